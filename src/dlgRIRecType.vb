@@ -1,0 +1,48 @@
+Option Strict Off
+Option Explicit On
+Imports VB = Microsoft.VisualBasic
+Friend Class dlgRIRecType
+	Inherits System.Windows.Forms.Form
+	
+	Private Sub CancelButton_Renamed_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton_Renamed.Click
+		Me.Tag = "" ' disallow RILoad
+		Me.Hide()
+    End Sub
+	
+	Private Sub dlgRIRecType_KeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+		' KeyPreview is set, so these keys work whichever control has focus.
+		If e.KeyCode = System.Windows.Forms.Keys.Escape Then
+			'cancel
+			Me.Tag = ""
+			Me.Hide()
+		ElseIf e.KeyCode = System.Windows.Forms.Keys.F1 Then 
+            System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm\RILoad.htm")
+        End If
+
+    End Sub
+	
+	Private Sub dlgRIRecType_Load(ByVal Sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+
+		Call LoadFormLocationSize(Me)
+	End Sub
+	
+	Private Sub OKButton_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
+
+        If optII.Checked Then
+            Me.Tag = "II"
+        ElseIf optRC.Checked Then
+            Me.Tag = "RC"
+        ElseIf optRI.Checked Then
+            Me.Tag = "RI"
+        ElseIf optRO.Checked Then
+            Me.Tag = "RO"
+        Else
+            ' No option checked also lands here, so OK with nothing picked returns TX.
+            Me.Tag = "TX"
+        End If
+
+        ' Hide rather than Close keeps the form and its Tag readable by the caller.
+        Me.Hide()
+
+    End Sub
+End Class

@@ -1,0 +1,53 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuEditTransmittal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuEditRstFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditHgz As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditLbyL As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditMult As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDel2N As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuEditDefaults As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditInstDat As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditRILoad As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditRods As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewAbs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewBms As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewBok As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewErr As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewNeighbors As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewNMO As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewRILD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewRunList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewSegments As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewStats As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTranslate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransDigiloop As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransDigiloopDSD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransXML As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransTDS As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMelvoLio As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransRaw As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransZeiss As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDosToUnix As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuUnixToDos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuHgzToB6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuR5ToHgz As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTransB6ToHgz As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuHgfToLvl As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCheck As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuChkLvl As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuChkVObs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuChkCalRec As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAddDummyDesc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAddPids As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuChangeElev As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,56 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuChgTZ As ToolStripMenuItem
+    Friend WithEvents mnuChgSSN As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem13 As ToolStripSeparator
+    Friend WithEvents mnuCombine As ToolStripMenuItem
+    Friend WithEvents mnuSplitLvlFile As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem14 As ToolStripSeparator
+    Friend WithEvents mnuCompSun As ToolStripMenuItem
+    Friend WithEvents mnuCompLvlDh As ToolStripMenuItem
+    Friend WithEvents mnuConvertTime As ToolStripMenuItem
+    Friend WithEvents mnuPredictTemps As ToolStripMenuItem
+    Friend WithEvents mnuRenum As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem15 As ToolStripSeparator
+    Friend WithEvents mnuFindProbChar As ToolStripMenuItem
+    Friend WithEvents mnuTZCalc As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem16 As ToolStripSeparator
+    Friend WithEvents mnuOptions As ToolStripMenuItem
+    Friend WithEvents mnuAddPidsdes As ToolStripMenuItem
+    Friend WithEvents mnuAddPIDsRestart As ToolStripMenuItem
+    Friend WithEvents mnuAddPos As ToolStripMenuItem
+    Friend WithEvents mnuConvTimeLVL As ToolStripMenuItem
+    Friend WithEvents mnuConvTimeHGZ As ToolStripMenuItem
+    Friend WithEvents mnuRenumber As ToolStripMenuItem
+    Friend WithEvents mnuRenumInstDat As ToolStripMenuItem
+    Friend WithEvents mnuRenumRodsDat As ToolStripMenuItem
+    Friend WithEvents mnuChgProgDefaults As ToolStripMenuItem
+    Friend WithEvents mnuWebTools As ToolStripMenuItem
+    Friend WithEvents mnuAerial As ToolStripMenuItem
+    Friend WithEvents mnuAViewProj As ToolStripMenuItem
+    Friend WithEvents mnuAViewConstraints As ToolStripMenuItem
+    Friend WithEvents mnuViewLevelProj As ToolStripMenuItem
+    Friend WithEvents mnuLocus As ToolStripMenuItem
+    Friend WithEvents mnuProjProp As ToolStripMenuItem
+    Friend WithEvents mnuUpdate As ToolStripMenuItem
+    Friend WithEvents mnuUpDtContrib As ToolStripMenuItem
+    Friend WithEvents mnuUpDtCountry As ToolStripMenuItem
+    Friend WithEvents mnuUpdtInst As ToolStripMenuItem
+    Friend WithEvents mnuUpDtRods As ToolStripMenuItem
+    Friend WithEvents mnuUpdateProgram As ToolStripMenuItem
+    Friend WithEvents mnuHelp As ToolStripMenuItem
+    Friend WithEvents mnuTransHelp As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem17 As ToolStripSeparator
+    Friend WithEvents mnuHelpAbout As ToolStripMenuItem
+    Friend WithEvents OFD1 As OpenFileDialog
+    Friend WithEvents SFD1 As SaveFileDialog
+    Friend WithEvents PD1 As PrintDialog
+    Friend WithEvents PB As ProgressBar
+    Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
+    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents FBD1 As FolderBrowserDialog
+    Friend WithEvents FtD1 As FontDialog
+    Friend WithEvents mnuRecent As ToolStripMenuItem
+    Friend WithEvents mnuBySSN As ToolStripMenuItem
+End Class
