@@ -64,7 +64,7 @@ Public Class DlgTrouble
                     Cursor.Current = Cursors.WaitCursor
                     Application.DoEvents()
                     'Upload the file as Trouble/MMDD-HHMMSS-FileName
-                    strSFTPDir = "ftp://uploads.example/Trouble/" & Format(Now, "MMdd-HHmmss") & "-" & strFName
+                    strSFTPDir = BaseFtp & "/Trouble/" & Format(Now, "MMdd-HHmmss") & "-" & strFName
                     FtpUpldFile("reporter@uploads.example", "<FTP_PASSWORD>",
                         strSFTPDir, strFName, strResponse, strAllForms)
                     If strAllForms <> "" Then
@@ -73,8 +73,8 @@ Public Class DlgTrouble
                     End If
 
                     Application.DoEvents()
-                    dblTimer = Timer
-                    While Timer - dblTimer < 0.2
+                    dblTimer = DateAndTime.Timer
+                    While DateAndTime.Timer - dblTimer < 0.2
                     End While
 
                 End If
@@ -110,13 +110,13 @@ Public Class DlgTrouble
                     "Description of problem: " & txtProblem.Text & vbNewLine & vbNewLine &
                     "Files included: " & vbNewLine & txtFiles.Text
         STF(strFName, strProbDesc, strAllForms)
-        dblTimer = Timer
-        While Timer - dblTimer < 0.2
+        dblTimer = DateAndTime.Timer
+        While DateAndTime.Timer - dblTimer < 0.2
         End While
 
         'Upload the trouble report
         FtpUpldFile("reporter@uploads.example", "<FTP_PASSWORD>",
-                    "ftp://uploads.example/Trouble/" & Format(Now, "MMdd-HHmmss") & "-" & strFName, strFName, strResponse, strAllForms)
+                    BaseFtp & "/Trouble/" & Format(Now, "MMdd-HHmmss") & "-" & strFName, strFName, strResponse, strAllForms)
         If strAllForms <> "" Then
             'An error occurred; skip through to exit
             GoTo Err_OKButtonclick

@@ -91,7 +91,7 @@ ErrHandler:
         ' left open by the failed step.
         FileClose()
         MsgBox(Err.Description, , "Create RILoad File")
-        SaveErrorInfo(Err.Description, , Me.Name, "mnuCreateRIScript_Click")
+        SaveErrorInfo(Err.Description, "", Me.Name, "mnuCreateRIScript_Click")
     End Sub
 
     Private Sub mnuCreateRunList_Click(sender As System.Object, _
@@ -292,7 +292,7 @@ ErrHandler:
 ErrHandler:
         FileClose()
         MsgBox(Err.Description, , "Edit .lvl File")
-        SaveErrorInfo(Err.Description, , Me.Name, "mnuEditLvl_Click")
+        SaveErrorInfo(Err.Description, "", Me.Name, "mnuEditLvl_Click")
     End Sub
 
     Private Sub mnuEditMult_Click(sender As System.Object, _
@@ -320,7 +320,7 @@ ErrHandler:
 ErrHandler:
         FileClose()
         MsgBox(Err.Description)
-        SaveErrorInfo(Err.Description, , Me.Name, "mnuEditMult.Click")
+        SaveErrorInfo(Err.Description, "", Me.Name, "mnuEditMult.Click")
     End Sub
 
     Private Sub mnuEditRILoad_Click(sender As System.Object, _
@@ -396,7 +396,7 @@ ErrHandler:
 ErrHandler:
         FileClose()
         MsgBox(Err.Description, , "Edit Report")
-        SaveErrorInfo(Err.Description, , Me.Name, "mnuEditRpt.Click")
+        SaveErrorInfo(Err.Description, "", Me.Name, "mnuEditRpt.Click")
     End Sub
 
     Private Sub mnuEditRstFile_Click(sender As System.Object, _
@@ -411,7 +411,7 @@ ErrHandler:
 ErrHandler:
         FileClose()
         MsgBox(Err.Description, , "Edit Reset File")
-        SaveErrorInfo(Err.Description, , Me.Name, "mnuEditRstFile.Click")
+        SaveErrorInfo(Err.Description, "", Me.Name, "mnuEditRstFile.Click")
     End Sub
 
     Private Sub mnuEditTransmittal_Click(sender As System.Object, _

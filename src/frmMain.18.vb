@@ -111,9 +111,8 @@ Partial Public Class frmMain
 
         Ln += 10
         FileClose(Fl)
-        ' The recent-file entry holds two paths joined by "|". Anything reading it back must split
-        ' on that character.
-        mruMan.AddRecentFile(BbkObsFile & "|" & JobFileFullFname)
+        ' The recent-file entry holds two paths joined by " | ", as RecentFileClick splits it.
+        mruMan.AddRecentFile(BbkObsFile & " | " & JobFileFullFname)
         mnuEdit.Enabled = True
         mnuView.Enabled = True
         mnuTranslate.Enabled = True

@@ -141,7 +141,7 @@ Partial Public Class frmMain
         tod = Parsable1.ToShortDateString
         ' Timer counts seconds since midnight, so this gives hours. For example, 13:30 is 48600 /
         ' 3600 = 13.5, which is "afternoon".
-        l = Timer / 3600
+        l = DateAndTime.Timer / 3600
         If l < 12 Then
             timeOfDay = "morning"
         ElseIf l < 18 Then

@@ -176,9 +176,9 @@ Partial Public Class frmMain
         Dim e12 As Double
         Dim k As Short
         Dim raw_stream(0) As String
-        ' If either settings file is missing, the defaults dialog is opened before the files are
+        ' If Melvolio.ini is missing, the defaults dialog is opened before the files are
         ' read.
-        If Not My.Computer.FileSystem.FileExists(My.Application.Info.DirectoryPath & "\Melvolio.ini") Or Not My.Computer.FileSystem.FileExists(My.Application.Info.DirectoryPath & "\Defaults.txt") Then
+        If Not My.Computer.FileSystem.FileExists(My.Application.Info.DirectoryPath & "\Melvolio.ini") Then
             mnuChgProgDefaults.PerformClick()
         End If
         ' Melvolio.ini must be read first, because it sets SupportFilePath, where Defaults.txt is
@@ -212,6 +212,8 @@ Partial Public Class frmMain
                     End If
             End Select
         Next k
+        ' A missing Defaults.txt opens the defaults dialog, which writes it under SupportFilePath.
+        If Not My.Computer.FileSystem.FileExists(SupportFilePath & "Defaults.txt") Then mnuChgProgDefaults.PerformClick()
         If Not My.Computer.FileSystem.FileExists(SupportFilePath & "Defaults.txt") Then
             ' The caller reports the missing file through ErrMsg.
             ErrMsg = ErrMsg & "Defaults.txt" & vbCrLf

@@ -49,7 +49,7 @@ Public Class frmRegister
         Cursor.Current = Cursors.WaitCursor
         System.Windows.Forms.Application.DoEvents()
 
-        Call FtpUpldFile("uploader@upload.example", "YOUR_FTP_PASSWORD", "ftp://upload.example/Register/" + sfn, sfn, sEmail, strMsg)
+        Call FtpUpldFile("uploader@upload.example", "YOUR_FTP_PASSWORD", BaseFtp & "/Register/" + sfn, sfn, sEmail, strMsg)
 
         ' A non-empty strMsg after the upload is treated as failure.
         If strMsg <> "" Then
@@ -58,8 +58,8 @@ Public Class frmRegister
 
         System.Windows.Forms.Application.DoEvents()
 
-        sWork = Timer
-        Do Until Timer - sWork >= 0.2
+        sWork = DateAndTime.Timer
+        Do Until DateAndTime.Timer - sWork >= 0.2
         Loop
 
         Me.Close()

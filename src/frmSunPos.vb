@@ -152,7 +152,7 @@ Handles MyBase.FormClosing
         Exit Sub
 D1:
         MsgBox(Err.Description)
-        modFU.SaveErrorInfo(Err.Description, , Name, "CurrentTime")
+        modFU.SaveErrorInfo(Err.Description, "", Name, "CurrentTime")
     End Sub
     ' The Value property returns a DateTime but also provides a date and/or time in the string in the Text Property.
     ' So set the date and/or time values in DTP1.Value. The data is then converted to text and returned.

@@ -50,7 +50,7 @@ Friend Class frmTrans
       ' A title of 70 or more characters is split at the first space at or after position 30, and
       ' each half is centred on its own line.
       Pos1 = CShort(InStr(30, gblProjTitle, " "))
-      Pt1 = Left(gblProjTitle, Pos1 - 1)
+      Pt1 = Strings.Left(gblProjTitle, Pos1 - 1)
       Pt2 = Mid(gblProjTitle, Pos1 + 1)
       Pos1 = CShort((80 - Len(Pt1)) \ 2)
       PrintLine(FF, TAB(Pos1), Pt1)

@@ -411,7 +411,7 @@ MyErrorHandler:
             ' Example: D = 85 00 10 and R = 274 59 40 give 360 - R = 85 00 20, a spread of 10.0
             ' seconds and a mean of 85 00 15.
             vt1 = (vt1 + vt2) / 2
-            DegToDMS(vt1, txtUpMn.Text)
+            DegToDMS(vt1, txtUpMn.Text, 2, 1, False, False)
             txtUpD.Text = ""
             txtUpR.Text = ""
         End If
@@ -429,7 +429,7 @@ MyErrorHandler:
             sprd = Math.Abs(hz1 - hz2) * 3600
             txtLowSprd.Text = Fmt(sprd, "#0.0")
             hz1 = (hz1 + hz2) / 2
-            DegToDMS(hz1, txtLoMn.Text)
+            DegToDMS(hz1, txtLoMn.Text, 2, 1, False, False)
             txtLowD.Text = ""
             txtLowR.Text = ""
         End If
@@ -449,7 +449,7 @@ MyErrorHandler:
         If Trim(txtLowD.Text) = "" Then Exit Sub
         ' The leading space pads the two-digit direct format to the width of the three-digit
         ' reverse format.
-        txtLowD.Text = " " & FmtLatOrLon("N", txtLowD.Text, "DD MM SS.s")
+        txtLowD.Text = " " & FmtLatOrLon("N", txtLowD.Text, "DD MM SS.s", 1)
         dblVal = DMSToDeg(txtLowD.Text)
         ' Range checks: upper D at most 90, upper R at least 270, lower D at least 90, lower R at
         ' most 270. A failure only warns and leaves the value in place.
@@ -466,7 +466,7 @@ MyErrorHandler:
 
         On Error GoTo MyErrorHandler
         If Trim(txtUpD.Text) = "" Then Exit Sub
-        txtUpD.Text = " " & FmtLatOrLon("N", txtUpD.Text, "DD MM SS.s")
+        txtUpD.Text = " " & FmtLatOrLon("N", txtUpD.Text, "DD MM SS.s", 1)
 
         dblVal = DMSToDeg(txtUpD.Text)
         If dblVal > 90 Then MsgBox("Upper direct > 90 deg!") : Exit Sub
@@ -486,7 +486,7 @@ MyErrorHandler:
         Dim dblVal As Double
 
         If Trim(txtUpR.Text) = "" Then Exit Sub
-        txtUpR.Text = FmtLatOrLon("W", txtUpR.Text, "DDD MM SS.s")
+        txtUpR.Text = FmtLatOrLon("W", txtUpR.Text, "DDD MM SS.s", 1)
         dblVal = DMSToDeg(txtUpR.Text)
         If dblVal < 270 Then MsgBox("Upper reverse < 270 deg!") : Exit Sub
 
@@ -500,7 +500,7 @@ MyErrorHandler:
         Dim dblVal As Double
 
         If Trim(txtLowR.Text) = "" Then Exit Sub
-        txtLowR.Text = FmtLatOrLon("W", txtLowR.Text, "DDD MM SS.s")
+        txtLowR.Text = FmtLatOrLon("W", txtLowR.Text, "DDD MM SS.s", 1)
         dblVal = DMSToDeg(txtLowR.Text)
         If dblVal > 270 Then MsgBox("Lower reverse > 270 deg!") : Exit Sub
 

@@ -2,6 +2,7 @@ Partial Module modDsdata
 
     Public NdxFile As String = ""
     Public arrDsDataIndex() As String
+    Private GeoidModArr() As String   ' GeoidModel.dat lines, loaded on first use by ExportDsdata
     ''' <summary>
     ''' ErrMsg is written only when an error is raised, so a caller that wants to detect failure
     ''' must clear it before the call.

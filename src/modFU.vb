@@ -8,6 +8,7 @@ Module modFU
     Public gblMonitors As Short
     Public blnWorkOffline As Boolean
     Public blnCapsLockSet As Boolean
+    Public gCErrMessage As String = ""   ' extra error text from LoadComboCat, shown by frmDataSet
     ''' <summary>
     ''' Indices 1 to 16 are filled in Main, and index 0 stays unused.
     ''' </summary>
@@ -598,7 +599,7 @@ L0:
         intFNum1 = FreeFile()
 
         If LCase(Right(strFileName, 3)) = "dsc" Then
-            sngTimer = Timer
+            sngTimer = DateAndTime.Timer
             FileOpen(intFNum1, strFileName, OpenMode.Binary)
             intFNum2 = FreeFile()
             FileOpen(intFNum2, strTempName, OpenMode.Binary)
@@ -623,9 +624,9 @@ L0:
             ' already exists.
             Kill(strFileName)
             Rename(strTempName, strFileName)
-            sngTimer = Timer - sngTimer
+            sngTimer = DateAndTime.Timer - sngTimer
         Else
-            sngTimer = Timer
+            sngTimer = DateAndTime.Timer
             If strFileName <> "" Then
                 FileOpen(intFNum1, strFileName, OpenMode.Input)
                 strFiCon = InputString(intFNum1, LOF(intFNum1))
@@ -638,7 +639,7 @@ L0:
                 FilePut(intFNum1, strFiCon)
                 FileClose(intFNum1)
             End If
-            sngTimer = Timer - sngTimer
+            sngTimer = DateAndTime.Timer - sngTimer
         End If
         Exit Sub
 

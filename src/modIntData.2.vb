@@ -56,7 +56,7 @@ Partial Module modIntData
         'PHOTO FILE NAME MUST BE PUT ON THE END of the PhotoNumFromNGS string after the &filename= tag.
 
         For intRecCtr = 1 To 50
-            strURLPID = "https://www.ngs.noaa.gov/get_image/ListImages?p="
+            strURLPID = BaseUrl & "/get_image/ListImages?p="
             For intCtr = 0 To 99
                 ' intPBValue is the offset of the current batch: 0, 100, 200 and so on. Blank
                 ' entries are left out of the request.
@@ -146,7 +146,7 @@ NextRec:
             GetIntBinaryData(strPhotoNum, arrBytes, 1, ErrMsg)
             PhotoFile = Mid(strPhotoNum, InStrRev(strPhotoNum, "/") + 1)
         Else
-            strURL = "https://www.ngs.noaa.gov/cgi-bin/get_image.prl?PROCESSING=get_image&PID=" & strPid & "&filename=" & PhotoFile
+            strURL = BaseUrl & "/cgi-bin/get_image.prl?PROCESSING=get_image&PID=" & strPid & "&filename=" & PhotoFile
             GetIntBinaryData(strURL, arrBytes, 1, ErrMsg)
         End If
 

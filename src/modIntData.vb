@@ -16,7 +16,7 @@ Partial Module modIntData
 
     Public Function IsWebConnected(Optional strURI As String = "https://www.google.com") As Boolean
 
-        Dim objUri As Uri = New Uri(strURI)
+        Dim objUri As Uri = New Uri(BaseUrl & "/")
         Dim webReq As WebRequest
 
         webReq = WebRequest.Create(objUri)
@@ -632,7 +632,7 @@ L0:
         Dim strName As String = ""
         Dim arrPhotos() As String
         Dim strText As String = ""
-        Dim strTXD As String = "https://www.ngs.noaa.gov/cgi-bin/get_image.prl?" & "PROCESSING=list" & "&PID=" & strPid
+        Dim strTXD As String = BaseUrl & "/cgi-bin/get_image.prl?" & "PROCESSING=list" & "&PID=" & strPid
 
         ' When no photos are found, the result still has one element, left as Nothing.
         ReDim arrPhotoNames(0)

@@ -38,6 +38,7 @@ Partial Module modTransLate
         Dim NewTempScaleF As Short
         Dim SetUpCount As Short
         Dim IntShotKnt As Short
+        Dim FirstRecord As Short
         Dim PointNum As Short
         Dim BSum As Single
         Dim FSum As Single
@@ -132,7 +133,7 @@ Partial Module modTransLate
         SetUpCount = 0
         For FirstFileReadJ = LBound(InFileB) To UBound(InFileB)
             strLine = InFileB(FirstFileReadJ)
-            If Trim(strLine) <> "" And Microsoft.VisualBasic.Mid(strLine, 7, 1) <> "+" Then
+            If VB.Trim(strLine) <> "" And Microsoft.VisualBasic.Mid(strLine, 7, 1) <> "+" Then
                 ErrMsg = "Not a valid raw Leica file / file record." & vbCrLf & _
                 "'+' expected in col 7 (line number " & Str(FirstFileReadJ) & " )"
                 Exit Sub
@@ -472,7 +473,7 @@ Partial Module modTransLate
                         If Microsoft.VisualBasic.Mid(strLine, 81, 3) = "71." Then
                             CodePointNum = Val(Microsoft.VisualBasic.Mid(strLine, 92, 4))
                             If CodePointNum = 0 Then
-                                CodePointName = RemLeadZeros(Trim(Microsoft.VisualBasic.Mid(strLine, 88)))
+                                CodePointName = RemLeadZeros(VB.Trim(Microsoft.VisualBasic.Mid(strLine, 88)))
                             End If
                         End If
 
@@ -758,7 +759,7 @@ Partial Module modTransLate
                                         ObserverNumber = TargetNumbrs(CInt(Val(ObserverInitials)))
                                         ObserverInitials = TargCode(CInt(Val(ObserverInitials)))
                                     Else
-                                        If Trim(ObserverInitials) <> "" Then
+                                        If VB.Trim(ObserverInitials) <> "" Then
                                             For ObsIndex = LBound(TargCode) To UBound(TargCode)
                                                 If TargCode(ObsIndex) = ObserverInitials Then
                                                     ObserverNumber = TargetNumbrs(ObsIndex)

@@ -100,7 +100,7 @@ Partial Module modWriteDesc
 
         ' The search starts at the second character, so a leading Chr(0) is ignored. A null in the
         ' last position means the whole field was used, so no repositioning is needed.
-        X = InStr(2, strString, Chr$(0), CompareMethod.Binary)
+        X = InStr(2, strString, Chr(0), CompareMethod.Binary)
         If X > 0 And X < intChar_Count Then 'the desc text was written as a variable string. We'll
             'have to reconstruct this back to a variable string
             strString = Left(strString, X)

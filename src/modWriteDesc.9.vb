@@ -35,6 +35,7 @@ Partial Module modWriteDesc
         Dim PrevRow As String = ""
         Dim NextRow As String = ""
         Dim dtDateAdjusted As Date
+        Dim ar() As String
 
         ' Because ar is reset to one element just above, this check always passes and the geoid
         ' model table is read on every call.
