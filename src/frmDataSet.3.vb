@@ -176,8 +176,8 @@ Partial Friend Class frmDataSet
             Case ".bbk", ".lst", ".ha", "bbk", "lst", "ha"
                 fn = FreeFile()
                 ' No file name means nothing is opened and the form is left as it is.
-                If BbkFile = "" Then Exit Sub
-                FileOpen(fn, BbkFile, OpenMode.Input)
+                If BbkDesFile = "" Then Exit Sub
+                FileOpen(fn, BbkDesFile, OpenMode.Input)
                 'Read first line and initialize textbox controls.
                 If Not EOF(fn) Then
                     inline = LineInput(fn)

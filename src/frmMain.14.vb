@@ -106,6 +106,9 @@ Partial Public Class frmMain
                     GoTo ReadBbKObsError
                 End If
                 Organ = Trim(Mid(RecLine, 25, 40))
+                ' The header holds the project's job code in columns 8-9; the end lines read it
+                ' from frmDataSet.
+                frmDataSet.txtJobCode.Text = Mid(RecLine, 8, 2)
             End If
             ' Ln is the sequence number in columns 1-6. StopRunning keeps the last one seen
             ' for each part.

@@ -301,7 +301,7 @@ Partial Public Class frmMain
         Response = MsgBox("Add new observations?", vbYesNo)
         If Response = vbYes Then
             With frmRstGenInfo
-                .Show()
+                .ShowDialog()
                 If .Tag = "Okay" Then
                     Make90Records(strData)
                     ' Make90Records reports failure through strData, which the handler logs.

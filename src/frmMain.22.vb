@@ -215,7 +215,7 @@ Partial Public Class frmMain
 		PrintFile(AbsFile)
 	End Sub
 	Private Sub mnuPrintAdjBms_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPrintAdjBms.Click
-		PrintFile(BbkObsFile)
+		PrintFile(BmsFile)
 	End Sub
 	Private Sub mnuPrintChkLst_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPrintChkLst.Click
 		' Lines here run past 75 and under 91 characters, so PrintDoc chooses 10-point portrait.

@@ -308,7 +308,7 @@ ErrHandler:
                     End If
                 End If
                 If Trim(strData) <> "" Then
-                    If idx <= StopRunning(intPart) Then
+                    If Val(Strings.Left(strData, 6)) <= StopRunning(intPart) Then
                         PrintLine(idxFile2, strData)
                     Else
                         PrintLine(idxFile3, strData)

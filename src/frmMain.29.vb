@@ -88,7 +88,7 @@ Partial Public Class frmMain
             LevLineExists(Part) = True
         Else
 
-            ' For an existing part, the file is split at StopRunning(Part) lines. It is then
+            ' For an existing part, the file is split after the record numbered StopRunning(Part). It is then
             ' rebuilt from the two pieces so that the line numbering can continue from the last
             ' line.
             DelLastLine()
@@ -115,7 +115,7 @@ Partial Public Class frmMain
                 End If
 
 
-                If LnCtr <= StopRunning(Part) Then
+                If Val(VB.Left(LevLineStr, 6)) <= StopRunning(Part) Then
                     PrintLine(J, LevLineStr)
                 Else
                     PrintLine(K, LevLineStr)
