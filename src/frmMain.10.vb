@@ -119,11 +119,11 @@ EditLvlFileError:
         End If
         'save a backup of the hgz
         ObsFileBak = VB.Left(BbkObsFile, Len(BbkObsFile) - 4) + ".bak"
-        ' The copy is made before the delete so the unsorted file goes to the recycle bin while a
-        ' working copy keeps the original path. Left(..., Len - 4) assumes a four-character
-        ' extension such as ".hgz".
+        ' The copy is made before the delete so a working copy keeps the original path.
+        ' Left(..., Len - 4) assumes a four-character extension such as ".hgz". Kill, because
+        ' Mono's DeleteFile with a RecycleOption deletes the path as a folder and fails.
         FileCopy(BbkObsFile, ObsFileBak)
-        My.Computer.FileSystem.DeleteFile(BbkObsFile, UIOption.OnlyErrorDialogs, RecycleOption.SendToRecycleBin)
+        Kill(BbkObsFile)
         Rename(ObsFileBak, BbkObsFile)
         ObsFileTmp = gblAppDataFolder + "Tempfle.tmp"
         ' The sorted result goes to a temporary file. The original is replaced only when ErrMsg

@@ -41,8 +41,9 @@ Partial Public Class frmMain
 
         BbkObsFile = LCase(SFD1.FileName)
         If File.Exists(BbkObsFile) Then
-            ' Any old file goes to the Recycle Bin before the new header is written.
-            My.Computer.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            ' Any old file is deleted before the new header is written (Kill: Mono's DeleteFile
+            ' with a RecycleOption deletes the path as a folder and fails).
+            Kill(BbkObsFile)
         End If
 
         Me.Text = My.Application.Info.Title & "     " & BbkObsFile

@@ -54,9 +54,9 @@ Partial Public Class frmMain
         FileCopy(BbkObsFile, strBackupName)
 
         ' Together with the rename below, this leaves the project file under its own name with the
-        ' contents it had on opening. The earlier copy goes to the Recycle Bin and no .bak file
-        ' remains.
-        My.Computer.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+        ' contents it had on opening, and no .bak file remains. Kill, because Mono's DeleteFile
+        ' with a RecycleOption deletes the path as a folder and fails.
+        Kill(BbkObsFile)
         Rename(strBackupName, BbkObsFile)
 
         If FType(BbkObsFile) = "TEXT - UNIX" Then
@@ -273,7 +273,7 @@ Partial Public Class frmMain
         'Save .hgz88 file name
         RstObsFile = LCase(OFD1.FileName)
 
-        If My.Computer.FileSystem.FileExists(OFD1.FileName) Then
+        If My.Computer.FileSystem.FileExists(OFD1.FileName) And OFD1.FileName <> RstObsFile Then
             ' The file on disk is renamed to the lowercase name kept in RstObsFile, so only the
             ' letter case changes.
             Rename(OFD1.FileName, RstObsFile)

@@ -295,9 +295,9 @@ ErrHandler:
             idxFile1 = FreeFile()
             FileOpen(idxFile1, BbkObsFile, OpenMode.Input)
             idxFile2 = FreeFile()
-            FileOpen(idxFile2, gblAppDataFolder & "BbkTemp1.tmp", OpenMode.Output)
+            FileOpen(idxFile2, gblAppDataFolder & "bbktemp1.tmp", OpenMode.Output)
             idxFile3 = FreeFile()
-            FileOpen(idxFile3, gblAppDataFolder & "Bbktemp2.tmp", OpenMode.Output)
+            FileOpen(idxFile3, gblAppDataFolder & "bbktemp2.tmp", OpenMode.Output)
 
             While Not EOF(idxFile1)
                 strData = LineInput(idxFile1)

@@ -97,10 +97,10 @@ Partial Public Class frmMain
             FileOpen(I, BbkObsFile, OpenMode.Input)
 
             J = CShort(FreeFile())
-            FileOpen(J, gblAppDataFolder & "BbkTemp1.tmp", OpenMode.Output)
+            FileOpen(J, gblAppDataFolder & "bbktemp1.tmp", OpenMode.Output)
 
             K = CShort(FreeFile())
-            FileOpen(K, gblAppDataFolder & "Bbktemp2.tmp", OpenMode.Output)
+            FileOpen(K, gblAppDataFolder & "bbktemp2.tmp", OpenMode.Output)
 
             Do While Not EOF(I)
                 LevLineStr = LineInput(I)
@@ -127,8 +127,6 @@ Partial Public Class frmMain
             FileClose(I, J, K)
             Kill(BbkObsFile)
 
-            ' Windows file names ignore case, so "bbktemp1.tmp" is the file written as
-            ' "BbkTemp1.tmp" above.
             VB.Rename(gblAppDataFolder & "bbktemp1.tmp", BbkObsFile)
 
             FileOpen(I, BbkObsFile, OpenMode.Append)

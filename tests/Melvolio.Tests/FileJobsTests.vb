@@ -1,0 +1,126 @@
+Imports System.Reflection
+
+''' <summary>The File, Options and Help menu jobs, run through their menu items.</summary>
+Public Class FileJobsTests
+    ''' <summary>A new lower-case folder holding copies of the named test files.</summary>
+    Private Shared Function Folder(ParamArray names() As String) As String
+        Dim dir = Path.Combine("/tmp", "melvfile" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        For Each n In names
+            Dim src = Path.Combine(Ui.AppDir, "data", "file", n)
+            If Not File.Exists(src) Then src = Path.Combine(Ui.AppDir, "data", "sample", n)
+            File.Copy(src, Path.Combine(dir, n))
+        Next
+        Return dir
+    End Function
+
+    ''' <summary>Queues Cancel for the next open or save dialog.</summary>
+    Friend Shared Sub CancelFile()
+        Ui.Answer(Function(f) f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance) IsNot Nothing,
+                  Sub(f) Ui.ClickButton(f, "Cancel"))
+    End Sub
+
+    ''' <summary>Queues a reply for the next InputBox.</summary>
+    Friend Shared Sub Reply(text As String)
+        Ui.Answer(Function(f) f.GetType().Assembly IsNot GetType(Melvolio.frmMain).Assembly AndAlso
+                      Ui.MessageText(f) Is Nothing AndAlso f.Controls.OfType(Of TextBox)().Any(),
+                  Sub(f)
+                      f.Controls.OfType(Of TextBox)().First().Text = text
+                      Ui.ClickButton(f, "OK")
+                  End Sub)
+    End Sub
+
+    ''' <summary>Opens a .hgz project through File > Open > .hgz with its description file.</summary>
+    Friend Shared Sub OpenHgz(hgz As String, des As String)
+        Ui.PickFile(hgz)
+        If des Is Nothing Then CancelFile() Else Ui.PickFile(des)
+        Ui.Run(Sub() Ui.Main.mnuFileOpenHgz.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub NewHgzPrefillsFromBbkDescription()
+        Ui.Reset()
+        Dim dir = Folder("proj.bbk")
+        Dim code As String = Nothing
+        Ui.PickFile(Path.Combine(dir, "new.hgz"))
+        Ui.PickFile(Path.Combine(dir, "proj.bbk"))
+        Ui.Answer(Of Melvolio.frmDataSet)(Sub(f)
+                                               code = f.txtJobCode.Text
+                                               f.cmdCancel.PerformClick()
+                                           End Sub)
+        Ui.Run(Sub() Ui.Main.mnuFileNewHgz.PerformClick())
+        Assert.Equal("XY", code)
+        Dim head = File.ReadAllLines(Path.Combine(dir, "new.hgz"))(0)
+        Assert.StartsWith("000010*XY*VERTOBS MDOT  MARYLAND DEPARTMENT", head)
+    End Sub
+
+    ''' <summary>Fills the reset form's required fields and presses OK.</summary>
+    Private Shared Sub AnswerReset(newDesig As String)
+        Ui.Answer(Of Melvolio.frmRstGenInfo)(Sub(f)
+                                                  f.cboState.Text = "MD"
+                                                  f.txtAccession.Text = "L27345"
+                                                  f.txtOrigDesignation.Text = "K 512"
+                                                  f.txtOrigPID.Text = "AB1234"
+                                                  f.txtOrigElev.Text = "112.34567"
+                                                  f.txtYrSet.Text = "1998"
+                                                  f.cboVDatum.Text = "88"
+                                                  f.txtNewMkDesig.Text = newDesig
+                                                  f.txtNewYrSet.Text = "2024"
+                                                  f.cmdOkay.PerformClick()
+                                              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewHgz88WritesResetRecords()
+        Ui.Reset()
+        Dim dir = Folder()
+        Dim rst = Path.Combine(dir, "reset.hgz88")
+        Ui.PickFile(rst)
+        AnswerReset("K 512 RESET")
+        Ui.Run(Sub() Ui.Main.mnuFileNewRst.PerformClick())
+        Assert.Contains("Done!", Ui.Messages)
+        Dim codes = File.ReadAllLines(rst).Select(Function(l) l.Substring(6, 4)).ToArray()
+        Assert.Equal({"*MD*", "*10*", "*11*", "*90*", "*91*", "*92*"}, codes)
+    End Sub
+
+    <Fact>
+    Public Sub OpenHgz88AddsRecordsFromItsDialog()
+        Ui.Reset()
+        Dim dir = Folder()
+        Dim rst = Path.Combine(dir, "reset.hgz88")
+        Ui.PickFile(rst)
+        AnswerReset("K 512 RESET")
+        Ui.Run(Sub() Ui.Main.mnuFileNewRst.PerformClick())
+        Dim before = File.ReadAllLines(rst).Length
+        Ui.Reset()
+        Ui.PickFile(rst)
+        CancelFile()
+        Ui.Press("Add new observations?", "Yes")
+        AnswerReset("K 512 RESET 2")
+        Ui.Run(Sub() Ui.Main.mnuFileOpenRst.PerformClick())
+        Assert.Contains("Done!", Ui.Messages)
+        Dim lines = File.ReadAllLines(rst)
+        Assert.Equal(before + 3, lines.Length)
+        Assert.Contains(lines, Function(l) l.Contains("K 512 RESET 2"))
+    End Sub
+
+    <Fact>
+    Public Sub ImportNormalLvlLandsInItsPart()
+        Ui.Reset()
+        Dim dir = Folder("twopart.hgz", "sample1.lvl")
+        Dim hgz = Path.Combine(dir, "twopart.hgz")
+        OpenHgz(hgz, Nothing)
+        Ui.Reset()
+        Ui.PickFile(Path.Combine(dir, "sample1.lvl"))
+        Reply("1")
+        Ui.Run(Sub() Ui.Main.mnuImportNormalLvl.PerformClick())
+        Assert.Contains("Processing Complete!", Ui.Messages)
+        Dim lines = File.ReadAllLines(hgz).Where(Function(l) l.Trim() <> "").ToList()
+        Dim part2 = lines.FindIndex(Function(l) l.Substring(6, 4) = "*10*" AndAlso l.Substring(18, 4) = "   2")
+        Dim setups = lines.Select(Function(l, i) If(l.Substring(6, 4) = "*40*", i, -1)).Where(Function(i) i >= 0).ToList()
+        ' The new setup goes into part 1, before part 2 begins; the end line keeps the job code.
+        Assert.Equal(3, setups.Count)
+        Assert.True(setups(1) < part2, String.Join(vbLf, lines))
+        Assert.EndsWith("*AB*", lines.Last())
+    End Sub
+End Class
