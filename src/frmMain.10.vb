@@ -130,8 +130,7 @@ EditLvlFileError:
         ' comes back empty, and otherwise it is left as it was.
         SortHgzByDate(BbkObsFile, ObsFileTmp, ErrMsg)
         If ErrMsg = "" Then
-            ' Kill deletes for good. The recycle-bin copy from the step above still holds the
-            ' unsorted data.
+            ' Kill deletes for good.
             Kill(BbkObsFile)
             Rename(ObsFileTmp, BbkObsFile)
             ' Renumber runs only after the sorted file has taken the original name.

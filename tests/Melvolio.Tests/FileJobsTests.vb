@@ -123,4 +123,118 @@ Public Class FileJobsTests
         Assert.True(setups(1) < part2, String.Join(vbLf, lines))
         Assert.EndsWith("*AB*", lines.Last())
     End Sub
+
+    ''' <summary>Runs a print job, pressing OK in its print dialog, and hands back the text of the PDF that the default (cups-pdf) printer made.</summary>
+    Friend Shared Function Printed(job As Action) As String
+        Dim home = File.ReadAllLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(f) f(0) = Environment.UserName)(5)
+        Dim pdfDir = Path.Combine(home, "PDF")
+        Directory.CreateDirectory(pdfDir)
+        Dim before = Directory.GetFiles(pdfDir, "*.pdf")
+        Ui.Answer(Function(f) f.GetType().FullName = "System.Windows.Forms.CommonDialog+DialogForm" AndAlso f.Text = "Print",
+                  Sub(f) Ui.ClickButton(f, "OK"))
+        Ui.Run(job)
+        Assert.Contains("1 Pages sent to printer", Ui.Messages)
+        For i = 1 To 60
+            Dim made = Directory.GetFiles(pdfDir, "*.pdf").Except(before).ToList()
+            If made.Count > 0 Then
+                Threading.Thread.Sleep(500)
+                Dim p = Process.Start(New ProcessStartInfo("pdftotext", """" & made(0) & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                Dim text = p.StandardOutput.ReadToEnd()
+                p.WaitForExit()
+                Return text
+            End If
+            Threading.Thread.Sleep(500)
+        Next
+        Throw New Exception("no PDF came out of the printer")
+    End Function
+
+    <Fact>
+    Public Sub PrintAdjBmsPrintsTheBmsFile()
+        Ui.Reset()
+        Dim dir = Folder("twopart.hgz")
+        OpenHgz(Path.Combine(dir, "twopart.hgz"), Nothing)
+        File.WriteAllText(Path.Combine(dir, "twopart.bms"), "ADJUSTED BENCH MARKS LIST" & vbCrLf)
+        Ui.Reset()
+        Assert.Contains("ADJUSTED BENCH MARKS LIST", Printed(Sub() Ui.Main.mnuPrintAdjBms.PerformClick()))
+    End Sub
+
+    <Fact>
+    Public Sub PrintCheckListPrintsItsList()
+        Ui.Reset()
+        Dim text = Printed(Sub() Ui.Main.mnuPrintChkLst.PerformClick())
+        Assert.True(text.Trim().Length > 100, text)
+    End Sub
+
+    <Fact>
+    Public Sub PrintLvlPrintsTheChosenFile()
+        Ui.Reset()
+        Dim dir = Folder("sample1.lvl")
+        Ui.PickFile(Path.Combine(dir, "sample1.lvl"))
+        Assert.Contains("245 471503", Printed(Sub() Ui.Main.mnuPrintLvl.PerformClick()))
+    End Sub
+
+    <Fact>
+    Public Sub RiverCrossingFindsTheJobCodeOfAProjectWithoutDescription()
+        Ui.Reset()
+        Dim dir = Folder("twopart.hgz", "sample1.lvl")
+        OpenHgz(Path.Combine(dir, "twopart.hgz"), Nothing)
+        Ui.Reset()
+        Reply("1")
+        Ui.PickFile(Path.Combine(dir, "sample1.lvl"))
+        Ui.Run(Sub() Ui.Main.mnuImportRiverLvl.PerformClick())
+        ' The job code is found in the end line, so the job goes on to count the chosen files.
+        Assert.Contains(Ui.Messages, Function(m) m.Contains("Two files required!"))
+        Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("Job code not found"))
+    End Sub
+
+    <Fact>
+    Public Sub SortChronologicallyPutsSetupsInDateOrder()
+        Ui.Reset()
+        Dim dir = Folder("unsorted.hgz")
+        Dim hgz = Path.Combine(dir, "unsorted.hgz")
+        OpenHgz(hgz, Nothing)
+        Ui.Reset()
+        Ui.Run(Sub() Ui.Main.mnuSortFile.PerformClick())
+        Assert.Contains("Sorting complete!", Ui.Messages)
+        Dim dates = File.ReadAllLines(hgz).Where(Function(l) l.Length > 16 AndAlso l.Substring(6, 4) = "*40*").Select(Function(l) l.Substring(10, 6))
+        Assert.Equal({"240315", "240316"}, dates)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteErrorFilesDeletesThoseOfTheOpenProject()
+        Ui.Reset()
+        Dim dir = Folder("twopart.hgz")
+        OpenHgz(Path.Combine(dir, "twopart.hgz"), Nothing)
+        File.WriteAllText(Path.Combine(dir, "a.err"), "x")
+        File.WriteAllText(Path.Combine(dir, "b.err"), "x")
+        Ui.Reset()
+        Ui.Run(Sub() Ui.Main.mnuDeleteErrFiles.PerformClick())
+        Assert.Contains("Error files deleted.", Ui.Messages)
+        Assert.Empty(Directory.GetFiles(dir, "*.err"))
+    End Sub
+
+    <Fact>
+    Public Sub ListBySsnAndByDesignationToggleTheSavedSetting()
+        Ui.Reset()
+        Ui.Run(Sub()
+                   Ui.Main.mnuBySSN.Checked = False
+                   Ui.Main.mnuBySSN.PerformClick()
+                   Assert.True(Ui.Main.mnuBySSN.Checked)
+                   Assert.False(Ui.Main.mnuByDesig.Checked)
+                   Assert.Equal("True", GetSetting("Melvolio", "Settings", "ListbySSN"))
+                   Ui.Main.mnuByDesig.PerformClick()
+                   Assert.True(Ui.Main.mnuByDesig.Checked)
+                   Assert.Equal("False", GetSetting("Melvolio", "Settings", "ListbySSN"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ChangeTimeoutSavesTheNewTime()
+        Ui.Reset()
+        Reply("45")
+        Ui.Run(Sub() Ui.Main.mnuChgTimeout.PerformClick())
+        Assert.Contains("Timeout changed.", Ui.Messages)
+        Assert.Equal("45", GetSetting("Melvolio", "Settings", "Timeout"))
+        Assert.Equal(45, Melvolio.modIntData.gblTimeOut)
+    End Sub
 End Class
