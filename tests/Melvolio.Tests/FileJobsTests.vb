@@ -125,7 +125,7 @@ Public Class FileJobsTests
     End Sub
 
     ''' <summary>Runs a print job, pressing OK in its print dialog, and hands back the text of the PDF that the default (cups-pdf) printer made.</summary>
-    Friend Shared Function Printed(job As Action) As String
+    Friend Shared Function Printed(job As Action, Optional pages As Boolean = True) As String
         Dim home = File.ReadAllLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(f) f(0) = Environment.UserName)(5)
         Dim pdfDir = Path.Combine(home, "PDF")
         Directory.CreateDirectory(pdfDir)
@@ -133,7 +133,7 @@ Public Class FileJobsTests
         Ui.Answer(Function(f) f.GetType().FullName = "System.Windows.Forms.CommonDialog+DialogForm" AndAlso f.Text = "Print",
                   Sub(f) Ui.ClickButton(f, "OK"))
         Ui.Run(job)
-        Assert.Contains("1 Pages sent to printer", Ui.Messages)
+        If pages Then Assert.Contains("1 Pages sent to printer", Ui.Messages)
         For i = 1 To 60
             Dim made = Directory.GetFiles(pdfDir, "*.pdf").Except(before).ToList()
             If made.Count > 0 Then
@@ -236,5 +236,53 @@ Public Class FileJobsTests
         Assert.Contains("Timeout changed.", Ui.Messages)
         Assert.Equal("45", GetSetting("Melvolio", "Settings", "Timeout"))
         Assert.Equal(45, Melvolio.modIntData.gblTimeOut)
+    End Sub
+
+    ''' <summary>Presses a mouse button on the plot over the given point, as the plot's own mouse handler sees it.</summary>
+    Private Shared Sub MouseOnPoint(plot As Melvolio.frmPlotTrans, pt As Short, button As MouseButtons)
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim north = DirectCast(GetType(Melvolio.frmPlotTrans).GetField("North", flags).GetValue(plot), Double())
+        Dim east = DirectCast(GetType(Melvolio.frmPlotTrans).GetField("East", flags).GetValue(plot), Double())
+        Dim args = New Object() {north(pt), east(pt), 0, 0}
+        GetType(Melvolio.frmPlotTrans).GetMethod("UTMToScrXY", flags).Invoke(plot, args)
+        GetType(Control).GetMethod("OnMouseDown", flags).Invoke(plot, {New MouseEventArgs(button, 1, CInt(args(2)), CInt(args(3)), 0)})
+    End Sub
+
+    ''' <summary>Clicks a drop-down item as a mouse click does: its menu raises ItemClicked.</summary>
+    Friend Shared Sub ItemClicked(item As ToolStripItem)
+        GetType(ToolStrip).GetMethod("OnItemClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(item.Owner, {New ToolStripItemClickedEventArgs(item)})
+    End Sub
+
+    <Fact>
+    Public Sub PlotShowsThePointsWithGppcInversePointDataAndPrint()
+        Ui.Reset()
+        Dim dir = Folder("sample.hgz", "sample.des")
+        OpenHgz(Path.Combine(dir, "sample.hgz"), Path.Combine(dir, "sample.des"))
+        Ui.Reset()
+        Ui.Run(Sub()
+                   Ui.Main.mnuPlot.PerformClick()
+                   Dim plot = Melvolio.My.MyProject.Forms.frmPlotTrans
+                   Assert.True(plot.Visible, "plot: " & String.Join("/", Ui.Messages))
+                   plot.Refresh()
+                   Application.DoEvents()
+                   ' Right click on point 2, then the point menu's items.
+                   MouseOnPoint(plot, 2, MouseButtons.Right)
+                   ItemClicked(plot.mnuPtData)
+                   MouseOnPoint(plot, 2, MouseButtons.Right)
+                   ItemClicked(plot.Inverse)
+                   MouseOnPoint(plot, 3, MouseButtons.Left)
+                   MouseOnPoint(plot, 1, MouseButtons.Right)
+                   ItemClicked(plot.GPPC)
+                   Assert.True(Melvolio.My.MyProject.Forms.frmGPPC.Visible, "gppc: " & String.Join("/", Ui.Messages))
+                   Assert.Equal("0001", Melvolio.My.MyProject.Forms.frmGPPC.cboSource.Text)
+               End Sub)
+        Assert.Contains(Ui.Messages, Function(m) m.StartsWith("Pt# 2" & vbCrLf & "Desig L 512"))
+        Assert.Contains(Ui.Messages, Function(m) m.Contains("Meters"))
+        Ui.Reset()
+        Dim text = Printed(Sub() Melvolio.My.MyProject.Forms.frmPlotTrans.mnuPrintView.PerformClick(), False)
+        Ui.Run(Sub()
+                   Melvolio.My.MyProject.Forms.frmGPPC.Close()
+                   Melvolio.My.MyProject.Forms.frmPlotTrans.Close()
+               End Sub)
     End Sub
 End Class
