@@ -4,9 +4,11 @@ Friend Class frmLineInfo
 	Inherits System.Windows.Forms.Form
 	
 	Private Sub cmdCancel_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
-		' An empty Tag means the entries were not accepted. Nothing is saved.
+		' An empty Tag means the entries were not accepted. Nothing is saved. Close, not Hide:
+		' the dialog instance is kept either way, and Mono leaves the main window disabled after
+		' a hidden dialog.
 		Me.Tag = CStr("")
-		Me.Hide()
+		Me.Close()
 	End Sub
 	
 	Private Sub cmdOkay_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles cmdOkay.Click
@@ -22,10 +24,10 @@ Friend Class frmLineInfo
 		SaveSetting(My.Application.Info.Title, "Settings", "COP", Trim(txtChief.Text))
 		SaveSetting(My.Application.Info.Title, "Settings", "Running", Trim(txtRunning.Text))
 		SaveSetting(My.Application.Info.Title, "Settings", "Accession", Trim(txtAccession.Text))
-		' The caller reads Tag to tell Okay from Cancel. Hide keeps the instance so its fields can
-		' still be read.
+		' The caller reads Tag to tell Okay from Cancel. Closing a modal dialog keeps the instance,
+		' so its fields can still be read.
 		Me.Tag = CStr("Okay")
-		Me.Hide()
+		Me.Close()
 		
 	End Sub
 	
@@ -132,7 +134,7 @@ ErrorHandler:
 	Private Sub frmLineInfo_KeyDown(ByVal Sender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.Escape Then
 			Me.Tag = CStr("")
-			Me.Hide()
+			Me.Close()
 		ElseIf eventArgs.KeyCode = System.Windows.Forms.Keys.F1 Then 
 			System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm", System.Windows.Forms.HelpNavigator.Topic, "welcome.htm")
 		End If

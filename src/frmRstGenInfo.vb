@@ -38,9 +38,11 @@ Friend Class frmRstGenInfo
     End Sub
 
     Private Sub cmdCancel_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
-        ' An empty Tag tells the caller that nothing is to be saved.
+        ' An empty Tag tells the caller that nothing is to be saved. Close, not Hide: the
+        ' dialog instance is kept either way, and Mono leaves the main window disabled after a
+        ' hidden dialog.
         Me.Tag = ""
-        Me.Hide()
+        Me.Close()
     End Sub
 
 
@@ -57,10 +59,10 @@ Friend Class frmRstGenInfo
         End If
         CheckFormData(ErrMsg)
         If ErrMsg = "" Then
-            ' The caller reads Tag to tell Okay from Cancel. Hide keeps the entered values
+            ' The caller reads Tag to tell Okay from Cancel. Closing a modal dialog keeps the entered values
             ' readable after return.
             Me.Tag = "Okay"
-            Me.Hide()
+            Me.Close()
             Exit Sub
         End If
         '

@@ -78,6 +78,8 @@ Public Class FileJobsTests
         Ui.PickFile(rst)
         AnswerReset("K 512 RESET")
         Ui.Run(Sub() Ui.Main.mnuFileNewRst.PerformClick())
+        ' The main window is usable again once the dialog is gone.
+        Ui.Run(Sub() Assert.True(Ui.Main.Enabled))
         Assert.Contains("Done!", Ui.Messages)
         Dim codes = File.ReadAllLines(rst).Select(Function(l) l.Substring(6, 4)).ToArray()
         Assert.Equal({"*MD*", "*10*", "*11*", "*90*", "*91*", "*92*"}, codes)
@@ -284,5 +286,49 @@ Public Class FileJobsTests
                    Melvolio.My.MyProject.Forms.frmGPPC.Close()
                    Melvolio.My.MyProject.Forms.frmPlotTrans.Close()
                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenHgzLoadsTheProjectAndEnablesTheJobs()
+        Ui.Reset()
+        Dim dir = Folder("sample.hgz", "sample.des")
+        Dim hgz = Path.Combine(dir, "sample.hgz")
+        OpenHgz(hgz, Path.Combine(dir, "sample.des"))
+        Assert.True(Ui.Messages.Count = 0, String.Join("/", Ui.Messages))
+        Ui.Run(Sub()
+                   Assert.EndsWith(hgz, Ui.Main.Text)
+                   Assert.True(Ui.Main.mnuCreate.Enabled)
+                   Assert.True(Ui.Main.mnuPrint.Enabled)
+                   Assert.Equal("AB", Melvolio.My.MyProject.Forms.frmDataSet.txtJobCode.Text)
+               End Sub)
+        Assert.Equal(File.ReadAllText(Path.Combine(Ui.AppDir, "data", "sample", "sample.hgz")), File.ReadAllText(hgz))
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsSystemInfoRegistryAndClearsIt()
+        Ui.Reset()
+        Ui.Press("This will clear window locations", "Yes")
+        Ui.Run(Sub()
+                   Ui.Main.mnuHelpAbout.PerformClick()
+                   Dim about = Melvolio.My.MyProject.Forms.frmAbout
+                   Assert.True(about.Visible)
+                   Assert.Equal("About Melvolio", about.Text)
+                   about.cmdSysInfo.PerformClick()
+                   Dim info = Application.OpenForms.OfType(Of Melvolio.frmEdit)().Last()
+                   Assert.StartsWith("Computer Information:", info.txtEdit.Text)
+                   info.Close()
+                   about.btnRegistry.PerformClick()
+                   Dim tree = Melvolio.My.MyProject.Forms.frmTreeView
+                   Assert.True(tree.Visible)
+                   Assert.Contains(tree.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode)(), Function(n) n.Text.ToLower() = "settings")
+                   tree.Close()
+                   about.btnClearReg.PerformClick()
+                   Assert.Equal("Done!", Melvolio.My.MyProject.Forms.dlgSplashMsg.lblMsg.Text)
+                   Assert.True(Melvolio.My.MyProject.Forms.dlgSplashMsg.Visible)
+                   Assert.Null(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\VB and VBA Program Settings\Melvolio"))
+                   Melvolio.My.MyProject.Forms.dlgSplashMsg.Close()
+                   about.Close()
+               End Sub)
+        SaveSetting("Melvolio", "Settings", "Registered", "Y")
     End Sub
 End Class
