@@ -88,9 +88,9 @@ Partial Public Class frmMain
             LevLineExists(Part) = True
         Else
 
-            ' For an existing part, the file is split after the record numbered StopRunning(Part). It is then
-            ' rebuilt from the two pieces so that the line numbering can continue from the last
-            ' line.
+            ' For an existing part, the file is split after the record numbered StopRunning(Part).
+            ' It is then rebuilt from the two pieces so that the line numbering can continue from
+            ' the last line.
             DelLastLine()
 
             I = CShort(FreeFile())

@@ -59,8 +59,8 @@ Friend Class frmRstGenInfo
         End If
         CheckFormData(ErrMsg)
         If ErrMsg = "" Then
-            ' The caller reads Tag to tell Okay from Cancel. Closing a modal dialog keeps the entered values
-            ' readable after return.
+            ' The caller reads Tag to tell Okay from Cancel. Closing a modal dialog keeps the
+            ' entered values readable after return.
             Me.Tag = "Okay"
             Me.Close()
             Exit Sub
