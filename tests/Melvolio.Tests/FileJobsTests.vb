@@ -126,6 +126,26 @@ Public Class FileJobsTests
         Assert.EndsWith("*AB*", lines.Last())
     End Sub
 
+    <Fact>
+    Public Sub ImportNormalLvlStartsANewPart()
+        Ui.Reset()
+        Dim dir = Folder("twopart.hgz", "sample1.lvl")
+        Dim hgz = Path.Combine(dir, "twopart.hgz")
+        OpenHgz(hgz, Nothing)
+        Ui.Reset()
+        Ui.PickFile(Path.Combine(dir, "sample1.lvl"))
+        Reply("3")
+        Ui.Answer(Of Melvolio.frmLineInfo)(Sub(f)
+                                                f.txtPart.Text = "3"
+                                                f.cmdOkay.PerformClick()
+                                            End Sub)
+        Ui.Run(Sub() Ui.Main.mnuImportNormalLvl.PerformClick())
+        Assert.Contains("Processing Complete!", Ui.Messages)
+        Assert.Contains(File.ReadAllLines(hgz), Function(l) l.Substring(6, 4) = "*10*" AndAlso l.Substring(18, 4).Trim() = "3")
+        ' The line dialog is gone and the main window is usable again.
+        Ui.Run(Sub() Assert.True(Ui.Main.Enabled))
+    End Sub
+
     ''' <summary>Runs a print job, pressing OK in its print dialog, and hands back the text of the PDF that the default (cups-pdf) printer made.</summary>
     Friend Shared Function Printed(job As Action, Optional pages As Boolean = True) As String
         Dim home = File.ReadAllLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(f) f(0) = Environment.UserName)(5)
