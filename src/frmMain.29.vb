@@ -88,19 +88,19 @@ Partial Public Class frmMain
             LevLineExists(Part) = True
         Else
 
-            ' For an existing part, the file is split at StopRunning(Part) lines. It is then
-            ' rebuilt from the two pieces so that the line numbering can continue from the last
-            ' line.
+            ' For an existing part, the file is split after the record numbered StopRunning(Part).
+            ' It is then rebuilt from the two pieces so that the line numbering can continue from
+            ' the last line.
             DelLastLine()
 
             I = CShort(FreeFile())
             FileOpen(I, BbkObsFile, OpenMode.Input)
 
             J = CShort(FreeFile())
-            FileOpen(J, gblAppDataFolder & "BbkTemp1.tmp", OpenMode.Output)
+            FileOpen(J, gblAppDataFolder & "bbktemp1.tmp", OpenMode.Output)
 
             K = CShort(FreeFile())
-            FileOpen(K, gblAppDataFolder & "Bbktemp2.tmp", OpenMode.Output)
+            FileOpen(K, gblAppDataFolder & "bbktemp2.tmp", OpenMode.Output)
 
             Do While Not EOF(I)
                 LevLineStr = LineInput(I)
@@ -115,7 +115,7 @@ Partial Public Class frmMain
                 End If
 
 
-                If LnCtr <= StopRunning(Part) Then
+                If Val(VB.Left(LevLineStr, 6)) <= StopRunning(Part) Then
                     PrintLine(J, LevLineStr)
                 Else
                     PrintLine(K, LevLineStr)
@@ -127,8 +127,6 @@ Partial Public Class frmMain
             FileClose(I, J, K)
             Kill(BbkObsFile)
 
-            ' Windows file names ignore case, so "bbktemp1.tmp" is the file written as
-            ' "BbkTemp1.tmp" above.
             VB.Rename(gblAppDataFolder & "bbktemp1.tmp", BbkObsFile)
 
             FileOpen(I, BbkObsFile, OpenMode.Append)
