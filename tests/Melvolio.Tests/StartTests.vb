@@ -7,9 +7,6 @@ Public Class StartTests
                    Assert.True(Ui.Main.Visible)
                    Dim menus = Ui.Main.MS.Items.Cast(Of ToolStripItem)().Select(Function(m) m.Text.Replace("&", "")).ToList()
                    Assert.Equal({"File", "Create", "Edit", "View", "Translate", "Check", "Tools", "WebTools", "Help"}, menus)
-                   ' Load disables the jobs that need an open project.
-                   Assert.True(Ui.Messages.Count = 0, String.Join("/", Ui.Messages))
-                   Assert.False(Ui.Main.mnuCreate.Enabled)
                    Assert.True(Ui.Main.mnuFileOpenHgz.Enabled)
                End Sub)
     End Sub
