@@ -42,7 +42,7 @@ Partial Public Class frmMain
             If Errors > 0 Or Warnings > 0 Then
                 ' Str puts a leading space before a positive number, so Str(3) gives " 3".
                 MsgBox(Str(Errors) & " Errors found." & vbCrLf & Str(Warnings) & " Warnings found.", , "Check lvl File")
-                ViewFile(ErrFile, True, -1, "Errors and Warnings", "P", False, False, False)
+                ViewFile(ErrFile, True, 0, "Errors and Warnings", "P", False, False, False)
                 resp = MsgBox("Edit the .lvl file?", MsgBoxStyle.YesNo, "Check .lvl file")
                 If resp = MsgBoxResult.Yes Then
                     EditLvlFile(Filen)

@@ -262,6 +262,7 @@ errhandler:
         t = OFD1.FileName
         t = t.Substring(0, t.LastIndexOf("\"c))
         For Each Filnm In OFD1.FileNames
+            s = ""
             ' InStr matches anywhere in the full path, so a folder name containing ".des" or
             ' ".dsc" also blocks conversion.
             If InStr(1, Filnm, ".des") > 0 Then

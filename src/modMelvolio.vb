@@ -813,6 +813,8 @@ ReadDESErr:
                 End If
             End If
         Next
+        ' A match on the file's last line ends the loop with no later line to clear the message.
+        If InstInfo <> "" Then ErrMsg = ""
 
     End Sub
 

@@ -95,7 +95,7 @@ Partial Module modTransLate
 					StaNum = CShort(Val(Mid(TTxt(Cnt1), 11, 4)))
 
 					StaID = Trim(Des(StaNum))
-					If Mid(TTxt(NumDim2), 15, 25) <> Left(StaID, 25) Then StaID = Mid(TTxt(Cnt1), 15, 25)
+					If Mid(TTxt(Cnt1), 15, 25) <> Left(StaID, 25) Then StaID = Mid(TTxt(Cnt1), 15, 25)
 					If Len(StaID) < 50 Then StaID = StaID & Space(50 - Len(StaID))
 					
 					NumDim2 = NumDim2 + 1

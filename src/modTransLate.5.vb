@@ -172,8 +172,8 @@ Partial Module modTransLate
 			If Left(obs, 12) = "OperatorName" Then Dte = GetEData(obs)
 			If Left(obs, 4) = "Date" Then
 				DTFrom = GetEData(obs)
-				' "2021-03-04" gives "030421" (month, day, two-digit year).
-				PtSeq = Mid(DTFrom, 6, 2) & Mid(DTFrom, 9, 2) & Mid(DTFrom, 3, 2)
+				' "2021-03-04" gives "210304" (two-digit year, month, day).
+				PtSeq = Mid(DTFrom, 3, 2) & Mid(DTFrom, 6, 2) & Mid(DTFrom, 9, 2)
 			End If
 			If Left(obs, 4) = "Time" Then
 				job = GetEData(obs)

@@ -279,7 +279,7 @@ Partial Module modTransLate
 					End If
 					If PrintSideShot Then ' Starting new setup, add to cumulative variables to get average.
 						tPreCorrRRS = tPreCorrRRS + tBSDt + tFSDt
-						tTInst = CDbl(tTInst + tBSHt = tFSHt)
+						tTInst = CDbl(tTInst + tBSHt - tFSHt)
 					End If
 					' A section ends when the point number reaches tCS or the next line is not an
 					' S2 record.
