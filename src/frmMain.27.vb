@@ -260,7 +260,7 @@ errhandler:
             End If
         End With
         t = OFD1.FileName
-        t = t.Substring(0, t.LastIndexOf("\"c))
+        t = System.IO.Path.GetDirectoryName(t)
         For Each Filnm In OFD1.FileNames
             s = ""
             ' InStr matches anywhere in the full path, so a folder name containing ".des" or
