@@ -54,9 +54,9 @@ Partial Public Class frmMain
         FileCopy(BbkObsFile, strBackupName)
 
         ' Together with the rename below, this leaves the project file under its own name with the
-        ' contents it had on opening. The earlier copy goes to the Recycle Bin and no .bak file
-        ' remains.
-        My.Computer.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+        ' contents it had on opening, and no .bak file remains. Kill, because Mono's DeleteFile
+        ' with a RecycleOption deletes the path as a folder and fails.
+        Kill(BbkObsFile)
         Rename(strBackupName, BbkObsFile)
 
         If FType(BbkObsFile) = "TEXT - UNIX" Then

@@ -199,8 +199,9 @@ Partial Public Class frmMain
                     BaseUrl = ccValue
                 Case "SUPPORT FILE PATH="
                     SupportFilePath = ccValue
-                    ' A support path without inst.dat is replaced by the application folder.
-                    If Not My.Computer.FileSystem.FileExists(SupportFilePath & "inst.dat") Then
+                    ' A support path without inst.dat is replaced by the application folder, and so
+                    ' is a blank one, which would otherwise follow the current folder (ChDir on open).
+                    If SupportFilePath = "" Or Not My.Computer.FileSystem.FileExists(SupportFilePath & "inst.dat") Then
                         SupportFilePath = My.Application.Info.DirectoryPath & "\"
                     End If
 

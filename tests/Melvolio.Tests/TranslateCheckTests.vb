@@ -13,10 +13,12 @@ Public Class TranslateCheckTests
         Return dir
     End Function
 
-    ''' <summary>Opens the copied sample project through File > Open.</summary>
+    ''' <summary>Opens a copied project and its .des file through File > Open.</summary>
     Private Sub OpenProject(dir As String, Optional name As String = "sample.hgz")
         Ui.PickFile(Path.Combine(dir, name))
+        Ui.PickFile(Path.Combine(dir, Path.ChangeExtension(name, ".des")))
         Ui.Run(Sub() Ui.Main.mnuFileOpenHgz.PerformClick())
+        Assert.True(Ui.Messages.Count = 0, String.Join(" / ", Ui.Messages))
     End Sub
 
     ''' <summary>Answers the .lvl defaults dialog with order 1, class 2, zone R and Celsius.</summary>
@@ -34,7 +36,7 @@ Public Class TranslateCheckTests
 
     ''' <summary>The lines of a written file that start with the record letter.</summary>
     Private Function Records(file1 As String, letter As String) As List(Of String)
-        Assert.True(File.Exists(file1), file1 & " missing: " & String.Join("/", Ui.Messages))
+        Assert.True(File.Exists(file1), file1 & " missing: " & String.Join(" / ", Ui.Messages) & GetSetting("Melvolio", "ErrorInfo", "LastErrProc") & GetSetting("Melvolio", "ErrorInfo", "LastErrMsg"))
         Return File.ReadAllLines(file1).Where(Function(l) l.StartsWith(letter)).ToList()
     End Function
 
@@ -63,5 +65,54 @@ Public Class TranslateCheckTests
         Ui.Run(Sub() Ui.Main.mnuUnixToDos.PerformClick())
         Assert.Contains("1 file(s) converted to DOS.", Ui.Messages)
         Assert.Equal("one" & vbCrLf & "two" & vbCrLf, File.ReadAllText(Path.Combine(dir, "a.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub CheckLvlShowsItsErrorList()
+        Dim dir = NewDir()
+        OpenProject(dir)
+        ' A wind code of 7 in the first B record is out of range.
+        Dim lvl = Path.Combine(dir, "sample1.lvl")
+        Dim lines = File.ReadAllLines(lvl)
+        Dim i = Array.FindIndex(lines, Function(l) l.StartsWith("B"))
+        lines(i) = Left(lines(i), 47) & "7" & Mid(lines(i), 49)
+        File.WriteAllLines(lvl, lines)
+        Ui.Reset()
+        Ui.PickFile(lvl)
+        Ui.Run(Sub() Ui.Main.mnuChkLvl.PerformClick())
+        Dim errText = File.ReadAllText(Path.Combine(dir, "sample1_lvl.err"))
+        Assert.Contains("ind", errText)
+        Ui.Run(Sub()
+                   Dim shown = Application.OpenForms.OfType(Of Melvolio.frmEdit)().Where(Function(f) f.Visible AndAlso f.Text = "Errors and Warnings").ToList()
+                   Assert.True(shown.Count = 1, String.Join("/", Ui.Messages))
+                   Assert.Contains("ind", shown(0).txtEdit.Text)
+                   shown(0).Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub HgzToBlue6KeepsTheProjectsLongDesignation()
+        ' long.des gives mark 0001 a 26-character designation; long.hgz holds its first 25.
+        Dim dir = NewDir()
+        OpenProject(dir, "long.hgz")
+        Ui.Run(Sub() Ui.Main.mnuHgzToB6.PerformClick())
+        Dim b6 = File.ReadAllText(Path.Combine(dir, "long.r6in"))
+        Assert.DoesNotContain(vbCr, b6)
+        Dim rec30 = b6.Split(CChar(vbLf)).Where(Function(l) l.StartsWith("30*AB12340001")).Single()
+        Assert.Equal("K 512 1998 RESET NORTHWEST", Trim(Mid(rec30, 30, 50)))
+    End Sub
+
+    <Fact>
+    Public Sub HgfToLvlSumsTheB5SectionHeightDifference()
+        Dim dir = NewDir()
+        OpenProject(dir)
+        SaveSetting("Melvolio", "Settings", "LastDirectory", dir)
+        Ui.PickFile(Path.Combine(dir, "b5.hgf"))
+        AnswerDefaults()
+        Ui.Run(Sub() Ui.Main.mnuHgfToLvl.PerformClick())
+        Dim lvl = Path.Combine(dir, "b5.lvl")
+        Assert.Equal(2, Records(lvl, "S").Count)
+        ' (1.5234 - 1.2110) + (1.4000 - 1.3000)
+        Assert.Equal(0.4124, Val(Mid(Records(lvl, "E").Single(), 66, 10)), 4)
     End Sub
 End Class
