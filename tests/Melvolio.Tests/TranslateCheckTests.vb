@@ -115,4 +115,29 @@ Public Class TranslateCheckTests
         ' (1.5234 - 1.2110) + (1.4000 - 1.3000)
         Assert.Equal(0.4124, Val(Mid(Records(lvl, "E").Single(), 66, 10)), 4)
     End Sub
+
+    <Fact>
+    Public Sub CheckInstrRodsFindsTheLastInstDatLine()
+        ' last.hgz uses instrument 338120, which is inst.dat's last line.
+        Dim dir = NewDir()
+        OpenProject(dir, "last.hgz")
+        Ui.Run(Sub() Ui.Main.mnuChkCalRec.PerformClick())
+        Assert.Contains("All equipment in Rods.dat and Inst.dat files.", Ui.Messages)
+        Assert.False(File.Exists(Path.Combine(dir, "last_Cal.err")))
+    End Sub
+
+    <Fact>
+    Public Sub CheckVertObsWritesItsErrorFileAndStamp()
+        Dim dir = NewDir()
+        OpenProject(dir)
+        Ui.Run(Sub() Ui.Main.mnuChkVObs.PerformClick())
+        Assert.True(Ui.Messages.Any(Function(m) m.StartsWith("File checking complete.")), String.Join(" / ", Ui.Messages))
+        Dim errText = File.ReadAllText(Path.Combine(dir, "sample_hgz.err"))
+        Assert.Contains("CHECKED BY MELVOLIO", File.ReadAllText(Path.Combine(dir, "sample.hgz")))
+        Ui.Run(Sub()
+                   Dim shown = Application.OpenForms.OfType(Of Melvolio.frmEdit)().Where(Function(f) f.Visible AndAlso f.Text = "Errors and Warnings").ToList()
+                   Assert.Equal(errText.Replace(vbCrLf, vbLf), shown.Single().txtEdit.Text)
+                   shown(0).Close()
+               End Sub)
+    End Sub
 End Class
