@@ -34,6 +34,37 @@ Public Class TranslateCheckTests
                                               End Sub)
     End Sub
 
+    ''' <summary>Types the answer into the next input box (a form with one text box) and presses OK.</summary>
+    Private Sub AnswerInput(text As String)
+        Ui.Answer(Function(f) Ui.MessageText(f) Is Nothing AndAlso TextBoxes(f).Count = 1,
+                  Sub(f)
+                      TextBoxes(f)(0).Text = text
+                      Ui.ClickButton(f, "OK")
+                  End Sub)
+    End Sub
+
+    Private Function TextBoxes(c As Control) As List(Of TextBox)
+        Dim found As New List(Of TextBox)
+        For Each x As Control In c.Controls
+            If TypeOf x Is TextBox Then found.Add(DirectCast(x, TextBox))
+            found.AddRange(TextBoxes(x))
+        Next
+        Return found
+    End Function
+
+    ''' <summary>Runs a translator's menu item on a raw file of data/trans with the project open.</summary>
+    Private Function Translate(item As Func(Of ToolStripMenuItem), raw As String, ParamArray inputs() As String) As String
+        Dim dir = NewDir()
+        OpenProject(dir)
+        Ui.PickFile(Path.Combine(dir, raw))
+        AnswerDefaults()
+        For Each answer1 In inputs
+            AnswerInput(answer1)
+        Next
+        Ui.Run(Sub() item().PerformClick())
+        Return Path.Combine(dir, Path.GetFileNameWithoutExtension(raw) & ".lvl")
+    End Function
+
     ''' <summary>The lines of a written file that start with the record letter.</summary>
     Private Function Records(file1 As String, letter As String) As List(Of String)
         Assert.True(File.Exists(file1), file1 & " missing: " & String.Join(" / ", Ui.Messages) & GetSetting("Melvolio", "ErrorInfo", "LastErrProc") & GetSetting("Melvolio", "ErrorInfo", "LastErrMsg"))
@@ -139,5 +170,30 @@ Public Class TranslateCheckTests
                    Assert.Equal(errText.Replace(vbCrLf, vbLf), shown.Single().txtEdit.Text)
                    shown(0).Close()
                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DigiloopWritesTheLoop()
+        ' Observer number 1; the stored height of observer 1 is 1.55, so no height is asked.
+        Dim lvl = Translate(Function() Ui.Main.mnuTransDigiloop, "loop.dgs", "1")
+        Dim b = Records(lvl, "B").Single()
+        Assert.Equal("240315", Mid(b, 57, 6))
+        Assert.Single(Records(lvl, "S"))
+        Assert.Equal(0.3124, Val(Mid(Records(lvl, "E").Single(), 66, 10)), 4)
+    End Sub
+
+    <Fact>
+    Public Sub TdsRawWritesTwoSetups()
+        Dim lvl = Translate(Function() Ui.Main.mnuTransTDS, "tds.raw")
+        Assert.Equal(2, Records(lvl, "S").Count)
+        Assert.Equal(0.4223, Val(Mid(Records(lvl, "E").Single(), 66, 10)), 4)
+    End Sub
+
+    <Fact>
+    Public Sub TopconLevWritesTheSection()
+        ' Collimation asked once.
+        Dim lvl = Translate(Function() Ui.Main.mnuMelvoLio, "topcon.lev", "2.5")
+        Assert.Equal("20.6  21.6", Mid(Records(lvl, "S").Single(), 51, 10))
+        Assert.Equal(0.3124, Val(Mid(Records(lvl, "E").Single(), 66, 10)), 4)
     End Sub
 End Class
