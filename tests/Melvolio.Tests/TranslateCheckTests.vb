@@ -196,4 +196,45 @@ Public Class TranslateCheckTests
         Assert.Equal("20.6  21.6", Mid(Records(lvl, "S").Single(), 51, 10))
         Assert.Equal(0.3124, Val(Mid(Records(lvl, "E").Single(), 66, 10)), 4)
     End Sub
+
+    <Fact>
+    Public Sub R5ToHgzWritesNumberedRecords()
+        Dim dir = NewDir()
+        Ui.PickFile(Path.Combine(dir, "reduce.r5in"))
+        Ui.Press("Unix", "Yes")
+        Ui.Run(Sub() Ui.Main.mnuR5ToHgz.PerformClick())
+        Assert.Contains("Done!", Ui.Messages)
+        Dim hgz = File.ReadAllText(Path.Combine(dir, "reduce.hgz"))
+        Assert.DoesNotContain(vbCr, hgz)
+        Dim lines = hgz.Split(CChar(vbLf))
+        Assert.Equal("000010*AB*VERTOBS MDOT  MARYLAND DEPARTMENT OF TRANSPORTATION     88    20240402", lines(0))
+        Assert.Equal("000040*30*0001K 512 1998               KM0.000   MT112.34567 AB12343905120765230", lines(3))
+        Assert.DoesNotContain(lines, Function(l) l.Contains("AD$"))
+    End Sub
+
+    <Fact>
+    Public Sub Blue6ToHgzJoinsThe30And31Records()
+        Dim dir = NewDir()
+        Ui.PickFile(Path.Combine(dir, "blue6.r6in"))
+        Ui.Press("DOS", "Yes")
+        Ui.Run(Sub() Ui.Main.mnuTransB6ToHgz.PerformClick())
+        Assert.Contains("Done!", Ui.Messages)
+        Dim lines = File.ReadAllLines(Path.Combine(dir, "blue6.hgz"))
+        Dim rec30 = lines.Where(Function(l) Mid(l, 7, 4) = "*30*").ToList()
+        Assert.Equal(3, rec30.Count)
+        Assert.Equal("0001K 512 1998 RESET NORTHWES", Mid(rec30(0), 11, 29))
+        Assert.Equal("AB1234", Mid(rec30(0), 62, 6))
+        Assert.Equal(4, lines.Where(Function(l) Mid(l, 7, 4) = "*41*").Count)
+    End Sub
+
+    <Fact>
+    Public Sub DosToUnixDropsTheCarriageReturns()
+        Dim dir = NewDir()
+        Ui.PickFile(Path.Combine(dir, "sample1.lvl"))
+        Ui.Run(Sub() Ui.Main.mnuDosToUnix.PerformClick())
+        Assert.Contains("1 file(s) converted to UNIX.", Ui.Messages)
+        Dim text = File.ReadAllText(Path.Combine(dir, "sample1.lvl"))
+        Assert.DoesNotContain(vbCr, text)
+        Assert.Equal(File.ReadAllText(Path.Combine(Ui.AppDir, "data", "sample", "sample1.lvl")).Replace(vbCr, ""), text)
+    End Sub
 End Class
