@@ -237,4 +237,14 @@ Public Class TranslateCheckTests
         Assert.DoesNotContain(vbCr, text)
         Assert.Equal(File.ReadAllText(Path.Combine(Ui.AppDir, "data", "sample", "sample1.lvl")).Replace(vbCr, ""), text)
     End Sub
+
+    <Fact>
+    Public Sub GsiWritesTheSetupAndSection()
+        ' GSI-8 words: code 1 date 031524 and observer 001, code 2 instrument/rods/collimation,
+        ' code 11 start, one setup, code 33 temperatures, code 99 end.
+        Dim lvl = Translate(Function() Ui.Main.mnuTransRaw, "leica.gsi")
+        Assert.Equal("240315", Mid(Records(lvl, "B").Single(), 57, 6))
+        Assert.Equal("S  1 1.52340", Left(Records(lvl, "S").Single(), 12))
+        Assert.Equal(0.3124, Val(Mid(Records(lvl, "E").Single(), 66, 10)), 4)
+    End Sub
 End Class
