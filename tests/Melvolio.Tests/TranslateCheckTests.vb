@@ -247,4 +247,15 @@ Public Class TranslateCheckTests
         Assert.Equal("S  1 1.52340", Left(Records(lvl, "S").Single(), 12))
         Assert.Equal(0.3124, Val(Mid(Records(lvl, "E").Single(), 66, 10)), 4)
     End Sub
+
+    <Fact>
+    Public Sub ZeissWritesTheBfSection()
+        Dim lvl = Translate(Function() Ui.Main.mnuTransZeiss, "zeiss.dat")
+        Assert.Equal("240315", Mid(Records(lvl, "B").Single(), 57, 6))
+        Assert.Equal("S  1 1.52340", Left(Records(lvl, "S").Single(), 12))
+        Dim e = Records(lvl, "E").Single()
+        Assert.Equal("   2", Mid(e, 3, 4))
+        Assert.Equal("21.0", Mid(e, 35, 4))
+        Assert.Equal(0.3124, Val(Mid(e, 66, 10)), 4)
+    End Sub
 End Class
