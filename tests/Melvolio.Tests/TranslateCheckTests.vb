@@ -258,4 +258,20 @@ Public Class TranslateCheckTests
         Assert.Equal("21.0", Mid(e, 35, 4))
         Assert.Equal(0.3124, Val(Mid(e, 66, 10)), 4)
     End Sub
+
+    <Fact>
+    Public Sub DigiloopDsJoinsItsThreeFiles()
+        Dim dir = NewDir()
+        OpenProject(dir)
+        For Each ext In {".40A", ".41B", ".41A"}
+            Ui.PickFile(Path.Combine(dir, "kern" & ext))
+        Next
+        AnswerDefaults()
+        Ui.Run(Sub() Ui.Main.mnuTransDigiloopDSD.PerformClick())
+        Dim lvl = Path.Combine(dir, "kern.lvl")
+        Assert.Equal("240315", Mid(Records(lvl, "B").Single(), 57, 6))
+        ' Readings are in half-centimetres: 304.68 / 200 m.
+        Assert.Equal("S  1 1.52340", Left(Records(lvl, "S").Single(), 12))
+        Assert.Equal(0.3124, Val(Mid(Records(lvl, "E").Single(), 66, 10)), 4)
+    End Sub
 End Class
