@@ -155,8 +155,8 @@ Partial Module modTransLate
                 If Len(strNoteVal) = 5 Then strNoteVal = "0" & strNoteVal
                 DateToday = CnvDt2(strNoteVal)
                 intStaNo = Val(EquipArray(J1 + 1))
-                strStationTo = Format(EquipArray(J1 + 3), "0000")
-                strStationFrom = Format(EquipArray(J1 + 4), "0000")
+                strStationTo = Format(Val(EquipArray(J1 + 3)), "0000")
+                strStationFrom = Format(Val(EquipArray(J1 + 4)), "0000")
                 sngDistFt = Val(EquipArray(J1 + 5))
                 sngDistFt2 = Val(EquipArray(J1 + 6))
                 intFirstID = Val(EquipArray(J1 + 7))
@@ -221,7 +221,7 @@ Partial Module modTransLate
                 strNoteVal = EquipArray(J1)
                 If Len(strNoteVal) = 5 Then strNoteVal = "0" & strNoteVal
                 intStaNo = Val(EquipArray(J1 + 1))
-                strStationTo = Format(EquipArray(J1 + 3), "0000")
+                strStationTo = Format(Val(EquipArray(J1 + 3)), "0000")
                 intGetIBench = Val(dlglvldefaults.cboRdOnMk.Text)
                 ' Run header number cntr reads sum record number cntr, so runs must appear in
                 ' the same order in both files.
@@ -285,7 +285,7 @@ Partial Module modTransLate
                 Else
                     If i = 1 Then
                         intStaNo = Val(EquipArray(J1))
-                        strStationFrom = Format(Mid(FcnDesig(cntr), 57, 4), "0000")
+                        strStationFrom = Format(Val(Mid(FcnDesig(cntr), 57, 4)), "0000")
                         sngDistFt2 = Val(Mid(FcnDesig(cntr), 62, 5))
                         dblBInt = Val(Mid(FcnDesig(cntr), 75, 10))
                         Call PrintERec(fInFile, intStaNo, sngDistFt2, intFirstID, intSecondID, strStationFrom, intCirNdx, sngTotalPreviousBSToRB2, sngTotalPreviousBSToRB1, dblBInt, False, dblRodA, dblRodB, 1, vblnVorderIs1)

@@ -84,7 +84,7 @@ Public Class TranslateCheckTests
         Assert.Equal("338120", Trim(Mid(Records(lvl, "I")(0), 7, 8)))
         Assert.Equal("B JDS", Left(Records(lvl, "B")(0), 5))
         Assert.Single(Records(lvl, "S"))
-        Assert.Single(Records(lvl, "E"))
+        Assert.Equal("   2", Mid(Records(lvl, "E").Single(), 3, 4))
     End Sub
 
     <Fact>
@@ -269,9 +269,12 @@ Public Class TranslateCheckTests
         AnswerDefaults()
         Ui.Run(Sub() Ui.Main.mnuTransDigiloopDSD.PerformClick())
         Dim lvl = Path.Combine(dir, "kern.lvl")
-        Assert.Equal("240315", Mid(Records(lvl, "B").Single(), 57, 6))
+        Dim b = Records(lvl, "B").Single()
+        Assert.Equal("0830 240315", Mid(b, 52, 11))
         ' Readings are in half-centimetres: 304.68 / 200 m.
         Assert.Equal("S  1 1.52340", Left(Records(lvl, "S").Single(), 12))
-        Assert.Equal(0.3124, Val(Mid(Records(lvl, "E").Single(), 66, 10)), 4)
+        Dim e = Records(lvl, "E").Single()
+        Assert.Equal("0915", Mid(e, 44, 4))
+        Assert.Equal(0.3124, Val(Mid(e, 66, 10)), 4)
     End Sub
 End Class
