@@ -21,9 +21,11 @@ Public Class TranslateCheckTests
         Assert.True(Ui.Messages.Count = 0, String.Join(" / ", Ui.Messages))
     End Sub
 
-    ''' <summary>Answers the .lvl defaults dialog with order 1, class 2, zone R and Celsius.</summary>
+    ''' <summary>Answers the .lvl defaults dialog with stadia 100 F, order 1, class 2, zone R and Celsius.</summary>
     Private Sub AnswerDefaults()
         Ui.Answer(Of Melvolio.dlglvldefaults)(Sub(f)
+                                                  f.txtStadiaF.Text = "100"
+                                                  f.cboStadiaCode.Text = "F"
                                                   f.txtOrder.Text = "1"
                                                   f.txtClass.Text = "2"
                                                   f.cboTimeZone.Text = "R"
@@ -276,5 +278,26 @@ Public Class TranslateCheckTests
         Dim e = Records(lvl, "E").Single()
         Assert.Equal("0915", Mid(e, 44, 4))
         Assert.Equal(0.3124, Val(Mid(e, 66, 10)), 4)
+    End Sub
+
+    <Fact>
+    Public Sub TdsThenPredictTempsAndCheckLvl()
+        Dim dir = NewDir()
+        OpenProject(dir)
+        Ui.PickFile(Path.Combine(dir, "tds.raw"))
+        AnswerDefaults()
+        Ui.Press("predict temperatures", "Yes")
+        Ui.Press("check it now", "Yes")
+        Dim shown As String = Nothing
+        Ui.Answer(Of Melvolio.frmEdit)(Sub(f)
+                                           shown = f.txtEdit.Text
+                                           f.Close()
+                                       End Sub)
+        Ui.Run(Sub() Ui.Main.mnuTransTDS.PerformClick())
+        Dim lvl = Path.Combine(dir, "tds.lvl")
+        ' PredictTemps fills the probe temperatures of every S record.
+        Assert.All(Records(lvl, "S"), Sub(l) Assert.Matches("^\d+\.\d +\d+\.\d$", Mid(l, 50, 11).Trim()))
+        Assert.Contains(" 0 Errors found." & vbCrLf & " 4 Warnings found.", Ui.Messages)
+        Assert.Contains("Warning-Number of measurements", shown)
     End Sub
 End Class
