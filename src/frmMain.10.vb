@@ -276,6 +276,7 @@ SortHgzError:
                             CLine = ""
                             DateStr = InFile
                         End If
+                        PrintLine(FileNum, Prev)
                     End If
 
                 Case "C"       'C line
@@ -339,8 +340,8 @@ SortHgzError:
                             DateStr = InFile
                         End If
                     End If
-                Case "S"       'S line
-                    ' S lines go to whichever output file is open at the time.
+                Case Is <> ""       'S, E, D and other lines
+                    ' These lines go to whichever output file is open at the time.
                     PrintLine(FileNum, tmpS(i))
                 Case ""
             End Select

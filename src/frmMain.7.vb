@@ -92,7 +92,7 @@ Partial Public Class frmMain
             ' belong to the chosen part.
             Select Case Mid(Pid_od, 8, 2)
                 Case "10"
-                    If (Val(Mid(Pid_od, 19, 4)) = SSNtoAdd) Or (Val(Mid(Pid_od, 19, 4)) = SSNtoAdd = 0) Then
+                    If (Val(Mid(Pid_od, 19, 4)) = SSNtoAdd) Or (SSNtoAdd = 0) Then
                         inPart = 1
                     Else
                         inPart = 0
@@ -121,20 +121,20 @@ Partial Public Class frmMain
 
                 Case "41"
                     If inPart = 1 Then
-                        FirstOrder(Val(Mid(17, 4))) = True
-                        FirstOrder(Val(Mid(21, 4))) = True
+                        FirstOrder(Val(Mid(Pid_od, 17, 4))) = True
+                        FirstOrder(Val(Mid(Pid_od, 21, 4))) = True
                     End If
 
                 Case "42"
                     If inPart = 1 Then
-                        FirstOrder(Val(Mid(17, 4))) = True
-                        FirstOrder(Val(Mid(21, 4))) = True
+                        FirstOrder(Val(Mid(Pid_od, 17, 4))) = True
+                        FirstOrder(Val(Mid(Pid_od, 21, 4))) = True
                     End If
 
                 Case "43"
                     If inPart = 1 Then
-                        FirstOrder(Val(Mid(17, 4))) = True
-                        FirstOrder(Val(Mid(21, 4))) = True
+                        FirstOrder(Val(Mid(Pid_od, 17, 4))) = True
+                        FirstOrder(Val(Mid(Pid_od, 21, 4))) = True
                     End If
             End Select
         Loop
@@ -304,13 +304,13 @@ err_handler:
 
         x1 = FreeFile()
 
-        If File.Exists(RstObsFile) Then
-            FileOpen(x1, RstObsFile, OpenMode.Input)
+        If File.Exists(BbkObsFile) Then
+            FileOpen(x1, BbkObsFile, OpenMode.Input)
 
         Else
 
-            If File.Exists(BbkObsFile) Then
-                FileOpen(x1, BbkObsFile, OpenMode.Input)
+            If File.Exists(RstObsFile) Then
+                FileOpen(x1, RstObsFile, OpenMode.Input)
 
             Else
                 msg = "File not found!"

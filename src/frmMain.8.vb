@@ -132,10 +132,8 @@ Partial Public Class frmMain
                     StrDesig = Trim$(Mid(Str, 24, 30))
                     ReadRecDesig(StrDesig, Mess)
                     If Mess = "" Then
-                        ' This overwrites only as many characters as the replacement holds,
-                        ' starting at column 24. The rest of the 30-column field keeps its old
-                        ' text.
-                        Mid(Str, 24, 30) = Fmt3(Desc.Pid, 6)
+                        ' The PID goes in columns 17-22, as in the .des path.
+                        Mid(Str, 17, 6) = Fmt3(Desc.Pid, 6)
                     End If
             End Select
             PrintLine(File2, Str)

@@ -67,6 +67,8 @@ L1:
             .DefaultExt = "lvl"
             If .ShowDialog = DialogResult.Cancel Then Exit Sub
         End With
+        ' The zenith form compares the side with "A" and "B", as mnuOpenLvl sets it.
+        strNearSide = UCase(strNearSide)
         ' The zenith form is reset to set 1 backsight for the new file. Compute and save stay off
         ' until a shot has been taken.
         With frmZenith

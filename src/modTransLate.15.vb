@@ -180,6 +180,7 @@ Partial Module modTransLate
         Next
         ' Cleared so a station with no returned data gets an empty elevation.
         ReDim DesEl(HighSSN)
+        i = 0
         For SSN = LowSSN To HighSSN
             If PID(SSN) <> "" Then
                 ReDim Preserve PIDb(i)
