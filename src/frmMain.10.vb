@@ -123,7 +123,7 @@ EditLvlFileError:
         ' working copy keeps the original path. Left(..., Len - 4) assumes a four-character
         ' extension such as ".hgz".
         FileCopy(BbkObsFile, ObsFileBak)
-        My.Computer.FileSystem.DeleteFile(BbkObsFile, UIOption.OnlyErrorDialogs, RecycleOption.SendToRecycleBin)
+        FileIO.FileSystem.DeleteFile(BbkObsFile, UIOption.OnlyErrorDialogs, RecycleOption.SendToRecycleBin)
         Rename(ObsFileBak, BbkObsFile)
         ObsFileTmp = gblAppDataFolder + "Tempfle.tmp"
         ' The sorted result goes to a temporary file. The original is replaced only when ErrMsg

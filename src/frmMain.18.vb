@@ -42,7 +42,7 @@ Partial Public Class frmMain
         BbkObsFile = LCase(SFD1.FileName)
         If File.Exists(BbkObsFile) Then
             ' Any old file goes to the Recycle Bin before the new header is written.
-            My.Computer.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         End If
 
         Me.Text = My.Application.Info.Title & "     " & BbkObsFile

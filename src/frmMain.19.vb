@@ -56,7 +56,7 @@ Partial Public Class frmMain
         ' Together with the rename below, this leaves the project file under its own name with the
         ' contents it had on opening. The earlier copy goes to the Recycle Bin and no .bak file
         ' remains.
-        My.Computer.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+        FileIO.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         Rename(strBackupName, BbkObsFile)
 
         If FType(BbkObsFile) = "TEXT - UNIX" Then
@@ -492,7 +492,7 @@ ErrorHandler:
             Response = MsgBox(strMsg, vbDefaultButton2 + vbQuestion + vbYesNo)
             If Response = vbNo Then Exit Sub
 
-            My.Computer.FileSystem.DeleteFile(strLvlFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(strLvlFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         End If
 
         strFType = FType(strHgfFile)

@@ -208,7 +208,7 @@ Bad:
             ' Yes sends it to the Recycle Bin rather than deleting it outright.
             reponse = MsgBox(s, CType(MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, Microsoft.VisualBasic.MsgBoxStyle))
             If reponse = CShort(MsgBoxResult.No) Then Exit Sub
-            My.Computer.FileSystem.DeleteFile(LvlFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(LvlFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         End If
 
         'Determine output file attributes
@@ -366,7 +366,7 @@ Bad:
             S = S & "DO YOU WANT TO OVERWRITE IT?"
             reponse = MsgBox(S, CType(MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, Microsoft.VisualBasic.MsgBoxStyle))
             If reponse = CShort(MsgBoxResult.No) Then Exit Sub
-            My.Computer.FileSystem.DeleteFile(LvlFilename, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(LvlFilename, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         End If
 
         '

@@ -69,7 +69,7 @@ Partial Public Class frmMain
             If nMsgBoxResult = vbNo Then Exit Sub
             ' The old file goes to the Recycle Bin, so the user can still recover it if the new
             ' translation fails.
-            My.Computer.FileSystem.DeleteFile(sLvlFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(sLvlFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         End If
 
 
@@ -290,7 +290,7 @@ MelvoLioError:
             nMsgBoxResult = MsgBox(sMsgBoxText, vbYesNo + vbQuestion + vbDefaultButton2)
             If nMsgBoxResult = vbNo Then Exit Sub
 
-            My.Computer.FileSystem.DeleteFile(sLvlFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(sLvlFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
 
         End If
 
@@ -428,7 +428,7 @@ TransBBKErr:
             sMsgBoxText = sMsgBoxText & "DO YOU WANT TO OVERWRITE IT?"
             nMsgBoxResult = MsgBox(sMsgBoxText, vbYesNo + vbQuestion + vbDefaultButton2)
             If nMsgBoxResult = vbNo Then Exit Sub
-            My.Computer.FileSystem.DeleteFile(sLvlFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(sLvlFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         End If
 
 

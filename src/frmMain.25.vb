@@ -69,7 +69,7 @@ Partial Public Class frmMain
             ' Yes the file goes to the Recycle Bin before translating.
             LineNum = MsgBox(Response, vbQuestion + vbYesNo + MsgBoxStyle.DefaultButton2)
             If LineNum = vbNo Then Exit Sub
-            My.Computer.FileSystem.DeleteFile(LvlFileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(LvlFileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         End If
 
         dlglvldefaults.ShowDialog()
@@ -225,7 +225,7 @@ MessyError:
             If ErrCnt = vbNo Then
                 Exit Sub
             Else
-                My.Computer.FileSystem.DeleteFile(LvlFileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+                FileIO.FileSystem.DeleteFile(LvlFileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
             End If
         End If
 

@@ -190,7 +190,7 @@ Partial Public Class frmMain
         FileClose(wnum, vnum, fnum)
         ' The original is removed before the rename because Rename fails when the target name
         ' already exists.
-        My.Computer.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+        FileIO.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         Rename(gblAppDataFolder & "Bbk.tmp", BbkObsFile)
         Call ReadDesFile(Msg)
         Cursor.Current = Cursors.Default
@@ -433,7 +433,7 @@ EH:     FileClose()
         If InStr(1, bbkType, "UNIX") Then bbkType = "UNIX" Else bbkType = "DOS"
 
         'DELETE THE FILE AND RE-BUILD
-        My.Computer.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+        FileIO.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         Call ATF(BbkObsFile, recs, bbkType, msg, 0)
         If msg <> "" Then GoTo EH
 

@@ -55,7 +55,7 @@ L1:
         ' file is only replaced after the user agrees, and the old one goes to the recycle bin.
         If System.IO.File.Exists(jd & "-" & rn & strNearSide & ".lvl") Then
             If MsgBox("File exists." & vbNewLine & "Overwrite?", vbYesNo + vbDefaultButton2, "Create New River Crossing File") = vbYes Then
-                My.Computer.FileSystem.DeleteFile(jd & "-" & rn & strNearSide & ".lvl", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+                FileIO.FileSystem.DeleteFile(jd & "-" & rn & strNearSide & ".lvl", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
             Else
                 Exit Sub
             End If

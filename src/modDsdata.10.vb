@@ -345,7 +345,7 @@ Partial Module modDsdata
         ' The input is sent to the Recycle Bin before the cleaned lines are written back under the
         ' same name. If writing fails, the original exists only in the Recycle Bin. ErrMsg from
         ' these two calls is returned without being checked here.
-        My.Computer.FileSystem.DeleteFile(strHHFName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+        FileIO.FileSystem.DeleteFile(strHHFName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
 
         RemBlanksInArray(arrHH, arrNewHH, ErrMsg)
 
@@ -519,7 +519,7 @@ ErrorHandler:
         frmMain.PB.Visible = False
         frmMain.ToolStripStatusLabel1.Text = ""
         ' This deletes the companion .sql file, not the input.
-        My.Computer.FileSystem.DeleteFile(strCorFName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+        FileIO.FileSystem.DeleteFile(strCorFName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
 
         ' No RemBlanksInArray step here, so cleared entries reach ATF as empty strings.
         ATF(strIngFName, arrIng, "DOS", ErrMsg)

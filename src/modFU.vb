@@ -1759,7 +1759,7 @@ L0:
         ' Recycle Bin, and the copy takes its name back.
         Dim strBakFileName As String = Left(strFileName, Len(strFileName) - 4) & ".bak"
         FileCopy(strFileName, strBakFileName)
-        My.Computer.FileSystem.DeleteFile(strFileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+        FileIO.FileSystem.DeleteFile(strFileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         Rename(strBakFileName, strFileName)
     End Sub
 

@@ -60,7 +60,7 @@ Partial Module modWriteDesc
             If oResponse = MsgBoxResult.No Then Exit Sub
             ' The existing file is moved to the Recycle Bin only after the user confirms, and
             ' before the output file is opened.
-            My.Computer.FileSystem.DeleteFile(DSCFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(DSCFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         End If
 
         'Calculate number of records in desk and number of Posids in desk

@@ -1,0 +1,101 @@
+''' <summary>The Tools menu jobs, each run through its menu item on a copy of small projects.</summary>
+Public Class ToolsTests
+
+    ''' <summary>Copies the sample project and the tools data to a new folder and gives its path.</summary>
+    Private Shared Function Folder() As String
+        Dim dir = Path.Combine(Path.GetTempPath(), "tools" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(dir)
+        Directory.CreateDirectory(Path.Combine(Environment.GetEnvironmentVariable("HOME"), ".local/share/Trash/files"))
+        For Each f In Directory.GetFiles(Path.Combine(Ui.AppDir, "data", "sample")).Concat(Directory.GetFiles(Path.Combine(Ui.AppDir, "data", "tools")))
+            File.Copy(f, Path.Combine(dir, Path.GetFileName(f)))
+        Next
+        Return dir
+    End Function
+
+    ''' <summary>Opens the .hgz through File > Open with the description file given.</summary>
+    Private Shared Sub OpenProject(hgz As String, des As String)
+        Melvolio.RstObsFile = ""
+        Ui.PickFile(hgz)
+        Ui.PickFile(des)
+        Ui.Run(Sub() Ui.Main.mnuFileOpenHgz.PerformClick())
+    End Sub
+
+    ''' <summary>Runs a menu item after Reset, with nothing queued but what the caller queued.</summary>
+    Private Shared Sub Click(item As ToolStripMenuItem)
+        Ui.Run(Sub() item.PerformClick())
+    End Sub
+
+    ''' <summary>Queues typed text and OK for the next input box whose title is given.</summary>
+    Private Shared Sub Type(title As String, text As String)
+        Ui.Answer(Function(f) f.Text = title,
+                  Sub(f)
+                      f.Controls.OfType(Of TextBox)().First().Text = text
+                      Ui.ClickButton(f, "OK")
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AddDummyDescAppendsOnlyThePartsMissingMark()
+        Ui.Reset()
+        Dim dir = Folder()
+        OpenProject(Path.Combine(dir, "two.hgz"), Path.Combine(dir, "two.dsc"))
+        Type("Add Dummy Point", "1")
+        Ui.PickFile(Path.Combine(dir, "two.dsc"))
+        Click(Ui.Main.mnuAddDummyDesc)
+        Assert.Contains("1 Dummy description(s) created.", Ui.Messages)
+        Dim dsc = File.ReadAllText(Path.Combine(dir, "two.dsc"))
+        Assert.Contains("@0002", dsc)
+        Assert.DoesNotContain("@0004", dsc)
+        Assert.DoesNotContain("@0000", dsc)
+    End Sub
+
+    <Fact>
+    Public Sub AddPidsFromRestartPutsThe90PidAtColumn17()
+        Ui.Reset()
+        Dim dir = Folder()
+        Dim hgz = Path.Combine(dir, "sample.hgz")
+        Dim lines = File.ReadAllLines(hgz).ToList()
+        lines(5) = lines(5).Replace("AB1235", "      ")
+        lines.Insert(lines.Count - 1, "000175*90*            L 512 1998")
+        File.WriteAllText(hgz, String.Join(vbCrLf, lines) & vbCrLf)
+        OpenProject(hgz, Path.Combine(dir, "sample.des"))
+        Ui.PickFile(Path.Combine(dir, "sample.restart"))
+        Click(Ui.Main.mnuAddPIDsRestart)
+        Dim text = File.ReadAllText(hgz)
+        Console.WriteLine(text & String.Join("|", Ui.Messages))
+        Assert.Contains("000060*30*0002L 512 1998               KM0.913   MT114.48015 AB1235", text)
+        Assert.Contains("000175*90*      AB1235 L 512 1998", text)
+        Assert.Contains("1 PIDs added to file." & vbCrLf & "0 PIDs added to .des file.", Ui.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub SplitLvlWritesEveryRecordOfEachDay()
+        Ui.Reset()
+        Dim dir = Folder()
+        Ui.PickFile(Path.Combine(dir, "twodays.lvl"))
+        Click(Ui.Main.mnuSplitLvlFile)
+        Assert.Contains("Done!", Ui.Messages)
+        Dim day1 = File.ReadAllLines(Path.Combine(dir, "20240315.lvl"))
+        Dim day2 = File.ReadAllLines(Path.Combine(dir, "20240316.lvl"))
+        Dim input = File.ReadAllLines(Path.Combine(dir, "twodays.lvl"))
+        ' Every record of the input lands in its day file (E lines and the B line that opens day 2
+        ' included); day 2 starts with a bare I and C line.
+        Assert.StartsWith("B JDS MLG    3 M 512 2003", day2(2))
+        Assert.Equal(input.Length, day1.Length + day2.Length - 2)
+    End Sub
+
+    <Fact>
+    Public Sub AddPidsFromDesFillsTheOpenHgzNotTheHgz88()
+        Ui.Reset()
+        Dim dir = Folder()
+        Dim hgz = Path.Combine(dir, "sample.hgz")
+        File.WriteAllText(hgz, File.ReadAllText(hgz).Replace("AB1235", "      "))
+        OpenProject(hgz, Path.Combine(dir, "sample.des"))
+        ' An .hgz88 opened earlier in the session stays named.
+        File.WriteAllText(Path.Combine(dir, "old.hgz88"), "000010*AB*" & vbCrLf)
+        Melvolio.RstObsFile = Path.Combine(dir, "old.hgz88")
+        Click(Ui.Main.mnuAddPidsdes)
+        Assert.Contains("000060*30*0002L 512 1998               KM0.913   MT114.48015 AB1235", File.ReadAllText(hgz))
+        Assert.Contains("1 PIDs added!", Ui.Messages)
+    End Sub
+End Class
