@@ -476,7 +476,7 @@ Err_cmdPrint_Click:
 
         ' The original goes to the Recycle Bin rather than being erased, and then the temp file
         ' takes its name.
-        My.Computer.FileSystem.DeleteFile(BbkObsFile, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs,
+        FileIO.FileSystem.DeleteFile(BbkObsFile, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs,
                                           Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
 
         Rename(gblAppDataFolder & "Bbk.tmp", BbkObsFile)

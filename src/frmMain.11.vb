@@ -325,7 +325,7 @@ ErrHnd:
 			If Response = vbNo Then
 				Exit Sub      ' Go back.
 			Else    ' User chose Yes.
-				My.Computer.FileSystem.DeleteFile(NewFile, _
+				FileIO.FileSystem.DeleteFile(NewFile, _
 					 Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, _
 					 Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
 			End If

@@ -130,7 +130,7 @@ SetupEditor_Error:
         FileClose(intFF1, intFF2)
         ' The original goes to the Recycle Bin before the rename. If the rename fails, the new
         ' content remains only in Bbk.tmp.
-        My.Computer.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs,
+        FileIO.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs,
                                           FileIO.RecycleOption.SendToRecycleBin)
         Rename(gblAppDataFolder & "Bbk.tmp", BbkObsFile)
         Cursor.Current = Cursors.Default

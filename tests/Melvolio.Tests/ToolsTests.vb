@@ -97,4 +97,51 @@ Public Class ToolsTests
         Assert.Contains("000060*30*0002L 512 1998               KM0.913   MT114.48015 AB1235", File.ReadAllText(hgz))
         Assert.Contains("1 PIDs added!", Ui.Messages)
     End Sub
+    <Fact>
+    Public Sub AddDesignationsCopiesTheDscDesignation()
+        Ui.Reset()
+        Dim dir = Folder()
+        Dim hgz = Path.Combine(dir, "sample.hgz")
+        OpenProject(hgz, Path.Combine(dir, "sample.dsc"))
+        Click(Ui.Main.mnuAddDesigToHgz)
+        Assert.Contains("1 designations changed!", Ui.Messages)
+        Assert.Contains("000050*30*0001K 512 1998 RESET         KM0.000", File.ReadAllText(hgz))
+    End Sub
+
+    <Fact>
+    Public Sub AddPosWritesTheDscPositionsOfMatchingMarks()
+        Ui.Reset()
+        Dim dir = Folder()
+        Dim hgz = Path.Combine(dir, "sample.hgz")
+        OpenProject(hgz, Path.Combine(dir, "sample.dsc"))
+        Click(Ui.Main.mnuAddPos)
+        Dim text = File.ReadAllText(hgz)
+        Assert.Contains("MT114.48015 AB12353905150765153", text)
+        Assert.Contains("MT113.45662 AB12363905210765119", text)
+        ' Mark 1's designation differs in the .dsc, so it is listed and keeps its position.
+        Assert.Contains("MT112.34567 AB12343905120765230", text)
+        Assert.Contains(Ui.Messages, Function(m) m.Contains("1  K 512 1998 RESET"))
+    End Sub
+
+    <Fact>
+    Public Sub CompareElevationsShiftsToTheSelectedMarkAndSaves()
+        Ui.Reset()
+        Dim dir = Folder()
+        Dim hgz = Path.Combine(dir, "sample.hgz")
+        OpenProject(hgz, Path.Combine(dir, "sample.des"))
+        Ui.Answer(Of Melvolio.frmListView)(Sub(f)
+                                               f.ListView1.Items(0).Selected = True
+                                               ' Later, so the viewer and boxes they open are answered too.
+                                               f.BeginInvoke(Sub()
+                                                                 f.cmdCSVFile.PerformClick()
+                                                                 f.cmdOkay.PerformClick()
+                                                             End Sub)
+                                           End Sub)
+        Click(Ui.Main.mnuChangeElev)
+        Assert.Contains("Changes saved to VERTOBS (.hgz) file.", Ui.Messages)
+        Dim text = File.ReadAllText(hgz)
+        Assert.Contains("MT112.34600 AB1234", text)
+        Assert.Contains("MT114.48048 AB1235", text)
+        Assert.Contains("0001,AB1234", File.ReadAllText(Path.Combine(dir, "Data.csv")).Replace(" ", ""))
+    End Sub
 End Class
