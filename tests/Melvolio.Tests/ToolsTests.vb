@@ -144,4 +144,33 @@ Public Class ToolsTests
         Assert.Contains("MT114.48048 AB1235", text)
         Assert.Contains("0001,AB1234", File.ReadAllText(Path.Combine(dir, "Data.csv")).Replace(" ", ""))
     End Sub
+    <Fact>
+    Public Sub ChangeSsnsRenumbersToTheDescriptionOrder()
+        Ui.Reset()
+        Dim dir = Folder()
+        Dim hgz = Path.Combine(dir, "sample.hgz")
+        OpenProject(hgz, Path.Combine(dir, "sample.des"))
+        Ui.PickFile(Path.Combine(dir, "renum.dsc"))
+        Click(Ui.Main.mnuChgSSN)
+        Dim text = File.ReadAllText(hgz)
+        Assert.Contains("000050*30*0003K 512 1998", text)
+        Assert.Contains("000070*30*0001M 512 2003", text)
+        Assert.Contains("000090*41*24031500030002", text)
+        Assert.Contains("000100*43*240315000300020830", text)
+        Assert.Contains(Ui.Messages, Function(m) m.EndsWith(" SSNs changed!"))
+    End Sub
+
+    <Fact>
+    Public Sub ChangeTimeZoneTakesTheZoneOfTheDesCounty()
+        Ui.Reset()
+        Dim dir = Folder()
+        Dim hgz = Path.Combine(dir, "sample.hgz")
+        File.WriteAllText(hgz, File.ReadAllText(hgz).Replace(".012Q08", ".012R08").Replace("0002Q0830", "0002R0830"))
+        OpenProject(hgz, Path.Combine(dir, "sample.des"))
+        Click(Ui.Main.mnuChgTZ)
+        Dim text = File.ReadAllText(hgz)
+        Assert.Contains("155300050      .012Q0815", text)
+        Assert.Contains("000090*41*24031500010002Q0830", text)
+        Assert.Contains("3 Time zone characters changed.", Ui.Messages)
+    End Sub
 End Class
