@@ -3,6 +3,7 @@ Public Class ToolsTests
 
     ''' <summary>Copies the sample project and the tools data to a new folder and gives its path.</summary>
     Private Shared Function Folder() As String
+        Ui.Start()
         Dim dir = Path.Combine(Path.GetTempPath(), "tools" & Guid.NewGuid().ToString("N").Substring(0, 8))
         Directory.CreateDirectory(dir)
         Directory.CreateDirectory(Path.Combine(Environment.GetEnvironmentVariable("HOME"), ".local/share/Trash/files"))
@@ -172,5 +173,28 @@ Public Class ToolsTests
         Assert.Contains("155300050      .012Q0815", text)
         Assert.Contains("000090*41*24031500010002Q0830", text)
         Assert.Contains("3 Time zone characters changed.", Ui.Messages)
+    End Sub
+    <Fact>
+    Public Sub CorrectUpperProbeTempsAddsTheBias()
+        Ui.Reset()
+        Dim dir = Folder()
+        Dim lvl = Path.Combine(dir, "sample1.lvl")
+        Type("Correct Upper Probe Temps", "0.5")
+        Ui.PickFile(lvl)
+        Click(Ui.Main.mnuCorrUpperT)
+        Assert.Contains("Done!", Ui.Messages)
+        Assert.Equal("S  1 1.14603  3 0.05 37.99 0.98238  3 0.06 38.11  13.1  14.1", File.ReadAllLines(lvl)(3))
+    End Sub
+
+    <Fact>
+    Public Sub CombineRawFilesJoinsTheChosenFiles()
+        Ui.Reset()
+        Dim dir = Folder()
+        Ui.PickFile("""" & Path.Combine(dir, "sample1.lvl") & """ """ & Path.Combine(dir, "sample2.lvl") & """")
+        Ui.PickFile(Path.Combine(dir, "both.lvl"))
+        Click(Ui.Main.mnuCombine)
+        Assert.Contains("2 files combined.", Ui.Messages)
+        Assert.Equal(File.ReadAllLines(Path.Combine(dir, "sample1.lvl")).Concat(File.ReadAllLines(Path.Combine(dir, "sample2.lvl"))),
+                     File.ReadAllLines(Path.Combine(dir, "both.lvl")))
     End Sub
 End Class
