@@ -197,4 +197,46 @@ Public Class ToolsTests
         Assert.Equal(File.ReadAllLines(Path.Combine(dir, "sample1.lvl")).Concat(File.ReadAllLines(Path.Combine(dir, "sample2.lvl"))),
                      File.ReadAllLines(Path.Combine(dir, "both.lvl")))
     End Sub
+    <Fact>
+    Public Sub Convert12To24HoursInHgzAndLvl()
+        Ui.Reset()
+        Dim dir = Folder()
+        Dim hgz = Path.Combine(dir, "sample.hgz")
+        File.WriteAllText(hgz, File.ReadAllText(hgz).Replace("Q0815", "Q0315").Replace("0002Q08300915", "0002Q02300315"))
+        OpenProject(hgz, Path.Combine(dir, "sample.des"))
+        Click(Ui.Main.mnuConvTimeHGZ)
+        Assert.Contains("3 Changed.", Ui.Messages)
+        Assert.Contains(".012Q1515", File.ReadAllText(hgz))
+        Assert.Contains("0002Q14301515", File.ReadAllText(hgz))
+        Dim lvl = Path.Combine(dir, "sample1.lvl")
+        File.WriteAllText(lvl, File.ReadAllText(lvl).Replace(" 0830 240315", " 0130 240315"))
+        Ui.PickFile(lvl)
+        Click(Ui.Main.mnuConvTimeLVL)
+        Assert.Contains(" 1330 240315", File.ReadAllText(lvl))
+    End Sub
+    <Fact>
+    Public Sub InsertTempsAveragesTheLoggerRowsOfEachSight()
+        Ui.Reset()
+        Dim dir = Folder()
+        Dim lvl = Path.Combine(dir, "temps.lvl")
+        Ui.PickFile(lvl)
+        Ui.PickFile(Path.Combine(dir, "hh306a.txt"))
+        Click(Ui.Main.mnuInsertTempsFromHH306A)
+        Assert.Contains("12 Temperatures inserted!", Ui.Messages)
+        Assert.StartsWith("S  1 1.14603  3 0.05 37.99 0.98238  3 0.06 38.11  20.0  18.0 0831", File.ReadAllLines(lvl)(3))
+    End Sub
+    <Fact>
+    Public Sub PredictTempsFillsTheSightTemperatures()
+        Ui.Reset()
+        Dim dir = Folder()
+        OpenProject(Path.Combine(dir, "sample.hgz"), Path.Combine(dir, "sample.des"))
+        Dim lvl = Path.Combine(dir, "sample1.lvl")
+        Ui.PickFile(lvl)
+        Ui.Press("Warning!", "Yes")
+        Click(Ui.Main.mnuPredictTemps)
+        Assert.Contains("Processing complete." & vbCrLf & " 0 Errors found.", Ui.Messages)
+        Dim s1 = File.ReadAllLines(lvl)(3)
+        Assert.StartsWith("S  1 1.14603  3 0.05 37.99 0.98238  3 0.06 38.11", s1)
+        Assert.NotEqual("  13.1  13.6", s1.Substring(48, 12))
+    End Sub
 End Class
