@@ -289,7 +289,9 @@ Partial Public Class frmMain
         If ErrMsg <> "" Then GoTo Err_Renumber
         lNum = 0
         For i = LBound(raw_stream) To UBound(raw_stream)
-            If Trim(raw_stream(i)) <> "" Then
+            ' Only records (a "*" in column 7) are numbered; the header line of inst.dat and
+            ' rods.dat is left as it is.
+            If Trim(raw_stream(i)) <> "" And Mid(raw_stream(i), 7, 1) = "*" Then
 
                 If stNum = "" Then
                     ' The code in columns 8 and 9 of the first non-blank line is used as the

@@ -239,4 +239,26 @@ Public Class ToolsTests
         Assert.StartsWith("S  1 1.14603  3 0.05 37.99 0.98238  3 0.06 38.11", s1)
         Assert.NotEqual("  13.1  13.6", s1.Substring(48, 12))
     End Sub
+    <Fact>
+    Public Sub RenumberLinesOfHgzAndInstDat()
+        Ui.Reset()
+        Dim dir = Folder()
+        Dim hgz = Path.Combine(dir, "sample.hgz")
+        File.WriteAllText(hgz, File.ReadAllText(hgz).Replace("000060*30*", "000055*30*"))
+        OpenProject(hgz, Path.Combine(dir, "sample.des"))
+        Click(Ui.Main.mnuRenumber)
+        Assert.Contains("VERTOBS Renumbered!", Ui.Messages)
+        Assert.Equal("000060*30*0002", File.ReadAllLines(hgz)(5).Substring(0, 14))
+        ' inst.dat from a support folder of the test's own.
+        Dim keep = Melvolio.SupportFilePath
+        File.WriteAllLines(Path.Combine(dir, "inst.dat"), File.ReadAllLines(Path.Combine(Ui.AppDir, "inst.dat")).Select(Function(l, i) If(i = 2, "000017" & l.Substring(6), l)))
+        Melvolio.SupportFilePath = dir & "\"
+        Try
+            Click(Ui.Main.mnuRenumInstDat)
+        Finally
+            Melvolio.SupportFilePath = keep
+        End Try
+        Dim inst = File.ReadAllLines(Path.Combine(dir, "inst.dat"))
+        Assert.Equal(File.ReadAllLines(Path.Combine(Ui.AppDir, "inst.dat")), inst)
+    End Sub
 End Class
