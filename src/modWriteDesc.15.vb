@@ -45,7 +45,7 @@ Partial Module modWriteDesc
             ' A linefeed starts a new line for the positions reported after it.
             If sTmp = vbLf Then
                 iLine = iLine + 1
-                iColumn = 1
+                iColumn = 0
             End If
             sCharType = ""
             Select Case Asc(sTmp)

@@ -261,4 +261,39 @@ Public Class ToolsTests
         Dim inst = File.ReadAllLines(Path.Combine(dir, "inst.dat"))
         Assert.Equal(File.ReadAllLines(Path.Combine(Ui.AppDir, "inst.dat")), inst)
     End Sub
+    ''' <summary>The text of the open viewer whose caption is given.</summary>
+    Private Shared Function Viewer(caption As String) As String
+        Dim text As String = Nothing
+        Ui.Run(Sub()
+                   Dim f = Application.OpenForms.OfType(Of Melvolio.frmEdit)().Last(Function(x) x.Text = caption)
+                   text = f.txtEdit.Text
+                   f.Close()
+               End Sub)
+        Return text
+    End Function
+
+    <Fact>
+    Public Sub FindProblemCharactersListsTheTabAndTheAccent()
+        Ui.Reset()
+        Dim dir = Folder()
+        Ui.PickFile(Path.Combine(dir, "probchar.txt"))
+        Click(Ui.Main.mnuFindProbChar)
+        Dim report = File.ReadAllLines(Path.Combine(dir, "probchar-rtp.txt")).Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries))).ToList()
+        Assert.Contains("4 1 4 9 Horizontal tab", report)
+        ' The accent is the second character of line 2.
+        Assert.Contains("11 2 2 233 Extended ASCII character", report)
+        Assert.Contains("This is a DOS file.", report)
+    End Sub
+
+    <Fact>
+    Public Sub CompLvlDhReportsEachLeg()
+        Ui.Reset()
+        Dim dir = Folder()
+        OpenProject(Path.Combine(dir, "sample.hgz"), Path.Combine(dir, "sample.des"))
+        Type("Compute LVL_DH", "1 2 3")
+        Click(Ui.Main.mnuCompLvlDh)
+        Dim report = Viewer("LVL_DH")
+        Assert.Contains("0001 K 512 1998                      0002 L 512 1998                         2.13400     0.02      2.13402", report)
+        Assert.Contains("0002 L 512 1998                      0003 M 512 2003                        -1.02300    -0.01     -1.02301", report)
+    End Sub
 End Class
