@@ -296,4 +296,26 @@ Public Class ToolsTests
         Assert.Contains("0001 K 512 1998                      0002 L 512 1998                         2.13400     0.02      2.13402", report)
         Assert.Contains("0002 L 512 1998                      0003 M 512 2003                        -1.02300    -0.01     -1.02301", report)
     End Sub
+    <Fact>
+    Public Sub SunPositionAtNoonIsSouthAndHighAndPrints()
+        Ui.Reset()
+        Folder()
+        Click(Ui.Main.mnuCompSun)
+        Ui.Answer(Function(f) f.Text = "Print",
+                  Sub(f) Ui.ClickButton(f, "OK"))
+        Ui.Run(Sub()
+                   Dim f = Melvolio.My.MyProject.Forms.frmSunPos
+                   f.DTP1.Value = New Date(2024, 6, 20, 12, 0, 0)
+                   f.txtTime.Text = "12:00:00"
+                   f.txtGMTOffset.Text = "5"
+                   f.txtLat.Text = "39-00-00"
+                   f.txtLon.Text = "077-00-00"
+                   f.cmdOkay.PerformClick()
+                   Assert.Equal("171-40-11", f.lblSunAz.Text)
+                   Assert.Equal("74-17-51", f.lblSunAlt.Text)
+                   f.btnPrint.PerformClick()
+                   f.Close()
+               End Sub)
+        Assert.Equal({"1 Pages sent to printer"}, Ui.Messages)
+    End Sub
 End Class
