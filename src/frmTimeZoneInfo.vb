@@ -81,7 +81,7 @@ ErrorHandler:
         On Error Resume Next
         Call LoadFormLocationSize(Me)
 
-        Call LoadComboRegion(cboCountry, "Country", "")
+        Call LoadComboRegion(cboCountry, "Country", "Country")
 
         ' Falls back to "US" when no country has been saved; selections are saved only by btnExit.
         cboCountry.Text = GetSetting(My.Application.Info.Title, Me.Name, "Country", "US")

@@ -318,4 +318,24 @@ Public Class ToolsTests
                End Sub)
         Assert.Equal({"1 Pages sent to printer"}, Ui.Messages)
     End Sub
+    <Fact>
+    Public Sub TimeZoneCalculatorGivesTheCountyZone()
+        Ui.Reset()
+        Folder()
+        Click(Ui.Main.mnuTZCalc)
+        Ui.Run(Sub()
+                   Dim f = Melvolio.My.MyProject.Forms.frmTimeZoneInfo
+                   f.cboCountry.Text = "US"
+                   f.cboState.Text = "MD"
+                   f.cboCounty.Text = "HOWARD"
+                   f.DTP.Value = New Date(2024, 1, 15)
+                   Dim winter = f.txtTZLetter.Text & " " & f.txtTZName.Text
+                   f.DTP.Value = New Date(2024, 7, 15)
+                   Assert.Equal("R Eastern Standard Time", winter)
+                   Assert.Equal("Q Eastern Daylight Saving Time", f.txtTZLetter.Text & " " & f.txtTZName.Text)
+                   ' The country list is loaded from Country.dat.
+                   Assert.Contains("US UNITED STATES", f.cboCountry.Items.Cast(Of String)())
+                   f.Close()
+               End Sub)
+    End Sub
 End Class
