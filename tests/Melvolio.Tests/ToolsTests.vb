@@ -338,4 +338,42 @@ Public Class ToolsTests
                    f.Close()
                End Sub)
     End Sub
+    ''' <summary>Starts the web stand-in (stubs/WebService) on port 8080 unless something answers there.</summary>
+    Private Shared Sub WebStandIn()
+        Try
+            Using c As New Net.Sockets.TcpClient("127.0.0.1", 8080)
+            End Using
+            Return
+        Catch ex As Net.Sockets.SocketException
+        End Try
+        Dim root = Path.GetFullPath(Path.Combine(Ui.AppDir, "..", "..", "..", "..", ".."))
+        Dim exe = Path.Combine(root, "stubs", "WebService", "bin", "Debug", "net48", "WebService.exe")
+        If Not File.Exists(exe) Then Process.Start("dotnet", "build """ & Path.Combine(root, "stubs", "WebService", "WebService.vbproj") & """ -nologo -v q").WaitForExit()
+        Process.Start("mono", """" & exe & """ 8080")
+        Threading.Thread.Sleep(3000)
+    End Sub
+
+    <Fact>
+    Public Sub ConvertR6ToDatWritesControlObservationsAndCoordinates()
+        Ui.Reset()
+        Dim dir = Folder()
+        WebStandIn()
+        Dim r6 = Path.Combine(dir, "line.r6")
+        ' A long file (10,000 ignored 16* lines) must not push the PIDs past the 10,000 the web
+        ' lookup takes.
+        File.AppendAllText(r6, String.Concat(Enumerable.Repeat("16*" & vbCrLf, 10000)))
+        Ui.PickFile(r6)
+        Ui.Answer(Of Melvolio.dlgOptions)(Sub(f)
+                                              f.Option_0.Checked = True
+                                              f.OKButton.PerformClick()
+                                          End Sub)
+        Click(Ui.Main.mnuConvertR6ToDat)
+        Assert.Equal({"Done!"}, Ui.Messages)
+        Dim dat = File.ReadAllLines(r6 & ".dat")
+        ' Control heights come from the web service for every PID.
+        Assert.Equal({"# E 1   98.76500 !", "# E 2  104.22100 !", "# E 3  110.90300 !"}, dat.Skip(2).Take(3))
+        ' The 43* corrections (thousandths) are added: 5.456 + 0.016.
+        Assert.StartsWith("L 0001-0002    5.47200  914 'G 21", dat(5))
+        Assert.Equal("C 1  4300850   298191", dat(7))
+    End Sub
 End Class
