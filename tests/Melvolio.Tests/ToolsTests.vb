@@ -376,4 +376,49 @@ Public Class ToolsTests
         Assert.StartsWith("L 0001-0002    5.47200  914 'G 21", dat(5))
         Assert.Equal("C 1  4300850   298191", dat(7))
     End Sub
+    <Fact>
+    Public Sub RiverCrossingSideAndZenithSet()
+        Ui.Reset()
+        Dim dir = Folder()
+        OpenProject(Path.Combine(dir, "sample.hgz"), Path.Combine(dir, "sample.des"))
+        Click(Ui.Main.mnuToolsRiverXing)
+        ' The program's own default instances (they live on the UI thread).
+        Dim river As Melvolio.frmRiver = Nothing
+        Dim z As Melvolio.frmZenith = Nothing
+        Ui.Run(Sub()
+                   river = Melvolio.My.MyProject.Forms.frmRiver
+                   z = Melvolio.My.MyProject.Forms.frmZenith
+               End Sub)
+        ' A new file for near side "a": the zenith form gets side "A".
+        Type("Occasion", "1")
+        Type("Occupied Side", "a")
+        Ui.PickFile(Path.Combine(dir, "new.lvl"))
+        Ui.Run(Sub() river.mnuNewLvl.PerformClick())
+        Ui.Run(Sub() Assert.Equal("A", z.txtOccSide.Text))
+        ' An open side-A file with its theodolite record (JSI 101, target separations A and B).
+        Dim lvl = Path.Combine(dir, "241215-1a.lvl")
+        File.WriteAllText(lvl, "T A 101 000 439872   LEICA            TDM5005          70.0000 128.000" & vbCrLf)
+        Ui.PickFile(lvl)
+        Ui.Run(Sub() river.mnuOpenLvl.PerformClick())
+        Ui.Run(Sub()
+                   river.btnZenith.PerformClick()
+                   ' Angles typed in (the keyboard path); each box's Leave handler formats it.
+                   Dim typed = {"89 59 50.0", "270 00 12.0", "90 00 40.0", "269 59 22.0"}
+                   Dim boxes = {z.txtUpD, z.txtUpR, z.txtLowD, z.txtLowR}
+                   For i = 0 To 3
+                       boxes(i).Text = typed(i)
+                       GetType(Melvolio.frmZenith).GetMethod(boxes(i).Name & "_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(z, {boxes(i), EventArgs.Empty})
+                   Next
+                   z.txtSetNum.Text = "2"
+                   z.btnComp.PerformClick()
+                   z.btnSave.PerformClick()
+                   ' Side A after backsight set 2: the foresights go to side B's target.
+                   Assert.Equal("FS", z.cboBSFS.Text)
+                   Assert.Equal("128.000", z.txtTargSep.Text)
+                   z.Hide()
+                   river.Close()
+               End Sub)
+        Dim lines = File.ReadAllLines(lvl)
+        Assert.Equal("Z A BS 70.0000 02 " & lines(1).Substring(18, 4) & " 89 59 49.0 02.0 90 00 39.0 02.0", lines(1))
+    End Sub
 End Class
