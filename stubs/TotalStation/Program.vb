@@ -17,7 +17,10 @@ Module modProgram
     Sub Main(ByVal args() As String)
         dblH = FromDms(If(args.Length > 1, args(1), "123.45300"))
         dblV = FromDms(If(args.Length > 2, args(2), "89.59500"))
-        Using fs As New FileStream(args(0), FileMode.Open, FileAccess.ReadWrite)
+        ' Separate unbuffered streams for reading and writing, so a reply never carries back
+        ' the bytes just read.
+        Using fs As New FileStream(args(0), FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1),
+              fsOut As New FileStream(args(0), FileMode.Open, FileAccess.Write, FileShare.ReadWrite, 1)
             Dim strLine As New StringBuilder
             Console.WriteLine("Total station stand-in on " & args(0))
             Do
@@ -27,8 +30,8 @@ Module modProgram
                     Dim strReply As String = Answer(Trim(strLine.ToString().Replace(vbCr, "")))
                     Console.WriteLine(strLine.ToString().Trim() & " -> " & strReply.Trim())
                     Dim arrOut() As Byte = Encoding.ASCII.GetBytes(strReply)
-                    fs.Write(arrOut, 0, arrOut.Length)
-                    fs.Flush()
+                    fsOut.Write(arrOut, 0, arrOut.Length)
+                    fsOut.Flush()
                     strLine.Clear()
                 Else
                     strLine.Append(ChrW(b And 127))

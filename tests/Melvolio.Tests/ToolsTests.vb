@@ -376,6 +376,29 @@ Public Class ToolsTests
         Assert.StartsWith("L 0001-0002    5.47200  914 'G 21", dat(5))
         Assert.Equal("C 1  4300850   298191", dat(7))
     End Sub
+    ''' <summary>Mono's own configuration parser (the runtime's exported entry).</summary>
+    Private Declare Sub mono_config_parse_memory Lib "__Internal" (ByVal config As String)
+
+    ''' <summary>
+    ''' Starts the total station stand-in (stubs/TotalStation/start.sh) on a pseudo-terminal at port
+    ''' and gives its process. Debian's Mono 6.8 cannot set 7E1 or the modem lines on a Linux
+    ''' pseudo-terminal (the kernel keeps CS8 and has no TIOCMGET), so those two native calls of
+    ''' SerialPort are mapped to a no-op here; the line settings are left to socat.
+    ''' </summary>
+    Private Shared Function TotalStationStandIn(port As String) As Process
+        mono_config_parse_memory("<configuration><dllmap dll=""MonoPosixHelper"" target=""libMonoPosixHelper.so"">" &
+            "<dllentry dll=""libMonoPosixHelper.so"" name=""set_signal"" target=""getpid""/>" &
+            "<dllentry dll=""libMonoPosixHelper.so"" name=""set_attributes"" target=""getpid""/></dllmap></configuration>")
+        Dim root = Path.GetFullPath(Path.Combine(Ui.AppDir, "..", "..", "..", "..", ".."))
+        Dim p = Process.Start("bash", """" & Path.Combine(root, "stubs", "TotalStation", "start.sh") & """ " & port)
+        For i = 1 To 600
+            If File.Exists(port & "-dev") Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Threading.Thread.Sleep(2000)
+        Return p
+    End Function
+
     <Fact>
     Public Sub RiverCrossingSideAndZenithSet()
         Ui.Reset()
@@ -398,27 +421,42 @@ Public Class ToolsTests
         ' An open side-A file with its theodolite record (JSI 101, target separations A and B).
         Dim lvl = Path.Combine(dir, "241215-1a.lvl")
         File.WriteAllText(lvl, "T A 101 000 439872   LEICA            TDM5005          70.0000 128.000" & vbCrLf)
+        Dim port = Path.Combine(dir, "ts")
+        SaveSetting("Melvolio", "Settings", "ComPort", port)
+        Dim ts = TotalStationStandIn(port)
         Ui.PickFile(lvl)
         Ui.Run(Sub() river.mnuOpenLvl.PerformClick())
-        Ui.Run(Sub()
-                   river.btnZenith.PerformClick()
-                   ' Angles typed in (the keyboard path); each box's Leave handler formats it.
-                   Dim typed = {"89 59 50.0", "270 00 12.0", "90 00 40.0", "269 59 22.0"}
-                   Dim boxes = {z.txtUpD, z.txtUpR, z.txtLowD, z.txtLowR}
-                   For i = 0 To 3
-                       boxes(i).Text = typed(i)
-                       GetType(Melvolio.frmZenith).GetMethod(boxes(i).Name & "_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(z, {boxes(i), EventArgs.Empty})
-                   Next
-                   z.txtSetNum.Text = "2"
-                   z.btnComp.PerformClick()
-                   z.btnSave.PerformClick()
-                   ' Side A after backsight set 2: the foresights go to side B's target.
-                   Assert.Equal("FS", z.cboBSFS.Text)
-                   Assert.Equal("128.000", z.txtTargSep.Text)
-                   z.Hide()
-                   river.Close()
-               End Sub)
+        Try
+            Ui.Run(Sub()
+                       river.btnZenith.PerformClick()
+                       z.cboComPort.Text = GetSetting("Melvolio", "Settings", "ComPort")
+                       z.txtTimeOut.Text = "3"
+                       ' The upper target shot face left and (after CFACE) face right by the total
+                       ' station; the lower target typed in (the keyboard path).
+                       Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                       For Each box In {z.txtUpD, z.txtUpR}
+                           GetType(Melvolio.frmZenith).GetMethod("txt_Gotfocus", flags).Invoke(z, {box, EventArgs.Empty})
+                           z.btnShoot.PerformClick()
+                       Next
+                       z.txtLowD.Text = "90 00 40.0"
+                       z.txtLowR.Text = "269 59 22.0"
+                       ' Each box's Leave handler formats and checks it.
+                       For Each box In {z.txtUpD, z.txtUpR, z.txtLowD, z.txtLowR}
+                           GetType(Melvolio.frmZenith).GetMethod(box.Name & "_Leave", flags).Invoke(z, {box, EventArgs.Empty})
+                       Next
+                       z.txtSetNum.Text = "2"
+                       z.btnComp.PerformClick()
+                       z.btnSave.PerformClick()
+                       ' Side A after backsight set 2: the foresights go to side B's target.
+                       Assert.Equal("FS", z.cboBSFS.Text)
+                       Assert.Equal("128.000", z.txtTargSep.Text)
+                       z.Hide()
+                       river.Close()
+                   End Sub)
+        Finally
+            Process.Start("kill", ts.Id.ToString()).WaitForExit()
+        End Try
         Dim lines = File.ReadAllLines(lvl)
-        Assert.Equal("Z A BS 70.0000 02 " & lines(1).Substring(18, 4) & " 89 59 49.0 02.0 90 00 39.0 02.0", lines(1))
+        Assert.Equal("Z A BS 70.0000 02 " & lines(1).Substring(18, 4) & " 89 59 50.0 00.0 90 00 39.0 02.0", lines(1))
     End Sub
 End Class
