@@ -119,11 +119,11 @@ EditLvlFileError:
         End If
         'save a backup of the hgz
         ObsFileBak = VB.Left(BbkObsFile, Len(BbkObsFile) - 4) + ".bak"
-        ' The copy is made before the delete so a working copy keeps the original path.
-        ' Left(..., Len - 4) assumes a four-character extension such as ".hgz". Kill, because
-        ' Mono's DeleteFile with a RecycleOption deletes the path as a folder and fails.
+        ' The copy is made before the delete so the unsorted file goes to the recycle bin while a
+        ' working copy keeps the original path. Left(..., Len - 4) assumes a four-character
+        ' extension such as ".hgz".
         FileCopy(BbkObsFile, ObsFileBak)
-        Kill(BbkObsFile)
+        FileIO.FileSystem.DeleteFile(BbkObsFile, UIOption.OnlyErrorDialogs, RecycleOption.SendToRecycleBin)
         Rename(ObsFileBak, BbkObsFile)
         ObsFileTmp = gblAppDataFolder + "Tempfle.tmp"
         ' The sorted result goes to a temporary file. The original is replaced only when ErrMsg
@@ -275,6 +275,7 @@ SortHgzError:
                             CLine = ""
                             DateStr = InFile
                         End If
+                        PrintLine(FileNum, Prev)
                     End If
 
                 Case "C"       'C line
@@ -338,8 +339,8 @@ SortHgzError:
                             DateStr = InFile
                         End If
                     End If
-                Case "S"       'S line
-                    ' S lines go to whichever output file is open at the time.
+                Case Is <> ""       'S, E, D and other lines
+                    ' These lines go to whichever output file is open at the time.
                     PrintLine(FileNum, tmpS(i))
                 Case ""
             End Select

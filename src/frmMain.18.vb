@@ -41,9 +41,8 @@ Partial Public Class frmMain
 
         BbkObsFile = LCase(SFD1.FileName)
         If File.Exists(BbkObsFile) Then
-            ' Any old file is deleted before the new header is written (Kill: Mono's DeleteFile
-            ' with a RecycleOption deletes the path as a folder and fails).
-            Kill(BbkObsFile)
+            ' Any old file goes to the Recycle Bin before the new header is written.
+            FileIO.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         End If
 
         Me.Text = My.Application.Info.Title & "     " & BbkObsFile

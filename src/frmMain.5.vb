@@ -199,8 +199,7 @@ Partial Public Class frmMain
                     BaseUrl = ccValue
                 Case "SUPPORT FILE PATH="
                     SupportFilePath = ccValue
-                    ' A support path without inst.dat is replaced by the application folder, and so
-                    ' is a blank one, which would otherwise follow the current folder (ChDir on open).
+                    ' A blank support path, or one without inst.dat, is replaced by the application folder.
                     If SupportFilePath = "" Or Not My.Computer.FileSystem.FileExists(SupportFilePath & "inst.dat") Then
                         SupportFilePath = My.Application.Info.DirectoryPath & "\"
                     End If
@@ -290,7 +289,9 @@ Partial Public Class frmMain
         If ErrMsg <> "" Then GoTo Err_Renumber
         lNum = 0
         For i = LBound(raw_stream) To UBound(raw_stream)
-            If Trim(raw_stream(i)) <> "" Then
+            ' Only records (a "*" in column 7) are numbered; the header line of inst.dat and
+            ' rods.dat is left as it is.
+            If Trim(raw_stream(i)) <> "" And Mid(raw_stream(i), 7, 1) = "*" Then
 
                 If stNum = "" Then
                     ' The code in columns 8 and 9 of the first non-blank line is used as the

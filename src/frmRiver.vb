@@ -55,7 +55,7 @@ L1:
         ' file is only replaced after the user agrees, and the old one goes to the recycle bin.
         If System.IO.File.Exists(jd & "-" & rn & strNearSide & ".lvl") Then
             If MsgBox("File exists." & vbNewLine & "Overwrite?", vbYesNo + vbDefaultButton2, "Create New River Crossing File") = vbYes Then
-                My.Computer.FileSystem.DeleteFile(jd & "-" & rn & strNearSide & ".lvl", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+                FileIO.FileSystem.DeleteFile(jd & "-" & rn & strNearSide & ".lvl", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
             Else
                 Exit Sub
             End If
@@ -67,6 +67,8 @@ L1:
             .DefaultExt = "lvl"
             If .ShowDialog = DialogResult.Cancel Then Exit Sub
         End With
+        ' The zenith form compares the side with "A" and "B", as mnuOpenLvl sets it.
+        strNearSide = UCase(strNearSide)
         ' The zenith form is reset to set 1 backsight for the new file. Compute and save stay off
         ' until a shot has been taken.
         With frmZenith
