@@ -87,11 +87,11 @@ Public Class DlgTrouble
             GoTo Err_OKButtonclick
         End If
 
-        strLastError = "Last error description: " & GetSetting(My.Application.Info.Title, "Settings", "LastErrDesc") & vbCrLf
-        strLastError = strLastError & "Last error message: " & GetSetting(My.Application.Info.Title, "Settings", "LastErrMsg") & vbCrLf
-        strLastError = strLastError & "Last error date: " & GetSetting(My.Application.Info.Title, "Settings", "LastErrDt") & vbCrLf
-        strLastError = strLastError & "Last error form: " & GetSetting(My.Application.Info.Title, "Settings", "LastErrForm") & vbCrLf
-        strLastError = strLastError & "Last error procedure: " & GetSetting(My.Application.Info.Title, "Settings", "LastErrProc") & vbCrLf
+        strLastError = "Last error description: " & GetSetting(My.Application.Info.Title, "ErrorInfo", "LastErrDesc") & vbCrLf
+        strLastError = strLastError & "Last error message: " & GetSetting(My.Application.Info.Title, "ErrorInfo", "LastErrMsg") & vbCrLf
+        strLastError = strLastError & "Last error date: " & GetSetting(My.Application.Info.Title, "ErrorInfo", "LastErrDt") & vbCrLf
+        strLastError = strLastError & "Last error form: " & GetSetting(My.Application.Info.Title, "ErrorInfo", "LastErrForm") & vbCrLf
+        strLastError = strLastError & "Last error procedure: " & GetSetting(My.Application.Info.Title, "ErrorInfo", "LastErrProc") & vbCrLf
 
         SB.Items(0).Text = "Sending trouble report..."
         'Put the info in form Name, email, program, version, build, & revision
@@ -177,7 +177,7 @@ Err_OKButtonclick:
         strFileNames = OFD1.FileNames
         strLastFolder = Path.GetDirectoryName(strFileNames(0)) & "\"
         SaveSetting(My.Application.Info.Title, "Settings", "LastFolder", strLastFolder)
-        txtFiles.Text = txtFiles.Text & Join(OFD1.FileNames, vbCrLf) & vbCrLf
+        txtFiles.Text = txtFiles.Text & Join(OFD1.FileNames, vbLf) & vbLf
 
         Exit Sub
 DialogError:

@@ -52,7 +52,7 @@ Partial Public Class frmMain
             GoTo ErrHandler
         End If
 
-        For idxT = LBound(strTemp) To UBound(strTemp) - 1
+        For idxT = LBound(strTemp) To UBound(strTemp)
             If strTemp(idxT) <> "" Then
                 strTemp2 = Split(strTemp(idxT), ", ")
                 If Val(strTemp2(3)) > Val(strAccession) Then

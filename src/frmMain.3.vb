@@ -16,10 +16,78 @@ Partial Public Class frmMain
     End Sub
     Public Sub RefreshDescTextForm()
     End Sub
+    ''' <summary>
+    ''' Shows the photo an editor link points at (get_image.prl or OPUS getimage, PID in Desc.Pid),
+    ''' downloaded to the app data folder; a link to a PID's photo list shows all its photos.
+    ''' </summary>
     Public Sub ShowPhoto(e As LinkClickedEventArgs, ByRef ErrMsg As String)
+        Dim strPhotoFile As String = e.LinkText
+
+        On Error GoTo L0
+        ErrMsg = ""
+        If InStr(1, e.LinkText, "PROCESSING=list", CompareMethod.Text) > 0 Then
+            ViewWPhoto(Desc.Pid, ErrMsg)
+        Else
+            ' GetIntPhotoFile cuts the file name from the link after "&filename=".
+            GetIntPhotoFile(Desc.Pid, e.LinkText, gblAppDataFolder, strPhotoFile, ErrMsg)
+            If ErrMsg = "" Then ShowPhotoFile(Desc.Pid & "  " & strPhotoFile, gblAppDataFolder & strPhotoFile)
+        End If
+        ' The editor does not read ErrMsg back, so it is shown here.
+        If ErrMsg <> "" Then MsgBox(ErrMsg)
+        Exit Sub
+L0:
+        ErrMsg = Err.Description
+        MsgBox(ErrMsg)
+        SaveErrorInfo(Err.Description, e.LinkText, Me.Name, "ShowPhoto")
     End Sub
 
+    ''' <summary>
+    ''' Lists the photos of one PID on the web, downloads each to the app data folder and shows it.
+    ''' ErrMsg says why none was shown.
+    ''' </summary>
     Public Sub ViewWPhoto(strPid As String, ByRef ErrMsg As String)
+        Dim arrPids(0) As String
+        Dim arrPhotoData() As String = Nothing
+        Dim arrItems() As String
+        Dim strPhotoFile As String
+        Dim i As Integer
+
+        On Error GoTo L0
+        ErrMsg = ""
+        arrPids(0) = strPid
+        GetIntPhotoListForAll(arrPids, arrPhotoData, gblTimeOut, ErrMsg, False)
+        If ErrMsg <> "" Then Exit Sub
+        If arrPhotoData.Length = 0 Then
+            ErrMsg = "No photos found for " & strPid
+            Exit Sub
+        End If
+
+        For i = 0 To UBound(arrPhotoData)
+            ' Each entry is "pid||date||filename".
+            arrItems = Split(arrPhotoData(i), "||")
+            strPhotoFile = arrItems(2)
+            GetIntPhotoFile(arrItems(0), "", gblAppDataFolder, strPhotoFile, ErrMsg)
+            If ErrMsg <> "" Then Exit Sub
+            ShowPhotoFile(arrItems(0) & "  " & arrItems(1) & "  " & strPhotoFile, gblAppDataFolder & strPhotoFile)
+        Next
+        Exit Sub
+L0:
+        ErrMsg = Err.Description
+    End Sub
+
+    ''' <summary>
+    ''' Shows a downloaded photo in a window of its own.
+    ''' </summary>
+    Private Sub ShowPhotoFile(strTitle As String, strFile As String)
+        Dim frmPhoto As New Form With {.Name = "frmPhoto", .Text = strTitle, .ClientSize = New Size(640, 480)}
+        Dim picPhoto As New PictureBox With {.Dock = DockStyle.Fill, .SizeMode = PictureBoxSizeMode.Zoom}
+
+        ' A copy, so the file is not kept locked.
+        Using imgFile As Image = Image.FromFile(strFile)
+            picPhoto.Image = New Bitmap(imgFile)
+        End Using
+        frmPhoto.Controls.Add(picPhoto)
+        frmPhoto.Show()
     End Sub
     Public Sub mnuFormatUpdateGoText()
     End Sub

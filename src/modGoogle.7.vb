@@ -20,7 +20,7 @@ Partial Module modGoogle
         If Lat1 <> 0 And Lon1 <> 0 And Lat2 <> 0 And Lon2 <> 0 Then
             PrintLine(F, "  <Placemark>")
             PrintLine(F, "    <name>" & strName & "</name>")
-            PrintLine(F, "    <styleUrl>" & strLineStyle & "</styleUrl>")
+            PrintLine(F, "    <styleUrl>#" & strLineStyle & "</styleUrl>")
             PrintLine(F, "    <LineString>")
             PrintLine(F, "      <tessellate>1</tessellate>")
             PrintLine(F, "      <coordinates>")

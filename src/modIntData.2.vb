@@ -129,12 +129,12 @@ NextRec:
         frmMain.sbStatusBar.Text = "Downloading " & PhotoFile & "..."
 
         ' The OPUS test must come before the general test, because an OPUS address also starts
-        ' with the 24-character site prefix.
-        If Left(strPhotoNum, 30) = "https://www.ngs.noaa.gov/OPUS/" Then
+        ' with the site prefix (BaseUrl, which is upper case).
+        If UCase(Left(strPhotoNum, Len(BaseUrl) + 6)) = BaseUrl & "/OPUS/" Then
             GetIntBinaryData(strPhotoNum, arrBytes, 1, ErrMsg)
             If ErrMsg <> "" Then Exit Sub
             PhotoFile = "OPUS.jpg"
-        ElseIf Left(strPhotoNum, 24) = "https://www.ngs.noaa.gov" Then
+        ElseIf UCase(Left(strPhotoNum, Len(BaseUrl))) = BaseUrl Then
             GetIntBinaryData(strPhotoNum, arrBytes, 1, ErrMsg)
             If ErrMsg <> "" Then Exit Sub
             ' Here the name is cut from PhotoFile, not from strPhotoNum. The 10 is the length of

@@ -191,6 +191,8 @@ Partial Module modIntData
         'Rewrite the file:
         intFNum = FreeFile()
         FileOpen(intFNum, SupportFilePath & "inst.dat", OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
+        ' GetInstData skips the first line as the header.
+        PrintLine(intFNum, "INST.DAT  LEVEL INSTRUMENTS  CODE SERIAL  MAKE            MODEL       OWNER               CALDATE STADIA")
 
         ' The first six lines are skipped; rows are kept only when their first cell starts with 2
         ' or 8.
@@ -299,6 +301,8 @@ Partial Module modIntData
         'Rewrite the file:
         intFNum = FreeFile()
         FileOpen(intFNum, SupportFilePath & "rods.dat", OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
+        ' GetRodData skips the first line as the header.
+        PrintLine(intFNum, "RODS.DAT  LEVEL RODS  CODE SERIAL  LAB   STDDT CTEMP COE  AEXCESS INDEX OWNER      UNGMAKE            TYPE         FIRST")
 
         For i = LBound(arrHtml) To UBound(arrHtml)
 
@@ -411,7 +415,7 @@ Partial Module modIntData
     ''' </summary>
     Public Sub NCAT2783ForOne(ByVal str27LatHDMS As String, ByVal str27LonHDMS As String, ByRef str83LatHDMS As String, ByRef str83LonHDMS As String, ByRef ErrMsg As String)
         Dim strRet As String = ""
-        Dim strNCAT As String = "https://geodesy.noaa.gov/api/ncat/llh?"
+        Dim strNCAT As String = BaseUrl & "/api/ncat/llh?"
         Dim ncat As clsNCAT
         ErrMsg = ""
 
