@@ -25,7 +25,7 @@ Partial Public Class frmMain
 
         If (File.Exists("update.txt")) Then File.Delete("update.txt")
         If (File.Exists("MelvolioX.exe")) Then File.Delete("MelvolioX.exe")
-        If (File.Exists("MelvolioOld.exe")) Then My.Computer.FileSystem.DeleteFile("MelvolioOld.exe", Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+        If (File.Exists("MelvolioOld.exe")) Then FileIO.FileSystem.DeleteFile("MelvolioOld.exe", Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
         If (File.Exists("Temp")) Then File.Delete("Temp")
 
         strAccession = My.Application.Info.Version.Major.ToString("0") & "." &
@@ -95,7 +95,7 @@ Partial Public Class frmMain
                                        "Please send email to: helpdesk@survey.example", vbExclamation, "Update files")
 
                             Else
-                                My.Computer.FileSystem.DeleteFile(strTemp2(0), Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+                                FileIO.FileSystem.DeleteFile(strTemp2(0), Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
                                 If File.Exists(strTemp2(0)) Then Kill(strTemp2(0))
                                 Rename("Temp", strTemp2(0))
                             End If

@@ -521,14 +521,14 @@ Partial Module modIntData
 
             For j2% = LBound(arrTemp) To UBound(arrTemp)
 
-                If Left(arrTemp(j2%), 6) = Left(arrPids(m%), 6) Then
+                If Left(arrTemp(j2%), 6) = Mid(arrPids(m%), intPidPosition%, 6) Then
                     arrIDBVData(m%) = arrTemp(j2%)
                     Exit For
                 End If
 
             Next
 
-            If Left(arrIDBVData(m%), 6) <> Left(arrPids(m%), 6) Then
+            If Left(arrIDBVData(m%), 6) <> Mid(arrPids(m%), intPidPosition%, 6) Then
                 ' Pids with no vertical row still get a line, with empty pipe-separated fields, so
                 ' the output keeps one entry per pid.
                 arrIDBVData(m%) = arrPids(m%) & "|        |          | | |  | | | | | |     | | | "

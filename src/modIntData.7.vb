@@ -47,7 +47,7 @@ Partial Module modIntData
 
         If File.Exists(strFname) Then
             frmMain.sbStatusBar.Items(0).Text = "Moving old to recycle bin"
-            My.Computer.FileSystem.DeleteFile(strFname, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(strFname, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
 
         End If
 
@@ -120,7 +120,7 @@ Partial Module modIntData
         End If
 
         If File.Exists(SupportFilePath & "country.dat") Then
-            My.Computer.FileSystem.DeleteFile(SupportFilePath & "country.dat", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(SupportFilePath & "country.dat", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
 
         End If
 
@@ -185,7 +185,7 @@ Partial Module modIntData
         End If
 
         If File.Exists(SupportFilePath & "inst.dat") Then
-            My.Computer.FileSystem.DeleteFile(SupportFilePath & "inst.dat", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(SupportFilePath & "inst.dat", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         End If
 
         'Rewrite the file:
@@ -295,7 +295,7 @@ Partial Module modIntData
         End If
 
         If File.Exists(SupportFilePath & "rods.dat") Then
-            My.Computer.FileSystem.DeleteFile(SupportFilePath & "rods.dat", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(SupportFilePath & "rods.dat", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         End If
 
         'Rewrite the file:

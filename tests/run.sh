@@ -1,11 +1,18 @@
 #!/bin/bash
 # Builds the program, the stand-ins and the tests, then runs the tests under Mono on a virtual
-# display. The tests get a home of their own, so the settings (registry) they write stay there.
+# display, with the stand-in web service (127.0.0.1:8080) and FTP server (2121) running; they are
+# stopped after. The tests get a home of their own, so the settings (registry) they write stay there.
 set -e
 cd "$(dirname "$0")/.."
 dotnet build tests/Melvolio.Tests/Melvolio.Tests.vbproj -nologo -v q
+dotnet build stubs/WebService/WebService.vbproj -nologo -v q
+dotnet build stubs/Ftp/Ftp.vbproj -nologo -v q
 runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 out="$PWD/tests/Melvolio.Tests/bin/Debug/net48"
 export HOME="$(mktemp -d)" MONO_IOMAP=all
+mono stubs/WebService/bin/Debug/net48/WebService.exe 8080 >"$HOME/web.log" 2>&1 & web=$!
+mono stubs/Ftp/bin/Debug/net48/Ftp.exe 2121 "$HOME/uploads" >"$HOME/ftp.log" 2>&1 & ftp=$!
+trap 'kill $web $ftp 2>/dev/null' EXIT
+sleep 2
 cd "$out"
 xvfb-run -a mono "$runner" "$out/Melvolio.Tests.dll" -noshadow -parallel none "$@"
