@@ -14,5 +14,6 @@ mono stubs/WebService/bin/Debug/net48/WebService.exe 8080 >"$HOME/web.log" 2>&1 
 mono stubs/Ftp/bin/Debug/net48/Ftp.exe 2121 "$HOME/uploads" >"$HOME/ftp.log" 2>&1 & ftp=$!
 trap 'kill $web $ftp 2>/dev/null' EXIT
 sleep 2
-cd "$out"
+# Started outside its folder, as start.sh does, so Support File Path falls back to the program folder.
+cd "$HOME"
 xvfb-run -a mono "$runner" "$out/Melvolio.Tests.dll" -noshadow -parallel none "$@"

@@ -240,9 +240,10 @@ Module modReplies
     End Function
 
     ''' <summary>
-    ''' /get_rilist/rilist?ecode=a+b: registered instruments (17 cells: code, serial, make, model, owner,
-    ''' 9 blank, C factor, calibration date yyyy/mm/dd, stadia factor) and rods (14 cells: code, serial,
-    ''' make, model, units, type, calibration dates, lab, length, corrections, scale, temperature, blank)
+    ''' /get_rilist/rilist?ecode=a+b: registered instruments (17 cells: code, serial, make, model, C factor,
+    ''' 9 blank, owner, calibration date yyyy/mm/dd, stadia factor) and rods (14 cells: code, serial, make,
+    ''' model, units, index type, calibration dates, owner, lab, index and scale corrections, expansion
+    ''' coefficient, temperature, blank)
     ''' whose code is asked for, one row per line after six header lines (UpdateInstDat,
     ''' UpdateRodsDat, IsEquipInEDB).
     ''' </summary>
@@ -251,8 +252,8 @@ Module modReplies
         sb.Append("<h2>Registered equipment, codes " & String.Join(" ", Need(arrCodes, "ecode")) & "</h2>" & vbLf & "<table border=1>" & vbLf)
         sb.Append("<tr><th>Code</th><th>Serial</th><th>Make</th><th>Model</th><th>More</th></tr>" & vbLf)
         For Each arrI In Instruments.Where(Function(r) arrCodes.Contains(r(0)))
-            sb.Append("<tr><td>" & String.Join("</td><td>", {arrI(0), arrI(1), arrI(2), arrI(3), arrI(4), "", "", "", "", "", "", "", "", "",
-                arrI(5), arrI(6), arrI(7)}) & "</td></tr>" & vbLf)
+            sb.Append("<tr><td>" & String.Join("</td><td>", {arrI(0), arrI(1), arrI(2), arrI(3), arrI(5), "", "", "", "", "", "", "", "", "",
+                arrI(4), arrI(6), arrI(7)}) & "</td></tr>" & vbLf)
         Next
         For Each arrR In Rods.Where(Function(r) arrCodes.Contains(r(0)))
             ' Several calibrations: every calibration cell lists one value per date, split by <br>.

@@ -7,6 +7,15 @@ Imports Melvolio
 ''' </summary>
 Public Class WebJobsTests
 
+    ''' <summary>
+    ''' The support files are the program's own, as when start.sh starts it: the runner starts it in
+    ''' its folder, where an empty Support File Path stays relative and File > Open's ChDir loses them.
+    ''' </summary>
+    Public Sub New()
+        Ui.Start()
+        If SupportFilePath = "" Then SupportFilePath = Ui.AppDir & "/"
+    End Sub
+
     ''' <summary>Copies data/web to a fresh folder and gives back that folder.</summary>
     Private Shared Function CopyData() As String
         Dim strDir = Path.Combine(Path.GetTempPath(), "webjobs-" & Guid.NewGuid().ToString("N"))
@@ -35,6 +44,114 @@ Public Class WebJobsTests
         Assert.Equal("110.90300", modMelvolio.DesEl(2))
         Assert.Equal("121.07600", modMelvolio.DesEl(3))
         Assert.True(modMelvolio.blnEBM(1))
+    End Sub
+    ''' <summary>The text of the newest open editor window whose title holds the words; closes it.</summary>
+    Private Shared Function ViewerText(strTitle As String) As String
+        Dim strText As String = Nothing
+        Ui.Run(Sub()
+                   Dim frm = Application.OpenForms.OfType(Of frmEdit)().LastOrDefault(Function(f) f.Text.Contains(strTitle))
+                   Assert.True(frm IsNot Nothing, "no window " & strTitle & ": " & String.Join("/", Ui.Messages))
+                   strText = frm.txtEdit.Text
+                   frm.Close()
+               End Sub)
+        Return strText
+    End Function
+
+    <Fact>
+    Public Sub AerialViewProjectWritesStyledKml()
+        Ui.Reset()
+        Dim strDir = OpenProject()
+        Ui.Run(Sub() Ui.Main.mnuAViewProj.PerformClick())
+        Dim strKml = File.ReadAllText(Path.Combine(strDir, "web.kml"))
+        Assert.Contains("HV1206", strKml)
+        ' Every line refers to a style defined in the header.
+        Assert.Contains("<styleUrl>#DblRedLin</styleUrl>", strKml)
+        Assert.DoesNotContain("<styleUrl>DblRedLin", strKml)
+    End Sub
+
+    <Fact>
+    Public Sub AerialViewConstraintsWritesKmlFromTheService()
+        Ui.Reset()
+        Dim strDir = CopyData()
+        Ui.PickFile(Path.Combine(strDir, "constraints.txt"))
+        Ui.PickFile(Path.Combine(strDir, "comparison.txt"))
+        Ui.Run(Sub() Ui.Main.mnuAViewConstraints.PerformClick())
+        Dim strKml = File.ReadAllText(Path.Combine(strDir, "constraints.kml"))
+        Assert.True(Ui.Messages.Count = 0, String.Join("/", Ui.Messages))
+        ' Names from the service, RMS from the comparison file, remarks from the level lines.
+        Assert.Contains("OAK (0.012)", strKml)
+        Assert.Contains("K 21 (0.020)", strKml)
+        Assert.Contains("L27650", strKml)
+    End Sub
+
+    <Fact>
+    Public Sub LevelProjectsListsTheLinesOfEachPid()
+        Ui.Reset()
+        OpenProject()
+        Ui.Run(Sub() Ui.Main.mnuViewLevelProj.PerformClick())
+        Dim strText = ViewerText("Leveling Projects")
+        Assert.Matches("HV1201  OAK +L12873, L27650, L33510", strText)
+        Assert.Matches("HV1208  K 21 +L27650, L31244", strText)
+    End Sub
+
+    ''' <summary>Runs an update menu item in a fresh folder (as its support file path).</summary>
+    Private Shared Function RunUpdate(mnu As Func(Of ToolStripMenuItem), Optional after As Action = Nothing) As String
+        Dim strDir = CopyData()
+        Dim strSupport = SupportFilePath
+        Try
+            Ui.Run(Sub()
+                       SupportFilePath = strDir & "/"
+                       mnu().PerformClick()
+                       If after IsNot Nothing Then after()
+                   End Sub)
+        Finally
+            SupportFilePath = strSupport
+        End Try
+        Return strDir
+    End Function
+
+    <Fact>
+    Public Sub UpdateContribWritesTheAgencies()
+        Ui.Reset()
+        Dim strDir = RunUpdate(Function() Ui.Main.mnuUpDtContrib)
+        Assert.True(Ui.Messages.Any(Function(m) m.StartsWith("Update complete!")), String.Join("/", Ui.Messages))
+        Assert.Contains("FUSGS  U.S. GEOLOGICAL SURVEY", File.ReadAllLines(Path.Combine(strDir, "contrib.dat")))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateCountryWritesStatesAndCounties()
+        Ui.Reset()
+        Dim strDir = RunUpdate(Function() Ui.Main.mnuUpDtCountry)
+        Assert.Contains("Update of country.dat file complete!", Ui.Messages)
+        Dim arrLines = File.ReadAllLines(Path.Combine(strDir, "country.dat"))
+        Assert.Contains("RB*;VA VIRGINIA", arrLines)
+        Assert.Contains(arrLines, Function(l) l.StartsWith("RC*;059 FAIRFAX"))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateInstKeepsTheFirstInstrumentFindable()
+        Ui.Reset()
+        Dim strInfo As String = "", strErr As String = "", dtObs As Date = Today
+        RunUpdate(Function() Ui.Main.mnuUpdtInst, Sub()
+                                                      GetInstData("0", strInfo, dtObs, strErr)
+                                                      GetInstData("336201", strInfo, dtObs, strErr)
+                                                  End Sub)
+        Assert.Contains("Update of inst.dat file complete!", Ui.Messages)
+        Assert.Equal("", strErr)
+        Assert.StartsWith("000010*20*243336201", strInfo)
+    End Sub
+
+    <Fact>
+    Public Sub UpdateRodsKeepsTheFirstRodFindable()
+        Ui.Reset()
+        Dim strErr As String = "", strRec As String = ""
+        RunUpdate(Function() Ui.Main.mnuUpDtRods, Sub()
+                                                      GetRodData("0", 0, strRec, strErr)
+                                                      GetRodData("21430", 1, strRec, strErr)
+                                                  End Sub)
+        Assert.Contains("Update of rods.dat file complete!", Ui.Messages)
+        Assert.Equal("", strErr)
+        Assert.Equal("396", RodCode(1))
     End Sub
 
 End Class
