@@ -26,7 +26,7 @@ Public Class frmRegister
         '### Get user's email address
         snName = Me.txtEmail.Text
 
-        If InStr(snName, "@") < 2 Or InStr(snName, ".") < 4 Then
+        If InStr(snName, "@") < 2 Or InStrRev(snName, ".") < 4 Then
             MsgBox("Invalid email address")
             Exit Sub
         End If

@@ -153,5 +153,62 @@ Public Class WebJobsTests
         Assert.Equal("", strErr)
         Assert.Equal("396", RodCode(1))
     End Sub
+    <Fact>
+    Public Sub UpdateProgramDownloadsTheLastListedFile()
+        Ui.Reset()
+        Dim strFile = Path.Combine(Ui.AppDir, "ReadMe.txt")
+        If File.Exists(strFile) Then File.Delete(strFile)
+        Ui.Run(Sub() Ui.Main.mnuUpdateProgram.PerformClick())
+        ' update.txt lists ReadMe.txt as its only (so last) line.
+        Assert.True(Ui.Messages.Contains("Supporting files updated."), String.Join("/", Ui.Messages))
+        Assert.StartsWith("Melvolio release notes", File.ReadAllText(strFile))
+    End Sub
+
+    ''' <summary>The files the FTP stand-in stored in one remote folder (run.sh: $HOME/uploads).</summary>
+    Private Shared Function Uploads(strFolder As String) As String()
+        Dim strDir = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "uploads", strFolder)
+        Return If(Directory.Exists(strDir), Directory.GetFiles(strDir), New String() {})
+    End Function
+
+    <Fact>
+    Public Sub RegisterUploadsTheRegistration()
+        Ui.Reset()
+        Dim intBefore = Uploads("Register").Length
+        Ui.Answer(Of frmRegister)(Sub(f)
+                                      f.txtSubmitterName.Text = "Jo Surveyor"
+                                      f.txtEmail.Text = "jo.surveyor@survey.example"
+                                      f.OK_Button.PerformClick()
+                                  End Sub)
+        Ui.Run(Sub() Ui.Main.mnuHelpRegister.PerformClick())
+        Dim arrFiles = Uploads("Register")
+        Assert.True(arrFiles.Length = intBefore + 1, String.Join("/", Ui.Messages))
+        Assert.Contains("Melvolio|Jo Surveyor|jo.surveyor@survey.example", File.ReadAllText(arrFiles.OrderBy(Function(f) File.GetLastWriteTime(f)).Last()))
+        Assert.Equal("True", GetSetting("Melvolio", "Settings", "Registered"))
+    End Sub
+
+    <Fact>
+    Public Sub TroubleReportUploadsTheReportWithItsFilesAndLastError()
+        Ui.Reset()
+        Dim strDir = CopyData()
+        Dim intBefore = Uploads("Trouble").Length
+        Ui.Run(Sub() SaveErrorInfo("Test failure", "while testing", "frmMain", "TroubleTest"))
+        Ui.Answer(Of DlgTrouble)(Sub(f)
+                                     f.txtSubmitterName.Text = "Jo Surveyor"
+                                     f.txtEmail.Text = "jo.surveyor@survey.example"
+                                     f.txtProblem.Text = "The project does not open."
+                                     Ui.PickFile(Path.Combine(strDir, "web.hgz"))
+                                     ' Posted, so the file dialog opens after this answer returns.
+                                     f.BeginInvoke(New MethodInvoker(Sub()
+                                                                         f.cmdProbFiles.PerformClick()
+                                                                         f.OK_Button.PerformClick()
+                                                                     End Sub))
+                                 End Sub)
+        Ui.Run(Sub() Ui.Main.mnuSendTroubleRpt.PerformClick())
+        Assert.True(Ui.Messages.Contains("Trouble report sent."), String.Join("/", Ui.Messages))
+        Dim strReport = File.ReadAllText(Uploads("Trouble").Single(Function(f) f.EndsWith("-trouble.txt") AndAlso File.ReadAllText(f).Contains("does not open")))
+        Assert.Contains("Last error description: Test failure", strReport)
+        Assert.Contains("Last error procedure: TroubleTest", strReport)
+        Assert.Contains(Uploads("Trouble"), Function(f) f.EndsWith("-web.hgz"))
+    End Sub
 
 End Class
