@@ -214,6 +214,8 @@ ErrHandler:
 
         ' Any failure while opening the browser is silently ignored.
         On Error Resume Next
+        ' The browser goes to its start address only when it loads, so one left open is closed.
+        If Application.OpenForms.OfType(Of frmBrowser)().Any() Then frmBrowser.Close()
         frmBrowser.StartingAddress = BaseUrl & "/locus/"
         frmBrowser.Show()
         frmBrowser.WindowState = System.Windows.Forms.FormWindowState.Normal

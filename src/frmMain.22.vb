@@ -518,6 +518,8 @@ ErrHandler:
 		PrintFile(BbkObsFile)
 	End Sub
 	Private Sub mnuProjProp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuProjProp.Click
+		' The browser goes to its start address only when it loads, so one left open is closed.
+		If Application.OpenForms.OfType(Of frmBrowser)().Any() Then frmBrowser.Close()
 		frmBrowser.StartingAddress = BaseUrl & "/project_tracking/surveyproposal"
 		frmBrowser.Show()
 	End Sub

@@ -82,8 +82,9 @@ L0:
         Dim frmPhoto As New Form With {.Name = "frmPhoto", .Text = strTitle, .ClientSize = New Size(640, 480)}
         Dim picPhoto As New PictureBox With {.Dock = DockStyle.Fill, .SizeMode = PictureBoxSizeMode.Zoom}
 
-        ' A copy, so the file is not kept locked.
-        Using imgFile As Image = Image.FromFile(strFile)
+        ' Read through a stream (GDI+ opens a file name itself, without the path mapping) and
+        ' copied, so the file is not kept locked.
+        Using stmFile As New IO.MemoryStream(IO.File.ReadAllBytes(strFile)), imgFile As Image = Image.FromStream(stmFile)
             picPhoto.Image = New Bitmap(imgFile)
         End Using
         frmPhoto.Controls.Add(picPhoto)

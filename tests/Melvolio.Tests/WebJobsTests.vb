@@ -210,5 +210,66 @@ Public Class WebJobsTests
         Assert.Contains("Last error procedure: TroubleTest", strReport)
         Assert.Contains(Uploads("Trouble"), Function(f) f.EndsWith("-web.hgz"))
     End Sub
+    <Fact>
+    Public Sub LocusAndProposalOpenTheBrowserAtTheirPages()
+        Ui.Reset()
+        Dim strLocus As String = "", strProposal As String = ""
+        Ui.Run(Sub()
+                   Ui.Main.mnuLocus.PerformClick()
+                   strLocus = Melvolio.My.MyProject.Forms.frmBrowser.cboAddress.Text
+                   Ui.Main.mnuProjProp.PerformClick()
+                   strProposal = Melvolio.My.MyProject.Forms.frmBrowser.cboAddress.Text
+               End Sub)
+        Assert.Equal(BaseUrl & "/locus/", strLocus)
+        ' The window is still open: the second item must still go to its own page.
+        Assert.Equal(BaseUrl & "/project_tracking/surveyproposal", strProposal)
+    End Sub
+
+    ''' <summary>Clicks a button of the browser window with PIDs in its box.</summary>
+    Private Shared Sub ClickBrowserButton(strPids As String, btn As Func(Of Button))
+        Ui.Run(Sub()
+                   Melvolio.My.MyProject.Forms.frmBrowser.Show()
+                   Melvolio.My.MyProject.Forms.frmBrowser.txtPids.Text = strPids
+                   btn().PerformClick()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BrowserPhotoButtonShowsThePhotosOfThePid()
+        Ui.Reset()
+        ClickBrowserButton("HV1201", Function() Melvolio.My.MyProject.Forms.frmBrowser.btnPhoto)
+        Dim arrTitles As String() = Nothing
+        Ui.Run(Sub()
+                   Dim lstPhotos = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Name = "frmPhoto").ToList()
+                   arrTitles = lstPhotos.Select(Function(f) f.Text).ToArray()
+                   Assert.True(lstPhotos.All(Function(f) DirectCast(f.Controls(0), PictureBox).Image.Width = 320))
+                   lstPhotos.ForEach(Sub(f) f.Close())
+               End Sub)
+        Assert.True(arrTitles.Length = 2, String.Join("/", Ui.Messages))
+        Assert.Contains(arrTitles, Function(t) t.Contains("HV1201_2.JPG"))
+    End Sub
+
+    <Fact>
+    Public Sub BrowserNeighborButtonListsTheMarksAround()
+        Ui.Reset()
+        ClickBrowserButton("HV1201", Function() Melvolio.My.MyProject.Forms.frmBrowser.btnNeighbor)
+        Dim strText = ViewerText("Neighbors")
+        Assert.Contains("OAK RM 1", strText)
+        Assert.Contains("HV1213", strText)
+        Assert.DoesNotContain("HV1301", strText)
+    End Sub
+
+    <Fact>
+    Public Sub BrowserGoogleButtonWritesKmlOfTheMarkAndNeighbors()
+        Ui.Reset()
+        Dim strKml = gblAppDataFolder & "Dsdata.kml"
+        If File.Exists(strKml) Then File.Delete(strKml)
+        ClickBrowserButton("HV1206", Function() Melvolio.My.MyProject.Forms.frmBrowser.cmdGoogleView)
+        ' Google Earth is absent: the job ends at the .kml, with the program's message.
+        Assert.True(Ui.Messages.Any(Function(m) m.Contains("Unable to find GoogleEarth.exe")), String.Join("/", Ui.Messages))
+        Dim strText = File.ReadAllText(strKml)
+        Assert.Contains("H 21", strText)
+        Assert.Contains("HV1201", strText)
+    End Sub
 
 End Class
