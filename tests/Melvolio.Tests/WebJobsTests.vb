@@ -271,5 +271,115 @@ Public Class WebJobsTests
         Assert.Contains("H 21", strText)
         Assert.Contains("HV1201", strText)
     End Sub
+    ''' <summary>Shows text in an editor window, selects the PID in it and clicks one of its right-click items.</summary>
+    Private Shared Sub EditorMenu(strPid As String, mnu As Func(Of frmEdit, ToolStripMenuItem))
+        Ui.Run(Sub()
+                   ViewFile("Marks: " & strPid & vbCrLf, False, 0, "Pid list", "P", False, False, False)
+                   Dim frm = Application.OpenForms.OfType(Of frmEdit)().Last(Function(f) f.Text.Contains("Pid list"))
+                   frm.txtEdit.Select(frm.txtEdit.Text.IndexOf(strPid), 6)
+                   mnu(frm).PerformClick()
+                   frm.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EditorPhotoLinkShowsThePhoto()
+        Ui.Reset()
+        Dim strLink = BaseUrl & "/cgi-bin/get_image.prl?PROCESSING=get_image&PID=HV1206&filename=HV1206_1.JPG"
+        Dim strTitle As String = ""
+        Ui.Run(Sub()
+                   ViewFile("Photo: " & strLink & vbCrLf, False, 0, "Photo link", "P", False, False, False)
+                   Dim frm = Application.OpenForms.OfType(Of frmEdit)().Last(Function(f) f.Text.Contains("Photo link"))
+                   GetType(frmEdit).GetMethod("txtEdit_LinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                       Invoke(frm, {frm.txtEdit, New LinkClickedEventArgs(strLink)})
+                   frm.Close()
+                   Dim frmPhoto = Application.OpenForms.Cast(Of Form)().Last(Function(f) f.Name = "frmPhoto")
+                   strTitle = frmPhoto.Text
+                   frmPhoto.Close()
+               End Sub)
+        Assert.Equal("HV1206  HV1206_1.JPG", strTitle)
+    End Sub
+
+    <Fact>
+    Public Sub EditorDownloadDatasheetsShowsTheSheet()
+        Ui.Reset()
+        Dim strDir = CopyData()
+        Ui.Run(Sub() Ui.Main.FBD1.SelectedPath = strDir)
+        EditorMenu("HV1208", Function(f) f.mnuDSbyPID)
+        Dim strText = ViewerText("Datasheet(s)")
+        Assert.Contains("DESIGNATION -  K 21", strText)
+        Assert.Contains("L27650, L31244", strText)
+        Assert.Contains("DESIGNATION -  K 21", File.ReadAllText(Path.Combine(strDir, "Datasheets.dat")))
+    End Sub
+
+    <Fact>
+    Public Sub EditorParentTextShowsTheParentsHistory()
+        Ui.Reset()
+        EditorMenu("HV1202", Function(f) f.mnuParentText)
+        Dim strText = ViewerText("Historical Text")
+        ' OAK RM 1's parent is OAK (HV1201), recovered in 1991 and 2004.
+        Assert.Contains("HV1201", strText)
+        Assert.Contains("GPS OBSERVATIONS TAKEN", strText)
+    End Sub
+
+    <Fact>
+    Public Sub EditorNeighborsListsTheMarksAround()
+        Ui.Reset()
+        ' The radius prompt (an input box): 12 km reaches TYSON, 9.9 km away.
+        Ui.Answer(Function(f) f.Text = "Neighbor List by PID",
+                  Sub(f)
+                      Dim txt = f.Controls.Cast(Of Control)().SelectMany(Function(c) c.Controls.Cast(Of Control)().Concat({c})).OfType(Of TextBox)().First()
+                      txt.Text = "12000"
+                      Ui.ClickButton(f, "OK")
+                  End Sub)
+        EditorMenu("HV1210", Function(f) f.mnuNeigbor)
+        Dim strText = ViewerText("Neighbor Report")
+        Assert.Contains("CHAIN BRIDGE", strText)
+        Assert.Contains("HV1211", strText)
+    End Sub
+
+    <Fact>
+    Public Sub EditorPlotByPidWritesKml()
+        Ui.Reset()
+        Dim strKml = gblAppDataFolder & "AllByPids.kml"
+        If File.Exists(strKml) Then File.Delete(strKml)
+        EditorMenu("HV1211", Function(f) f.mnuPlotByPid)
+        Assert.True(Ui.Messages.Any(Function(m) m.Contains("Unable to find GoogleEarth.exe")), String.Join("/", Ui.Messages))
+        Dim strText = File.ReadAllText(strKml)
+        Assert.Contains("TYSON", strText)
+        Assert.Contains("HV1211", strText)
+    End Sub
+
+    <Fact>
+    Public Sub ResetFormFillsTheOriginalMarkFromItsPid()
+        Ui.Reset()
+        Dim strDir = CopyData()
+        Dim strDesig As String = "", strElev As String = ""
+        Ui.PickFile(Path.Combine(strDir, "reset.hgz88"))
+        Ui.Answer(Of frmRstGenInfo)(Sub(f)
+                                        f.txtOrigPID.Text = "HV1208"
+                                        GetType(frmRstGenInfo).GetMethod("txtOrigPID_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                                            Invoke(f, {f.txtOrigPID, EventArgs.Empty})
+                                        strDesig = f.txtOrigDesignation.Text
+                                        strElev = f.txtOrigElev.Text
+                                        f.Close()
+                                    End Sub)
+        Ui.Run(Sub() Ui.Main.mnuFileNewRst.PerformClick())
+        Assert.Equal("K 21", strDesig)
+        Assert.Equal("121.0760", Trim(strElev))
+    End Sub
+
+    <Fact>
+    Public Sub CheckVertObsFlagsUnregisteredEquipment()
+        Ui.Reset()
+        OpenProject()
+        Ui.Press("Northfield Headquarters", "Yes")
+        Ui.Run(Sub() Ui.Main.mnuChkVObs.PerformClick())
+        Dim strText = ViewerText("Errors and Warnings")
+        ' Rod 28108 is not in the service's equipment list; instrument 710433 and rod 21430 are.
+        Assert.Contains("Rod serial number 28108 Not in", strText)
+        Assert.DoesNotContain("serial number 21430 Not in", strText)
+        Assert.DoesNotContain("serial number 710433 Not in", strText)
+    End Sub
 
 End Class
