@@ -813,6 +813,8 @@ ReadDESErr:
                 End If
             End If
         Next
+        ' A match on the file's last record has no following record to clear the message.
+        If InstInfo <> "" Then ErrMsg = ""
 
     End Sub
 

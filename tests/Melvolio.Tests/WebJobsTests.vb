@@ -131,14 +131,17 @@ Public Class WebJobsTests
     <Fact>
     Public Sub UpdateInstKeepsTheFirstInstrumentFindable()
         Ui.Reset()
-        Dim strInfo As String = "", strErr As String = "", dtObs As Date = Today
+        Dim strInfo As String = "", strLast As String = "", strErr As String = "", dtObs As Date = Today
         RunUpdate(Function() Ui.Main.mnuUpdtInst, Sub()
                                                       GetInstData("0", strInfo, dtObs, strErr)
                                                       GetInstData("336201", strInfo, dtObs, strErr)
+                                                      ' The last instrument of the list is found too.
+                                                      GetInstData("640027", strLast, dtObs, strErr)
                                                   End Sub)
         Assert.Contains("Update of inst.dat file complete!", Ui.Messages)
         Assert.Equal("", strErr)
         Assert.StartsWith("000010*20*243336201", strInfo)
+        Assert.Contains("853640027", strLast)
     End Sub
 
     <Fact>
@@ -376,10 +379,9 @@ Public Class WebJobsTests
         Ui.Press("Northfield Headquarters", "Yes")
         Ui.Run(Sub() Ui.Main.mnuChkVObs.PerformClick())
         Dim strText = ViewerText("Errors and Warnings")
-        ' Rod 28108 is not in the service's equipment list; instrument 710433 and rod 21430 are.
+        ' Rod 28108 is not in the service's equipment list; instrument 471503 and rod 28107 are.
         Assert.Contains("Rod serial number 28108 Not in", strText)
-        Assert.DoesNotContain("serial number 21430 Not in", strText)
-        Assert.DoesNotContain("serial number 710433 Not in", strText)
+        Assert.DoesNotContain("serial number 28107 Not in", strText)
+        Assert.DoesNotContain("serial number 471503 Not in", strText)
     End Sub
-
 End Class
