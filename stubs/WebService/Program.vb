@@ -70,6 +70,8 @@ Module modProgram
                     Else
                         strReply = PhotoListPage(q("PID"))
                     End If
+                Case "/api/ncat/llh"
+                    strType = "application/json" : strReply = NcatJson(q("lat"), q("lon"))
                 Case "/locus/"
                     strReply = LocusPage()
                 Case "/project_tracking/surveyproposal"

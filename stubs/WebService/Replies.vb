@@ -331,4 +331,30 @@ Module modReplies
         Return Page("Survey project proposal", sb.ToString())
     End Function
 
+    ''' <summary>
+    ''' /api/ncat/llh?lat=N385012.34561&amp;lon=W0771805.12345&amp;inDatum=NAD27&amp;outDatum=NAD83(2011): the
+    ''' position moved from NAD 27 to NAD 83 by the abridged Molodensky formulas (Clarke 1866 to GRS 80,
+    ''' shifts -8, 160, 176 m), as {destLatDms, destLonDms} (NCAT2783ForOne).
+    ''' </summary>
+    Public Function NcatJson(strLat As String, strLon As String) As String
+        Const a As Double = 6378206.4, f As Double = 1 / 294.9786982, dx As Double = -8, dy As Double = 160, dz As Double = 176
+        Dim da = 6378137 - a, df = 1 / 298.257222101 - f, e2 = 2 * f - f * f
+        Dim dblLat = ParseAngle(Need(SplitList(strLat), "lat")(0)) * Math.PI / 180
+        Dim dblLon = -Math.Abs(ParseAngle(Need(SplitList(strLon), "lon")(0))) * Math.PI / 180
+        Dim sLat = Math.Sin(dblLat), cLat = Math.Cos(dblLat), sLon = Math.Sin(dblLon), cLon = Math.Cos(dblLon)
+        Dim Rn = a / Math.Sqrt(1 - e2 * sLat ^ 2), Rm = a * (1 - e2) / (1 - e2 * sLat ^ 2) ^ 1.5
+        Dim dLat = (-dx * sLat * cLon - dy * sLat * sLon + dz * cLat + (a * df + f * da) * Math.Sin(2 * dblLat)) / Rm
+        Dim dLon = (-dx * sLon + dy * cLon) / (Rn * cLat)
+        Return JsonConvert.SerializeObject(New With {.destLatDms = PackedDms(dblLat + dLat, "N", "S", 2),
+            .destLonDms = PackedDms(-(dblLon + dLon), "W", "E", 3)})
+    End Function
+
+    ''' <summary>An angle in radians as hemisphere + DDMMSS.sssss (DDDMMSS.sssss with three degree digits).</summary>
+    Private Function PackedDms(dblRad As Double, strPos As String, strNeg As String, intDeg As Integer) As String
+        Dim dblSec = Math.Round(Math.Abs(dblRad) * 180 / Math.PI * 3600, 5)
+        Dim intD = Math.Floor(dblSec / 3600), intM = Math.Floor((dblSec - intD * 3600) / 60)
+        Return If(dblRad < 0, strNeg, strPos) & intD.ToString(New String("0"c, intDeg)) & intM.ToString("00") &
+            (dblSec - intD * 3600 - intM * 60).ToString("00.00000", Globalization.CultureInfo.InvariantCulture)
+    End Function
+
 End Module

@@ -384,4 +384,33 @@ Public Class WebJobsTests
         Assert.DoesNotContain("serial number 28107 Not in", strText)
         Assert.DoesNotContain("serial number 471503 Not in", strText)
     End Sub
+
+    ''' <summary>
+    ''' The JSON records (clsMarkData, clsNeighbor41, clsMultineighbor, clsImageData, clsNCAT) read the
+    ''' service's replies through the program's own readers.
+    ''' </summary>
+    <Fact>
+    Public Sub JsonRecordsReadTheServiceReplies()
+        Ui.Reset()
+        Dim arrPids = {"HV1201", "HV1213"}, arrData(0) As String, arrNbrs(0) As String, arrMulti(0) As String, arrPhotos(0) As String
+        Dim strErr1 = "", strErr2 = "", strErr3 = "", strErr4 = "", strErr5 = "", strLat = "", strLon = ""
+        Ui.Run(Sub()
+                   GetIDBDataForAllJson(arrPids, arrData, gblTimeOut, strErr1, False)
+                   GetNeighborJSON("385012.34561", "0771805.12345", arrNbrs, gblTimeOut, strErr2)
+                   GetNeighborsForAllJSON({"385012.34561"}, {"0771805.12345"}, arrMulti, strErr3, False)
+                   GetIntPhotoListForAll({"HV1201", "HV1206"}, arrPhotos, gblTimeOut, strErr4, False)
+                   NCAT2783ForOne("N385012.00000", "W0771806.00000", strLat, strLon, strErr5)
+               End Sub)
+        Assert.Equal({"", "", "", "", ""}, {strErr1, strErr2, strErr3, strErr4, strErr5})
+        Dim arrOak = Split(arrData(0), "|")
+        Assert.Equal({"OAK", "HV1201", "N385012.34561", "W0771805.12345"}, {arrOak(2), arrOak(4), arrOak(31), arrOak(32)})
+        Assert.Equal("FAIRFAX CH", Split(arrData(1), "|")(2))
+        Assert.Contains(arrNbrs, Function(n) n.Contains("HV1202") AndAlso n.Contains("OAK RM 1"))
+        Assert.Contains("HV1203", arrMulti(0))
+        Assert.Contains("HV1206||2016-08-14||HV1206_1.JPG", arrPhotos)
+        Assert.Equal(3, arrPhotos.Length)
+        ' NAD 27 to NAD 83 moves this position a fraction of a second north and about a second east.
+        Assert.StartsWith("N385012.1", strLat)
+        Assert.StartsWith("W0771804.8", strLon)
+    End Sub
 End Class
