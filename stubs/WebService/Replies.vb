@@ -202,8 +202,9 @@ Module modReplies
 
     ''' <summary>
     ''' Ends a list page with comment lines until it holds intBreaks line feeds. The updaters refuse a
-    ''' reply shorter than the real lists (UpdateContribDatFile 4100, UpdateCountryDatFile 3600,
-    ''' UpdateInstDat 100, UpdateRodsDat 500 line breaks) and skip every line starting with "&lt;".
+    ''' reply shorter than the real lists (UpdateContribDatFile 4100, UpdateCountryDatFile 3600 line
+    ''' breaks) and skip every line starting with "&lt;". The full agency and county lists would
+    ''' take some hundreds of KB of data files, so these two lists are padded instead.
     ''' The page ends without a final line feed, so no blank line is written as an entry.
     ''' </summary>
     Private Function Padded(sb As StringBuilder, intBreaks As Integer) As String
@@ -264,7 +265,8 @@ Module modReplies
             sb.Append("<tr><td>" & String.Join("</td><td>", arrCells) & "</td></tr>" & vbLf)
         Next
         sb.Append("</table>" & vbLf)
-        Return Padded(sb, 500)
+        ' The tables hold more rows than the updaters' minimum line counts (100 and 500).
+        Return sb.Append("</body></html>").ToString()
     End Function
 
     ''' <summary>

@@ -6,6 +6,7 @@ Imports Melvolio
 ''' The project data/web/web.hgz holds the stand-in's marks HV1201 (OAK), HV1206 (H 21) and HV1208 (K 21).
 ''' </summary>
 Public Class WebJobsTests
+    Implements IDisposable
 
     ''' <summary>
     ''' The support files are the program's own, as when start.sh starts it: the runner starts it in
@@ -14,6 +15,11 @@ Public Class WebJobsTests
     Public Sub New()
         Ui.Start()
         If SupportFilePath = "" Then SupportFilePath = Ui.AppDir & "/"
+    End Sub
+
+    ''' <summary>Leaves no recorded messages behind for the next test.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui.Reset()
     End Sub
 
     ''' <summary>Copies data/web to a fresh folder and gives back that folder.</summary>
@@ -100,6 +106,8 @@ Public Class WebJobsTests
         Dim strSupport = SupportFilePath
         Try
             Ui.Run(Sub()
+                       ' GetInstData and GetRodData look in the current folder first.
+                       ChDir(strDir)
                        SupportFilePath = strDir & "/"
                        mnu().PerformClick()
                        If after IsNot Nothing Then after()
@@ -136,12 +144,12 @@ Public Class WebJobsTests
                                                       GetInstData("0", strInfo, dtObs, strErr)
                                                       GetInstData("336201", strInfo, dtObs, strErr)
                                                       ' The last instrument of the list is found too.
-                                                      GetInstData("640027", strLast, dtObs, strErr)
+                                                      GetInstData("866862", strLast, dtObs, strErr)
                                                   End Sub)
         Assert.Contains("Update of inst.dat file complete!", Ui.Messages)
         Assert.Equal("", strErr)
         Assert.StartsWith("000010*20*243336201", strInfo)
-        Assert.Contains("853640027", strLast)
+        Assert.Contains("853866862", strLast)
     End Sub
 
     <Fact>
