@@ -248,7 +248,10 @@ DialogError:
             g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
             g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
             g.CopyFromScreen(ssSize.Left, ssSize.Top, 0, 0, ssSize.Size)
-            bmp.Save(fileName, ImageFormat.Png)
+            ' Saved through a stream: GDI+ opens a file name itself, without the path mapping.
+            Using stmShot As New FileStream(fileName, FileMode.Create)
+                bmp.Save(stmShot, ImageFormat.Png)
+            End Using
             txtFiles.Text = txtFiles.Text & fileName & vbLf
             g.Dispose()
             bmp.Dispose()

@@ -421,4 +421,25 @@ Public Class WebJobsTests
         Assert.StartsWith("N385012.1", strLat)
         Assert.StartsWith("W0771804.8", strLon)
     End Sub
+
+    <Fact>
+    Public Sub TroubleReportAttachesAScreenshotAndKeepsCheckedText()
+        Ui.Reset()
+        Ui.Answer(Of DlgTrouble)(Sub(f)
+                                     f.txtSubmitterName.Text = "Jo Surveyor"
+                                     f.txtProblem.Text = "The plot window stays blank."
+                                     f.BeginInvoke(New MethodInvoker(Sub()
+                                                                         f.btnScreenShot.PerformClick()
+                                                                         ' Word is a host program: its stand-in leaves the text as it is.
+                                                                         f.btnChkSpell.PerformClick()
+                                                                         f.OK_Button.PerformClick()
+                                                                     End Sub))
+                                 End Sub)
+        Ui.Run(Sub() Ui.Main.mnuSendTroubleRpt.PerformClick())
+        Assert.True(Ui.Messages.Contains("Trouble report sent."), String.Join("/", Ui.Messages))
+        Dim strReport = File.ReadAllText(Uploads("Trouble").Single(Function(f) f.EndsWith("-trouble.txt") AndAlso File.ReadAllText(f).Contains("stays blank")))
+        Assert.Contains("Description of problem: The plot window stays blank.", strReport)
+        Dim strShot = Uploads("Trouble").Single(Function(f) f.EndsWith("-Screenshot0.png"))
+        Assert.Equal(&H89, File.ReadAllBytes(strShot)(0))
+    End Sub
 End Class
