@@ -36,6 +36,8 @@ Public Class WebJobsTests
     Private Shared Function OpenProject(Optional strIdb As String = "No") As String
         Dim strDir = CopyData()
         Ui.PickFile(Path.Combine(strDir, "web.hgz"))
+        ' The next file dialog asks for a description (.des) file: the project has none.
+        Ui.Answer(Function(f) f.GetType().FullName.Contains("CommonDialog"), Sub(f) Ui.ClickButton(f, "Cancel"))
         Ui.Press("Shall I get existing BM", strIdb)
         Ui.Run(Sub() Ui.Main.mnuFileOpenHgz.PerformClick())
         Return strDir
@@ -230,6 +232,7 @@ Public Class WebJobsTests
                    strLocus = Melvolio.My.MyProject.Forms.frmBrowser.cboAddress.Text
                    Ui.Main.mnuProjProp.PerformClick()
                    strProposal = Melvolio.My.MyProject.Forms.frmBrowser.cboAddress.Text
+                   Melvolio.My.MyProject.Forms.frmBrowser.Close()
                End Sub)
         Assert.Equal(BaseUrl & "/locus/", strLocus)
         ' The window is still open: the second item must still go to its own page.
@@ -242,6 +245,8 @@ Public Class WebJobsTests
                    Melvolio.My.MyProject.Forms.frmBrowser.Show()
                    Melvolio.My.MyProject.Forms.frmBrowser.txtPids.Text = strPids
                    btn().PerformClick()
+                   ' Closed, as Mono leaves open windows disabled after a later dialog that hides itself.
+                   Melvolio.My.MyProject.Forms.frmBrowser.Close()
                End Sub)
     End Sub
 
