@@ -202,8 +202,9 @@ Module modReplies
 
     ''' <summary>
     ''' Ends a list page with comment lines until it holds intBreaks line feeds. The updaters refuse a
-    ''' reply shorter than the real lists (UpdateContribDatFile 4100, UpdateCountryDatFile 3600,
-    ''' UpdateInstDat 100, UpdateRodsDat 500 line breaks) and skip every line starting with "&lt;".
+    ''' reply shorter than the real lists (UpdateContribDatFile 4100, UpdateCountryDatFile 3600 line
+    ''' breaks) and skip every line starting with "&lt;". The full agency and county lists would
+    ''' take some hundreds of KB of data files, so these two lists are padded instead.
     ''' The page ends without a final line feed, so no blank line is written as an entry.
     ''' </summary>
     Private Function Padded(sb As StringBuilder, intBreaks As Integer) As String
@@ -240,9 +241,10 @@ Module modReplies
     End Function
 
     ''' <summary>
-    ''' /get_rilist/rilist?ecode=a+b: registered instruments (17 cells: code, serial, make, model, owner,
-    ''' 9 blank, C factor, calibration date yyyy/mm/dd, stadia factor) and rods (14 cells: code, serial,
-    ''' make, model, units, type, calibration dates, lab, length, corrections, scale, temperature, blank)
+    ''' /get_rilist/rilist?ecode=a+b: registered instruments (17 cells: code, serial, make, model, C factor,
+    ''' 9 blank, owner, calibration date yyyy/mm/dd, stadia factor) and rods (14 cells: code, serial, make,
+    ''' model, units, index type, calibration dates, owner, lab, index and scale corrections, expansion
+    ''' coefficient, temperature, blank)
     ''' whose code is asked for, one row per line after six header lines (UpdateInstDat,
     ''' UpdateRodsDat, IsEquipInEDB).
     ''' </summary>
@@ -251,8 +253,8 @@ Module modReplies
         sb.Append("<h2>Registered equipment, codes " & String.Join(" ", Need(arrCodes, "ecode")) & "</h2>" & vbLf & "<table border=1>" & vbLf)
         sb.Append("<tr><th>Code</th><th>Serial</th><th>Make</th><th>Model</th><th>More</th></tr>" & vbLf)
         For Each arrI In Instruments.Where(Function(r) arrCodes.Contains(r(0)))
-            sb.Append("<tr><td>" & String.Join("</td><td>", {arrI(0), arrI(1), arrI(2), arrI(3), arrI(4), "", "", "", "", "", "", "", "", "",
-                arrI(5), arrI(6), arrI(7)}) & "</td></tr>" & vbLf)
+            sb.Append("<tr><td>" & String.Join("</td><td>", {arrI(0), arrI(1), arrI(2), arrI(3), arrI(5), "", "", "", "", "", "", "", "", "",
+                arrI(4), arrI(6), arrI(7)}) & "</td></tr>" & vbLf)
         Next
         For Each arrR In Rods.Where(Function(r) arrCodes.Contains(r(0)))
             ' Several calibrations: every calibration cell lists one value per date, split by <br>.
@@ -263,7 +265,8 @@ Module modReplies
             sb.Append("<tr><td>" & String.Join("</td><td>", arrCells) & "</td></tr>" & vbLf)
         Next
         sb.Append("</table>" & vbLf)
-        Return Padded(sb, 500)
+        ' The tables hold more rows than the updaters' minimum line counts (100 and 500).
+        Return sb.Append("</body></html>").ToString()
     End Function
 
     ''' <summary>
@@ -328,6 +331,32 @@ Module modReplies
         Next
         sb.Append("</select><br>" & vbLf & "Description: <textarea name=desc></textarea><br>" & vbLf & "<input type=submit value=Submit></form>")
         Return Page("Survey project proposal", sb.ToString())
+    End Function
+
+    ''' <summary>
+    ''' /api/ncat/llh?lat=N385012.34561&amp;lon=W0771805.12345&amp;inDatum=NAD27&amp;outDatum=NAD83(2011): the
+    ''' position moved from NAD 27 to NAD 83 by the abridged Molodensky formulas (Clarke 1866 to GRS 80,
+    ''' shifts -8, 160, 176 m), as {destLatDms, destLonDms} (NCAT2783ForOne).
+    ''' </summary>
+    Public Function NcatJson(strLat As String, strLon As String) As String
+        Const a As Double = 6378206.4, f As Double = 1 / 294.9786982, dx As Double = -8, dy As Double = 160, dz As Double = 176
+        Dim da = 6378137 - a, df = 1 / 298.257222101 - f, e2 = 2 * f - f * f
+        Dim dblLat = ParseAngle(Need(SplitList(strLat), "lat")(0)) * Math.PI / 180
+        Dim dblLon = -Math.Abs(ParseAngle(Need(SplitList(strLon), "lon")(0))) * Math.PI / 180
+        Dim sLat = Math.Sin(dblLat), cLat = Math.Cos(dblLat), sLon = Math.Sin(dblLon), cLon = Math.Cos(dblLon)
+        Dim Rn = a / Math.Sqrt(1 - e2 * sLat ^ 2), Rm = a * (1 - e2) / (1 - e2 * sLat ^ 2) ^ 1.5
+        Dim dLat = (-dx * sLat * cLon - dy * sLat * sLon + dz * cLat + (a * df + f * da) * Math.Sin(2 * dblLat)) / Rm
+        Dim dLon = (-dx * sLon + dy * cLon) / (Rn * cLat)
+        Return JsonConvert.SerializeObject(New With {.destLatDms = PackedDms(dblLat + dLat, "N", "S", 2),
+            .destLonDms = PackedDms(-(dblLon + dLon), "W", "E", 3)})
+    End Function
+
+    ''' <summary>An angle in radians as hemisphere + DDMMSS.sssss (DDDMMSS.sssss with three degree digits).</summary>
+    Private Function PackedDms(dblRad As Double, strPos As String, strNeg As String, intDeg As Integer) As String
+        Dim dblSec = Math.Round(Math.Abs(dblRad) * 180 / Math.PI * 3600, 5)
+        Dim intD = Math.Floor(dblSec / 3600), intM = Math.Floor((dblSec - intD * 3600) / 60)
+        Return If(dblRad < 0, strNeg, strPos) & intD.ToString(New String("0"c, intDeg)) & intM.ToString("00") &
+            (dblSec - intD * 3600 - intM * 60).ToString("00.00000", Globalization.CultureInfo.InvariantCulture)
     End Function
 
 End Module
