@@ -16,4 +16,13 @@ trap 'kill $web $ftp 2>/dev/null' EXIT
 sleep 2
 # Started outside its folder, as start.sh does, so Support File Path falls back to the program folder.
 cd "$HOME"
-xvfb-run -a mono "$runner" "$out/Melvolio.Tests.dll" -noshadow -parallel none "$@"
+# The verdict is read from the results file, since Mono's runner may crash on its way out after
+# the last test has finished.
+set +e
+xvfb-run -a mono "$runner" "$out/Melvolio.Tests.dll" -noshadow -parallel none -xml "$HOME/results.xml" "$@"
+rc=$?
+attr() { grep -o "<assembly [^>]*" "$HOME/results.xml" 2>/dev/null | grep -o " $1=\"[0-9]*\"" | grep -o "[0-9]*"; }
+passed=$(attr passed); failed=$(attr failed); errors=$(attr errors)
+[ -n "$passed" ] || { echo "no test results (runner exit code $rc)"; exit 1; }
+echo "$passed passed, $((failed + errors)) failed"
+[ "$passed" -gt 0 ] && [ "$failed" = 0 ] && [ "$errors" = 0 ]

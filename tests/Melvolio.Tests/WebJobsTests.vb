@@ -106,6 +106,7 @@ Public Class WebJobsTests
     Private Shared Function RunUpdate(mnu As Func(Of ToolStripMenuItem), Optional after As Action = Nothing) As String
         Dim strDir = CopyData()
         Dim strSupport = SupportFilePath
+        Dim strCurDir = CurDir()
         Try
             Ui.Run(Sub()
                        ' GetInstData and GetRodData look in the current folder first.
@@ -116,6 +117,12 @@ Public Class WebJobsTests
                    End Sub)
         Finally
             SupportFilePath = strSupport
+            ChDir(strCurDir)
+            ' The updates reload the cached lists from the new files: reload the shipped ones.
+            Ui.Run(Sub()
+                       GetInstData("0", "", Nothing, "")
+                       GetRodData("0", 0, "", "")
+                   End Sub)
         End Try
         Return strDir
     End Function
