@@ -103,4 +103,14 @@ Public Class ViewJobsTests
         Dim dir = OpenSample()
         Assert.Equal(Lines(dir, "sample.stt"), View(Function() Ui.Main.mnuViewStats, "Statistics"))
     End Sub
+
+    <Fact>
+    Public Sub ViewOfMissingFileSaysNotFound()
+        Ui.Reset()
+        Dim dir = OpenSample()
+        File.Delete(Path.Combine(dir, "sample.nmo"))
+        Ui.Run(Sub() Ui.Main.mnuViewNMO.PerformClick())
+        Assert.Contains(Ui.Messages, Function(m) m.Contains("File not found!"))
+        Assert.DoesNotContain(Application.OpenForms.OfType(Of Melvolio.frmEdit)(), Function(f) f.Text = "New Minus Old")
+    End Sub
 End Class
