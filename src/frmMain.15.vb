@@ -176,8 +176,6 @@ PadErr:
         Dim j As Short
         Dim TempDir As String = ""
 
-        ' Sized fresh on each run so no elevation from an earlier file carries over.
-        ReDim Elev(HighSSN)
         Dim ArrayLines(0) As String
 
         On Error GoTo PadErr
@@ -235,6 +233,9 @@ PadErr:
             GoTo PadExit
         End If
 
+        ' Sized fresh on each run, after the description read that may raise HighSSN, so no
+        ' elevation from an earlier file carries over.
+        ReDim Elev(HighSSN)
 
         '*****************************************************************
         'Read Adjusted coordinates file

@@ -70,8 +70,8 @@ Partial Public Class frmMain
         Select Case dlgRIRecType.Tag
             Case "II" : frmRIEdit.SetUpForm("II,,,,,,,")
             Case "RI" : frmRIEdit.SetUpForm("RI,,,,,,")
-            Case "RC" : frmRIEdit.SetUpForm("RC,,,,,,")
-            Case "RO" : frmRIEdit.SetUpForm("RO,,,,,,")
+            Case "RC" : frmRIEdit.SetUpForm("RC,,,,,,,,,,,,,,,,")
+            Case "RO" : frmRIEdit.SetUpForm("RO,,,,,,,,,,,,,,,,,,,,")
             Case "TX" : frmRIEdit.SetUpForm("TX,,,")
         End Select
         frmRIEdit.ShowDialog()
