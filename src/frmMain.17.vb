@@ -165,7 +165,7 @@ ErrHandler:
 
         ' The file goes to the Recycle Bin, so its earlier contents can still be restored. Only
         ' error dialogs are shown.
-        My.Computer.FileSystem.DeleteFile(BbkObsFile, _
+        FileIO.FileSystem.DeleteFile(BbkObsFile, _
                                           UIOption.OnlyErrorDialogs, _
                                           RecycleOption.SendToRecycleBin)
         If strHdg <> "" Then Exit Sub

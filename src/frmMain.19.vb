@@ -56,7 +56,7 @@ Partial Public Class frmMain
         ' Together with the rename below, this leaves the project file under its own name with the
         ' contents it had on opening. The earlier copy goes to the Recycle Bin and no .bak file
         ' remains.
-        My.Computer.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+        FileIO.FileSystem.DeleteFile(BbkObsFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         Rename(strBackupName, BbkObsFile)
 
         If FType(BbkObsFile) = "TEXT - UNIX" Then

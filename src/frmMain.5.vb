@@ -199,8 +199,9 @@ Partial Public Class frmMain
                     BaseUrl = ccValue
                 Case "SUPPORT FILE PATH="
                     SupportFilePath = ccValue
-                    ' A support path without inst.dat is replaced by the application folder.
-                    If Not My.Computer.FileSystem.FileExists(SupportFilePath & "inst.dat") Then
+                    ' A blank support path, or one without inst.dat, is replaced by the application
+                    ' folder (a blank one would follow the project folder once a project is open).
+                    If SupportFilePath = "" Or Not My.Computer.FileSystem.FileExists(SupportFilePath & "inst.dat") Then
                         SupportFilePath = My.Application.Info.DirectoryPath & "\"
                     End If
 
