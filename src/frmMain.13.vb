@@ -1058,7 +1058,7 @@ Partial Public Class frmMain
         n = 0
         FNum = FreeFile()
         ' If this file was never produced, the handler reports the error as unconnected segments.
-        FTA(gblAppDataFolder & "43records.tmp", Recs43, FtaText, ErrMsg, False)
+        FTA(gblAppDataFolder & "43Records.tmp", Recs43, FtaText, ErrMsg, False)
         If ErrMsg <> "" Then GoTo outahere
         FileOpen(FNum, gblAppDataFolder & "BBk.tmp", OpenMode.Input)
         FNum2 = FreeFile()
@@ -1118,7 +1118,7 @@ outahere:
             ' Known error texts are turned into messages about the cause in the data.
             If InStr(1, ErrMsg, "invalid angle") > 0 Then
                 ErrMsg = "Invalid Lat/Lon on a point or points!"
-            ElseIf InStr(1, ErrMsg, "43records.tmp file not found!") > 0 Then
+            ElseIf InStr(1, ErrMsg, "43Records.tmp file not found!") > 0 Then
                 ErrMsg = "Not all segments appear to be connected!"
             End If
             MsgBox(ErrMsg, vbCritical)

@@ -29,6 +29,10 @@ Public Class CreateEditViewTests
         Dim dir = OpenProject()
         AnswerAbstract()
         Ui.Run(Sub() Ui.Main.mnuCreateAbs.PerformClick())
-        Assert.True(File.Exists(Path.Combine(dir, "cev.abs")), String.Join("/", Ui.Messages))
+        Dim abs = File.ReadAllText(Path.Combine(dir, "cev.abs"))
+        Assert.Contains("0001 0002 0003", abs)
+        ' The *30* records are rewritten with the abstract's distances and elevations.
+        Assert.True(File.ReadAllText(Path.Combine(dir, "cev.hgz")).Contains("*30*0002L 512 1998               KM0.912   MT114.48024"),
+                    String.Join("/", Ui.Messages))
     End Sub
 End Class
