@@ -35,4 +35,35 @@ Public Class CreateEditViewTests
         Assert.True(File.ReadAllText(Path.Combine(dir, "cev.hgz")).Contains("*30*0002L 512 1998               KM0.912   MT114.48024"),
                     String.Join("/", Ui.Messages))
     End Sub
+    <Fact>
+    Public Sub NewMinusOldComparesPathAndListsLevelLines()
+        Dim dir = OpenProject()
+        AnswerAbstract()
+        Ui.Run(Sub() Ui.Main.mnuCreateAbs.PerformClick())
+        ' The level-line lookup asks the web stand-in, started here on a port of this test's own.
+        Dim exe = Path.GetFullPath(Path.Combine(Ui.AppDir, "..", "..", "..", "..", "..", "stubs", "WebService", "bin", "Debug", "net48", "WebService.exe"))
+        Assert.True(File.Exists(exe), "build stubs/WebService first: " & exe)
+        Dim web = Process.Start(New ProcessStartInfo("mono", """" & exe & """ 8112") With {.UseShellExecute = False})
+        Dim oldUrl = Melvolio.modWriteDesc.BaseUrl
+        Try
+            Threading.Thread.Sleep(2000)
+            Melvolio.modWriteDesc.BaseUrl = "http://127.0.0.1:8112"
+            Ui.Press("Get L-numbers", "Yes")
+            Ui.Run(Sub() Ui.Main.mnuCreateNewMinOld.PerformClick())
+        Finally
+            Melvolio.modWriteDesc.BaseUrl = oldUrl
+            If Not web.HasExited Then web.Kill()
+        End Try
+        Dim nmo = File.ReadAllText(Path.Combine(dir, "cev.nmo"))
+        Assert.True(nmo.Contains("NEW MINUS OLD COMPARISON"), String.Join("/", Ui.Messages))
+        ' New 114.48024 against the published 114.480 of 0002.
+        Assert.Contains("0002 AB1235", nmo)
+        Assert.Contains("L22190, L26004", nmo)
+    End Sub
+
+    <Fact>
+    Public Sub Dbg()
+        Dim dir = OpenProject()
+        Ui.Run(Sub() Throw New Exception(String.Join("|", Melvolio.modMelvolio.DesEl) & "#" & String.Join("|", Melvolio.modMelvolio.blnEBM) & "#" & String.Join("|", Melvolio.modMelvolio.Pid) & "#" & Melvolio.modWriteDesc.HighSSN))
+    End Sub
 End Class
