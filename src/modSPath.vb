@@ -266,7 +266,7 @@ SLNetErr:
         GotPathTree = False
     End Sub
     Public Sub FindPathTree(ByRef FromPt As Short, ByRef ToPt As Short, _
-     ByRef strPath As String, ByRef sngDist As Single, ByRef ElevDiff As Double, ErrMsg As String)
+     ByRef strPath As String, ByRef sngDist As Single, ByRef ElevDiff As Double, ByRef ErrMsg As String)
         Dim Node As clsPathSNode
         Dim PathNode As clsPathSNode
         Dim AdjNode As clsPathSNode

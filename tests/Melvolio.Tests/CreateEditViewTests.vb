@@ -1,14 +1,14 @@
 ''' <summary>Create, Edit and View menu jobs, run through their menu items on a project copied from data/cev.</summary>
 Public Class CreateEditViewTests
     ''' <summary>Copies data/cev to a fresh folder and opens cev.hgz through File > Open.</summary>
-    Private Function OpenProject() As String
+    Private Function OpenProject(Optional hgz As String = "cev.hgz") As String
         Dim dir = Path.Combine(Path.GetTempPath(), "cev" & Guid.NewGuid().ToString("N").Substring(0, 8))
         Directory.CreateDirectory(dir)
         For Each f In Directory.GetFiles(Path.Combine(Ui.AppDir, "data", "cev"))
             File.Copy(f, Path.Combine(dir, Path.GetFileName(f)))
         Next
         Ui.Reset()
-        Ui.PickFile(Path.Combine(dir, "cev.hgz"))
+        Ui.PickFile(Path.Combine(dir, hgz))
         Ui.PickFile(Path.Combine(dir, "cev.des"))
         Ui.Run(Sub() Ui.Main.mnuFileOpenHgz.PerformClick())
         Return dir
@@ -62,8 +62,21 @@ Public Class CreateEditViewTests
     End Sub
 
     <Fact>
-    Public Sub Dbg()
-        Dim dir = OpenProject()
-        Ui.Run(Sub() Throw New Exception(String.Join("|", Melvolio.modMelvolio.DesEl) & "#" & String.Join("|", Melvolio.modMelvolio.blnEBM) & "#" & String.Join("|", Melvolio.modMelvolio.Pid) & "#" & Melvolio.modWriteDesc.HighSSN))
+    Public Sub FindPathTreePicksTheShorterOfTwoPaths()
+        ' loop.hgz runs 0001-0002 directly over 2 km and through 0003 over 0.5 + 0.5 km.
+        OpenProject("loop.hgz")
+        Ui.Run(Sub()
+                   Dim strPath = "", sngDist As Single, dblDh As Double, strErr = ""
+                   Melvolio.modSPath.NewNetwork()
+                   Melvolio.modSPath.LoadNetwork(strErr)
+                   Melvolio.modSPath.FindPathTree(1, 2, strPath, sngDist, dblDh, strErr)
+                   Assert.Equal("", strErr)
+                   Assert.Equal("0001 0003 0002", Trim(strPath))
+                   Assert.Equal(1.0!, sngDist)
+                   ' An unknown end mark comes back through ErrMsg.
+                   Melvolio.modSPath.FindPathTree(1, 9, strPath, sngDist, dblDh, strErr)
+                   Assert.Equal("Ending node not found", strErr)
+               End Sub)
     End Sub
+
 End Class
