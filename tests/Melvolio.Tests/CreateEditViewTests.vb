@@ -79,4 +79,15 @@ Public Class CreateEditViewTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ListingOfAdjBmsTakesMarksTheDescriptionAdds()
+        ' big.des adds mark 0005 to the project's three, and adj.out adjusts it.
+        Dim dir = OpenProject()
+        Ui.PickFile(Path.Combine(dir, "big.des"))
+        Ui.PickFile(Path.Combine(dir, "adj.out"))
+        Ui.Run(Sub() Ui.Main.mnuCreateBmList.PerformClick())
+        Assert.True(Ui.Messages.Contains("Adjusted BM listing created!"), String.Join("/", Ui.Messages))
+        Dim bms = File.ReadAllLines(Path.Combine(dir, "cev.bms"))
+        Assert.Matches("^0005  P 512 2003 +100\.000 +328\.083$", bms.Last())
+    End Sub
 End Class
