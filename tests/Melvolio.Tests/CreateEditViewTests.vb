@@ -90,4 +90,26 @@ Public Class CreateEditViewTests
         Dim bms = File.ReadAllLines(Path.Combine(dir, "cev.bms"))
         Assert.Matches("^0005  P 512 2003 +100\.000 +328\.083$", bms.Last())
     End Sub
+    <Fact>
+    Public Sub CreateRILoadScriptWritesAnRCRecord()
+        Dim dir = OpenProject()
+        Ui.Answer(Of Melvolio.dlgRIRecType)(Sub(f)
+                                                f.optRC.Checked = True
+                                                f.OKButton.PerformClick()
+                                            End Sub)
+        Ui.Answer(Of Melvolio.frmRIEdit)(Sub(f)
+                                             ' An RC record has its type and 16 fields.
+                                             Assert.Equal(17, f.DGV1.Rows.Count)
+                                             Dim arrVal = {"396", "28107", "MDOT", "BLTLAB", "20230914", "20.0", "C"}
+                                             For i = 0 To arrVal.Length - 1
+                                                 f.DGV1.Rows(i + 1).Cells(1).Value = arrVal(i)
+                                             Next
+                                             f.cmdSave.PerformClick()
+                                         End Sub)
+        Ui.Run(Sub() Ui.Main.mnuCreateRIScript.PerformClick())
+        Dim strLine = File.ReadAllLines(Path.Combine(dir, "cevRI.txt"))(0)
+        Assert.Equal("RC, 396, 28107, MDOT, BLTLAB, 20230914, 20.0, C" & String.Concat(Enumerable.Repeat(", ", 9)), strLine)
+        ' The script is then open for line-by-line editing.
+        Ui.Run(Sub() Assert.Equal(Path.Combine(dir, "cevRI.txt"), Melvolio.My.MyProject.Forms.frmEdit.EditFileName))
+    End Sub
 End Class
