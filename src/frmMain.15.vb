@@ -78,8 +78,8 @@ Partial Public Class frmMain
 
         frmSelectPoints.ShowDialog()
 
-        ' An empty Tag ends the command without writing any file.
-        If frmSelectPoints.Tag = "" Then GoTo PadExit1
+        ' Any Tag but "Okay" (Cancel sets "Canceled") ends the command without writing any file.
+        If frmSelectPoints.Tag <> "Okay" Then GoTo PadExit1
 
         fn = FreeFile()
         FileOpen(fn, gblAppDataFolder & "adj2.tmp", OpenMode.Output)

@@ -77,8 +77,9 @@ Partial Public Class frmMain
         Next
         frmSelectPoints.ShowDialog(Me)
 
-        ' An empty Tag means the selection was not confirmed, so nothing is written.
-        If frmSelectPoints.Tag = "" Then
+        ' Any Tag but "Okay" (Cancel sets "Canceled") means the selection was not confirmed,
+        ' so nothing is written.
+        If frmSelectPoints.Tag <> "Okay" Then
             Exit Sub
         End If
 

@@ -112,4 +112,45 @@ Public Class CreateEditViewTests
         ' The script is then open for line-by-line editing.
         Ui.Run(Sub() Assert.Equal(Path.Combine(dir, "cevRI.txt"), Melvolio.My.MyProject.Forms.frmEdit.EditFileName))
     End Sub
+
+    ''' <summary>Answers frmSelectPoints by picking the first mark and pressing the given button.</summary>
+    Private Sub AnswerSelectPoints(strButton As String)
+        Ui.Answer(Of Melvolio.frmSelectPoints)(Sub(f)
+                                                   f.lstPoints.SelectedIndex = 0
+                                                   Ui.ClickButton(f, strButton)
+                                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub GhilaniAdjustWritesFixedMarkAndSections()
+        Dim dir = OpenProject()
+        AnswerSelectPoints("Okay")
+        Ui.Answer(Of Melvolio.frmEdit)(Sub(f) f.cmdCancel.PerformClick())
+        Ui.Run(Sub() Ui.Main.mnuGAdjust.PerformClick())
+        Dim dat = File.ReadAllLines(Path.Combine(dir, "cev.dat"))
+        Assert.Equal({"ROUTE 29 CORRIDOR BENCH MARKS HOWARD COUNTY MD", "1 4 ", "0001 112.346"}, dat.Take(3).ToArray())
+        Assert.Equal(7, dat.Length)
+    End Sub
+
+    <Fact>
+    Public Sub GhilaniAdjustCancelWritesNothing()
+        Dim dir = OpenProject()
+        AnswerSelectPoints("Cancel")
+        Ui.Run(Sub() Ui.Main.mnuGAdjust.PerformClick())
+        Assert.False(File.Exists(Path.Combine(dir, "cev.dat")))
+    End Sub
+
+    <Fact>
+    Public Sub StarnetAdjustWritesMarksByPid()
+        Dim dir = OpenProject()
+        AnswerSelectPoints("Okay")
+        Ui.Answer(Of Melvolio.dlgOptions)(Sub(f)
+                                              f.Option_1.Checked = True
+                                              f.OKButton.PerformClick()
+                                          End Sub)
+        Ui.Answer(Of Melvolio.frmEdit)(Sub(f) f.cmdCancel.PerformClick())
+        Ui.Run(Sub() Ui.Main.mnuSAdjust.PerformClick())
+        Dim dat = File.ReadAllText(Path.Combine(dir, "cev.dat"))
+        Assert.True(dat.Contains("E   AB1234   112.346   !"), dat)
+    End Sub
 End Class
