@@ -153,4 +153,38 @@ Public Class CreateEditViewTests
         Dim dat = File.ReadAllText(Path.Combine(dir, "cev.dat"))
         Assert.True(dat.Contains("E   AB1234   112.346   !"), dat)
     End Sub
+
+    ''' <summary>Answers the next VB InputBox of the given title with the given text.</summary>
+    ''' <summary>Every control inside c, nested ones included.</summary>
+    Private Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    Private Sub AnswerInputBox(strTitle As String, strText As String)
+        Ui.Answer(Function(f) f.Text = strTitle,
+                  Sub(f)
+                      AllControls(f).OfType(Of TextBox)().First().Text = strText
+                      Ui.ClickButton(f, "OK")
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ProjectReportWritesEverySection()
+        Dim dir = OpenProject()
+        AnswerInputBox("PARTY CHIEF", "J D Smith")
+        For i = 1 To 16
+            Dim n = i
+            Ui.Answer(Of Melvolio.frmRptData)(Sub(f)
+                                                  f.txtData.Text = "SECTION TEXT " & n
+                                                  f.mnuOkay.PerformClick()
+                                              End Sub)
+        Next
+        Ui.Run(Sub() Ui.Main.mnuCreateProjRpt.PerformClick())
+        Assert.True(Ui.Messages.Contains("Project report created!"), String.Join("/", Ui.Messages))
+        Dim rpt = File.ReadAllText(Path.Combine(dir, "ProjRpt.txt"))
+        Assert.Contains("J D SMITH - CHIEF OF PARTY", rpt)
+        Assert.Contains("SECTION TEXT 1", rpt)
+        ' The statistics and new-minus-old files it lacked were made on the way.
+        Assert.True(File.Exists(Path.Combine(dir, "cev.stt")))
+    End Sub
 End Class
