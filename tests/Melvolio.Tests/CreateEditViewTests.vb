@@ -154,12 +154,12 @@ Public Class CreateEditViewTests
         Assert.True(dat.Contains("E   AB1234   112.346   !"), dat)
     End Sub
 
-    ''' <summary>Answers the next VB InputBox of the given title with the given text.</summary>
     ''' <summary>Every control inside c, nested ones included.</summary>
     Private Function AllControls(c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
     End Function
 
+    ''' <summary>Answers the next VB InputBox of the given title with the given text.</summary>
     Private Sub AnswerInputBox(strTitle As String, strText As String)
         Ui.Answer(Function(f) f.Text = strTitle,
                   Sub(f)
@@ -186,5 +186,60 @@ Public Class CreateEditViewTests
         Assert.Contains("SECTION TEXT 1", rpt)
         ' The statistics and new-minus-old files it lacked were made on the way.
         Assert.True(File.Exists(Path.Combine(dir, "cev.stt")))
+    End Sub
+
+
+    ''' <summary>Runs Create > Running List on a file of the project, sorted by the given option.</summary>
+    Private Function RunningList(strFile As String, intSort As Integer) As String()
+        Dim dir = OpenProject()
+        Ui.PickFile(Path.Combine(dir, strFile))
+        Ui.Answer(Of Melvolio.dlgSortOpt)(Sub(f)
+                                              f.Controls.Find("Option1_" & intSort, True).OfType(Of RadioButton)().First().Checked = True
+                                              f.OKButton.PerformClick()
+                                          End Sub)
+        Ui.Run(Sub() Ui.Main.mnuCreateRunList.PerformClick())
+        Return File.ReadAllLines(Path.Combine(dir, "cev.rlst"))
+    End Function
+
+    <Fact>
+    Public Sub RunningListFromHgzSortsByDistance()
+        Dim rlst = RunningList("cev.hgz", 5)
+        Dim rows = rlst.Where(Function(l) l.StartsWith("000")).ToArray()
+        Assert.True(rows.Length = 4, String.Join(vbLf, rlst))
+        Assert.StartsWith("0002", rows(0))
+    End Sub
+
+    <Fact>
+    Public Sub RunningListFromLvlListsSections()
+        Dim rlst = RunningList("cev.lvl", 0)
+        Assert.True(rlst.Any(Function(l) l.Contains("K 512 1998")), String.Join(vbLf, rlst))
+    End Sub
+
+    <Fact>
+    Public Sub StatisticsSummariesTheRunnings()
+        Dim dir = OpenProject()
+        Ui.Run(Sub() Ui.Main.mnuCreateStats.PerformClick())
+        Dim stt = File.ReadAllText(Path.Combine(dir, "cev.stt"))
+        Assert.Contains("Total No. Runnings:    4", stt)
+        Assert.Contains("Total Distance (km):   3.50", stt)
+    End Sub
+
+    <Fact>
+    Public Sub TransmittalWritesTheCountsAndOpensTheFile()
+        Dim dir = OpenProject()
+        Ui.Answer(Of Melvolio.frmTrans)(Sub(f)
+                                            f.txtCompDisk.Text = "1"
+                                            f.txtDiskItems_1.Text = "2"
+                                            f.txtAddress_1.Text = "MDOT SURVEYS"
+                                            ' Its OK handler opens the editor itself, so it runs after this answer returns.
+                                            f.BeginInvoke(New MethodInvoker(AddressOf f.cmdOkay.PerformClick))
+                                        End Sub)
+        Ui.Answer(Of Melvolio.frmEdit)(Sub(f) f.cmdCancel.PerformClick())
+        Ui.Run(Sub() Ui.Main.mnuCreTrans.PerformClick())
+        Dim strText = File.ReadAllText(Path.Combine(dir, "Transmit.txt"))
+        Assert.Contains("TRANSMITTAL OF GEODETIC LEVELING PROJECT MATERIAL", strText)
+        Assert.Contains("1 Computer Disk(s) Containing:", strText)
+        Assert.Contains("MDOT SURVEYS", strText)
+        Assert.True(Ui.Messages.Contains("Transmittal created!"))
     End Sub
 End Class
