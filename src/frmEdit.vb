@@ -990,7 +990,7 @@ L0:
         'overwrite any existing file without asking
         'the old file is sent to the recycle bin
         If File.Exists(EditFileName) Then
-            My.Computer.FileSystem.DeleteFile(EditFileName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(EditFileName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
         End If
 
         If txtEdit.Text <> "" Then

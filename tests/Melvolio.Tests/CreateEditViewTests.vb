@@ -242,4 +242,97 @@ Public Class CreateEditViewTests
         Assert.Contains("MDOT SURVEYS", strText)
         Assert.True(Ui.Messages.Contains("Transmittal created!"))
     End Sub
+
+
+    ''' <summary>The program's shared editor window.</summary>
+    Private ReadOnly Property Editor As Melvolio.frmEdit
+        Get
+            Return Melvolio.My.MyProject.Forms.frmEdit
+        End Get
+    End Property
+
+    ''' <summary>Selects the editor's line that starts with the given text, its line break included.</summary>
+    Private Sub SelectLine(strStart As String)
+        Dim t = Editor.txtEdit.Text
+        Dim i = t.IndexOf(strStart)
+        Editor.txtEdit.Select(i, t.IndexOf(vbLf, i) + 1 - i)
+    End Sub
+
+    <Fact>
+    Public Sub EditAdjSavesTheEditedFile()
+        Dim dir = OpenProject()
+        File.WriteAllText(Path.Combine(dir, "cev.dat"), "ROUTE 29" & vbCrLf & "1 4" & vbCrLf)
+        Ui.Answer(Of Melvolio.frmEdit)(Sub(f)
+                                           f.txtEdit.Text &= "0001 112.346" & vbCrLf
+                                           f.mnuSaveFile.PerformClick()
+                                           f.cmdCancel.PerformClick()
+                                       End Sub)
+        Ui.Run(Sub() Ui.Main.mnuEditAdj.PerformClick())
+        Assert.Equal({"ROUTE 29", "1 4", "0001 112.346"}, File.ReadAllLines(Path.Combine(dir, "cev.dat")))
+    End Sub
+
+    <Fact>
+    Public Sub EditLvlFileEditsARecordInTheLvlEditor()
+        Dim dir = OpenProject()
+        Ui.PickFile(Path.Combine(dir, "cev.lvl"))
+        Ui.Run(Sub() Ui.Main.mnuEditLvl.PerformClick())
+        Ui.Answer(Of Melvolio.frmlvlEditor)(Sub(f) f.cmdSave.PerformClick())
+        Ui.Run(Sub()
+                   Assert.Equal(Path.Combine(dir, "cev.lvl"), Editor.EditFileName)
+                   SelectLine("B JDS MLG")
+                   Editor.mnuEditLine.PerformClick()
+                   ' The record comes back from its editor in place, its fields kept.
+                   Assert.True(Editor.ChangesNotSaved)
+                   Assert.Contains("B JDS MLG    1 K 512 1998", Editor.txtEdit.Text)
+                   Editor.Hide()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EditVertObsLineByLineEditsARecordAndSaves()
+        Dim dir = OpenProject()
+        Ui.Run(Sub() Ui.Main.mnuEditLbyL.PerformClick())
+        Ui.Answer(Of Melvolio.frmBBKEditor)(Sub(f) f.cmdSave.PerformClick())
+        Ui.Run(Sub()
+                   Assert.Equal(Path.Combine(dir, "cev.hgz"), Editor.EditFileName)
+                   SelectLine("000060*30*")
+                   Editor.mnuEditLine.PerformClick()
+                   Editor.mnuSaveFile.PerformClick()
+                   Editor.Hide()
+               End Sub)
+        Assert.Contains("000060*30*0002L 512 1998", File.ReadAllText(Path.Combine(dir, "cev.hgz")))
+        Assert.Equal(18, File.ReadAllLines(Path.Combine(dir, "cev.hgz")).Length)
+    End Sub
+
+    <Fact>
+    Public Sub EditMultipleLinesOpensTheProjectForFreeEditing()
+        Dim dir = OpenProject()
+        Ui.Run(Sub()
+                   Ui.Main.mnuEditMult.PerformClick()
+                   Assert.Equal("Edit", Editor.EditFileMode)
+                   Assert.Contains("*41*24031500010002", Editor.txtEdit.Text)
+                   Editor.Hide()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteSecondToLastLinesKeepsTheHeader()
+        Dim dir = OpenProject()
+        Ui.Run(Sub() Ui.Main.mnuDel2N.PerformClick())
+        Dim hgz = File.ReadAllLines(Path.Combine(dir, "cev.hgz"))
+        Assert.True(Ui.Messages.Contains("Second through last lines deleted!"), String.Join("/", Ui.Messages))
+        Assert.Equal("000010*AB*VERTOBS MDOT  MARYLAND DEPARTMENT OF TRANSPORTATION     88    " & Format(Today, "yyyyMMdd"), hgz(0))
+    End Sub
+
+    <Fact>
+    Public Sub EditInstAndRodsOpenTheSupportFiles()
+        OpenProject()
+        Ui.Run(Sub()
+                   Ui.Main.mnuEditInstDat.PerformClick()
+                   Assert.Contains("LEICA           DNA03", Editor.txtEdit.Text)
+                   Ui.Main.mnuEditRods.PerformClick()
+                   Assert.Contains("39628107   BLTLAB", Editor.txtEdit.Text)
+                   Editor.Hide()
+               End Sub)
+    End Sub
 End Class
