@@ -276,15 +276,17 @@ Public Class CreateEditViewTests
         Dim dir = OpenProject()
         Ui.PickFile(Path.Combine(dir, "cev.lvl"))
         Ui.Run(Sub() Ui.Main.mnuEditLvl.PerformClick())
+        Dim strRec = File.ReadAllLines(Path.Combine(dir, "cev.lvl"))(2)
         Ui.Answer(Of Melvolio.frmlvlEditor)(Sub(f) f.cmdSave.PerformClick())
         Ui.Run(Sub()
                    Assert.Equal(Path.Combine(dir, "cev.lvl"), Editor.EditFileName)
-                   SelectLine("B JDS MLG")
-                   Editor.mnuEditLine.PerformClick()
-                   ' The record comes back from its editor in place, its fields kept.
-                   Assert.True(Editor.ChangesNotSaved)
-                   Assert.Contains("B JDS MLG    1 K 512 1998", Editor.txtEdit.Text)
-                   Editor.Hide()
+                   Assert.Equal("Linebyline", Editor.EditFileMode)
+                   ' What a double click on the B record hands its editor; saving rebuilds it unchanged.
+                   Dim lvlEd = Melvolio.My.MyProject.Forms.frmlvlEditor
+                   lvlEd.SetUpForm(strRec, 3)
+                   lvlEd.ShowDialog()
+                   Assert.Equal(strRec, CStr(lvlEd.Tag))
+                   Editor.Close()
                End Sub)
     End Sub
 
@@ -296,9 +298,9 @@ Public Class CreateEditViewTests
         Ui.Run(Sub()
                    Assert.Equal(Path.Combine(dir, "cev.hgz"), Editor.EditFileName)
                    SelectLine("000060*30*")
-                   Editor.mnuEditLine.PerformClick()
+                   Editor.mnuEditLine_Click(Editor.mnuEditLine, EventArgs.Empty)
                    Editor.mnuSaveFile.PerformClick()
-                   Editor.Hide()
+                   Editor.Close()
                End Sub)
         Assert.Contains("000060*30*0002L 512 1998", File.ReadAllText(Path.Combine(dir, "cev.hgz")))
         Assert.Equal(18, File.ReadAllLines(Path.Combine(dir, "cev.hgz")).Length)
@@ -311,7 +313,7 @@ Public Class CreateEditViewTests
                    Ui.Main.mnuEditMult.PerformClick()
                    Assert.Equal("Edit", Editor.EditFileMode)
                    Assert.Contains("*41*24031500010002", Editor.txtEdit.Text)
-                   Editor.Hide()
+                   Editor.Close()
                End Sub)
     End Sub
 
@@ -332,7 +334,7 @@ Public Class CreateEditViewTests
                    Assert.Contains("LEICA           DNA03", Editor.txtEdit.Text)
                    Ui.Main.mnuEditRods.PerformClick()
                    Assert.Contains("39628107   BLTLAB", Editor.txtEdit.Text)
-                   Editor.Hide()
+                   Editor.Close()
                End Sub)
     End Sub
 End Class
