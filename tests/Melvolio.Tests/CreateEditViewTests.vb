@@ -337,4 +337,82 @@ Public Class CreateEditViewTests
                    Editor.Close()
                End Sub)
     End Sub
+
+
+    <Fact>
+    Public Sub EditDefaultsWritesTheProjectRecordAndLevelDefaults()
+        Dim dir = OpenProject()
+        Ui.Answer(Of Melvolio.frmDataSet)(Sub(f)
+                                              f.txtProjTitle.Text = "ROUTE 29 RELEVELING"
+                                              f.txtJobCode.Text = "MD"
+                                              f.BeginInvoke(New MethodInvoker(AddressOf f.cmdOkay.PerformClick))
+                                          End Sub)
+        Ui.Answer(Of Melvolio.dlglvldefaults)(Sub(f)
+                                                  f.txtObserver.Text = "JDS"
+                                                  f.BeginInvoke(New MethodInvoker(AddressOf f.OKButton.PerformClick))
+                                              End Sub)
+        Ui.Run(Sub() Ui.Main.mnuEditDefaults.PerformClick())
+        ' Record 0 of the project's description holds the title.
+        Dim des = Text.Encoding.ASCII.GetString(File.ReadAllBytes(Path.Combine(dir, "cev.des")))
+        Assert.True(des.Contains("AROUTE 29 RELEVELING"), String.Join("/", Ui.Messages))
+        Assert.Equal("JDS", GetSetting("Melvolio", "Defaults", "Observer", ""))
+    End Sub
+
+    <Fact>
+    Public Sub EditReportAndTransmittalOpenTheFolderFiles()
+        Dim dir = OpenProject()
+        File.WriteAllText(Path.Combine(dir, "ProjRpt.txt"), "PROJECT REPORT" & vbCrLf)
+        File.WriteAllText(Path.Combine(dir, "Transmit.txt"), "TRANSMITTAL" & vbCrLf)
+        Dim seen As New List(Of String)
+        For i = 1 To 2
+            Ui.Answer(Of Melvolio.frmEdit)(Sub(f)
+                                               seen.Add(f.EditFileMode & " " & f.txtEdit.Text.Trim())
+                                               f.cmdCancel.PerformClick()
+                                           End Sub)
+        Next
+        Ui.Run(Sub()
+                   Ui.Main.mnuEditRpt.PerformClick()
+                   Ui.Main.mnuEditTransmittal.PerformClick()
+               End Sub)
+        Assert.Equal({"AllChar PROJECT REPORT", "AllChar TRANSMITTAL"}, seen)
+    End Sub
+
+    <Fact>
+    Public Sub EditResetFileOpensTheOpenResetFile()
+        Dim dir = OpenProject()
+        ' The reset file File > Open Reset would have set.
+        File.Copy(Path.Combine(dir, "cev.hgz"), Path.Combine(dir, "cev.hgz88"))
+        Melvolio.modWriteDesc.RstObsFile = Path.Combine(dir, "cev.hgz88")
+        Ui.Run(Sub()
+                   Ui.Main.mnuEditRstFile.PerformClick()
+                   Assert.Equal(Path.Combine(dir, "cev.hgz88"), Editor.EditFileName)
+                   Assert.Equal("Linebyline", Editor.EditFileMode)
+                   Editor.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ViewMenuShowsEachJobsFile()
+        Dim dir = OpenProject()
+        AnswerAbstract()
+        Ui.Run(Sub() Ui.Main.mnuCreateAbs.PerformClick())
+        For Each strExt In {".nmo", "RI.txt", ".rlst", ".stt", ".bms", ".bok"}
+            File.WriteAllText(Path.Combine(dir, "cev" & strExt), "FILE cev" & strExt & vbCrLf)
+        Next
+        Ui.PickFile(Path.Combine(dir, "cev_abs.err"))
+        Dim items = {Ui.Main.mnuViewAbs, Ui.Main.mnuViewBms, Ui.Main.mnuViewBok, Ui.Main.mnuViewErr, Ui.Main.mnuViewNeighbors,
+                     Ui.Main.mnuViewNMO, Ui.Main.mnuViewRILD, Ui.Main.mnuViewRunList, Ui.Main.mnuViewSegments, Ui.Main.mnuViewStats}
+        Dim shown As New List(Of String)
+        Ui.Run(Sub()
+                   Dim before = Application.OpenForms.OfType(Of Melvolio.frmEdit)().ToList()
+                   For Each m In items
+                       m.PerformClick()
+                   Next
+                   For Each f In Application.OpenForms.OfType(Of Melvolio.frmEdit)().Except(before).ToList()
+                       shown.Add(Path.GetFileName(f.EditFileName))
+                       f.Close()
+                   Next
+               End Sub)
+        Assert.Equal({"cev.abs", "cev.bms", "cev.bok", "cev_abs.err", "Neighbors.tmp", "cev.nmo", "cevRI.txt", "cev.rlst", "Segments.tmp", "cev.stt"}, shown)
+    End Sub
 End Class
