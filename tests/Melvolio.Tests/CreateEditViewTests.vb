@@ -110,7 +110,10 @@ Public Class CreateEditViewTests
         Dim strLine = File.ReadAllLines(Path.Combine(dir, "cevRI.txt"))(0)
         Assert.Equal("RC, 396, 28107, MDOT, BLTLAB, 20230914, 20.0, C" & String.Concat(Enumerable.Repeat(", ", 9)), strLine)
         ' The script is then open for line-by-line editing.
-        Ui.Run(Sub() Assert.Equal(Path.Combine(dir, "cevRI.txt"), Melvolio.My.MyProject.Forms.frmEdit.EditFileName))
+        Ui.Run(Sub()
+                   Assert.Equal(Path.Combine(dir, "cevRI.txt"), Editor.EditFileName)
+                   Editor.Close()
+               End Sub)
     End Sub
 
     ''' <summary>Answers frmSelectPoints by picking the first mark and pressing the given button.</summary>
@@ -361,6 +364,12 @@ Public Class CreateEditViewTests
     <Fact>
     Public Sub EditReportAndTransmittalOpenTheFolderFiles()
         Dim dir = OpenProject()
+        ' The modal editor is the shared one; under Mono a modal dialog shown over it by an earlier
+        ' job can leave it disabled, and a shown or disabled form refuses ShowDialog.
+        Ui.Run(Sub()
+                   Editor.Enabled = True
+                   Editor.Close()
+               End Sub)
         File.WriteAllText(Path.Combine(dir, "ProjRpt.txt"), "PROJECT REPORT" & vbCrLf)
         File.WriteAllText(Path.Combine(dir, "Transmit.txt"), "TRANSMITTAL" & vbCrLf)
         Dim seen As New List(Of String)
@@ -374,6 +383,7 @@ Public Class CreateEditViewTests
                    Ui.Main.mnuEditRpt.PerformClick()
                    Ui.Main.mnuEditTransmittal.PerformClick()
                End Sub)
+        Assert.True(seen.Count = 2, String.Join("/", Ui.Messages))
         Assert.Equal({"AllChar PROJECT REPORT", "AllChar TRANSMITTAL"}, seen)
     End Sub
 
