@@ -112,7 +112,7 @@ Public Class CreateEditViewTests
         ' The script is then open for line-by-line editing.
         Ui.Run(Sub()
                    Assert.Equal(Path.Combine(dir, "cevRI.txt"), Editor.EditFileName)
-                   Editor.Close()
+                   CloseEditor()
                End Sub)
     End Sub
 
@@ -254,6 +254,16 @@ Public Class CreateEditViewTests
         End Get
     End Property
 
+    ''' <summary>
+    ''' Closes the shared editor without its save prompt, so the next job gets a fresh one. Under Mono
+    ''' a modal dialog shown over it can leave it disabled, and a disabled form ignores Close.
+    ''' </summary>
+    Private Sub CloseEditor()
+        Editor.EditFileMode = "View"
+        Editor.Enabled = True
+        Editor.Close()
+    End Sub
+
     ''' <summary>Selects the editor's line that starts with the given text, its line break included.</summary>
     Private Sub SelectLine(strStart As String)
         Dim t = Editor.txtEdit.Text
@@ -289,7 +299,7 @@ Public Class CreateEditViewTests
                    lvlEd.SetUpForm(strRec, 3)
                    lvlEd.ShowDialog()
                    Assert.Equal(strRec, CStr(lvlEd.Tag))
-                   Editor.Close()
+                   CloseEditor()
                End Sub)
     End Sub
 
@@ -303,7 +313,7 @@ Public Class CreateEditViewTests
                    SelectLine("000060*30*")
                    Editor.mnuEditLine_Click(Editor.mnuEditLine, EventArgs.Empty)
                    Editor.mnuSaveFile.PerformClick()
-                   Editor.Close()
+                   CloseEditor()
                End Sub)
         Assert.Contains("000060*30*0002L 512 1998", File.ReadAllText(Path.Combine(dir, "cev.hgz")))
         Assert.Equal(18, File.ReadAllLines(Path.Combine(dir, "cev.hgz")).Length)
@@ -316,7 +326,7 @@ Public Class CreateEditViewTests
                    Ui.Main.mnuEditMult.PerformClick()
                    Assert.Equal("Edit", Editor.EditFileMode)
                    Assert.Contains("*41*24031500010002", Editor.txtEdit.Text)
-                   Editor.Close()
+                   CloseEditor()
                End Sub)
     End Sub
 
@@ -337,7 +347,7 @@ Public Class CreateEditViewTests
                    Assert.Contains("LEICA           DNA03", Editor.txtEdit.Text)
                    Ui.Main.mnuEditRods.PerformClick()
                    Assert.Contains("39628107   BLTLAB", Editor.txtEdit.Text)
-                   Editor.Close()
+                   CloseEditor()
                End Sub)
     End Sub
 
@@ -364,11 +374,9 @@ Public Class CreateEditViewTests
     <Fact>
     Public Sub EditReportAndTransmittalOpenTheFolderFiles()
         Dim dir = OpenProject()
-        ' The modal editor is the shared one; under Mono a modal dialog shown over it by an earlier
-        ' job can leave it disabled, and a shown or disabled form refuses ShowDialog.
+        ' The modal editor is the shared one: one an earlier job left shown or disabled refuses ShowDialog.
         Ui.Run(Sub()
-                   Editor.Enabled = True
-                   Editor.Close()
+                   CloseEditor()
                End Sub)
         File.WriteAllText(Path.Combine(dir, "ProjRpt.txt"), "PROJECT REPORT" & vbCrLf)
         File.WriteAllText(Path.Combine(dir, "Transmit.txt"), "TRANSMITTAL" & vbCrLf)
@@ -397,7 +405,7 @@ Public Class CreateEditViewTests
                    Ui.Main.mnuEditRstFile.PerformClick()
                    Assert.Equal(Path.Combine(dir, "cev.hgz88"), Editor.EditFileName)
                    Assert.Equal("Linebyline", Editor.EditFileMode)
-                   Editor.Close()
+                   CloseEditor()
                End Sub)
     End Sub
 
