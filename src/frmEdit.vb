@@ -641,7 +641,7 @@ L0:
         FileOpen(i, gblAppDataFolder & "PFile.tmp", OpenMode.Output)
         Print(i, prntstring)
         FileClose(i)
-        PrintFile(gblAppDataFolder & "Pfile.tmp")
+        PrintFile(gblAppDataFolder & "PFile.tmp")
 
         Exit Sub
 L0:
@@ -698,7 +698,7 @@ L0:
         FileOpen(i, gblAppDataFolder & "PFile.tmp", OpenMode.Output)
         Print(i, prntstring)
         FileClose(i)
-        PrintFile(gblAppDataFolder & "Pfile.tmp")
+        PrintFile(gblAppDataFolder & "PFile.tmp")
 
         Exit Sub
 L0:

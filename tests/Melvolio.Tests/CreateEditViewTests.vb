@@ -433,4 +433,35 @@ Public Class CreateEditViewTests
                End Sub)
         Assert.Equal({"cev.abs", "cev.bms", "cev.bok", "cev_abs.err", "Neighbors.tmp", "cev.nmo", "cevRI.txt", "cev.rlst", "Segments.tmp", "cev.stt"}, shown)
     End Sub
+
+
+    <Fact>
+    Public Sub EditorMenusFindReloadAndPrint()
+        Dim dir = OpenProject()
+        Dim strPrintForm As String = Nothing
+        Ui.Answer(Function(f) f.Text = "Print",
+                  Sub(f)
+                      strPrintForm = f.GetType().FullName
+                      Ui.ClickButton(f, "Cancel")
+                  End Sub)
+        Ui.Run(Sub()
+                   Ui.Main.mnuEditMult.PerformClick()
+                   Dim t = Editor.txtEdit
+                   ' Find: the search box and Find Next select the match.
+                   Editor.mnuFind.PerformClick()
+                   Editor.txtFind.Text = "*43*240316"
+                   Editor.cmdFindNext.PerformClick()
+                   Assert.Equal("*43*240316", t.SelectedText)
+                   ' Reload drops an edit and shows the file again.
+                   Dim strFile = t.Text
+                   t.Text = "EDITED"
+                   Editor.mnuReload.PerformClick()
+                   Assert.Equal(strFile, t.Text)
+                   ' Print reaches the print dialog with the text it wrote.
+                   Editor.mnuFilePrint.PerformClick()
+                   CloseEditor()
+               End Sub)
+        Assert.False(Ui.Messages.Any(Function(m) m.Contains("not found")), String.Join("/", Ui.Messages))
+        Assert.True(strPrintForm IsNot Nothing, String.Join("/", Ui.Messages))
+    End Sub
 End Class
