@@ -35,6 +35,7 @@ Public Class CreateEditViewTests
         Assert.True(File.ReadAllText(Path.Combine(dir, "cev.hgz")).Contains("*30*0002L 512 1998               KM0.912   MT114.48024"),
                     String.Join("/", Ui.Messages))
     End Sub
+
     <Fact>
     Public Sub NewMinusOldComparesPathAndListsLevelLines()
         Dim dir = OpenProject()
@@ -57,7 +58,7 @@ Public Class CreateEditViewTests
         Dim nmo = File.ReadAllText(Path.Combine(dir, "cev.nmo"))
         Assert.True(nmo.Contains("NEW MINUS OLD COMPARISON"), String.Join("/", Ui.Messages))
         ' New 114.48024 against the published 114.480 of 0002.
-        Assert.Contains("0002 AB1235", nmo)
+        Assert.Contains("114.48024  114.48000    0.24", nmo)
         Assert.Contains("L22190, L26004", nmo)
     End Sub
 
