@@ -192,7 +192,7 @@ ErrHandler:
 
         On Error GoTo ErrHandler
         Dim fileobj As String = ""
-        frmBBKEditor.Tag = SupportFilePath & "inst.dat"
+        frmBBKEditor.strFileName = SupportFilePath & "inst.dat"
         frmEdit.Text = SupportFilePath & "inst.dat"
         EditHgzFile(SupportFilePath & "inst.dat")
 
@@ -236,7 +236,7 @@ ErrHandler:
                                   e As System.EventArgs) Handles mnuEditLbyL.Click
 
         On Error GoTo ErrHandler
-        frmBBKEditor.Tag = BbkObsFile
+        frmBBKEditor.strFileName = BbkObsFile
         frmEdit.intColumns = 80
         frmEdit.Text = BbkObsFile
         EditHgzFile(BbkObsFile)
@@ -404,7 +404,7 @@ ErrHandler:
 
         On Error GoTo ErrHandler
 
-        frmBBKEditor.Tag = RstObsFile
+        frmBBKEditor.strFileName = RstObsFile
         frmEdit.Text = RstObsFile
         EditHgzFile(RstObsFile)
         Exit Sub

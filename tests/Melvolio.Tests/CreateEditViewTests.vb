@@ -465,4 +465,19 @@ Public Class CreateEditViewTests
         Assert.False(Ui.Messages.Any(Function(m) m.Contains("not found")), String.Join("/", Ui.Messages))
         Assert.True(strPrintForm IsNot Nothing, String.Join("/", Ui.Messages))
     End Sub
+
+
+    <Fact>
+    Public Sub VertObsRecordEditorClosedByItsTitleBarLeavesTheLine()
+        Dim dir = OpenProject()
+        Ui.Run(Sub() Ui.Main.mnuEditLbyL.PerformClick())
+        Ui.Answer(Of Melvolio.frmBBKEditor)(Sub(f) f.Close())
+        Ui.Run(Sub()
+                   Dim strText = Editor.txtEdit.Text
+                   SelectLine("000060*30*")
+                   Editor.mnuEditLine_Click(Editor.mnuEditLine, EventArgs.Empty)
+                   Assert.Equal(strText, Editor.txtEdit.Text)
+                   CloseEditor()
+               End Sub)
+    End Sub
 End Class
