@@ -70,8 +70,8 @@ Partial Public Class frmMain
         Select Case dlgRIRecType.Tag
             Case "II" : frmRIEdit.SetUpForm("II,,,,,,,")
             Case "RI" : frmRIEdit.SetUpForm("RI,,,,,,")
-            Case "RC" : frmRIEdit.SetUpForm("RC,,,,,,")
-            Case "RO" : frmRIEdit.SetUpForm("RO,,,,,,")
+            Case "RC" : frmRIEdit.SetUpForm("RC,,,,,,,,,,,,,,,,")
+            Case "RO" : frmRIEdit.SetUpForm("RO,,,,,,,,,,,,,,,,,,,,")
             Case "TX" : frmRIEdit.SetUpForm("TX,,,")
         End Select
         frmRIEdit.ShowDialog()
@@ -192,7 +192,7 @@ ErrHandler:
 
         On Error GoTo ErrHandler
         Dim fileobj As String = ""
-        frmBBKEditor.Tag = SupportFilePath & "inst.dat"
+        frmBBKEditor.strFileName = SupportFilePath & "inst.dat"
         frmEdit.Text = SupportFilePath & "inst.dat"
         EditHgzFile(SupportFilePath & "inst.dat")
 
@@ -236,7 +236,7 @@ ErrHandler:
                                   e As System.EventArgs) Handles mnuEditLbyL.Click
 
         On Error GoTo ErrHandler
-        frmBBKEditor.Tag = BbkObsFile
+        frmBBKEditor.strFileName = BbkObsFile
         frmEdit.intColumns = 80
         frmEdit.Text = BbkObsFile
         EditHgzFile(BbkObsFile)
@@ -404,7 +404,7 @@ ErrHandler:
 
         On Error GoTo ErrHandler
 
-        frmBBKEditor.Tag = RstObsFile
+        frmBBKEditor.strFileName = RstObsFile
         frmEdit.Text = RstObsFile
         EditHgzFile(RstObsFile)
         Exit Sub
