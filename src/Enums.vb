@@ -54,7 +54,7 @@ End Enum
 ''' Kind of query; GetIntData takes the value as its retry count.
 ''' </summary>
 Public Enum QueryType
-    ''' <summary>A request to the NGS service at BaseUrl: three retries, as its other requests use.</summary>
+    ''' <summary>A request to the web service at BaseUrl: three retries, as its other requests use.</summary>
     Ngs = 3
 End Enum
 
