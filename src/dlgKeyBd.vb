@@ -63,7 +63,7 @@ Public Class dlgKeyBd
                     ctlControlHadFocus.Text = txtEntry.Text
                 End If
                 Me.txtEntry.Text = ""
-                Me.Hide() ' Actually exit routine
+                Me.Close() ' Actually exit routine
                 Exit Sub
             Case 32 ' SPACE
                 txtEntry.Text = Strings.Left(txtEntry.Text, intCurLoc) & " " & Mid(txtEntry.Text, intCurLoc + 1)
@@ -277,7 +277,7 @@ Public Class dlgKeyBd
             txtEntry.Text = ""
             blnShift = False
             blnFunction = False
-            Me.Hide()
+            Me.Close()
         Else
         End If
     End Sub

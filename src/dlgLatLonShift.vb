@@ -4,12 +4,12 @@ Friend Class dlgLatLonShift
 	
 	Private Sub btnCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnCancel.Click
 		Me.Tag = ""
-		Me.Hide()
+		Me.Close()
 	End Sub
 	
 	''' <summary>
-	''' Runs only when the form is really closed; Hide in the OK and Cancel paths does not raise
-	''' this event, so the position is not saved then.
+	''' Runs each time the dialog ends, since the OK, Cancel and Escape paths close it, so the
+	''' position is saved then.
 	''' </summary>
 	Private Sub dlgLatLonShift_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 		Call modFormUtil.SaveFormLocationSize(Me)
@@ -33,7 +33,7 @@ Friend Class dlgLatLonShift
 
             Case Keys.Escape
                 Me.Tag = ""
-                Me.Hide()
+                Me.Close()
 
             Case Keys.F1
                 Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Windesc.chm\GeoFwdInv.htm")
@@ -76,10 +76,10 @@ Friend Class dlgLatLonShift
 	End Sub
 	
 	Private Sub OKButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OKButton.Click
-		' The caller reads Tag to tell OK ("Okay") from cancel (""). Hide keeps the text boxes
-		' readable afterwards.
+		' The caller reads Tag to tell OK ("Okay") from cancel (""). Close on a modal form only
+		' hides it, so the text boxes stay readable afterwards.
 		Me.Tag = "Okay"
-		Me.Hide()
+		Me.Close()
 	End Sub
 	
     Private Sub txtPhotoLat_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPhotoLat.Leave

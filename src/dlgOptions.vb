@@ -9,15 +9,15 @@ Friend Class dlgOptions
 	
 	Private Sub CancelButton_Renamed_Click(ByVal Sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
 		Me.Tag = ""
-		' Hide, not Close, so the caller can still read Tag.
-		Me.Hide()
+		' Close on a modal form only hides it, so the caller can still read Tag.
+		Me.Close()
 	End Sub
 	
     Private Sub dlgOptions_KeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' KeyPreview is on, so Escape reaches the form even when a child control has focus.
         If e.KeyCode = System.Windows.Forms.Keys.Escape Then
             Me.Tag = ""
-            Me.Hide()
+            Me.Close()
         End If
     End Sub
 	
@@ -40,7 +40,7 @@ Friend Class dlgOptions
 			End If
 		Next RAControl
 		
-		Me.Hide()
+		Me.Close()
 	End Sub
 	
     Private Sub dlgOptions_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing

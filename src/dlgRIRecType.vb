@@ -6,7 +6,7 @@ Friend Class dlgRIRecType
 	
 	Private Sub CancelButton_Renamed_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton_Renamed.Click
 		Me.Tag = "" ' disallow RILoad
-		Me.Hide()
+		Me.Close()
     End Sub
 	
 	Private Sub dlgRIRecType_KeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
@@ -14,7 +14,7 @@ Friend Class dlgRIRecType
 		If e.KeyCode = System.Windows.Forms.Keys.Escape Then
 			'cancel
 			Me.Tag = ""
-			Me.Hide()
+			Me.Close()
 		ElseIf e.KeyCode = System.Windows.Forms.Keys.F1 Then 
             System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm\RILoad.htm")
         End If
@@ -41,8 +41,8 @@ Friend Class dlgRIRecType
             Me.Tag = "TX"
         End If
 
-        ' Hide rather than Close keeps the form and its Tag readable by the caller.
-        Me.Hide()
+        ' Close on a modal form only hides it, so the form and its Tag stay readable by the caller.
+        Me.Close()
 
     End Sub
 End Class

@@ -4,7 +4,7 @@ Friend Class dlgSortOpt
 
     Private Sub CancelButton_Renamed_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton_Renamed.Click
         Me.Tag = ""
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub dlgSortOpt_KeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
@@ -13,7 +13,7 @@ Friend Class dlgSortOpt
         ' The form gets these keys first because KeyPreview is True.
         If e.KeyCode = Keys.Escape Then
             Me.Tag = ""
-            Me.Hide()
+            Me.Close()
         ElseIf e.KeyCode = Keys.F1 Then
             System.Windows.Forms.Help.ShowHelp(CType(Me, System.Windows.Forms.Control), My.Application.Info.DirectoryPath & "\Melvolio.chm\Runlist.htm")
         End If
@@ -35,9 +35,9 @@ Friend Class dlgSortOpt
     End Sub
 
     Private Sub OKButton_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
-        ' Tag "Okay" marks acceptance, and Cancel and Escape clear it. Hide keeps the form so the
+        ' Tag "Okay" marks acceptance, and Cancel and Escape clear it. Close only hides the modal form, so the
         ' caller can still read the checked option.
         Me.Tag = "Okay"
-        Me.Hide()
+        Me.Close()
     End Sub
 End Class

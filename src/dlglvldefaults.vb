@@ -11,7 +11,7 @@ Friend Class dlglvldefaults
     Private Sub btnCancel_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
 		' An empty Tag means no confirmation. Nothing typed into the fields is saved.
 		Me.Tag = ""
-		Me.Hide()
+		Me.Close()
 	End Sub
 	
     Private Sub cboColApp_KeyPress(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboColApp.KeyPress
@@ -151,7 +151,7 @@ Friend Class dlglvldefaults
 		' behaves like Cancel.
 		If e.KeyCode = System.Windows.Forms.Keys.Escape Then
 			Me.Tag = ""
-			Me.Hide()
+			Me.Close()
 		ElseIf e.KeyCode = System.Windows.Forms.Keys.F1 Then 
 			System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm\defaults.htm")
 		End If
@@ -163,7 +163,7 @@ Friend Class dlglvldefaults
 		On Error Resume Next
 		LoadFormLocationSize(Me)
 		
-		' Load runs once per instance. Hide does not end the instance, so showing the dialog again
+		' Load runs once per instance. Close on the modal dialog does not end the instance, so showing the dialog again
 		' does not add the items twice.
 		cboTimeZone.Items.Add("A - GMT+1")
 		cboTimeZone.Items.Add("B - GMT+2")
@@ -232,10 +232,10 @@ Friend Class dlglvldefaults
 		
 		SaveDefaults()
 		
-		' The caller tells OK from Cancel by this Tag. Hide keeps the instance, so the fields and
+		' The caller tells OK from Cancel by this Tag. Close on a modal form keeps the instance, so the fields and
 		' Tag can still be read after it returns.
 		Me.Tag = "Okay"
-		Me.Hide()
+		Me.Close()
 		' The position is stored only in the normal window state. A negative Top or Left is
 		' skipped, so the last stored value for that edge stays. Height and Width are always
 		' written.

@@ -107,7 +107,7 @@ DataErr:
 	
 	Private Sub cmdCancel_Click(ByVal Sender As Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
 		Me.Tag = ""
-		Me.Hide()
+		Me.Close()
 	End Sub
 	
 	Private Sub cmdOkay_Click(ByVal Sender As Object, ByVal e As System.EventArgs) Handles cmdOkay.Click
@@ -128,8 +128,8 @@ DataErr:
 		' The caller reads Tag after the form hides: "Okay" means accepted, an empty Tag means
 		' cancelled.
 		Me.Tag = "Okay"
-		' Hide rather than close, so the caller can still read the entered fields.
-		Me.Hide()
+		' Close on a modal form only hides it, so the caller can still read the entered fields.
+		Me.Close()
 		
 	End Sub
 	
@@ -137,7 +137,7 @@ DataErr:
 		' KeyPreview lets the form see Esc and F1 before the focused control does.
 		If e.KeyCode = System.Windows.Forms.Keys.Escape Then 'Esc key
 			Me.Tag = ""
-			Me.Hide()
+			Me.Close()
 		ElseIf e.KeyCode = System.Windows.Forms.Keys.F1 Then 
 			System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm\Abstracts.htm")
 		End If

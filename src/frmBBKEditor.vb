@@ -342,7 +342,7 @@ ErrorHandler:
 	Private Sub cmdExit_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit.Click
 		' An empty Tag tells the caller the edit was cancelled.
 		Me.Tag = ""
-		Me.Hide()
+		Me.Close()
 	End Sub
 
 	Private Sub cmdSave_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
@@ -650,17 +650,17 @@ ErrorHandler:
 
 		End Select
 
-		' The rebuilt line is returned through Tag. Hiding keeps the form alive so the caller can
+		' The rebuilt line is returned through Tag. Closing the modal form keeps it alive so the caller can
 		' still read it.
 		Me.Tag = strRecord
-		Me.Hide()
+		Me.Close()
 		Exit Sub
 
 ErrorHandler:
 		MsgBox(Err.Description, , "Save")
 		SaveErrorInfo(Err.Description, "", Me.Name, "cmdSave.Click")
 		' On failure Tag is left as it was, so the caller sees whatever it held before.
-		Me.Hide()
+		Me.Close()
 		Exit Sub
 
 	End Sub
@@ -685,7 +685,7 @@ ErrorHandler:
 		' edited.
 		If e.KeyCode = System.Windows.Forms.Keys.Escape Then
 			Me.Tag = ""
-			Me.Hide()
+			Me.Close()
 		ElseIf e.KeyCode = System.Windows.Forms.Keys.F1 Then
 			System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm\VertObs.htm#editing_the_bluebook_file")
 		End If

@@ -301,8 +301,8 @@ End Sub
 
         ' An empty Tag is how the caller tells a cancel apart from a save.
         Tag = ""    'Return Value
-        ' Hide rather than Close keeps the instance, and its Tag, alive for the caller to read.
-        Hide()      'Hide the form
+        ' Close on a modal form only hides it, so the instance and its Tag stay for the caller to read.
+        Close()      'Hide the form
     End Sub
 
     Private Sub cmdSave_Click(ByVal Sender As Object, ByVal e As EventArgs) _
@@ -463,14 +463,14 @@ On Error GoTo Vert_Err
         End Select
         'Send strRecord back to calling routine
         Tag = RTrim(strRecord) 'Return string
-        Hide()      'Hide the form
+        Close()      'Hide the form
 
 Exit Sub
 Vert_Err:
     ' Tag is not assigned on this path, so the caller sees whatever Tag held before.
     MsgBox(Err.Description, , "Save")
         SaveErrorInfo(Err.Description, "", Me.Name, "cmdSave.Click")
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub frmLVLEditor_Activated(ByVal Sender As Object, ByVal e As EventArgs) _
@@ -495,7 +495,7 @@ Vert_Err:
 
         If e.KeyCode = Keys.Escape Then
             Tag = "" 'Return Value
-            Me.Hide()
+            Me.Close()
         ElseIf e.KeyCode = Keys.F1 Then
             Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm\VertObs.htm#editing_the_bluebook_file")
         ElseIf e.KeyCode = Keys.Enter Then

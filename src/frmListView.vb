@@ -8,7 +8,7 @@ Imports VB = Microsoft.VisualBasic
 #End Region
 
 ''' <summary>
-''' One list window serves three modes chosen by strFunction. The form is hidden rather than closed,
+''' One list window serves three modes chosen by strFunction. The form is hidden, then closed,
 ''' and Tag carries "Okay" or "" back to the caller.
 ''' </summary>
 Friend Class frmListView
@@ -108,8 +108,9 @@ Err_MakeCSV:
     End Sub
 
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
-        ' Hiding rather than closing skips the unsaved-changes prompt in FormClosing.
+        ' Hiding before closing skips the unsaved-changes prompt in FormClosing.
         Me.Hide()
+        Me.Close()
         Me.Tag = ""
     End Sub
 
@@ -161,6 +162,7 @@ Err_MakeCSV:
                 cmdOkay.Text = "Okay"
 
                 Me.Hide()
+                Me.Close()
 
             Case "Discrepancy"
                 If strErrMsg <> "" Then
@@ -176,6 +178,7 @@ Err_MakeCSV:
                     End If
 
                     Me.Hide()
+                    Me.Close()
                     Exit Sub
                 End If
 
@@ -229,6 +232,7 @@ Err_MakeCSV:
 
         Me.Tag = "Okay"
         Me.Hide()
+        Me.Close()
         Exit Sub
 
 Err_CmdOkay:
@@ -316,6 +320,7 @@ Err_cmdPrint_Click:
 
                 ' Escape hides without touching Tag, so the caller sees whatever Tag held before.
                 Me.Hide()
+                Me.Close()
 
             Case Keys.F1
                 If strFunction = "ChgElev" Then

@@ -143,7 +143,7 @@ ErrorHandler:
     End Sub
     Private Sub cmdExit_Click(ByVal Sender As Object, ByVal e As EventArgs)
         Me.Tag = ""
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub frmRIEdit_Activated(ByVal Sender As Object, ByVal e As EventArgs) Handles Me.Activated
@@ -161,7 +161,7 @@ ErrorHandler:
     Private Sub frmRIEdit_KeyDown(ByVal Sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = System.Windows.Forms.Keys.Escape Then
             Me.Tag = ""
-            Me.Hide()
+            Me.Close()
         End If
     End Sub
 
@@ -253,7 +253,7 @@ ErrorHandler:
         ' Tag tells the caller the outcome: "Canceled" from this button, "" from Escape, or the
         ' joined record from Okay.
         Me.Tag = "Canceled"
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub cmdSave_Click_1(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSave.Click
@@ -329,7 +329,7 @@ ErrorHandler:
             ' For example, fields II, 250 and AB12 give "II, 250, AB12".
             strTag = Join(RecFld, ", ")
             Me.Tag = strTag
-            Me.Hide()
+            Me.Close()
         End If
 
     End Sub

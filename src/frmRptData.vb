@@ -22,13 +22,13 @@ Friend Class frmRptData
 		' An empty Tag marks the edit as cancelled.
 		Me.Tag = ""
 		OldtxtData.Text = ""
-		Me.Hide()
+		Me.Close()
 	End Sub
 
     Public Sub mnuOkay_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles mnuOkay.Click
-        ' The caller reads Tag for the choice; hiding rather than closing keeps txtData readable
-        ' afterwards.
+        ' The caller reads Tag for the choice; Close on a modal form only hides it, so txtData
+        ' stays readable afterwards.
         Me.Tag = "Okay"
-        Me.Hide()
+        Me.Close()
     End Sub
 End Class

@@ -19,30 +19,30 @@ Friend Class frmSelectPoints
     '*********************************************************************************************
 
     Private Sub CmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
-        ' Hide rather than Close keeps the form alive so the caller can read Tag after the dialog
+        ' Close on a modal form only hides it, so the caller can read Tag after the dialog
         ' returns.
-        Me.Hide()
+        Me.Close()
         Me.Tag = "Canceled"
     End Sub
 
     Private Sub CmdDelete_Click(sender As Object, e As EventArgs) Handles cmdDelete.Click
-        Me.Hide()
+        Me.Close()
         Me.Tag = "Delete"
     End Sub
 
     Private Sub CmdInsert_Click(sender As Object, e As EventArgs) Handles cmdInsert.Click
-        Me.Hide()
+        Me.Close()
         Me.Tag = "Insert"
     End Sub
 
     Private Sub CmdOkay_Click(sender As Object, e As EventArgs) Handles cmdOkay.Click
-        Me.Hide()
+        Me.Close()
         Me.Tag = "Okay"
     End Sub
 
     Private Sub FrmSelectPoints_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        ' Hiding does not raise FormClosing, so position and size are saved only when the form
-        ' really closes.
+        ' Every button and Escape close the dialog, so position and size are saved each time it
+        ' ends.
         SaveFormLocationSize(Me)
     End Sub
 

@@ -12,7 +12,7 @@ Friend Class frmTrans
 
   Private Sub cmdCancel_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
     Me.Tag = ""
-    Me.Hide()
+    Me.Close()
   End Sub
 
   Private Sub cmdOkay_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles cmdOkay.Click
@@ -100,10 +100,10 @@ Friend Class frmTrans
     FileClose(FF)
 
     MsgBox("Transmittal created!")
-    ' Tag is "Okay" here and "" on Cancel or Escape; Hide keeps the form alive so its Tag can
+    ' Tag is "Okay" here and "" on Cancel or Escape; Close on a modal form keeps it alive so its Tag can
     ' still be read.
     Me.Tag = "Okay"
-    Me.Hide()
+    Me.Close()
     My.Forms.frmMain.EditFile(TranFile, 80, "AllChar")
     Exit Sub
 
@@ -128,12 +128,12 @@ WinErr:
     ' 27 is Escape; KeyPreview lets the form see it before the focused control.
     If KeyCode = 27 Then
       Me.Tag = ""
-      Me.Hide()
+      Me.Close()
     End If
   End Sub
 
   ''' <summary>
-  ''' Load runs once per instance, and Hide keeps the instance, so the collections are filled only
+  ''' Load runs once per instance, and Close on the modal form keeps the instance, so the collections are filled only
   ''' once.
   ''' </summary>
   Private Sub frmTrans_Load(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
