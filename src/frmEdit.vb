@@ -87,9 +87,9 @@ Friend Class frmEdit
     End Sub
 
     Private Sub cmdOkay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOkay.Click
-        ' Close on a modal form only hides it, so the caller can still read Tag and the text.
+        ' Hide, not Close, so the caller can still read Tag and the text.
         Me.Tag = "OK"
-        Me.Close()
+        Me.Hide()
     End Sub
 
     Private Sub cmdReplace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdReplace.Click
@@ -1437,7 +1437,7 @@ L0:
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
         ' "Canceled" in Tag tells the caller the input was dropped.
         Me.Tag = "Canceled"
-        Me.Close()
+        Me.Hide()
     End Sub
 
     Private Sub mnuToolsUndo_Click(sender As Object, e As EventArgs) Handles mnuToolsUndo.Click
