@@ -351,4 +351,25 @@ Public Class FileJobsTests
                End Sub)
         SaveSetting("Melvolio", "Settings", "Registered", "Y")
     End Sub
+
+    <Fact>
+    Public Sub RiverCrossingImportAddsTheCrossingRecords()
+        Ui.Reset()
+        Dim dir = Folder("sample.hgz", "sample.des")
+        Dim hgz = Path.Combine(dir, "sample.hgz")
+        For Each f In {"241215-1a.lvl", "241215-1b.lvl"}
+            File.Copy(Path.Combine(Ui.AppDir, "data", "river", f), Path.Combine(dir, f))
+        Next
+        OpenHgz(hgz, Path.Combine(dir, "sample.des"))
+        Ui.Reset()
+        Reply("1")
+        Ui.Answer(Of Melvolio.frmLineInfo)(Sub(f) f.cmdOkay.PerformClick())
+        Ui.PickFile("""" & Path.Combine(dir, "241215-1a.lvl") & """ """ & Path.Combine(dir, "241215-1b.lvl") & """")
+        Ui.Run(Sub() Ui.Main.mnuImportRiverLvl.PerformClick())
+        Assert.Contains("Done!", Ui.Messages)
+        ' Side A's mark 1 to side B's mark 2: times, mean distance and the mean of the forward and
+        ' backward differences; the end line stays last.
+        Dim lines = File.ReadAllLines(hgz).Where(Function(l) l.Trim() <> "").Select(Function(l) l.Substring(6))
+        Assert.Equal({"*40*241215", "*42*24121500010002Q09000900" & Space(25) & "KM5.345MT-2.99767", "*43*241215000100020900", "*AB*"}, lines.Skip(lines.Count - 4))
+    End Sub
 End Class
