@@ -109,8 +109,9 @@ Public Class ViewJobsTests
         Ui.Reset()
         Dim dir = OpenSample()
         File.Delete(Path.Combine(dir, "sample.nmo"))
+        Dim before = Application.OpenForms.OfType(Of Melvolio.frmEdit)().Count(Function(f) f.Visible)
         Ui.Run(Sub() Ui.Main.mnuViewNMO.PerformClick())
         Assert.Contains(Ui.Messages, Function(m) m.Contains("File not found!"))
-        Assert.DoesNotContain(Application.OpenForms.OfType(Of Melvolio.frmEdit)(), Function(f) f.Text = "New Minus Old")
+        Assert.Equal(before, Application.OpenForms.OfType(Of Melvolio.frmEdit)().Count(Function(f) f.Visible))
     End Sub
 End Class
