@@ -41,20 +41,9 @@ Public Class CreateEditViewTests
         Dim dir = OpenProject()
         AnswerAbstract()
         Ui.Run(Sub() Ui.Main.mnuCreateAbs.PerformClick())
-        ' The level-line lookup asks the web stand-in, started here on a port of this test's own.
-        Dim exe = Path.GetFullPath(Path.Combine(Ui.AppDir, "..", "..", "..", "..", "..", "stubs", "WebService", "bin", "Debug", "net48", "WebService.exe"))
-        Assert.True(File.Exists(exe), "build stubs/WebService first: " & exe)
-        Dim web = Process.Start(New ProcessStartInfo("mono", """" & exe & """ 8112") With {.UseShellExecute = False})
-        Dim oldUrl = Melvolio.modWriteDesc.BaseUrl
-        Try
-            Threading.Thread.Sleep(2000)
-            Melvolio.modWriteDesc.BaseUrl = "http://127.0.0.1:8112"
-            Ui.Press("Get L-numbers", "Yes")
-            Ui.Run(Sub() Ui.Main.mnuCreateNewMinOld.PerformClick())
-        Finally
-            Melvolio.modWriteDesc.BaseUrl = oldUrl
-            If Not web.HasExited Then web.Kill()
-        End Try
+        ' The level-line lookup asks the web stand-in that tests/run.sh starts.
+        Ui.Press("Get L-numbers", "Yes")
+        Ui.Run(Sub() Ui.Main.mnuCreateNewMinOld.PerformClick())
         Dim nmo = File.ReadAllText(Path.Combine(dir, "cev.nmo"))
         Assert.True(nmo.Contains("NEW MINUS OLD COMPARISON"), String.Join("/", Ui.Messages))
         ' New 114.48024 against the published 114.480 of 0002.

@@ -338,26 +338,11 @@ Public Class ToolsTests
                    f.Close()
                End Sub)
     End Sub
-    ''' <summary>Starts the web stand-in (stubs/WebService) on port 8080 unless something answers there.</summary>
-    Private Shared Sub WebStandIn()
-        Try
-            Using c As New Net.Sockets.TcpClient("127.0.0.1", 8080)
-            End Using
-            Return
-        Catch ex As Net.Sockets.SocketException
-        End Try
-        Dim root = Path.GetFullPath(Path.Combine(Ui.AppDir, "..", "..", "..", "..", ".."))
-        Dim exe = Path.Combine(root, "stubs", "WebService", "bin", "Debug", "net48", "WebService.exe")
-        If Not File.Exists(exe) Then Process.Start("dotnet", "build """ & Path.Combine(root, "stubs", "WebService", "WebService.vbproj") & """ -nologo -v q").WaitForExit()
-        Process.Start("mono", """" & exe & """ 8080")
-        Threading.Thread.Sleep(3000)
-    End Sub
 
     <Fact>
     Public Sub ConvertR6ToDatWritesControlObservationsAndCoordinates()
         Ui.Reset()
         Dim dir = Folder()
-        WebStandIn()
         Dim r6 = Path.Combine(dir, "line.r6")
         ' A long file (10,000 ignored 16* lines) must not push the PIDs past the 10,000 the web
         ' lookup takes.

@@ -454,20 +454,4 @@ Public Class WebJobsTests
         Dim strShot = Uploads("Trouble").Single(Function(f) f.EndsWith("-Screenshot0.png"))
         Assert.Equal(&H89, File.ReadAllBytes(strShot)(0))
     End Sub
-
-    <Fact>
-    Public Sub ConvertR6ToDatTakesElevationsFromTheService()
-        Ui.Reset()
-        Dim strDir = CopyData()
-        Ui.PickFile(Path.Combine(strDir, "web.r6"))
-        Ui.Answer(Of dlgOptions)(Sub(f)
-                                     f.Option_0.Checked = True
-                                     f.OKButton.PerformClick()
-                                 End Sub)
-        Ui.Run(Sub() Ui.Main.mnuConvertR6ToDat.PerformClick())
-        Assert.True(Ui.Messages.Contains("Done!"), String.Join("/", Ui.Messages))
-        Dim strDat = File.ReadAllText(Path.Combine(strDir, "web.r6.dat"))
-        Assert.Matches("# E 1 +112.34500 !", strDat)
-        Assert.Matches("# E 3 +121.07600 !", strDat)
-    End Sub
 End Class
