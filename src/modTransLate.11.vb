@@ -118,6 +118,7 @@ Partial Module modTransLate
             RodTwoSerial(0) = EquipArray(4)
             dlglvldefaults.txtRod2Serial.Text = EquipArray(4)
             Call GetRodData(RodTwoSerial(0), 0, strRodRecord, ErrMsg)
+            dlglvldefaults.txtRod2Code.Text = Mid(strRodRecord, 11, 3)
             sngMed = Val(EquipArray(5))
             strIBench = EquipArray(6)
             ' A 3-character value is padded to 4 characters with a leading zero.
@@ -228,7 +229,7 @@ Partial Module modTransLate
                 intSecondID = Val(Mid(FcnDesig(cntr), 48, 1))
                 intFirstID = Val(Mid(FcnDesig(cntr), 50, 1))
                 sngDistFt = Val(Mid(FcnDesig(cntr), 42, 5))
-                Call PrintBRec(fInFile, strComment, strComment, intStaNo, sngDistFt, intFirstID, intSecondID, strStationTo, strNoteVal, intGetIBench, rdowN(1), False)
+                Call PrintBRec(fInFile, strComment, strComment, intStaNo, sngDistFt, intFirstID, intSecondID, strStationTo, strNoteVal, intGetIBench, strRdowNme, False)
                 i = 1
                 ' The run header is 4 tokens.
                 J1 = J1 + 3

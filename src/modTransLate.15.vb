@@ -147,7 +147,7 @@ Partial Module modTransLate
                     Len1 = Val(Mid$(inp_file(i), 59, 5))
                     Len1 = ConvToMt(Len1, P1)
                     Dir = Mid$(inp_file(i), 64, 2)
-                    iDiff = ConvToMt(Len1, Dir)
+                    iDiff = Val(Mid$(inp_file(i), 66, 10))
                 Case "43*"
                     If Mid$(inp_file(i), 42, 1) = " " Then
                         ' The six fields are read as thousandths and added to the difference, so

@@ -359,7 +359,9 @@ Public Class ToolsTests
         Assert.Equal({"# E 1   98.76500 !", "# E 2  104.22100 !", "# E 3  110.90300 !"}, dat.Skip(2).Take(3))
         ' The 43* corrections (thousandths) are added: 5.456 + 0.016.
         Assert.StartsWith("L 0001-0002    5.47200  914 'G 21", dat(5))
-        Assert.Equal("C 1  4300850   298191", dat(7))
+        ' A 42* section carries its difference in columns 66-75 too: -7.5388 + 0.005.
+        Assert.StartsWith("L 0003-0001   -7.53380 1751 'F 21", dat(7))
+        Assert.Equal("C 1  4300850   298191", dat(8))
     End Sub
     ''' <summary>Mono's own configuration parser (the runtime's exported entry).</summary>
     Private Declare Sub mono_config_parse_memory Lib "__Internal" (ByVal config As String)

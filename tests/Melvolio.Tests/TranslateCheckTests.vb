@@ -21,9 +21,10 @@ Public Class TranslateCheckTests
         Assert.True(Ui.Messages.Count = 0, String.Join(" / ", Ui.Messages))
     End Sub
 
-    ''' <summary>Answers the .lvl defaults dialog with stadia 100 F, order 1, class 2, zone R and Celsius.</summary>
-    Private Sub AnswerDefaults()
+    ''' <summary>Answers the .lvl defaults dialog with stadia 100 F, order 1, class 2, zone R, Celsius and any rod-2 code given.</summary>
+    Private Sub AnswerDefaults(Optional rod2Code As String = Nothing)
         Ui.Answer(Of Melvolio.dlglvldefaults)(Sub(f)
+                                                  If rod2Code IsNot Nothing Then f.txtRod2Code.Text = rod2Code
                                                   f.txtStadiaF.Text = "100"
                                                   f.cboStadiaCode.Text = "F"
                                                   f.txtOrder.Text = "1"
@@ -268,11 +269,18 @@ Public Class TranslateCheckTests
         For Each ext In {".40A", ".41B", ".41A"}
             Ui.PickFile(Path.Combine(dir, "kern" & ext))
         Next
-        AnswerDefaults()
+        ' No rod-2 code is typed: rods.dat gives 396 for rod 28108.
+        AnswerDefaults("")
         Ui.Run(Sub() Ui.Main.mnuTransDigiloopDSD.PerformClick())
         Dim lvl = Path.Combine(dir, "kern.lvl")
         Dim b = Records(lvl, "B").Single()
         Assert.Equal("0830 240315", Mid(b, 52, 11))
+        ' The run's observer is 3 (RTK), whose height is 1.48 (observer 1's is 1.55).
+        Assert.Equal("RTK", Mid(b, 3, 3))
+        Assert.Equal("1.48", Mid(b, 66, 4))
+        Dim iRec = Records(lvl, "I").Single()
+        Assert.Equal("396 28108", Mid(iRec, 42, 9))
+        Assert.Equal("1.48", Mid(iRec, 65, 4))
         ' Readings are in half-centimetres: 304.68 / 200 m.
         Assert.Equal("S  1 1.52340", Left(Records(lvl, "S").Single(), 12))
         Dim e = Records(lvl, "E").Single()
