@@ -439,6 +439,8 @@ CancelPressed:
         frmSetup.SetupDefaults(Mess)
         If Mess = vbNullString Then
             frmSetup.ShowDialog()
+            ' Cancel closes the form, as CreateIniFile does, and leaves both files as they are.
+            If frmSetup.Tag <> "Okay" Then frmSetup.Close() : Exit Sub
             frmSetup.CreateIniFile(Mess)
             If Mess = vbNullString Then
                 Call CheckLoadFiles(Mess)

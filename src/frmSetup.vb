@@ -53,31 +53,33 @@ Friend Class frmSetup
                 Next intSupportF
             End If
 
-            .cboZone1.Text = ""
-            .cboZone2.Text = ""
-            .cboZone3.Text = ""
-            .cboZone4.Text = ""
+            ' The defaults in force (read from Defaults.txt by CheckLoadFiles), or these values
+            ' where none is set yet, as at the first start.
+            .cboZone1.Text = gblZone1
+            .cboZone2.Text = gblZone2
+            .cboZone3.Text = gblZone3
+            .cboZone4.Text = gblZone4
 
-            .cboZone5.Text = ""
+            .cboZone5.Text = gblZone5
             LoadComboRegion(.cboCountry, "Country", "")
             LoadComboRegion(.cboState, "State", "US")
-            .cboCountry.Text = "US"
-            .cboState.Text = ""
+            .cboCountry.Text = If(gblCountry = "", "US", gblCountry)
+            .cboState.Text = gblState
             LoadCombo(My.Application.Info.DirectoryPath & "\Groups.dat", .cboGroup, 1, strErrors)
-            .cboGroup.Text = ""
+            .cboGroup.Text = gblGroup
             ' The match column is 1, not 0: LoadComboCat calls Mid on it even when nothing is matched.
             LoadComboCat(My.Application.Info.DirectoryPath & "\Contrib.dat", .cboAgency, "", 1, 0, 2, 6, 8, 65, strErrors)
-            .cboAgency.Text = ""
-            .cboCOP.Text = ""
+            .cboAgency.Text = gblAgency
+            .cboCOP.Text = gblCOP
             .cboDistUnits.Items.Add("FEET")
             .cboDistUnits.Items.Add("METERS")
-            .cboDistUnits.Text = "FEET"
+            .cboDistUnits.Text = If(gblUnits = "", "FEET", gblUnits)
             .cboHemi1.Items.Add("N")
             .cboHemi1.Items.Add("S")
-            .cboHemi1.Text = "N"
+            .cboHemi1.Text = If(gblHemi1 = "", "N", gblHemi1)
             .cboHemi2.Items.Add("E")
             .cboHemi2.Items.Add("W")
-            .cboHemi2.Text = "W"
+            .cboHemi2.Text = If(gblHemi2 = "", "W", gblHemi2)
             LoadCombo(My.Application.Info.DirectoryPath & "\Horizontal_Datum.dat", .cboHorzDatum, 2, strErrors)
             .cboHorzDatum.Text = "83"
             LoadCombo(My.Application.Info.DirectoryPath & "\Vertical_Datum.dat", .cboVertDatum, 2, strErrors)
@@ -86,7 +88,7 @@ Friend Class frmSetup
             .cboNewMkCat.Items.Add("R - Rod")
             .cboNewMkCat.Items.Add("L - Landmark")
             .cboNewMkCat.Items.Add("O - Other")
-            .cboNewMkCat.Text = ""
+            .cboNewMkCat.Text = gblMkCat
             .cboNewMkType.Items.Add("DD")
             .cboNewMkType.Items.Add("DB")
             .cboNewMkType.Items.Add("DG")
@@ -94,12 +96,12 @@ Friend Class frmSetup
             .cboNewMkType.Items.Add("DJ")
             .cboNewMkType.Items.Add("F")
             .cboNewMkType.Items.Add("I")
-            .cboNewMkType.Text = ""
+            .cboNewMkType.Text = gblMkType
             LoadCombo(My.Application.Info.DirectoryPath & "\Magnetism.dat", .cboNewMkMag, 1, strErrors)
-            .cboNewMkMag.Text = "N"
+            .cboNewMkMag.Text = If(gblMkMagCode = "", "N", gblMkMagCode)
             LoadCombo(My.Application.Info.DirectoryPath & "\Setting.dat", .cboNewMkSet, 2, strErrors)
-            .cboNewMkSet.Text = ""
-            .cboNewMkStab.Text = ""
+            .cboNewMkSet.Text = gblMkSetCode
+            .cboNewMkStab.Text = gblMkStab
         End With
         Exit Sub
 

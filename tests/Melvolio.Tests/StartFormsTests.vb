@@ -22,9 +22,27 @@ Public Class StartFormsTests
             Assert.Contains(lines, Function(l) l.StartsWith("Base URL=") AndAlso l.Length > 9)
             Assert.Contains(lines, Function(l) l.StartsWith("Base FTP=") AndAlso l.Length > 9)
             Assert.Contains(File.ReadAllLines(defaults), Function(l) l.StartsWith("Ellipsoid a=6378137"))
+            ' From the menu the dialog shows the defaults in force: Cancel leaves Defaults.txt as
+            ' it is, and OK with only the units changed keeps the others.
+            File.WriteAllText(defaults, defaultsText)
+            Ui.Run(Sub() Ui.Main.CheckLoadFiles(msg))
+            Ui.Answer(Of Melvolio.frmSetup)(Sub(f) f.cmdCancel.PerformClick())
+            Ui.Run(Sub() Ui.Main.mnuChgProgDefaults.PerformClick())
+            Assert.Equal(defaultsText, File.ReadAllText(defaults))
+            Ui.Answer(Of Melvolio.frmSetup)(Sub(f)
+                                                 f.cboDistUnits.Text = "FEET"
+                                                 f.cmdOK.PerformClick()
+                                             End Sub)
+            Ui.Run(Sub() Ui.Main.mnuChgProgDefaults.PerformClick())
+            lines = File.ReadAllLines(defaults)
+            For Each l In {"Units=FEET", "Country=US", "State=MD", "Group=A", "Agency=MDOT", "NewMarkCat=D", "NewMarkType=DB"}
+                Assert.Contains(l, lines)
+            Next
         Finally
             File.WriteAllText(ini, iniText)
             File.WriteAllText(defaults, defaultsText)
+            ' The program reads its defaults back, so later tests find them as they were.
+            Ui.Run(Sub() Ui.Main.CheckLoadFiles(""))
         End Try
     End Sub
 
