@@ -468,7 +468,6 @@ ErrHandler:
         Exit Sub
 
 ErrHandler:
-        Me.Close()
         MsgBox(X)
         Exit Sub
 

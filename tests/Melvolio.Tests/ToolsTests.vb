@@ -184,6 +184,11 @@ Public Class ToolsTests
         Click(Ui.Main.mnuCorrUpperT)
         Assert.Contains("Done!", Ui.Messages)
         Assert.Equal("S  1 1.14603  3 0.05 37.99 0.98238  3 0.06 38.11  13.1  14.1", File.ReadAllLines(lvl)(3))
+        ' A bias over 1 is refused with a message, and the program keeps running.
+        Type("Correct Upper Probe Temps", "1.5")
+        Click(Ui.Main.mnuCorrUpperT)
+        Assert.Contains("Invalid bias!", Ui.Messages)
+        Ui.Run(Sub() Assert.True(Ui.Main.Visible))
     End Sub
 
     <Fact>
