@@ -337,7 +337,7 @@ ErrHandler:
         setzone = ""
         On Error GoTo ErrHandler
         Call LoadFormLocationSize(Me)
-        zonefile = SupportFilePath & "zones.txt"
+        zonefile = SupportFilePath & "Zones.txt"
         Call LoadComboPart(zonefile, cboSPCZone, 1, 10, ans)
         If ans <> "" Then
             GoTo ErrHandler

@@ -518,8 +518,6 @@ Partial Public Class frmMain
 		' Clean up.
 		FileClose(Cld, Fld)
 
-		Call Renumber(BbkObsFile)
-
 		Exit Sub
 
 Err_Handler: 'Form error handler

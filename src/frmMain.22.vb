@@ -500,8 +500,8 @@ ErrHandler:
         PrintFile(RstObsFile)
     End Sub
     Private Sub mnuPrintRstRpt_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPrintRstRpt.Click
-        ' Dropping the last four characters swaps the extension: proj.obs gives proj.rpt.
-        Dim sRptFile As String = Microsoft.VisualBasic.Left(RstObsFile, Len(RstObsFile) - 4) & ".rpt"
+        ' The extension, whatever its length, is swapped: proj.hgz88 gives proj.rpt.
+        Dim sRptFile As String = System.IO.Path.ChangeExtension(RstObsFile, ".rpt")
         PrintFile(sRptFile)
     End Sub
     Private Sub mnuPrintRunList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPrintRunList.Click

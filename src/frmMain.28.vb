@@ -328,16 +328,11 @@ ErrHandler:
                 PrintLine(idxFile1, strData)
             End While
 
-            If Trim(strData) <> "" Then
-                If Len(Trim(strData)) <> 10 Then 'and that usually indicates the end of a level line.
-                    Ln = Ln + 10
-                    Print(idxFile1, Format(Ln, "000000"))
-                    PrintLine(idxFile1, "*" & Trim(frmDataSet.txtJobCode.Text) & "*")
-                End If
-            End If
             FileClose()
             Kill(gblAppDataFolder & "bbktemp2.tmp")
         End If
+        ' Renumbered once the rest of the file is back, which also adds the one end line.
+        Renumber(BbkObsFile)
         UpdateRunDate(strError)
 
         mnuView.Enabled = True

@@ -237,7 +237,7 @@ Err_Handler: 'Process error for x_combined_factor.
         Kp = sk0 * (1.0# + aA * (Lam2 ^ 2) * Kp)
     End Sub
     ''' <summary>
-    ''' Keeps the first line of zones.txt whose first four characters equal ZoneTx or whose columns
+    ''' Keeps the first line of Zones.txt whose first four characters equal ZoneTx or whose columns
     ''' 7–10 equal Zone. When no line matches, ZRec is left as passed in.
     ''' </summary>
     Public Sub GetZonePar(ByRef ZoneTx As String, ByRef Zone As String, ByRef ZRec As String)
@@ -246,7 +246,7 @@ Err_Handler: 'Process error for x_combined_factor.
         Dim ZoneFile As Short
         ZoneTx = UCase(Fmt3(ZoneTx, 4)) 'Set Zone Designator or Number
         ZoneFile = FreeFile()
-        FileOpen(ZoneFile, SupportFilePath & "zones.txt", OpenMode.Input)
+        FileOpen(ZoneFile, SupportFilePath & "Zones.txt", OpenMode.Input)
         Do While Not EOF(ZoneFile)
             s = LineInput(ZoneFile)
             If Left(s, 4) = ZoneTx Or Mid(s, 7, 4) = Zone Then      'Compare with record values

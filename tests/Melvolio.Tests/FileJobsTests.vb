@@ -120,10 +120,13 @@ Public Class FileJobsTests
         Dim lines = File.ReadAllLines(hgz).Where(Function(l) l.Trim() <> "").ToList()
         Dim part2 = lines.FindIndex(Function(l) l.Substring(6, 4) = "*10*" AndAlso l.Substring(18, 4) = "   2")
         Dim setups = lines.Select(Function(l, i) If(l.Substring(6, 4) = "*40*", i, -1)).Where(Function(i) i >= 0).ToList()
-        ' The new setup goes into part 1, before part 2 begins; the end line keeps the job code.
+        ' The new setup goes into part 1, before part 2 begins; one end line, the last, keeps the
+        ' job code, and the lines are numbered 000010, 000020, ... throughout.
         Assert.Equal(3, setups.Count)
         Assert.True(setups(1) < part2, String.Join(vbLf, lines))
         Assert.EndsWith("*AB*", lines.Last())
+        Assert.Single(lines, Function(l) l.Substring(6).Trim() = "*AB*")
+        Assert.Equal(lines.Select(Function(l, i) ((i + 1) * 10).ToString("000000")), lines.Select(Function(l) l.Substring(0, 6)))
     End Sub
 
     <Fact>
@@ -178,6 +181,18 @@ Public Class FileJobsTests
         File.WriteAllText(Path.Combine(dir, "twopart.bms"), "ADJUSTED BENCH MARKS LIST" & vbCrLf)
         Ui.Reset()
         Assert.Contains("ADJUSTED BENCH MARKS LIST", Printed(Sub() Ui.Main.mnuPrintAdjBms.PerformClick()))
+    End Sub
+
+    <Fact>
+    Public Sub PrintResetReportPrintsTheRptOfTheResetFile()
+        Ui.Reset()
+        Dim dir = Folder()
+        Ui.PickFile(Path.Combine(dir, "proj.hgz88"))
+        AnswerReset("K 512 RESET")
+        Ui.Run(Sub() Ui.Main.mnuFileNewRst.PerformClick())
+        File.WriteAllText(Path.Combine(dir, "proj.rpt"), "RESET REPORT OF PROJ" & vbCrLf)
+        Ui.Reset()
+        Assert.Contains("RESET REPORT OF PROJ", Printed(Sub() Ui.Main.mnuPrintRstRpt.PerformClick()))
     End Sub
 
     <Fact>
@@ -297,6 +312,11 @@ Public Class FileJobsTests
                    ItemClicked(plot.GPPC)
                    Assert.True(Melvolio.My.MyProject.Forms.frmGPPC.Visible, "gppc: " & String.Join("/", Ui.Messages))
                    Assert.Equal("0001", Melvolio.My.MyProject.Forms.frmGPPC.cboSource.Text)
+                   Dim gppc = Melvolio.My.MyProject.Forms.frmGPPC
+                   ' The Tab that the plot sends (lost on the test's display) leaves the point number:
+                   ' point 1, 39-05-12 N 076-52-30 W, on the saved zone, Maryland 1900 (Lambert, GRS 80).
+                   gppc.SelectNextControl(gppc.cboSource, True, True, True, True)
+                   Assert.Equal({"157,634.585", "410,814.606"}, {gppc.txtNorth.Text, gppc.txtEast.Text})
                End Sub)
         Assert.Contains(Ui.Messages, Function(m) m.StartsWith("Pt# 2" & vbCrLf & "Desig L 512"))
         Assert.Contains(Ui.Messages, Function(m) m.Contains("Meters"))
