@@ -34,7 +34,7 @@ Public Class DlgTrouble
         strFormsVisible = Replace(strFormsVisible, vbCrLf, " ")
 
         'Collect the system info
-        frmAbout.cmdSysInfo.PerformClick()
+        frmAbout.cmdSysInfo_Click(Nothing, EventArgs.Empty)
         'Collect the other info from the user
         strSubmitterName = txtSubmitterName.Text
         SaveSetting(My.Application.Info.Title, "Settings", "SubmitterName", txtSubmitterName.Text)

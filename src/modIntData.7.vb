@@ -11,7 +11,7 @@ Partial Module modIntData
 
 
     ''' <summary>
-    ''' Rewrites contrib.dat from the agency list, keeping each line that is not an HTML tag.
+    ''' Rewrites Contrib.dat from the agency list, keeping each line that is not an HTML tag.
     ''' </summary>
     Public Sub UpdateContribDatFile(ByRef strResult As String, ByVal intTimeOut As Integer, ByRef ErrMsg As String)
 
@@ -34,7 +34,7 @@ Partial Module modIntData
             Exit Sub
         End If
 
-        strFname = SupportFilePath & "contrib.dat"
+        strFname = SupportFilePath & "Contrib.dat"
         arrHtml = Split(strResults1, vbLf, , vbBinaryCompare)
 
         ' A reply shorter than 4100 lines is treated as failed; the check comes before the delete,
@@ -84,7 +84,7 @@ Partial Module modIntData
     End Sub
 
     ''' <summary>
-    ''' Rewrites country.dat from the country list, keeping each line that is not an HTML tag.
+    ''' Rewrites Country.dat from the country list, keeping each line that is not an HTML tag.
     ''' </summary>
     Public Sub UpdateCountryDatFile(ByRef strResult As String, ByVal intTimeOut As Integer, ByRef ErrMsg As String)
         Dim strResults1 As String = ""
@@ -119,8 +119,8 @@ Partial Module modIntData
             Exit Sub
         End If
 
-        If File.Exists(SupportFilePath & "country.dat") Then
-            FileIO.FileSystem.DeleteFile(SupportFilePath & "country.dat", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+        If File.Exists(SupportFilePath & "Country.dat") Then
+            FileIO.FileSystem.DeleteFile(SupportFilePath & "Country.dat", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
 
         End If
 
@@ -128,7 +128,7 @@ Partial Module modIntData
         arrHtml = Split(strResults1, vbLf, , vbBinaryCompare)
 
         Dim intFNum As Short = FreeFile()
-        FileOpen(intFNum, SupportFilePath & "country.dat", OpenMode.Output, OpenAccess.Default)
+        FileOpen(intFNum, SupportFilePath & "Country.dat", OpenMode.Output, OpenAccess.Default)
 
         For RecNum As Short = LBound(arrHtml) To UBound(arrHtml)
             If Left(arrHtml(RecNum), 1) <> "<" Then

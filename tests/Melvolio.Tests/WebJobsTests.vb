@@ -105,6 +105,8 @@ Public Class WebJobsTests
     ''' <summary>Runs an update menu item in a fresh folder (as its support file path).</summary>
     Private Shared Function RunUpdate(mnu As Func(Of ToolStripMenuItem), Optional after As Action = Nothing) As String
         Dim strDir = CopyData()
+        ' The folder holds the lists the program ships, as its support folder does.
+        For Each strList In {"Contrib.dat", "Country.dat"} : File.Copy(Path.Combine(Ui.AppDir, strList), Path.Combine(strDir, strList)) : Next
         Dim strSupport = SupportFilePath
         Dim strCurDir = CurDir()
         Try
@@ -130,17 +132,23 @@ Public Class WebJobsTests
     <Fact>
     Public Sub UpdateContribWritesTheAgencies()
         Ui.Reset()
-        Dim strDir = RunUpdate(Function() Ui.Main.mnuUpDtContrib)
+        Dim strName As String = ""
+        Dim strDir = RunUpdate(Function() Ui.Main.mnuUpDtContrib, Sub() strName = GetAgcyName("GMU"))
         Assert.True(Ui.Messages.Any(Function(m) m.StartsWith("Update complete!")), String.Join("/", Ui.Messages))
-        Assert.Contains("FUSGS  U.S. GEOLOGICAL SURVEY", File.ReadAllLines(Path.Combine(strDir, "contrib.dat")))
+        ' Only the service lists GMU: the program's reader of the list finds it after the update.
+        Assert.Equal("GEORGE MASON UNIVERSITY", strName)
+        Assert.Contains("FUSGS  U.S. GEOLOGICAL SURVEY", File.ReadAllLines(Path.Combine(strDir, "Contrib.dat")))
     End Sub
 
     <Fact>
     Public Sub UpdateCountryWritesStatesAndCounties()
         Ui.Reset()
-        Dim strDir = RunUpdate(Function() Ui.Main.mnuUpDtCountry)
+        Dim cboState As New ComboBox
+        Dim strDir = RunUpdate(Function() Ui.Main.mnuUpDtCountry, Sub() LoadComboRegion(cboState, "State", "US"))
         Assert.Contains("Update of country.dat file complete!", Ui.Messages)
-        Dim arrLines = File.ReadAllLines(Path.Combine(strDir, "country.dat"))
+        ' Only the service lists Texas: the state list the program loads (Setup, Data Set) holds it after the update.
+        Assert.Contains("TX TEXAS", cboState.Items.Cast(Of String)())
+        Dim arrLines = File.ReadAllLines(Path.Combine(strDir, "Country.dat"))
         Assert.Contains("RB*;VA VIRGINIA", arrLines)
         Assert.Contains(arrLines, Function(l) l.StartsWith("RC*;059 FAIRFAX"))
     End Sub
@@ -228,6 +236,8 @@ Public Class WebJobsTests
         Dim strReport = File.ReadAllText(Uploads("Trouble").Single(Function(f) f.EndsWith("-trouble.txt") AndAlso File.ReadAllText(f).Contains("does not open")))
         Assert.Contains("Last error description: Test failure", strReport)
         Assert.Contains("Last error procedure: TroubleTest", strReport)
+        ' The system information of Help > About > System Info.
+        Assert.Contains("Computer Name: " & Environment.MachineName, strReport)
         Assert.Contains(Uploads("Trouble"), Function(f) f.EndsWith("-web.hgz"))
     End Sub
     <Fact>
