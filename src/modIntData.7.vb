@@ -113,7 +113,7 @@ Partial Module modIntData
         End If
 
         arrHtml = Split(strResults1, vbLf, , vbBinaryCompare)
-        ' As in contrib.dat, a short reply exits before the old file is deleted.
+        ' As for Contrib.dat, a short reply exits before the old file is deleted.
         If UBound(arrHtml) < 3600 Then
             ErrMsg = "Problem getting data from the NGS IDB." & vbNewLine & "Please try again later."
             Exit Sub
