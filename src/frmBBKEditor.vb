@@ -659,7 +659,8 @@ ErrorHandler:
 ErrorHandler:
 		MsgBox(Err.Description, , "Save")
 		SaveErrorInfo(Err.Description, "", Me.Name, "cmdSave.Click")
-		' On failure Tag is left as it was, so the caller sees whatever it held before.
+		' On failure an empty Tag leaves the caller's line as it was.
+		Me.Tag = ""
 		Me.Close()
 		Exit Sub
 

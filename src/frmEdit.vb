@@ -989,7 +989,7 @@ L0:
 
         'overwrite any existing file without asking
         'the old file is sent to the recycle bin
-        If File.Exists(EditFileName) Then
+        If File.Exists(EditFileName) And txtEdit.Text <> "" Then
             FileIO.FileSystem.DeleteFile(EditFileName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
         End If
 

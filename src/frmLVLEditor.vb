@@ -467,7 +467,8 @@ On Error GoTo Vert_Err
 
 Exit Sub
 Vert_Err:
-    ' Tag is not assigned on this path, so the caller sees whatever Tag held before.
+    ' An empty Tag on this path leaves the caller's line as it was.
+    Tag = ""
     MsgBox(Err.Description, , "Save")
         SaveErrorInfo(Err.Description, "", Me.Name, "cmdSave.Click")
         Me.Close()

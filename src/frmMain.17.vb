@@ -75,10 +75,11 @@ Partial Public Class frmMain
             Case "TX" : frmRIEdit.SetUpForm("TX,,,")
         End Select
         frmRIEdit.ShowDialog()
+        If frmRIEdit.Tag = "" Or frmRIEdit.Tag = "Canceled" Then Exit Sub
         RIFile = FreeFile()
         ' Output mode replaces the whole file, which is why overwriting was confirmed above.
         FileOpen(RIFile, RILoadFile, OpenMode.Output)
-        ' Writes whatever frmRIEdit.Tag holds as a single line.
+        ' Writes the saved record as a single line.
         PrintLine(RIFile, frmRIEdit.Tag)
         FileClose(RIFile)
         ' RILoadFile now exists, so the RILoad edit handler opens it directly and shows no file

@@ -457,7 +457,7 @@ MessyError:
                 End If
                 frmRIEdit.SetUpForm(ClipText)
                 frmRIEdit.ShowDialog()
-                If frmRIEdit.Tag <> "" Then
+                If frmRIEdit.Tag <> "" And frmRIEdit.Tag <> "Canceled" Then
                     ClipText = frmRIEdit.Tag & vbNewLine
                 Else
                     ClipText = ""

@@ -99,11 +99,21 @@ Public Class CreateEditViewTests
         Ui.Run(Sub() Ui.Main.mnuCreateRIScript.PerformClick())
         Dim strLine = File.ReadAllLines(Path.Combine(dir, "cevRI.txt"))(0)
         Assert.Equal("RC, 396, 28107, MDOT, BLTLAB, 20230914, 20.0, C" & String.Concat(Enumerable.Repeat(", ", 9)), strLine)
+        ' Exit in the record editor, from Insert Line and from Create, writes nothing.
+        Ui.Answer(Of Melvolio.dlgRIRecType)(Sub(f) f.OKButton.PerformClick())
+        Ui.Answer(Of Melvolio.frmRIEdit)(Sub(f) f.cmdExit.PerformClick())
         ' The script is then open for line-by-line editing.
         Ui.Run(Sub()
                    Assert.Equal(Path.Combine(dir, "cevRI.txt"), Editor.EditFileName)
+                   Editor.mnuInsLine.PerformClick()
+                   Assert.DoesNotContain("Canceled", Editor.txtEdit.Text)
                    CloseEditor()
                End Sub)
+        Ui.Press("Overwrite", "Yes")
+        Ui.Answer(Of Melvolio.dlgRIRecType)(Sub(f) f.OKButton.PerformClick())
+        Ui.Answer(Of Melvolio.frmRIEdit)(Sub(f) f.cmdExit.PerformClick())
+        Ui.Run(Sub() Ui.Main.mnuCreateRIScript.PerformClick())
+        Assert.Equal({strLine}, File.ReadAllLines(Path.Combine(dir, "cevRI.txt")))
     End Sub
 
     ''' <summary>Answers frmSelectPoints by picking the first mark and pressing the given button.</summary>
@@ -281,6 +291,11 @@ Public Class CreateEditViewTests
         Ui.Run(Sub() Ui.Main.mnuEditLvl.PerformClick())
         Dim strRec = File.ReadAllLines(Path.Combine(dir, "cev.lvl"))(2)
         Ui.Answer(Of Melvolio.frmlvlEditor)(Sub(f) f.cmdSave.PerformClick())
+        ' A value the on-screen keyboard lets in and Save refuses (it overflows the conversion).
+        Ui.Answer(Of Melvolio.frmlvlEditor)(Sub(f)
+                                                f.DGV1.Rows(3).Cells(1).Value = "&HFFFFFFFFFFFFFFFFFFFF"
+                                                f.BeginInvoke(New MethodInvoker(AddressOf f.cmdSave.PerformClick))
+                                            End Sub)
         Ui.Run(Sub()
                    Assert.Equal(Path.Combine(dir, "cev.lvl"), Editor.EditFileName)
                    Assert.Equal("Linebyline", Editor.EditFileMode)
@@ -289,6 +304,10 @@ Public Class CreateEditViewTests
                    lvlEd.SetUpForm(strRec, 3)
                    lvlEd.ShowDialog()
                    Assert.Equal(strRec, CStr(lvlEd.Tag))
+                   ' The refused Save hands back nothing, not the record saved before.
+                   lvlEd.SetUpForm(strRec, 3)
+                   lvlEd.ShowDialog()
+                   Assert.Equal("", CStr(lvlEd.Tag))
                    CloseEditor()
                End Sub)
     End Sub
@@ -316,8 +335,13 @@ Public Class CreateEditViewTests
                    Ui.Main.mnuEditMult.PerformClick()
                    Assert.Equal("Edit", Editor.EditFileMode)
                    Assert.Contains("*41*24031500010002", Editor.txtEdit.Text)
+                   ' Saving emptied text saves nothing and keeps the file.
+                   Editor.txtEdit.Text = ""
+                   Editor.mnuSaveFile.PerformClick()
                    CloseEditor()
                End Sub)
+        Assert.True(Ui.Messages.Contains("No data to save!"), String.Join("/", Ui.Messages))
+        Assert.Equal(18, File.ReadAllLines(Path.Combine(dir, "cev.hgz")).Length)
     End Sub
 
     <Fact>
@@ -389,12 +413,29 @@ Public Class CreateEditViewTests
     Public Sub EditResetFileOpensTheOpenResetFile()
         Dim dir = OpenProject()
         ' The reset file File > Open Reset would have set.
-        File.Copy(Path.Combine(dir, "cev.hgz"), Path.Combine(dir, "cev.hgz88"))
+        Dim str90 = "000175*90*MD-024AB1234 K 512 1998               390761 0012        1998M112.3457"
+        File.WriteAllText(Path.Combine(dir, "cev.hgz88"), File.ReadAllText(Path.Combine(dir, "cev.hgz")).Replace("000180*AB*",
+            str90 & vbCrLf & "000178*92*MD-024AB1236 K 1 RESET 2024                              2024M112.3391" & vbCrLf & "000180*AB*"))
         Melvolio.modWriteDesc.RstObsFile = Path.Combine(dir, "cev.hgz88")
+        ' A good Save of the *92* record, then a Save the editor refuses for a bad elevation in the *90* record.
+        Ui.Answer(Of Melvolio.frmBBKEditor)(Sub(f) f.cmdSave.PerformClick())
+        Ui.Answer(Of Melvolio.frmBBKEditor)(Sub(f)
+                                                f.DGV1.Rows(10).Cells(1).Value = "97.6I53"
+                                                f.BeginInvoke(New MethodInvoker(AddressOf f.cmdSave.PerformClick))
+                                            End Sub)
         Ui.Run(Sub()
                    Ui.Main.mnuEditRstFile.PerformClick()
                    Assert.Equal(Path.Combine(dir, "cev.hgz88"), Editor.EditFileName)
                    Assert.Equal("Linebyline", Editor.EditFileMode)
+                   SelectLine("000178*92*")
+                   Editor.mnuEditLine_Click(Editor.mnuEditLine, EventArgs.Empty)
+                   CloseEditor()
+                   ' Opened again, as Mono's text box selects nothing after a replacement.
+                   Ui.Main.mnuEditRstFile.PerformClick()
+                   SelectLine("000175*90*")
+                   Editor.mnuEditLine_Click(Editor.mnuEditLine, EventArgs.Empty)
+                   ' The refused Save leaves the *90* line as it was.
+                   Assert.True(Editor.txtEdit.Text.Contains(str90 & vbCrLf & "000178*92*"), String.Join("/", Ui.Messages))
                    CloseEditor()
                End Sub)
     End Sub
