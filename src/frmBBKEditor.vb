@@ -221,7 +221,7 @@ Friend Class frmBBKEditor
 				DGV1.Rows.Add("Elev Units (MT,FT,YD)", Mid(Record, 66, 2))
 				DGV1.Rows.Add("Elevation Difference", Mid(Record, 68, 10))
 				DGV1.Rows.Add("Obs Initials (aaa)", Mid(Record, 78, 3))
-				strKeySet = "1114111W220014994944"
+				strKeySet = "111411W2200149949424"
 
 			Case "42"
 				NumItems = 10
@@ -669,6 +669,9 @@ ErrorHandler:
 	'UPGRADE_WARNING: Event frmBBKEditor.Activate may fire when form is initialized. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
 	Private Sub frmBBKEditor_Activated(ByVal Sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
 		' Items(1) shows the Insert state and Items(0) shows Num Lock.
+		' Where the platform can't report the Insert state (Mono) the error is passed by and
+		' that panel shows "Insert".
+		On Error Resume Next
 		If Control.IsKeyLocked(Keys.Insert) Then
 			StatusBar1.Items(1).Text = "Insert"
 		Else
@@ -704,6 +707,7 @@ ErrorHandler:
 	End Sub
 
 	Private Sub TBKeyUp()
+		On Error Resume Next
 		If Control.IsKeyLocked(Keys.Insert) Then
 			StatusBar1.Items(1).Text = "Insert"
 		Else
@@ -717,6 +721,7 @@ ErrorHandler:
 	End Sub
 
 	Private Sub frmBBKEditor_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
+		On Error Resume Next
 		If Control.IsKeyLocked(Keys.Insert) Then
 			StatusBar1.Items(1).Text = "Insert"
 		Else

@@ -479,6 +479,9 @@ Vert_Err:
 
         ' Refreshed on activation because Insert or Num Lock may have been toggled in another
         ' window.
+        ' Where the platform can't report the Insert state (Mono) the error is passed by and
+        ' that panel shows "Insert".
+        On Error Resume Next
         If Control.IsKeyLocked(Keys.Insert) Then
             StatusBar1.Items(1).Text = "Insert"
         Else
@@ -595,6 +598,7 @@ Vert_Err:
     Private Sub frmLVLEditor_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
         ' Repeated here so the status panels follow Insert and Num Lock toggles made while the
         ' form is active.
+        On Error Resume Next
         If Control.IsKeyLocked(Keys.Insert) Then
             StatusBar1.Items(1).Text = "Insert"
         Else

@@ -147,6 +147,9 @@ ErrorHandler:
     End Sub
 
     Private Sub frmRIEdit_Activated(ByVal Sender As Object, ByVal e As EventArgs) Handles Me.Activated
+        ' Where the platform can't report the Insert state (Mono) the error is passed by and
+        ' that panel shows "Insert".
+        On Error Resume Next
         If Control.IsKeyLocked(Keys.Insert) Then
             StatusBar1.Items(0).Text = "Insert"
         Else
@@ -182,6 +185,7 @@ ErrorHandler:
     End Sub
 
     Private Sub frmRIEdit_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
+        On Error Resume Next
         If Control.IsKeyLocked(Keys.Insert) Then
             ' After each key release, panel 2 shows the insert state and panel 1 the Num Lock
             ' state.
