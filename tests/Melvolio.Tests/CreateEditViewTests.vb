@@ -80,14 +80,32 @@ Public Class CreateEditViewTests
         Dim bms = File.ReadAllLines(Path.Combine(dir, "cev.bms"))
         Assert.Matches("^0005  P 512 2003 +100\.000 +328\.083$", bms.Last())
     End Sub
+
+    ''' <summary>
+    ''' Raises Activated and a key release on a shown record editor, as the platform would, and hands
+    ''' back what went wrong: the error they threw, or that the editor closed; "" if nothing.
+    ''' </summary>
+    Private Function StatusEventsFault(f As Form) As String
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Try
+            GetType(Form).GetMethod("OnActivated", flags).Invoke(f, {EventArgs.Empty})
+            GetType(Control).GetMethod("OnKeyUp", flags).Invoke(f, {New KeyEventArgs(Keys.Insert)})
+        Catch ex As Reflection.TargetInvocationException
+            Return f.Name & ": " & ex.InnerException.ToString()
+        End Try
+        Return If(f.Visible, "", f.Name & " closed")
+    End Function
+
     <Fact>
     Public Sub CreateRILoadScriptWritesAnRCRecord()
         Dim dir = OpenProject()
+        Dim strFault = "editor not shown"
         Ui.Answer(Of Melvolio.dlgRIRecType)(Sub(f)
                                                 f.optRC.Checked = True
                                                 f.OKButton.PerformClick()
                                             End Sub)
         Ui.Answer(Of Melvolio.frmRIEdit)(Sub(f)
+                                             strFault = StatusEventsFault(f)
                                              ' An RC record has its type and 16 fields.
                                              Assert.Equal(17, f.DGV1.Rows.Count)
                                              Dim arrVal = {"396", "28107", "MDOT", "BLTLAB", "20230914", "20.0", "C"}
@@ -97,6 +115,7 @@ Public Class CreateEditViewTests
                                              f.cmdSave.PerformClick()
                                          End Sub)
         Ui.Run(Sub() Ui.Main.mnuCreateRIScript.PerformClick())
+        Assert.True(strFault = "", strFault)
         Dim strLine = File.ReadAllLines(Path.Combine(dir, "cevRI.txt"))(0)
         Assert.Equal("RC, 396, 28107, MDOT, BLTLAB, 20230914, 20.0, C" & String.Concat(Enumerable.Repeat(", ", 9)), strLine)
         ' Exit in the record editor, from Insert Line and from Create, writes nothing.
@@ -290,7 +309,11 @@ Public Class CreateEditViewTests
         Ui.PickFile(Path.Combine(dir, "cev.lvl"))
         Ui.Run(Sub() Ui.Main.mnuEditLvl.PerformClick())
         Dim strRec = File.ReadAllLines(Path.Combine(dir, "cev.lvl"))(2)
-        Ui.Answer(Of Melvolio.frmlvlEditor)(Sub(f) f.cmdSave.PerformClick())
+        Dim strFault = "editor not shown"
+        Ui.Answer(Of Melvolio.frmlvlEditor)(Sub(f)
+                                                strFault = StatusEventsFault(f)
+                                                f.cmdSave.PerformClick()
+                                            End Sub)
         ' A value the on-screen keyboard lets in and Save refuses (it overflows the conversion).
         Ui.Answer(Of Melvolio.frmlvlEditor)(Sub(f)
                                                 f.DGV1.Rows(3).Cells(1).Value = "&HFFFFFFFFFFFFFFFFFFFF"
@@ -310,15 +333,35 @@ Public Class CreateEditViewTests
                    Assert.Equal("", CStr(lvlEd.Tag))
                    CloseEditor()
                End Sub)
+        Assert.True(strFault = "", strFault)
     End Sub
+
+    ''' <summary>Types a key into a row's value through the record editor's own key handling; hands back the key let in.</summary>
+    Private Function TypeKey(dgv As DataGridView, intRow As Integer, ch As Char) As Char
+        dgv.CurrentCell = dgv.Rows(intRow).Cells(1)
+        dgv.BeginEdit(True)
+        Dim e As New KeyPressEventArgs(ch)
+        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgv.EditingControl, {e})
+        dgv.CancelEdit()
+        Return e.KeyChar
+    End Function
 
     <Fact>
     Public Sub EditVertObsLineByLineEditsARecordAndSaves()
         Dim dir = OpenProject()
         Ui.Run(Sub() Ui.Main.mnuEditLbyL.PerformClick())
+        ' In a Section Running, Number of Setups takes digits and Temperature Scale upper-cases c.
+        Dim strFault = "editor not shown", strKeys = ""
+        Ui.Answer(Of Melvolio.frmBBKEditor)(Sub(f)
+                                                strFault = StatusEventsFault(f)
+                                                strKeys = TypeKey(f.DGV1, 12, "4"c) & TypeKey(f.DGV1, 7, "c"c)
+                                                f.cmdExit.PerformClick()
+                                            End Sub)
         Ui.Answer(Of Melvolio.frmBBKEditor)(Sub(f) f.cmdSave.PerformClick())
         Ui.Run(Sub()
                    Assert.Equal(Path.Combine(dir, "cev.hgz"), Editor.EditFileName)
+                   SelectLine("000090*41*")
+                   Editor.mnuEditLine_Click(Editor.mnuEditLine, EventArgs.Empty)
                    SelectLine("000060*30*")
                    Editor.mnuEditLine_Click(Editor.mnuEditLine, EventArgs.Empty)
                    Editor.mnuSaveFile.PerformClick()
@@ -326,6 +369,8 @@ Public Class CreateEditViewTests
                End Sub)
         Assert.Contains("000060*30*0002L 512 1998", File.ReadAllText(Path.Combine(dir, "cev.hgz")))
         Assert.Equal(18, File.ReadAllLines(Path.Combine(dir, "cev.hgz")).Length)
+        Assert.True(strFault = "", strFault)
+        Assert.Equal("4C", strKeys)
     End Sub
 
     <Fact>
