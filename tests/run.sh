@@ -17,12 +17,27 @@ sleep 2
 # Started outside its folder, as start.sh does, so Support File Path falls back to the program folder.
 cd "$HOME"
 # The verdict is read from the results file, since Mono's runner may crash on its way out after
-# the last test has finished.
+# the last test has finished. It may also hang there, unloading the tests' domain (a Timer thread
+# aborted mid-sort, and Environment.Exit waiting on the unload): then it is stopped a minute after
+# "Finished:", and the verdict is counted from the per-test lines that -verbose printed.
 set +e
-xvfb-run -a mono "$runner" "$out/Melvolio.Tests.dll" -noshadow -parallel none -xml "$HOME/results.xml" "$@"
-rc=$?
+log="$HOME/runner.log"
+(xvfb-run -a mono "$runner" "$out/Melvolio.Tests.dll" -noshadow -parallel none -verbose -xml "$HOME/results.xml" "$@"
+ echo $? >"$HOME/rc") 2>&1 | tee "$log" & tests=$!
+left=60
+while [ ! -f "$HOME/rc" ] && [ "$left" -gt 0 ]; do
+  sleep 1
+  grep -q "^  Finished:" "$log" && left=$((left - 1))
+done
+[ -f "$HOME/rc" ] || { echo "runner hung on its way out: stopped"; pkill -f "$out/Melvolio.Tests.dll"; }
+wait $tests
+rc=$(cat "$HOME/rc" 2>/dev/null)
 attr() { grep -o "<assembly [^>]*" "$HOME/results.xml" 2>/dev/null | grep -o " $1=\"[0-9]*\"" | grep -o "[0-9]*"; }
 passed=$(attr passed); failed=$(attr failed); errors=$(attr errors)
+if [ -z "$passed" ] && grep -q "^  Finished:" "$log"; then
+  failed=$(grep -c "\[FAIL\]$" "$log"); errors=0
+  passed=$(($(grep -c "\[FINISHED\] Time:" "$log") - failed))
+fi
 [ -n "$passed" ] || { echo "no test results (runner exit code $rc)"; exit 1; }
 echo "$passed passed, $((failed + errors)) failed"
 [ "$passed" -gt 0 ] && [ "$failed" = 0 ] && [ "$errors" = 0 ]
