@@ -14,8 +14,8 @@ Public Class CreateEditViewTests
         Return dir
     End Function
 
-    ''' <summary>Answers frmAbstract with marks 0001 to 0003 and a start elevation.</summary>
-    Private Sub AnswerAbstract()
+    ''' <summary>Answers frmAbstract with its first and last marks and a start elevation.</summary>
+    Friend Shared Sub AnswerAbstract()
         Ui.Answer(Of Melvolio.frmAbstract)(Sub(f)
                                                f.cboStartMk.Text = f.cboStartMk.Items(0).ToString()
                                                f.cboEndMk.Text = f.cboEndMk.Items(f.cboEndMk.Items.Count - 1).ToString()

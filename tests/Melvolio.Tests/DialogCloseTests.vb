@@ -12,12 +12,7 @@ Public Class DialogCloseTests
         Ui.PickFile(Path.Combine(dir, "sample.hgz"))
         Ui.PickFile(Path.Combine(dir, "sample.des"))
         Ui.Run(Sub() Ui.Main.mnuFileOpenHgz.PerformClick())
-        Ui.Answer(Of Melvolio.frmAbstract)(Sub(f)
-                                               f.cboStartMk.Text = f.cboStartMk.Items(0).ToString()
-                                               f.cboEndMk.Text = f.cboEndMk.Items(f.cboEndMk.Items.Count - 1).ToString()
-                                               f.txtStartEl.Text = "112.34567"
-                                               f.cmdOkay.PerformClick()
-                                           End Sub)
+        CreateEditViewTests.AnswerAbstract()
         Ui.Run(Sub() Ui.Main.mnuCreateAbs.PerformClick())
         Dim blnEnabled As Boolean
         Ui.Run(Sub()
