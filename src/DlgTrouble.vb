@@ -225,6 +225,8 @@ DialogError:
     Private Sub btnScreenShot_Click(sender As Object, e As EventArgs) Handles btnScreenShot.Click
         Dim SaveFileDialog1 As New SaveFileDialog()
         Dim fileName As String = ""
+        Dim bmp As Bitmap = Nothing
+        Dim g As Graphics = Nothing
 
         On Error GoTo Err_ScreenShot
         For i = 0 To Screen.AllScreens.Length - 1
@@ -239,10 +241,10 @@ DialogError:
             Dim ssSize = Screen.AllScreens(i).Bounds
 
             'Create a bitmap to hold the screenshot
-            Dim bmp As New Bitmap(ssSize.Width, ssSize.Height)
+            bmp = New Bitmap(ssSize.Width, ssSize.Height)
 
             'Create the Graphics object to perform the screen capture
-            Dim g As Graphics = Graphics.FromImage(bmp)
+            g = Graphics.FromImage(bmp)
             'Smooth graphics is nice.
             g.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
             g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
@@ -256,8 +258,12 @@ DialogError:
             g.Dispose()
             bmp.Dispose()
         Next
+        SaveFileDialog1.Dispose()
         Exit Sub
 Err_ScreenShot:
+        If g IsNot Nothing Then g.Dispose()
+        If bmp IsNot Nothing Then bmp.Dispose()
+        SaveFileDialog1.Dispose()
         MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
