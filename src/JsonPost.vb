@@ -30,6 +30,7 @@ Public Class JsonPost
             wc.Dispose()
             Return True
         Catch ex As Exception
+            wc.Dispose()
             Console.WriteLine(ex.Message)
         End Try
         Return False
