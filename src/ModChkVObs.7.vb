@@ -108,7 +108,7 @@ Partial Module modChkVObs
 Err_Routine:
         ' With no argument, FileClose closes every file opened with FileOpen.
         FileClose()
-        ErrMsg = Err.Description
+        If Err.Number <> 0 Then ErrMsg = Err.Description
         SaveErrorInfo(Err.Description, ErrMsg, "modChkVObs", "CheckInstRods")
 
     End Sub
