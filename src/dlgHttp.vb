@@ -6,11 +6,11 @@ Public Class dlgHttp
     ''' showing the error message.
     ''' </summary>
     Public Function StartHttpDownload() As Boolean
-        Dim objStream As System.IO.Stream
+        Dim objStream As System.IO.Stream = Nothing
         Dim intBytesRead As Integer
-        Dim objFileStream As System.IO.FileStream
+        Dim objFileStream As System.IO.FileStream = Nothing
         Dim objWebRequest As System.Net.HttpWebRequest
-        Dim hwrResponse As System.Net.HttpWebResponse
+        Dim hwrResponse As System.Net.HttpWebResponse = Nothing
         Dim bteContent(999) As Byte
 
         Show()
@@ -41,7 +41,7 @@ Public Class dlgHttp
             objFileStream = New System.IO.FileStream(strHttpFile, System.IO.FileMode.Create)
             objStream = objWebRequest.GetResponse().GetResponseStream()
 
-            pbrPercent.Maximum = CInt(hwrResponse.ContentLength)
+            If hwrResponse.ContentLength > 0 Then pbrPercent.Maximum = CInt(hwrResponse.ContentLength)
 
             Do
                 ' bteContent(999) holds 1000 bytes. Read returns 0 only at end of stream, which
@@ -75,6 +75,9 @@ Public Class dlgHttp
 
         Catch ex As Exception
             WriteToLog("log.txt", "ERROR " & Err.Description & ", " & Err.Number)
+            If objStream IsNot Nothing Then objStream.Close()
+            If objFileStream IsNot Nothing Then objFileStream.Close()
+            If hwrResponse IsNot Nothing Then hwrResponse.Close()
             MsgBox(Err.Description)
             Me.Close()
             Return False
