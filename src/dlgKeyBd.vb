@@ -16,7 +16,7 @@ Public Class dlgKeyBd
         If intNumChar = 0 Then intNumChar = 100
         ' The first key after activation replaces the shown text. RETURN and "File Name" entry are
         ' exempt so existing text is kept.
-        If blnSelected And intKey <> 13 And Me.Text <> "File Name" Then txtEntry.Text = "" ' If data is selected. Clear it when a keydown
+        If blnSelected And intKey <> 13 And Me.Text <> "File Name" Then txtEntry.Text = "" : intCurLoc = 0 ' If data is selected. Clear it when a keydown
         blnSelected = False
 
         Select Case intKey
@@ -72,6 +72,7 @@ Public Class dlgKeyBd
             Case 46 ' '.' Or DELETE
                 If blnFunction Then
                     txtEntry.Text = ""
+                    intCurLoc = 0
                 Else
                     ' Inserts the face text, so this is "+" in shift mode and "." otherwise.
                     txtEntry.Text = Strings.Left(txtEntry.Text, intCurLoc) & btn46.Text & Mid(txtEntry.Text, intCurLoc + 1)
@@ -98,10 +99,10 @@ Public Class dlgKeyBd
             Case Else
 
                 ' The length limit is checked only here; space, point and "I" insert without it.
-                If Len(txtEntry.Text) = intNumChar Then
+                If Len(txtEntry.Text) >= intNumChar Then
                     Beep()
                 Else
-                    txtEntry.Text = Strings.Left(txtEntry.Text, intCurLoc) & Chr(intKey) & Mid(txtEntry.Text, intCurLoc + 1)
+                    txtEntry.Text = Strings.Left(txtEntry.Text, intCurLoc) & If(blnFunction Or blnShift, CType(sender, Control).Text, Chr(intKey)) & Mid(txtEntry.Text, intCurLoc + 1)
                     intCurLoc += 1
                     txtEntry.SelectionStart = intCurLoc
                     blnFunction = False
@@ -209,9 +210,9 @@ Public Class dlgKeyBd
                         Select Case Val(ctlControl.Tag)
                             ' Tags 8, 13 and 32 match no case here, so those keys keep whatever
                             ' visibility the previous mode gave them.
-                            Case 0, 1, 42, 44, 46, 47, 58, 63, 65 To 90, 92 ' Do not show
+                            Case 0, 1, 42, 44, 47, 58, 63, 65 To 90, 92 ' Do not show
                                 ctlControl.Visible = False
-                            Case 48 To 57
+                            Case 46, 48 To 57
                                 ctlControl.Visible = True
                         End Select
                     End If
@@ -259,7 +260,7 @@ Public Class dlgKeyBd
 
     Private Sub txtEntry_GotFocus(sender As Object, e As EventArgs) Handles txtEntry.GotFocus
         ' Post data into the text box
-        If ctlControlHadFocus IsNot Nothing Then
+        If ctlControlHadFocus IsNot Nothing AndAlso txtEntry.Text = "" Then
             If TypeOf ctlControlHadFocus Is TextBox Or TypeOf ctlControlHadFocus Is ComboBox Then
                 txtEntry.Text = ctlControlHadFocus.Text
             End If
