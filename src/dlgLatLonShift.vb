@@ -36,13 +36,13 @@ Friend Class dlgLatLonShift
                 Me.Close()
 
             Case Keys.F1
-                Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Windesc.chm\GeoFwdInv.htm")
+                Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Windesc.chm", HelpNavigator.Topic, "GeoFwdInv.htm")
 
             Case Keys.C
                 If AltPressed Then
                     ' Copies the whole text of the control, not just the selection.
                     If (TypeOf ctl_GotFocus Is TextBox) Or (TypeOf ctl_GotFocus Is ComboBox) Or (TypeOf ctl_GotFocus Is ListBox) Then
-                        My.Computer.Clipboard.SetText(ctl_GotFocus.Text)
+                        If ctl_GotFocus.Text <> "" Then My.Computer.Clipboard.SetText(ctl_GotFocus.Text)
                         eventArgs.SuppressKeyPress = True
                     End If
                 End If
@@ -58,7 +58,7 @@ Friend Class dlgLatLonShift
             Case Keys.X
                 If AltPressed Then
                     If (TypeOf ctl_GotFocus Is TextBox) Or (TypeOf ctl_GotFocus Is ComboBox) Or (TypeOf ctl_GotFocus Is ListBox) Then
-                        My.Computer.Clipboard.SetText(ctl_GotFocus.Text)
+                        If ctl_GotFocus.Text <> "" Then My.Computer.Clipboard.SetText(ctl_GotFocus.Text)
                         ctl_GotFocus.Text = ""
                         eventArgs.SuppressKeyPress = True
                     End If
