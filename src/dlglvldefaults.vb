@@ -153,7 +153,7 @@ Friend Class dlglvldefaults
 			Me.Tag = ""
 			Me.Close()
 		ElseIf e.KeyCode = System.Windows.Forms.Keys.F1 Then 
-			System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm\defaults.htm")
+			System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm", System.Windows.Forms.HelpNavigator.Topic, "defaults.htm")
 		End If
 	End Sub
 	
