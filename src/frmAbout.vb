@@ -124,6 +124,7 @@ Friend Class frmAbout
         objReg = Registry.CurrentUser
         ' GetSetting and SaveSetting keep this program's values under this key.
         frmTreeView.strPath = "Software\VB and VBA Program Settings\" & My.Application.Info.Title
+        frmTreeView.TreeView1.Nodes.Clear()
         frmTreeView.TreeView1.Nodes.Add(New TreeNode(My.Application.Info.Title))
         EnumRegKeys("Software\VB and VBA Program Settings\" & My.Application.Info.Title, frmTreeView.TreeView1.Nodes(0))
         frmTreeView.TreeView1.ExpandAll()
@@ -153,6 +154,7 @@ Friend Class frmAbout
                     node = node.Parent
                 Next
             End If
+            If Key IsNot Nothing Then Key.Close()
         End Try
     End Sub
     Private Sub btnClearReg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearReg.Click
@@ -195,6 +197,7 @@ err_Renamed:
         objReg = Registry.CurrentUser
         Dim sPath As String = "Software\Microsoft\Internet Explorer\Main\FeatureControl"
         frmTreeView.strPath = "Software\Microsoft\Internet Explorer\Main\FeatureControl"
+        frmTreeView.TreeView1.Nodes.Clear()
         frmTreeView.TreeView1.Nodes.Add(New TreeNode(My.Application.Info.Title))
         EnumRegKeys(sPath, frmTreeView.TreeView1.Nodes(0))
         frmTreeView.TreeView1.ExpandAll()
