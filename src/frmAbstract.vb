@@ -139,7 +139,7 @@ DataErr:
 			Me.Tag = ""
 			Me.Close()
 		ElseIf e.KeyCode = System.Windows.Forms.Keys.F1 Then 
-			System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm\Abstracts.htm")
+			System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm", System.Windows.Forms.HelpNavigator.Topic, "Abstracts.htm")
 		End If
 	End Sub
 	
