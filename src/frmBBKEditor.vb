@@ -274,7 +274,7 @@ Friend Class frmBBKEditor
 				strKeySet = "42138111E2"
 
 			Case "91"
-				NumItems = 10
+				NumItems = 11
 				Me.Text = "Reset Running"
 				DGV1.Rows.Add("State code (aa)", Mid(Record, 11, 2))
 				DGV1.Rows.Add("-", "-")
@@ -348,7 +348,7 @@ ErrorHandler:
 	Private Sub cmdSave_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
 		Dim I As Short
 		Dim strRecord As String
-		Dim sngRecNum As Short
+		Dim sngRecNum As Integer
 		Dim strRecType As String
 		strRecord = ""
 		strRecType = ""
@@ -357,8 +357,8 @@ ErrorHandler:
 		' holds only the type, and Right still returns it.
 		strRecType = Microsoft.VisualBasic.Right(DGV1.Rows(0).Cells(1).Value, 2)
 		' "Record Number = " is 16 characters, so the number starts at position 17. For example,
-		' "Record Number = 000123" gives 123, which is written back as "000123". A Short overflows
-		' above 32767, and that error lands in ErrorHandler.
+		' "Record Number = 000123" gives 123, which is written back as "000123". An Integer holds
+		' any six-digit number.
 		sngRecNum = Val(Mid(DGV1.Rows(0).Cells(0).Value, 17))
 		' Every layout starts "nnnnnn*tt*", filling columns 1-10, so fields begin at column 11, as
 		' Mid(Record, 11, ...) assumes. Each Fmt3 width below must equal the matching Mid length
@@ -691,7 +691,7 @@ ErrorHandler:
 			Me.Tag = ""
 			Me.Close()
 		ElseIf e.KeyCode = System.Windows.Forms.Keys.F1 Then
-			System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm\VertObs.htm#editing_the_bluebook_file")
+			System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm", System.Windows.Forms.HelpNavigator.Topic, "VertObs.htm#editing_the_bluebook_file")
 		End If
 
 	End Sub
@@ -739,6 +739,8 @@ ErrorHandler:
 		' box column.
 		If DGV1.CurrentCell.ColumnIndex = 1 And Not e.Control Is Nothing Then
 			Dim tb As TextBox = DirectCast(e.Control, TextBox)
+			RemoveHandler tb.KeyDown, AddressOf TextBox_KeyDown
+			RemoveHandler tb.KeyPress, AddressOf TextBox_KeyPress
 			AddHandler tb.KeyDown, AddressOf TextBox_KeyDown
 			AddHandler tb.KeyPress, AddressOf TextBox_KeyPress
 		End If
@@ -771,9 +773,8 @@ ErrorHandler:
 		If intRow = 0 Then intKeyPress = 3
 
 		CheckKeyPress(e, intKeyPress)
-		' Space's KeyDown sets blnFlag before its KeyPress arrives, so a space is always marked
-		' handled and never typed. Any other key leaves e.Handled False here.
-		e.Handled = blnFlag
+		' CheckKeyPress alone decides whether the key is accepted. The flag set by Space's
+		' KeyDown is cleared for the next key.
 		blnFlag = False
 	End Sub
 
