@@ -320,7 +320,7 @@ SaveResultsError:
 
     Private Sub frmDataSet_KeyDown(ByVal sender As System.Object,
                                    ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        Dim Ctrl As Boolean
+        Dim Ctrl As Boolean = e.Control
         Dim objControl As Control
 
         objControl = Me.ActiveControl
@@ -349,7 +349,7 @@ SaveResultsError:
                 If Ctrl Then
                     If TypeOf objControl Is TextBox _
                             Or TypeOf objControl Is ComboBox Or TypeOf objControl Is ListBox Then
-                        My.Computer.Clipboard.SetText(objControl.Text)
+                        If objControl.Text <> "" Then My.Computer.Clipboard.SetText(objControl.Text)
                         objControl.Text = ""
                         e.SuppressKeyPress = True
                     End If
@@ -359,7 +359,7 @@ SaveResultsError:
                 If Ctrl Then
                     If TypeOf objControl Is TextBox _
                             Or TypeOf objControl Is ComboBox Or TypeOf objControl Is ListBox Then
-                        My.Computer.Clipboard.SetText(objControl.Text)
+                        If objControl.Text <> "" Then My.Computer.Clipboard.SetText(objControl.Text)
                         e.SuppressKeyPress = True
                     End If
                 End If
@@ -461,7 +461,7 @@ SaveResultsError:
             Dim ans As Short
             Const msg1 As String = "Any changes made to project data will not be saved." & _
                 vbCrLf & "Continue?"
-            Const MB_Style As Short = vbQuestion + vbYesNo + vbCritical
+            Const MB_Style As Short = vbQuestion + vbYesNo
             ans = MsgBox(msg1, MB_Style, "Unload Project Data Form")
             If ans = vbNo Then
                 Cancel = True
