@@ -261,6 +261,7 @@ ErrorHandler:
         Exit Sub
 
 ErrHandler:
+        FileClose(Ellipsoid)
         MsgBox("Error opening Ellipsoid.dat file")
         SaveErrorInfo(Err.Description, "Error opening Ellipsoid.dat file", Name, "cboEllipsoid.SelectedIndexChanged")
     End Sub
@@ -303,6 +304,7 @@ ErrHandler:
 
 ErrHandler:
 
+        FileClose(Ellipsoid)
         MsgBox("Error opening Ellipsoid.dat file")
         SaveErrorInfo(Err.Description, "Error opening Ellipsoid.dat file", Name, "cboElliplsoid.Leave")
 
