@@ -163,6 +163,7 @@ ErrHandler:
 
         On Error GoTo ErrHandler
         slat = Trim$(txtLatitude.Text)
+        Dim isSouth As Boolean = slat.StartsWith("-")
         ' Separators are stripped so the record holds the compact digit form that cboSource_Leave
         ' parses back into DD-MM-SS.
         slat = Replace$(slat, "-", "")
@@ -199,6 +200,7 @@ ErrHandler:
                 'Do nothing
             Else
                 .Latitude = slat
+                If isSouth Then .Hemi1 = "S"
             End If
             If Trim(tlng) = "" Then
                 'Do nothing
