@@ -3,6 +3,8 @@ Option Explicit On
 Friend Class frmLineInfo
 	Inherits System.Windows.Forms.Form
 	
+	Private blnFieldsFilled As Boolean
+	
 	Private Sub cmdCancel_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
 		' An empty Tag means the entries were not accepted. Nothing is saved. Close, not Hide:
 		' the dialog instance is kept either way, and Mono leaves the main window disabled after
@@ -42,17 +44,19 @@ Friend Class frmLineInfo
 		Dim filenum As Short
 		
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-		' Activated runs each time the form regains focus. These fields are refilled from saved
-		' settings, and then from the file, each time.
+		' Activated runs each time the form regains focus. These fields are filled from saved
+		' settings, and then from the file, once each time the form is shown.
+		If blnFieldsFilled Then Exit Sub
+		blnFieldsFilled = True
 		txtState.Text = GetSetting(My.Application.Info.Title, "Settings", "State", "  ")
 		txtChief.Text = CStr(GetSetting(My.Application.Info.Title, "Settings", "COP", "   "))
 		txtRunning.Text = CStr(GetSetting(My.Application.Info.Title, "Settings", "Running", "2"))
 		txtAccession.Text = CStr(GetSetting(My.Application.Info.Title, "Settings", "Accession", "00000"))
 		On Error GoTo ErrorHandler
-		' Both ends start at today, so the shown range always includes today. With no file or no B
-		' records, start and end are both today.
-		dateMin = Today
-		dateMax = Today
+		' Both ends start outside any real date, so only B record dates set the range. With no file
+		' or no B records, start and end are both today.
+		dateMin = Date.MaxValue
+		dateMax = Date.MinValue
 		filenum = FreeFile()
 		' Open leveling file
 		If My.Computer.FileSystem.FileExists(ComLvlFile) Then
@@ -67,13 +71,12 @@ Friend Class frmLineInfo
 						' B records hold the date as YYMMDD from column 57. It is rebuilt here as
 						' MM/DD/YY, so "240315" becomes "03/15/24".
 						LevelLineDate = Mid(strLevLine, 59, 2) & "/" & Mid(strLevLine, 61, 2) & "/" & Mid(strLevLine, 57, 2)
-						If IsDate(LevelLineDate) Then
-							datLevelingDate = CDate(LevelLineDate)
+						If Date.TryParseExact(LevelLineDate, "MM/dd/yy", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, datLevelingDate) Then
+							If datLevelingDate < dateMin Then dateMin = datLevelingDate
+							If datLevelingDate > dateMax Then dateMax = datLevelingDate
 						Else
 							MsgBox("Invalid date in .lvl file!" & vbCrLf & strLevLine)
 						End If
-						If datLevelingDate < dateMin Then dateMin = datLevelingDate
-						If datLevelingDate > dateMax Then dateMax = datLevelingDate
 					Case "C"	' Comment record
 						' Only an "N" in column 35 counts as not applied. Any other character,
 						' blank included, sets blnColApp to True.
@@ -107,6 +110,10 @@ Friend Class frmLineInfo
 				End Select
 			Loop 
 			FileClose(filenum)
+		End If
+		If dateMax < dateMin Then
+			dateMin = Today
+			dateMax = Today
 		End If
 		
 		txtStartYear.Text = Format(dateMin, "yyyy")
@@ -275,6 +282,10 @@ ErrorHandler:
 					End If
 				End With
 		End Select
+	End Sub
+	
+	Private Sub frmLineInfo_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+		If Not Me.Visible Then blnFieldsFilled = False
 	End Sub
 	
 	Private Sub frmLineInfo_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
