@@ -37,7 +37,7 @@ Friend Class frmListView
     Private NumBms As Short
     ''' <summary>
     ''' In ChgElev, SetUpForm leaves this at the data row count, excluding the MEAN DIFFERENCE row.
-    ''' MakeCSVFile and SaveToHgz reset it to the full item count.
+    ''' SaveToHgz resets it to the full item count.
     ''' </summary>
     Public NumRows As Short
     ''' <summary>
@@ -61,7 +61,7 @@ Friend Class frmListView
         Dim strTemp As String = ""
         Dim i, j As Short
 
-        NumRows = ListView1.Items.Count
+        Dim intRows As Short = ListView1.Items.Count
 
         If Me.Controls.Count < 1 Then Exit Sub
 
@@ -82,13 +82,12 @@ Friend Class frmListView
             End If
         Next
 
-        For i = 0 To NumRows - 1
+        For i = 0 To intRows - 1
             ' The first column comes from the item text. SubItems(0) is that same text, so the
-            ' remaining columns start at index 1. A row with fewer than NumCols cells raises an
-            ' error and ends in the handler.
+            ' remaining columns start at index 1. A missing cell is written as an empty value.
             Print(iFile, ListView1.Items(i).Text & ",")
             For j = 1 To NumCols - 1
-                Print(iFile, ListView1.Items(i).SubItems(j).Text)
+                If j < ListView1.Items(i).SubItems.Count Then Print(iFile, ListView1.Items(i).SubItems(j).Text)
                 If j = NumCols - 1 Then
                     PrintLine(iFile, "")
                 Else
@@ -163,6 +162,7 @@ Err_MakeCSV:
 
                 Me.Hide()
                 Me.Close()
+                Exit Sub
 
             Case "Discrepancy"
                 If strErrMsg <> "" Then
@@ -225,6 +225,12 @@ Err_MakeCSV:
                 ' ReIndex runs after the data file is closed, so it sees every renumbered record.
                 ReIndex(DesFile, strErrMsg) 'RENUMBER THE DESC FILE
 
+                If strErrMsg <> "" Then
+                    MsgBox(strErrMsg, MsgBoxStyle.Critical, My.Application.Info.Title)
+                    Me.Tag = ""
+                    Exit Sub
+                End If
+
                 'LET ME KNOW HOW THE ROUTINE WENT...
                 MsgBox(intSetMark.ToString & " mark(s) renumbered.", , My.Application.Info.Title)
 
@@ -276,7 +282,7 @@ Err_CmdOkay:
 
         For i = 1 To NumRows
             For j = 1 To NumCols
-                strLine = strLine & Fmt3(ListView1.Items(i - 1).SubItems(j - 1).Text, ColWidth(j)) & " "
+                strLine = strLine & Fmt3(If(ListView1.Items(i - 1).SubItems.Count >= j, ListView1.Items(i - 1).SubItems(j - 1).Text, ""), ColWidth(j)) & " "
             Next j
             strLine = strLine & vbNewLine
         Next 'irows
@@ -338,7 +344,7 @@ Err_cmdPrint_Click:
                     If TypeOf tb Is TextBox Or
                         TypeOf tb Is ComboBox Or
                         TypeOf tb Is ListBox Then
-                        My.Computer.Clipboard.SetText(tb.Text)
+                        If tb.Text <> "" Then My.Computer.Clipboard.SetText(tb.Text)
                         eventArgs.SuppressKeyPress = True
                     End If
                 End If
@@ -358,7 +364,7 @@ Err_cmdPrint_Click:
                     If TypeOf tb Is TextBox Or
                         TypeOf tb Is ComboBox Or
                         TypeOf tb Is ListBox Then
-                        My.Computer.Clipboard.SetText(tb.Text)
+                        If tb.Text <> "" Then My.Computer.Clipboard.SetText(tb.Text)
                         tb.Text = ""
                         eventArgs.SuppressKeyPress = True
                     End If
@@ -390,7 +396,7 @@ Err_cmdPrint_Click:
         ' asking.
         If Me.Visible Then
             intAns = MsgBox("Changes will not be saved!" & vbNewLine &
-                            "Continue?", MsgBoxStyle.Critical + MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "Renumber")
+                            "Continue?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "Renumber")
 
             If intAns = vbNo Then
                 Cancel = True
@@ -957,6 +963,7 @@ Err_SetUpForm:
         Select Case strFunction
             Case "ChgElev"
                 '8-12-13 ADDED CODE THAT CHANGES ALL ELEVATIONS IF A BM EL IS CHANGED IN THE LISTVIEW...
+                If Trim(ListView1.Items(shtLineItem).SubItems(6).Text) = "" Then Exit Sub
                 Diff = Val(ListView1.Items(shtLineItem).SubItems(6).Text) - Val(ListView1.Items(shtLineItem).SubItems(4).Text)
 
                 'FIGURE OUT THE ADJUSTMENT AND CHANGE ALL ELEVATIONS, ESPECIALLY USEFUL FOR LINES WITH MULTIPLE SETMARKS...
