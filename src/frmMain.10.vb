@@ -219,8 +219,9 @@ SortHgzError:
                     ' file.
                     InFile = OutDir + stmp + ".lvl"
 
-                    ' DateStr holds the path of the output file that is open now, so a record for
-                    ' the same day goes straight into it without reopening it.
+                    ' DateStr holds the dated path (before any letter suffix) of the output file
+                    ' that is open now, so a record for the same day goes straight into it
+                    ' without reopening it.
                     If InFile = DateStr Then      'file names are the same
                         'write the record to the open file (FileNum)
                         PrintLine(FileNum, Prev)
@@ -229,6 +230,7 @@ SortHgzError:
                         If My.Computer.FileSystem.FileExists(InFile) = True Then
                             FileClose(FileNum)
                             'create a separate file
+                            PrevOutFile = InFile
                             InFile = Replace(InFile, ".lvl", "a.lvl", 1, , CompareMethod.Binary)
                             If My.Computer.FileSystem.FileExists(InFile) = True Then InFile = Replace(InFile, "a.lvl", "b.lvl", 1, , CompareMethod.Binary)
                             If My.Computer.FileSystem.FileExists(InFile) = True Then InFile = Replace(InFile, "b.lvl", "c.lvl", 1, , CompareMethod.Binary)
@@ -249,7 +251,7 @@ SortHgzError:
                             PLine = ""
                             ILine = ""
                             CLine = ""
-                            DateStr = InFile
+                            DateStr = PrevOutFile
                         Else  'file doesn't exist
                             FileClose(FileNum)
                             'open a new file
