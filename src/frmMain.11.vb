@@ -75,10 +75,10 @@ Partial Public Class frmMain
 				PrintLine(OutFile, Trim(Mid(Barcode, 11)))
 				PrintLine(OutFile, "")
 			End If
-			If Mid(Barcode, 1, 1) = "40" Then
-				CurDate = CDate(Mid(Barcode(0), 13, 2) & "/" & Mid(Barcode(0), 15, 2) & "/" & _
-					Mid(Barcode(0), 11, 2))
-				GetInstData(Ssn, Datum, CurDate, CErrDesc)
+			If Mid(Barcode, 8, 2) = "40" Then
+				CurDate = DateTime.Parse(Mid(Barcode, 13, 2) & "/" & Mid(Barcode, 15, 2) & "/" & _
+					Mid(Barcode, 11, 2), System.Globalization.CultureInfo.InvariantCulture)
+				GetInstData(Mid(Barcode, 20, 8), Datum, CurDate, CErrDesc)
 				StadiaFactor(0) = Val(Mid(Datum, 78, 3))
 			End If
 
@@ -303,7 +303,7 @@ ErrHnd:
 
 		With SFD1                           ' Save File Dialog; open save screen
 			.InitialDirectory = CurrDataFile
-			.Filter = "(" & sDataFileType & ")|" & sDataFileType
+			.Filter = "(*" & sDataFileType & ")|*" & sDataFileType
 			' The default name is "l" followed by the stored Accession setting, then "all", then
 			' the extension.
 			.FileName = "l" & GetSetting(My.Application.Info.Title, "Settings", _
@@ -409,7 +409,7 @@ ErrHnd:
 			End If
 		Next
 
-		If FromPoints = "" Then
+		If ValidPoints = "" Then
 			MsgBox("No bench marks with published elevations and gravity were found.", MsgBoxStyle.Exclamation)
 			Exit Sub
 		End If
@@ -468,7 +468,7 @@ ErrHnd:
 		On Error Resume Next
 		Dim FormIdx As Short
 		' Every open form whose caption matches is closed, and errors are ignored.
-		For FormIdx = 0 To My.Application.OpenForms.Count - 1
+		For FormIdx = My.Application.OpenForms.Count - 1 To 0 Step -1
 			If My.Application.OpenForms(FormIdx).Text = strCaption Then
 				My.Application.OpenForms(FormIdx).Close()
 			End If
