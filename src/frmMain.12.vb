@@ -29,7 +29,7 @@ Partial Public Class frmMain
                     gbhou = Val(Mid(linep$, 71, 2))
                     ' Hours already moved are 12 to 16 and never below 5, so running the command
                     ' again changes nothing more.
-                    If gbhou < 5 Then
+                    If Trim$(Mid(linep$, 71, 2)) <> "" AndAlso gbhou < 5 Then
                         Hr = gbhou + 12
                         'Hence get a new time
                         Mid(linep$, 71, 2) = Format$(Hr, "00")
@@ -145,7 +145,7 @@ locerr:
                 Case "E"
                     'Foresight/intermediate sights may have a time
                     gbhou = Val(Mid(linep$, 44, 2))
-                    If gbhou < 5 Then
+                    If Trim$(Mid(linep$, 44, 2)) <> "" AndAlso gbhou < 5 Then
                         Hr = gbhou + 12
                         'Hence get a new time
                         Mid(linep$, 44, 2) = Format$(Hr, "00")
