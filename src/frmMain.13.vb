@@ -633,9 +633,9 @@ Partial Public Class frmMain
                     ' spurs there.
                     For SegIdx = 1 To SegCount
                         If SegUsed(SegIdx) = False And SegCode(SegIdx) = "S" And LoopCode(SegIdx) > 0 Then
-                            ' Right(, 4) still yields the point number, since Val drops the
+                            ' Right(, 5) yields the last point number, since Val drops the
                             ' trailing space.
-                            If Val(Strings.Left(SegPath(SegIdx), 5)) = FromPt And Val(Strings.Right(SegPath(SegIdx), 4)) = FromPt Then
+                            If Val(Strings.Left(SegPath(SegIdx), 5)) = FromPt And Val(Strings.Right(SegPath(SegIdx), 5)) = FromPt Then
                                 RunCount = RunCount + 1
                                 RunOrder(RunCount) = SegIdx
                                 SegUsed(SegIdx) = True
