@@ -188,7 +188,7 @@ Partial Public Class frmMain
                     strPreviousObs = RecLine
                 Case 41
                     'backsight
-                    dtObs = CDate(Mid(RecLine, 13, 2) & "/" & Mid(RecLine, 15, 2) & "/" & Mid(RecLine, 11, 2))
+                    dtObs = DateTime.Parse(Mid(RecLine, 13, 2) & "/" & Mid(RecLine, 15, 2) & "/" & Mid(RecLine, 11, 2), System.Globalization.CultureInfo.InvariantCulture)
                     ' A code "H" in column 48 doubles the rod-reading distance below.
                     If Mid(RecLine, 48, 1) = "H" Then cfFile = 2 Else cfFile = 1
                     StopRunning(intPart) = Ln
@@ -240,11 +240,11 @@ Partial Public Class frmMain
                     intPrevPointNum = Val(Mid(RecLine, 17, 4))
                     blnLeveledTo(intPrevPointNum) = True
                     strInst = Format$(intPrevPointNum, "0000")
-                    Print(intFile1, strInst & " ") 'Backsight
+                    If intPrevPointNum > 0 Then Print(intFile1, strInst & " ") 'Backsight
                     intPrevPointNum = Val(Mid(RecLine, 21, 4)) 'foresight
                     blnLeveledTo(intPrevPointNum) = True
                     strInst = Format$(intPrevPointNum, "0000")
-                    Print(intFile1, strInst & " ")
+                    If Val(Mid(RecLine, 17, 4)) > 0 Then Print(intFile1, strInst & " ")
                     sngElev = Val(Mid(RecLine, 61, 5))
                     sngObsElev = Val(Mid(RecLine, 68, 10))
                 Case 43
@@ -301,16 +301,20 @@ ReadBbKObsError:
             SectNum = SectNum + 1
             ReDim Preserve arrERunDt(SectNum)
             ReDim Preserve arrLRunDt(SectNum)
-            InSectNum(ToPt) = SectNum
+            If ToPt <> -1 Then InSectNum(ToPt) = SectNum
             If ToPt <> -1 And ToPt <> HighPt + 1 Then
                 GetSectionInfoLandscape(LevLineNum, FromPt, ToPt, ElevDif, Delta, Segment, ErrMsg, SectNum, InSectNum, arrBbkRecs, arrBbkNdx, SpurLevel, SpurCode)
-                If ErrMsg <> "" Then Exit Sub
+                If ErrMsg <> "" Then
+                    FileClose(intFile)
+                    Exit Sub
+                End If
                 ' Values chain along the path, so each start point must already have its
                 ' elevation and distance from the step before.
                 Elev(ToPt) = Elev(FromPt) + ElevDif
                 AccDist(ToPt) = AccDist(FromPt) + Delta
-                ' Point 0 still passes on its values, but it gets no record of its own.
-                If FromPt > 0 Then
+                ' Point 0 still passes on its values, but it gets no record of its own. A step from
+                ' point 0 ends at the real start, whose record the caller has already written.
+                If FromPt > 0 And ToPt > 0 Then
                     ' Sequence numbers advance by 10 for each record written.
                     Ln = Ln + 10
                     Print(intFile, Format$(Ln, "000000"))
