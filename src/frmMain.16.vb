@@ -321,9 +321,9 @@ Partial Public Class frmMain
         PrintLine(Z, TAB(10), "4.   Problems")
         PrintLine(Z, "")
         strng = MsgBox("Were there any problems encountered?", MsgBoxStyle.YesNo, "PROBLEMS")
+        frmRptData.txtData.Text = ""
         If strng <> CStr(vbNo) Then
             frmRptData.Text = "PROBLEMS ENCOUNTERED:"
-            frmRptData.txtData.Text = ""
             frmRptData.ToolTip1.SetToolTip(frmRptData.OldtxtData, "Describe any problems encountered during the survey.")
             frmRptData.ShowDialog()
             If frmRptData.Tag = "" Then GoTo LastLine
