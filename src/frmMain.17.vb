@@ -120,7 +120,7 @@ ErrHandler:
             .FileName = ""
             .Title = "Open .lvl/.bok/hgz File"
             .DefaultExt = "lvl"
-            .ShowDialog()
+            If .ShowDialog() = DialogResult.Cancel Then Exit Sub
         End With
         '
         ' Else read .lvl file and write running list
@@ -163,14 +163,14 @@ ErrHandler:
         On Error GoTo ErrHandler
         DateToday = Today
         FTA(BbkObsFile, strFileOut, strMessage, strHdg, False)   'File to array
+        If strHdg <> "" Then Exit Sub
 
         ' The file goes to the Recycle Bin, so its earlier contents can still be restored. Only
         ' error dialogs are shown.
         FileIO.FileSystem.DeleteFile(BbkObsFile, _
                                           UIOption.OnlyErrorDialogs, _
                                           RecycleOption.SendToRecycleBin)
-        If strHdg <> "" Then Exit Sub
-        strDateToday = strFileOut(0) & vbCrLf
+        strDateToday = LSet(strFileOut(0), 72)
         ' Keeps the first 72 characters and appends the date as eight digits in yyyyMMdd form. A
         ' first line of 72 or more characters becomes 80 characters with the date in columns 73 to
         ' 80.
