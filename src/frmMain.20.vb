@@ -195,7 +195,7 @@ Partial Public Class frmMain
 							DTotTemf = Val(Mid(strObs, 76 + 1, 5))
 							DisC = Val(Mid(strObs, 82 + 1, 5))
 
-							If Mid(strI, 19 + 1, 1) = "F" Then
+							If Mid(strI, 69 + 1, 1) = "F" Then
 								DTotTemf = FtoC(DTotTemf)
 								DisC = FtoC(DisC)
 							End If
