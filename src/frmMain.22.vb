@@ -79,6 +79,8 @@ Partial Public Class frmMain
                         dSstTemp = Val(Mid(sAllLines(iReadCount), 34, 5))
                     Else
                         dSstTemp = -99
+                        dBasicBP = -99
+                        dSstBP = -99
                     End If
                     If sUnitFlag = "F" And dSstTemp <> -99 Then dSstTemp = FtoC(dSstTemp)
                     iSstZone = Val(Mid(sAllLines(iReadCount), 40, 1))
@@ -120,7 +122,7 @@ Partial Public Class frmMain
                             PrintLine(ErrFileNum, "Invalid position of SSN" & iBasicNum & "or SSN" & iSsnum)
                             NumErrors = NumErrors + 1
                         End If
-                        If Not bMrgSS2BB And dLat1 <> 0 And dBasicTemp <> -99 Then
+                        If Not bMrgSS2BB And dLat1 <> 0 And dBasicTemp <> -99 And dSstTemp <> -99 Then
                             ' The starting temperature is the mean of both ends: 20 and 24 give
                             ' 22.
                             PrevTemp = (dBasicTemp + dSstTemp) / 2
@@ -160,7 +162,7 @@ Partial Public Class frmMain
                                 ' Predicted values replace columns 41-52 of D lines, and the rest
                                 ' is kept from column 53.
                                 sAllLines(iReadCount) = Microsoft.VisualBasic.Left(sAllLines(iReadCount), 40) & Fmt(dSstBP, "##0.0") & " " &
-                                                   Fmt(dBasicBP, "##0.0") & Mid(sAllLines(iReadCount), 53)
+                                                   Fmt(dBasicBP, "##0.0") & " " & Mid(sAllLines(iReadCount), 53)
                             End If
                         End If
                         If Microsoft.VisualBasic.Left(sAllLines(iReadCount), 1) = "S" And Not bMrgSS2BB Then
@@ -338,6 +340,7 @@ ErrHandler:
             MsgBox(CStr(intPgNum) & " Pages sent to printer")
         Catch ex As Exception
             FileClose()
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Print")
             Exit Sub
         End Try
     End Sub
@@ -391,15 +394,15 @@ ErrHandler:
         If intArrayIndex = 0 And strHeader1 <> "" Then
             iTtlStrWidth = e.Graphics.MeasureString(strHeader1, PF).Width
             iTtlStrHt = e.Graphics.MeasureString(strHeader1, PF).Height
-            iLeft = iPaperWidth - ((iRightMargin - iTtlStrWidth) / 2)
-            iTop = iTopMargin + ((iPrintableHt - iTtlStrHt) / 2)
+            iLeft = (iPaperWidth - iTtlStrWidth) / 2
+            iTop = iTopMargin
             e.Graphics.DrawString(strHeader1, PF, Brushes.Black, iLeft, iTop)
             intLineCount = 3
             If strHeader2 <> "" Then
                 iTtlStrWidth = e.Graphics.MeasureString(strHeader2, PF).Width
                 iTtlStrHt = e.Graphics.MeasureString(strHeader2, PF).Height
-                iLeft = iPaperWidth - ((iRightMargin - iTtlStrWidth) / 2)
-                iTop = iTopMargin + ((iPrintableHt - iTtlStrHt) / 2)
+                iLeft = (iPaperWidth - iTtlStrWidth) / 2
+                iTop = iTopMargin + (iTtlStrHt * 2)
                 e.Graphics.DrawString(strHeader2, PF, Brushes.Black, iLeft, iTop)
                 intLineCount = 5
             End If
@@ -455,7 +458,7 @@ ErrHandler:
 			.Title = "Print error file"
 			.DefaultExt = "err"
 			.Multiselect = False
-			.ShowDialog()
+			If .ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
 		End With
 		PrintFile(OFD1.FileName)
 	End Sub
@@ -480,7 +483,7 @@ ErrHandler:
 			.FileName = ""
             .Title = "Print Lvl/Bok File"
             .DefaultExt = "lvl"
-            .ShowDialog()
+            If .ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
 		End With
 		PrintFile(OFD1.FileName)
 		Exit Sub
