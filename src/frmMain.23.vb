@@ -34,7 +34,7 @@ Partial Public Class frmMain
 			.FileName = ""
 			.Title = "Open Reduce5 Observation File (r5in)"
 			.DefaultExt = "r5in"
-			.ShowDialog()
+			If .ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
 		End With
 		R5inFile = OFD1.FileName
 		' The output name is fixed from the input's base name. The user is asked only whether to
