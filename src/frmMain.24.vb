@@ -102,7 +102,9 @@ Partial Public Class frmMain
                         .FileName = ""
                         .Filter = "(*.*)|*.*"
                         .Title = "Open Probe Temperature File"
-                        .ShowDialog()
+                        If .ShowDialog() = Windows.Forms.DialogResult.Cancel Then
+                            Exit Sub
+                        End If
                     End With
                     strMsg = OFD1.FileName
                     FTA(strMsg, rawn, End_Line, sErrFile, False)
