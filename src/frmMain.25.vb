@@ -104,6 +104,8 @@ Partial Public Class frmMain
                 TempLevFN = OFD1.FileName
             End If
             LeicaXMLTolvl(RawXMLFileName, TempLevFN, LvlFileName, ErrFile, ErrMsg)
+        Else
+            ErrMsg = "Unrecognized xml file format."
         End If
 
         ' Defaults are saved only when translation returned no message. Any message skips them and
