@@ -111,9 +111,13 @@ Partial Public Class frmMain
         'Now write the data to the Google Earth file.
         sbStatusBar.Items(0).Text = "Creating .kml file..."
         Refresh()
-        ' Drops the last four characters of BbkObsFile, so a three-letter extension is swapped,
-        ' e.g. proj.bbk becomes proj.kml.
-        KmlFile = Strings.Left(BbkObsFile, Len(BbkObsFile) - 4) & ".kml"
+        ' Drops the last four characters of BbkObsFile (or of DesFile when no bbk file is set), so a
+        ' three-letter extension is swapped, e.g. proj.bbk becomes proj.kml.
+        If BbkObsFile <> "" Then
+            KmlFile = Strings.Left(BbkObsFile, Len(BbkObsFile) - 4) & ".kml"
+        Else
+            KmlFile = Strings.Left(DesFile, Len(DesFile) - 4) & ".kml"
+        End If
         GEFile = FreeFile()
         FileOpen(GEFile, KmlFile, OpenMode.Output, OpenAccess.Write, OpenShare.Shared, -1)
         Call GoogleHdr(GEFile, "0.7")
@@ -195,7 +199,7 @@ Partial Public Class frmMain
                 MaxLat = RadToDeg(LaR(RR))
                 MaxLng = RadToDeg(LoR(RR))
                 If MaxLng > 180 Then MaxLng = 360 - MaxLng Else MaxLng = -MaxLng
-                ' The last entry has no successor to compare with and is always drawn as a double
+                ' The last entry has no successor to compare with and is always drawn as a single
                 ' line.
                 If LL + 1 <= UBound(ArrCon) Then
 
@@ -207,7 +211,7 @@ Partial Public Class frmMain
                         Call GooglePlotLine(GEFile, Format(Lat1, "0000") & "-" & Format(RR, "0000"), MinLat, MinLng, MaxLat, MaxLng, "RedLin", Msg, False)
                     End If
                 Else
-                    Call GooglePlotLine(GEFile, Format(Lat1, "0000") & "-" & Format(RR, "0000"), MinLat, MinLng, MaxLat, MaxLng, "DblRedLin", Msg, False)
+                    Call GooglePlotLine(GEFile, Format(Lat1, "0000") & "-" & Format(RR, "0000"), MinLat, MinLng, MaxLat, MaxLng, "RedLin", Msg, False)
                 End If
             Next
         End If
@@ -306,7 +310,7 @@ ErrorHandler:
             .Title = "Open .hgz File - " & Dir
             .DefaultExt = "err"
             .Multiselect = False
-            .ShowDialog()
+            If .ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
         End With
         ErrFile = OFD1.FileName
         Call ViewFile(ErrFile, True, 0, "Errors", "P", False, False, False)
