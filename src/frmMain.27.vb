@@ -135,6 +135,7 @@ Partial Public Class frmMain
                 Itm = "Enter elevation for" & vbCrLf & Mid(Sta, 6)
                 RefHt = InputBox(Itm)
                 If RefHt = "" Then
+                    FileClose(ToF)
                     Exit Sub
                 End If
             End If
@@ -184,9 +185,11 @@ Partial Public Class frmMain
         Loop
         FileClose(FinF)
         f = False
+        errstr = ""
         ' CreateUTMFile3 has to write UTMCoords.dat before it is opened below. The FinF handle is
         ' reused after the close above.
         CreateUTMFile3(errstr, f)
+        If errstr <> "" Then GoTo errhandler
         FileOpen(FinF, gblAppDataFolder & "UTMCoords.dat", OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
         Do Until EOF(FinF)
             s = LineInput(FinF)
@@ -354,7 +357,10 @@ errhandler:
         For s = LBound(iPID) To UBound(iPID)
             t = iPID(s)
             Me.sbStatusBar.Items(0).Text = "Getting Projects..."
+            s2 = ""
+            MyErrString = ""
             GetLevelLines(Pid(t), s2, gblTimeOut, MyErrString)
+            If MyErrString <> "" Then s2 = MyErrString
             ' A fixed designation width of 30 keeps the accession column aligned under the header.
             OutStr = OutStr & Pid(t) & "  " & Fmt3(Des(t), 30) & "  " & s2 & vbCrLf
             PB.Value = s + 1
