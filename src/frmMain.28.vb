@@ -130,7 +130,10 @@ Partial Public Class frmMain
                         End If
                         .strURL = BaseUrl & "/web/tools/updates/melvolio5/" & strTemp2(0)
                         .Label1.Text = "Downloading " & strTemp2(0)
-                        .StartHttpDownload()
+                        If .StartHttpDownload() = False Then
+                            strError = "Problem downloading " & strTemp2(0)
+                            GoTo ErrHandler
+                        End If
                     End With
                     If strTemp2(0) <> "Melvolio.exe" And File.Exists("Temp") Then
                         expFileLen = FileLen("Temp")
