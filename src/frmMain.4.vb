@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports System.IO
+Imports System.Globalization
 Imports System.Data.SqlClient
 Imports System.Management
 Imports Microsoft.VisualBasic.ApplicationServices
@@ -115,6 +116,7 @@ Partial Public Class frmMain
         ' No index entry exists past the array end, so records cannot start at FromPt.
         If FromPt > UBound(arrBbkNdx) Then
             ErrMsg = "Unable to connect network - possible missing sections." & vbCrLf & "Run 'Create Running List (.rlst) File' to list connections."
+            FileClose(File3, File4, RodFile)
             Exit Sub
         End If
 
@@ -138,8 +140,8 @@ Partial Public Class frmMain
                 Select Case intRecType
                     Case 40
                         ' Columns 11-16 hold YYMMDD. The string is converted to a date under the
-                        ' current culture.
-                        datRunDate = Mid(tt(0), 13, 2) & "/" & Mid(tt(0), 15, 2) & "/" & Mid(tt(0), 11, 2)
+                        ' invariant culture, month first.
+                        datRunDate = DateTime.Parse(Mid(tt(0), 13, 2) & "/" & Mid(tt(0), 15, 2) & "/" & Mid(tt(0), 11, 2), CultureInfo.InvariantCulture)
                         If r <> Val(Inter(j)) Then
                             Exit Do
                         End If
@@ -215,9 +217,8 @@ Partial Public Class frmMain
 
                     Case 41, 42
                         ' The record after a 41 or 42 record may be its 43 companion. tmpString is
-                        ' cleared once used so a 43 record is not applied twice. strBackOrFore and
-                        ' strMBSfromBKrec are not cleared when no 43 follows, so earlier values
-                        ' carry forward.
+                        ' cleared once used so a 43 record is not applied twice. strBackOrFore,
+                        ' strMBSfromBKrec and refcor are cleared when no 43 follows.
                         If r < UBound(arrBbkRecs) Then tmpString = arrBbkRecs(r + 1)
                         If Mid(tmpString, 8, 2) = "43" Then
                             tt(21) = tmpString
@@ -226,9 +227,12 @@ Partial Public Class frmMain
                             strMBSfromBKrec = Mid(tt(21), 72, 9)
                         Else
                             tt(21) = ""
+                            strBackOrFore = ""
+                            strMBSfromBKrec = ""
+                            refcor = 0
                         End If
 
-                        datRunDate = Mid(tt(0), 13, 2) & "/" & Mid(tt(0), 15, 2) & "/" & Mid(tt(0), 11, 2)
+                        datRunDate = DateTime.Parse(Mid(tt(0), 13, 2) & "/" & Mid(tt(0), 15, 2) & "/" & Mid(tt(0), 11, 2), CultureInfo.InvariantCulture)
 
                         If intRecType = 41 Then
                             ' The rod temperature is the mean of columns 35-38 and 39-42. For
@@ -475,7 +479,7 @@ Partial Public Class frmMain
                                     Temp1 = (Temp1 - 32) * 5 / 9
                                 End If
 
-                                e1 = Elev(FromPt) + BRR / 2
+                                e1 = Elev(FromPt) - BRR / 2
 
                                 If Trim(strMBSfromBKrec) = "" Then
                                     'If there is no MBS in the 43 rec,
