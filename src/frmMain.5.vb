@@ -8,6 +8,8 @@ Imports System.Drawing.Printing
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
+    Private mRenumberOk As Boolean
+
     ''' <summary>
     ''' Screens the sights in Rec for outliers, flagging them with "R" in column 85, and returns the
     ''' shortest sight distance, the mean elevation and f_plus_b. Rec(1) is never read. Columns
@@ -123,6 +125,7 @@ Partial Public Class frmMain
                     k3 = krun      'there is always at least 2 sights.
                     If krun_max = 0 Then
                         krun_max = k3
+                        If Mid(Rec(k3), 59, 1) = "B" Then max_limit = Val(Mid(Rec(k3), 74, 10)) + mean_elev Else max_limit = Val(Mid(Rec(k3), 74, 10)) - mean_elev
                     Else
                         If Mid(Rec(k3), 59, 1) = "B" Then
                             f_b_limit = Val(Mid(Rec(k3), 74, 10)) + mean_elev
@@ -134,7 +137,7 @@ Partial Public Class frmMain
                         Else
                             max_limit = Val(Mid(Rec(krun_max), 74, 10)) - mean_elev
                         End If
-                        If Abs(f_b_limit) > Abs(max_limit) Then krun_max = k3
+                        If Abs(f_b_limit) > Abs(max_limit) Then krun_max = k3 : max_limit = f_b_limit
                     End If
                 End If
             Next krun
@@ -160,13 +163,13 @@ Partial Public Class frmMain
         ' falls back to the application folder plus "\".
         Dim strFileName As String = SupportFilePath & "inst.dat"
         Renumber(strFileName)
-        MsgBox("INST.DAT Renumbered!", MsgBoxStyle.OkOnly, My.Application.Info.Title)
+        If mRenumberOk Then MsgBox("INST.DAT Renumbered!", MsgBoxStyle.OkOnly, My.Application.Info.Title)
     End Sub
     Public Sub RenumRodsDat_Click(ByVal Sender As System.Object, _
             ByVal e As System.EventArgs) Handles mnuRenumRodsDat.Click
         Dim strFileName As String = SupportFilePath & "rods.dat"
         Renumber(strFileName)
-        MsgBox("RODS.DAT Renumbered!", MsgBoxStyle.OkOnly, My.Application.Info.Title)
+        If mRenumberOk Then MsgBox("RODS.DAT Renumbered!", MsgBoxStyle.OkOnly, My.Application.Info.Title)
     End Sub
     Public Sub CheckLoadFiles(ByRef ErrMsg As String)
         Dim InstData As String = ""     'Holds all the instrument data from the file 
@@ -284,6 +287,7 @@ Partial Public Class frmMain
         Dim i As Integer
         Dim raw_stream(0) As String
         Dim lastLine As Integer
+        mRenumberOk = False
         On Error GoTo Err_Renumber
         Call FTA(strFileName, raw_stream, InstData, ErrMsg, False)
         If ErrMsg <> "" Then GoTo Err_Renumber
@@ -312,7 +316,7 @@ Partial Public Class frmMain
         Call ATF(strFileName, raw_stream, InstData, ErrMsg, 0)
         ' Success leaves here, before the handler. An ErrMsg from FTA jumps to the handler with no
         ' runtime error set.
-        If ErrMsg = "" Then Exit Sub
+        If ErrMsg = "" Then mRenumberOk = True : Exit Sub
 Err_Renumber:
         MsgBox(Err().Description & vbCrLf & ErrMsg, MsgBoxStyle.OkOnly, "Renumber")
         Call SaveErrorInfo(Err().Description, ErrMsg, Name, "Renumber")
@@ -335,7 +339,7 @@ Err_Renumber:
                 Dim pntNum As Integer = Val(Mid(lines(i), 93, 5))
                 If pntNum > UBound(line) Then ReDim Preserve line(pntNum)
                 line(pntNum) = lineNum
-                lines(i) = Strings.Left(lines(i), 92) & Fmt(lineNum, "####0")
+                lines(i) = Strings.Left(lines(i), 92) & Fmt(lineNum, "####0") & Mid(lines(i), 98)
             End If
         Next i
         ' frmEdit must be done first, because the map used below is built here.
