@@ -100,7 +100,10 @@ SetupEditor_Error:
         ' The description file is loaded only while mnuEdit is disabled; otherwise the Des entries
         ' already loaded are used. strDescFile is empty, so GetDescripFname always shows the open
         ' dialog here.
-        If mnuEdit.Enabled = False Then GetDescripFname(strFolder, strExt, strDescFile)
+        If mnuEdit.Enabled = False Then
+            GetDescripFname(strFolder, strExt, strDescFile)
+            If strDescFile = "" Then Exit Sub
+        End If
         Cursor.Current = Cursors.WaitCursor
         intFF1 = FreeFile()
         FileOpen(intFF1, BbkObsFile, OpenMode.Input)
@@ -197,9 +200,17 @@ AddDesigToHgzError:
             Case ".lst"
                 BbkDesFile = DFile
                 ReadGEODDESC(strErrors)
+                If strErrors <> "" Then
+                    MsgBox(strErrors)
+                    Exit Sub
+                End If
             Case ".bbk"
                 BbkDesFile = DFile
                 ReadGEODDESC(strErrors)
+                If strErrors <> "" Then
+                    MsgBox(strErrors)
+                    Exit Sub
+                End If
             Case ".ha"
                 BbkDesFile = DFile
                 ReadGEODDESC(strErrors)
