@@ -37,6 +37,7 @@ Partial Public Class frmMain
         desDir = GetSetting(My.Application.Info.Title, "Settings", "LastDesDirectory")
         If desDir = "" Then desDir = "c:\"
         Call GetDescripFname(desDir, cntry, st)
+        If st = "" Then Exit Sub
         Cursor.Current = Cursors.WaitCursor
 
         'START WITH FIRST SSN AND GO 2 LEVELS DOWN IN DES ARRAY
@@ -377,7 +378,7 @@ EH:     FileClose()
 
                         'look forward one or two lines for *41* or 
                         '*42* recs and find an SSN to reference
-                        If recnum < UBound(recs) + 1 And DesFile <> "" Then
+                        If recnum < UBound(recs) And DesFile <> "" Then
                             ' The location comes from the SSN in columns 17-20 of a *41* or *42*
                             ' record one or two lines below the *40* header. If neither line has
                             ' one, the previous section's location is kept.
@@ -396,8 +397,8 @@ EH:     FileClose()
                                     ' original stays in place.
                                     GoTo EH
                                 End If
-                            ElseIf Mid(recs(recnum + 2), 7, 4) = "*41*" Or
-                                   Mid(recs(recnum + 2), 7, 4) = "*42*" Then
+                            ElseIf recnum + 2 <= UBound(recs) AndAlso (Mid(recs(recnum + 2), 7, 4) = "*41*" Or
+                                   Mid(recs(recnum + 2), 7, 4) = "*42*") Then
                                 SSNNum = Val(Mid(recs(recnum + 2), 17, 4))
                                 Call ReadRecord(DesFile, readErr, SSNNum)
                                 If readErr = 0 Then
