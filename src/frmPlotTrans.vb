@@ -104,10 +104,6 @@ Friend Class frmPlotTrans
         Dim st As String = ""
         Dim X As Integer = e.X
         Dim Y As Integer = e.Y
-        Dim m_Brush As SolidBrush = New SolidBrush(Color.Red)
-        Dim m_Pen2 As Pen = New Pen(Color.Red, 1)
-        Dim m_Brush2 As SolidBrush = New SolidBrush(Color.Red)
-        Dim ScrGraphics As Graphics = CreateGraphics
         On Error GoTo ErrorHandler
         If ButtonDown = 1 Then
             If ShiftChk = 1 Then
@@ -115,7 +111,8 @@ Friend Class frmPlotTrans
                 arrx = X
                 arry = Y
                 ' FindClosestPt sets SnapPt only when a point lies within 500 map units of the
-                ' click. Otherwise SnapPt keeps whatever point was snapped last.
+                ' click. Otherwise SnapPt stays 0.
+                SnapPt = 0
                 Call FindClosestPt(arrx, arry, SnapPt)
                 Y = arry
                 X = arrx
@@ -145,11 +142,17 @@ Friend Class frmPlotTrans
                     Dim m_UTMNorth As Double = North(SnapPt)
                     Dim m_UTMEast As Double = East(SnapPt)
                     Call UTMToScrXY(m_UTMNorth, m_UTMEast, X, Y)
+                    Dim m_Brush As SolidBrush = New SolidBrush(Color.Red)
+                    Dim m_Pen2 As Pen = New Pen(Color.Red, 1)
+                    Dim m_Brush2 As SolidBrush = New SolidBrush(Color.Red)
+                    Dim ScrGraphics As Graphics = CreateGraphics
                     ' UTMToScrXY returns Y without the 24-pixel menu offset that OnPaint adds.
                     ' Y+19 to Y+29 centres the 10-pixel marker on Y+24, where the point was drawn.
                     Dim arcRect As Rectangle = New Rectangle(X - 5, Y + 19, 10, 10)
                     ScrGraphics.FillEllipse(m_Brush2, arcRect)
                     m_Brush.Dispose()
+                    m_Pen2.Dispose()
+                    m_Brush2.Dispose()
                     ScrGraphics.Dispose()
                 End If
                 Exit Sub
@@ -219,6 +222,7 @@ Friend Class frmPlotTrans
                     Dim arrx, arry As Single
                     arrx = X
                     arry = Y
+                    SnapPt = 0
                     Call FindClosestPt(arrx, arry, SnapPt)
                     Y = arry
                     X = arrx
@@ -259,9 +263,10 @@ ErrorHandler:
             ' The repaint erases the previous rubber band. The band is drawn outside OnPaint, so
             ' the next repaint removes it.
             Me.Refresh()
-            Dim m_Pen As New Pen(Color.Black, 1)
-            m_Pen.DashStyle = System.Drawing.Drawing2D.DashStyle.DashDotDot
-            Me.CreateGraphics.DrawRectangle(m_Pen, DragX1, DragY1, DragX2 - DragX1, DragY2 - DragY1)
+            Using ScrGraphics As Graphics = Me.CreateGraphics, m_Pen As New Pen(Color.Black, 1)
+                m_Pen.DashStyle = System.Drawing.Drawing2D.DashStyle.DashDotDot
+                ScrGraphics.DrawRectangle(m_Pen, DragX1, DragY1, DragX2 - DragX1, DragY2 - DragY1)
+            End Using
         End If
     End Sub
 
@@ -366,9 +371,11 @@ ErrorHandler:
         ' lies within LowPt to HighPt.
         If Val(answer) < 10000 Then FoundPoint = Val(answer)
         If FoundPoint >= LowPt And FoundPoint <= HighPt Then
-            m_ZoomX = East(FoundPoint)
-            m_ZoomY = North(FoundPoint)
-            St = ""
+            If North(FoundPoint) <> 0 Then
+                m_ZoomX = East(FoundPoint)
+                m_ZoomY = North(FoundPoint)
+                St = ""
+            End If
         ElseIf Len(answer) = 6 And Not IsNumeric(Strings.Left(answer, 2)) And IsNumeric(Mid(answer, 3, 4)) And
                 InStr(1, answer, " ") = 0 Then
             answer = UCase(answer)
@@ -516,7 +523,7 @@ ErrorHandler:
             oPrinterSettings.DefaultPageSettings.Margins.Bottom = 50
             oPrinterSettings.DefaultPageSettings.Margins.Right = 50
             frmMain.PD1.PrinterSettings = oPrinterSettings
-            frmMain.PD1.ShowDialog()
+            If frmMain.PD1.ShowDialog() <> DialogResult.OK Then Exit Sub
             lngWidth = oPrinterSettings.DefaultPageSettings.PaperSize.Width
             lngHeight = oPrinterSettings.DefaultPageSettings.PaperSize.Height
             Me.WindowState = FormWindowState.Normal
@@ -559,6 +566,7 @@ ErrorHandler:
         m_lngZoomX = m_ZoomX
         m_lngZoomY = m_ZoomY
         ZoomFactor = m_ZF
+        Dim m_lngRect As RectangleF = m_URect
 
         oPrinterSettings.DefaultPageSettings.Landscape = True
         oPrinterSettings.DefaultPageSettings.Margins.Left = 50
@@ -566,7 +574,7 @@ ErrorHandler:
         oPrinterSettings.DefaultPageSettings.Margins.Bottom = 50
         oPrinterSettings.DefaultPageSettings.Margins.Right = 50
         frmMain.PD1.PrinterSettings = oPrinterSettings
-        frmMain.PD1.ShowDialog()
+        If frmMain.PD1.ShowDialog() <> DialogResult.OK Then Exit Sub
         Me.WindowState = FormWindowState.Normal
         If Me.Width <> standardX And Me.Height <> standardY Then
             Me.Width = standardX
@@ -575,6 +583,7 @@ ErrorHandler:
             m_ZoomY = m_lngZoomY
             m_Res = m_lngRes
             m_ZF = ZoomFactor
+            m_URect = m_lngRect
             m_blnInitial = False
             Me.Refresh()
         End If
@@ -583,6 +592,7 @@ ErrorHandler:
             PrintForm1.PrinterSettings = frmMain.PD1.PrinterSettings
             PrintForm1.Print()
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             MainMenu1.Visible = True
         End Try
@@ -769,16 +779,16 @@ ErrorHandler:
             ' Ticks with a non-positive projected north or east are skipped. The m_Res test keeps
             ' the divisions below from dividing by zero.
             If TickN(i) > 0 And TickE(i) > 0 And m_Res > 0 Then
-                X = ((TickE(i) - LowEast) / m_Res) + 20
-                Y = ((HighNorth - TickN(i)) / m_Res) + 40
+                X = ((TickE(i) - LowEast) / m_Res)
+                Y = ((HighNorth - TickN(i)) / m_Res) + 24
                 e.Graphics.DrawLine(m_Pen, X - 5, Y, X + 5, Y)
                 e.Graphics.DrawLine(m_Pen, X, Y - 5, X, Y + 5)
             End If
         Next i
         For i = 1 To 4
             If TickN(i) > 0 And TickE(i) > 0 And m_Res > 0 Then
-                X = ((TickE(i) - LowEast) / m_Res) + 20
-                Y = ((HighNorth - TickN(i)) / m_Res) + 40
+                X = ((TickE(i) - LowEast) / m_Res)
+                Y = ((HighNorth - TickN(i)) / m_Res) + 24
                 ' Ticks 1 and 2 are on the east bound and 3 and 4 on the west. The longitude label
                 ' goes above the tick and the latitude label below.
                 If i < 3 Then
@@ -1134,8 +1144,8 @@ ErrorHandler:
                     System.Drawing.Drawing2D.DashStyle.Solid
                 pt1 = Val(Strings.Left(arrHistory(Pt), 4))
                 Pt2 = Val(Mid(arrHistory(Pt), 6, 4))
-                ' Only the first point number is tested against the array bounds.
-                If UBound(East) >= pt1 Then
+                ' Both point numbers are tested against the array bounds.
+                If UBound(East) >= pt1 And UBound(East) >= Pt2 Then
                     PX = ((East(pt1) - WestLim) / m_Res)
                     PText = ((LowNorth - North(pt1)) / m_Res) + 24
                     XX = ((East(Pt2) - WestLim) / m_Res)
@@ -1145,7 +1155,7 @@ ErrorHandler:
                 End If
             End If
         Next Pt
-        Me.Text = "North = " & (m_URect.Bottom + m_URect.Height \ 2).ToString("##,###,###") & "  East = " & _
+        Me.Text = "North = " & (m_URect.Top - m_URect.Height \ 2).ToString("##,###,###") & "  East = " & _
                   (m_URect.Left + m_URect.Width \ 2).ToString("##,###,###") & "  Zoom factor=" & _
                   Str(m_ZF)
         ' A non-empty ErrString falls through into the handler, where it is shown and logged.
