@@ -151,9 +151,9 @@ ErrorHandler:
         ' that panel shows "Insert".
         On Error Resume Next
         If Control.IsKeyLocked(Keys.Insert) Then
-            StatusBar1.Items(0).Text = "Insert"
+            StatusBar1.Items(1).Text = "Insert"
         Else
-            StatusBar1.Items(0).Text = "Overwrite"
+            StatusBar1.Items(1).Text = "Overwrite"
         End If
     End Sub
 
@@ -237,18 +237,23 @@ ErrorHandler:
         Dim intRow As Integer = DGV1.CurrentRow.Index
         ' intRow is 0-based while Mid is 1-based, so grid row N reads character N of strKeySet.
         ' Letters give 0 from Val and are replaced by 10 to 14 below.
-        intKeySet = CInt(Val(Mid(strKeySet, intRow, 1)))
-        If Mid(strKeySet, intRow, 1) = "T" Then intKeySet = 10
-        If Mid(strKeySet, intRow, 1) = "E" Then intKeySet = 11
-        If Mid(strKeySet, intRow, 1) = "W" Then intKeySet = 12
-        If Mid(strKeySet, intRow, 1) = "H" Then intKeySet = 13
-        If Mid(strKeySet, intRow, 1) = "F" Then intKeySet = 14
+        If intRow > 0 Then
+            intKeySet = CInt(Val(Mid(strKeySet, intRow, 1)))
+            If Mid(strKeySet, intRow, 1) = "T" Then intKeySet = 10
+            If Mid(strKeySet, intRow, 1) = "E" Then intKeySet = 11
+            If Mid(strKeySet, intRow, 1) = "W" Then intKeySet = 12
+            If Mid(strKeySet, intRow, 1) = "H" Then intKeySet = 13
+            If Mid(strKeySet, intRow, 1) = "F" Then intKeySet = 14
+        Else
+            ' Row 0, the record type cell, uses key class 3, as in frmBBKEditor.
+            intKeySet = 3
+        End If
 
         CheckKeyPress(e, CShort(intKeySet))
 
         ' Handled is set here, after CheckKeyPress, so a typed space is always discarded. The flag
         ' is then cleared so the next key is judged afresh.
-        e.Handled = blnFlag
+        If blnFlag Then e.Handled = True
         blnFlag = False
 
     End Sub
@@ -268,7 +273,7 @@ ErrorHandler:
 
         ' Grid rows map one-to-one to RecFld, so the saved record keeps the field count it was
         ' loaded with.
-        For intNumRecs = 0 To UBound(RecFld)
+        For intNumRecs = 0 To Math.Min(UBound(RecFld), DGV1.Rows.Count - 1)
             RecFld(intNumRecs) = CStr(DGV1.Rows(intNumRecs).Cells(1).Value)
         Next
 
