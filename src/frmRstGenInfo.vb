@@ -123,7 +123,7 @@ ErrHandler:
                 cmdCancel.PerformClick()
             Case Keys.F1
                 ' F1 opens the reset leveling page inside the help file in the application folder.
-                Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm" & "\ResetLeveling.htm")
+                Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm", HelpNavigator.Topic, "ResetLeveling.htm")
         End Select
     End Sub
 
@@ -407,7 +407,7 @@ ErrHandler:
                 End If
             Case 46     'period
                 ' A period is accepted only directly after a digit 0-9.
-                If LastChar = "" OrElse Asc(LastChar) < 48 Or Asc(LastChar) > 57 Then
+                If LastChar = "" OrElse Asc(LastChar) < 48 OrElse Asc(LastChar) > 57 Then
                     ErrMsg = "A digit must precede a decimal!"
                 End If
                 If LastChar = "." Then
