@@ -21,7 +21,7 @@ Friend Class frmSunPos
         Dim Month_Renamed As Double, Day_Renamed As Double
         Dim MyDateTime As Date
         Dim JD As Double, RtASC As Double, Decl As Double, SunDist As Double, Sunaz As Double
-        Dim LMST As Double, HrAngle As Double, I As Short, TimeStr As String = ""
+        Dim LMST As Double, HrAngle As Double, I As Double, TimeStr As String = ""
         Dim rad2 As Double, T As Double, Latit As Double, PhiF As Double
         Dim alt As Double, moonaz As Double, Azimuth As String = ""
         ' Input fields must be valid.
@@ -43,7 +43,7 @@ Friend Class frmSunPos
                 ' If the time is over 24 hours, then break it up into
                 ' days and hours, such that 25.6 becomes 1 day and 1.6
                 ' hours.
-                I = CShort(Me.txtGMTOffset.Text)
+                I = Val(Me.txtGMTOffset.Text)
                 ' The offset is GMT minus local, so adding it turns local hours into GMT hours.
                 ' For example, 20.0 + 5 gives 25.0, which the step below turns into 1.0 on the
                 ' next day.
