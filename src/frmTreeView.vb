@@ -33,10 +33,10 @@ Public Class frmTreeView
 ByVal sKey As String, ByVal sKeyName As String, _
 ByRef oNameValue As Object) As String
 
-        Dim readHandle As Microsoft.Win32.RegistryKey
+        Dim readHandle As Microsoft.Win32.RegistryKey = Nothing
         Dim sValue As String = ""
         Try
-            readHandle = MainKey.OpenSubKey(sKey, True)
+            readHandle = MainKey.OpenSubKey(sKey, False)
             If readHandle Is Nothing Then _
 Throw New System.Exception( _
 "The Registry SubKey provided doesn't exist!")
@@ -46,6 +46,8 @@ Throw New System.Exception( _
             sValue = oNameValue.ToString
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error: Reading Registry Value", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If readHandle IsNot Nothing Then readHandle.Close()
         End Try
         ' Any failure returns an empty string.
         Return sValue
