@@ -156,12 +156,17 @@ Public Class frmZenith
                     If Trim(txtUpR.Text) = "" Then
                         txtUpR.Focus()
                         If strInstModel = "TDM5005" Then
+                            If cboBSFS.Text = "BS" Then
+                                intPtr = 1
+                            Else
+                                intPtr = 3
+                            End If
                             If Trim(arrZenDMS(intPtr)) <> "" Then
                                 x = Supplement(arrHorDMS(intPtr))
                                 y = Explement(arrZenDMS(intPtr))
                                 x = Replace(x, ".", "")
                                 x = Microsoft.VisualBasic.Left(x, 3) & "." & Mid$(x, 5, 2) & Mid$(x, 8)
-                                y = Replace(arrZenDMS(1), ".", "")
+                                y = Replace(y, ".", "")
                                 y = Microsoft.VisualBasic.Left(y, 3) & "." & Mid$(y, 5, 2) & Mid$(y, 8)
                                 strCommand(0) = "POSIT/A/" & x & "/" & y & vbCrLf
                                 strCommand(1) = ""
@@ -200,7 +205,7 @@ MyErrorHandler:
     End Sub
 
     Private Sub txt_Gotfocus(ByVal sender As System.Object, ByVal e As System.EventArgs) _
-  Handles txtSetNum.GotFocus, txtTimeOut.GotFocus, txtLowD.GotFocus, txtUpR.GotFocus,
+  Handles txtSetNum.GotFocus, txtTimeOut.GotFocus, txtLowD.GotFocus, txtUpR.GotFocus, txtTargSep.GotFocus,
   cboBSFS.GotFocus, txtStartTime.GotFocus, txtLowR.GotFocus,
   txtUpD.GotFocus, cboComPort.GotFocus
         Dim strCtlName As String
@@ -402,10 +407,9 @@ MyErrorHandler:
                 ' screen.
                 Exit Sub
             End If
-        Else
+        End If
             vt2 = 360 - vt2
-            ' After R is turned into 360 - R, the spread equals |D + R - 360| in seconds, so a
-            ' shown spread is at most 30.
+            ' After R is turned into 360 - R, the spread equals |D + R - 360| in seconds.
             sprd = Math.Abs(vt1 - vt2) * 3600
             txtUpSprd.Text = Fmt(sprd, "#0.0")
             ' Example: D = 85 00 10 and R = 274 59 40 give 360 - R = 85 00 20, a spread of 10.0
@@ -414,7 +418,6 @@ MyErrorHandler:
             DegToDMS(vt1, txtUpMn.Text, 2, 1, False, False)
             txtUpD.Text = ""
             txtUpR.Text = ""
-        End If
         ' hz1 and hz2 hold the lower target's zenith readings, despite their names.
         If Math.Abs(hz1 + hz2 - 360) * 3600 > 30 Then
             strMsg = "Lower D/R spread exceeds 30 seconds!" & vbCrLf & "Reshoot?"
@@ -424,7 +427,7 @@ MyErrorHandler:
                 txtLowR.Text = ""
                 Exit Sub
             End If
-        Else
+        End If
             hz2 = 360 - hz2
             sprd = Math.Abs(hz1 - hz2) * 3600
             txtLowSprd.Text = Fmt(sprd, "#0.0")
@@ -432,7 +435,6 @@ MyErrorHandler:
             DegToDMS(hz1, txtLoMn.Text, 2, 1, False, False)
             txtLowD.Text = ""
             txtLowR.Text = ""
-        End If
         btnSave.Enabled = True
         btnComp.Enabled = False
         btnSave.Focus()
@@ -529,8 +531,9 @@ MyErrorHandler:
     Private Sub btnKeybd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnKeybd.Click
         Dim strCtlName As String
 
-        ' ctlHadFocus is set only by txt_Gotfocus, so one of its boxes must have had focus before
-        ' KEYB is pressed.
+        ' ctlHadFocus is set only by txt_Gotfocus, so KEYB does nothing until one of its boxes
+        ' has had focus.
+        If ctlHadFocus Is Nothing Then Exit Sub
         strCtlName = ctlHadFocus.Name
         Select Case strCtlName
             Case "txtTimeOut", "txtSetNum", "txtStartTime"
