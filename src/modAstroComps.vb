@@ -485,7 +485,7 @@ Module modAstroComps
 		SinC = Math.Sin(DegToRad(2 * (MoonLon - SunLon)))
 		CosC = Math.Cos(DegToRad(2 * (MoonLon - SunLon)))
 		K1 = 2.6093076799522522E-11
-		MoonInvDist = 1 / (38440200000.0# + K1 * (0.05489972 * CosA + 0.0030139792560783998 * (CosA * CosA - SinA * SinA) + 0.007700097477899999 * CosB + 0.005595638415999999 * CosC))
+		MoonInvDist = 1 / 38440200000.0# + K1 * (0.05489972 * CosA + 0.0030139792560783998 * (CosA * CosA - SinA * SinA) + 0.007700097477899999 * CosB + 0.005595638415999999 * CosC)
 		
 		'  Hour angle of the mean sun at the observer
 		Tmp = gmt
