@@ -155,7 +155,7 @@ Module modCalcs
 
         '---Returns the arc cotangent of X
 
-        Acot = Math.Atan(X) + 2 * Math.Atan(1)
+        Acot = 2 * Math.Atan(1) - Math.Atan(X)
 
     End Function
 
@@ -309,7 +309,7 @@ Module modCalcs
             End If
         ElseIf TypeOf objNumber Is System.DateTime Then
             Fmt = Format(objNumber, FormatStr)
-        ElseIf IsNothing(objNumber) Then
+        ElseIf IsNothing(objNumber) OrElse IsDBNull(objNumber) Then
             Fmt = ""
         ElseIf Double.IsNegativeInfinity(objNumber) Then
             Fmt = ""
@@ -578,7 +578,7 @@ FmtLatLonErrorMgs:
             Else
                 strLatOrLon = Mid(strLatOrLon, intSign + 1)
                 intSign = InStr(strLatOrLon, """")
-                arrSplit(2) = Left(strLatOrLon, intSign - 1)
+                If intSign > 0 Then arrSplit(2) = Left(strLatOrLon, intSign - 1) Else arrSplit(2) = strLatOrLon
             End If
         ElseIf InStr(strLatOrLon, Chr(176)) > 1 Then
             ReDim arrSplit(2)
@@ -599,7 +599,7 @@ FmtLatLonErrorMgs:
             Else
                 strLatOrLon = Mid(strLatOrLon, intSign + 1)
                 intSign = InStr(strLatOrLon, """")
-                arrSplit(2) = Left(strLatOrLon, intSign - 1)
+                If intSign > 0 Then arrSplit(2) = Left(strLatOrLon, intSign - 1) Else arrSplit(2) = strLatOrLon
             End If
         ElseIf InStr(strLatOrLon, "-") > 1 Then
             ' A "-", "," or space after the first character splits the text directly into parts.
@@ -686,6 +686,9 @@ FmtLatLonErrorMgs:
                 arrSplit(2) = (Val(arrSplit(2)) * 60).ToString
 
                 arrSplit(1) = Left(arrSplit(1), InStr(arrSplit(1), ".") - 1)
+            Else
+                ReDim Preserve arrSplit(2)
+                arrSplit(2) = "00"
             End If
         ElseIf UBound(arrSplit) < 1 Then
             ' A lone value is treated as whole degrees with "00" minutes and seconds.
@@ -716,7 +719,7 @@ FmtLatLonErrorMgs:
             Case 0 : arrSplit(2) = Fmt(arrSplit(2), "00")
             Case 1 : arrSplit(2) = Fmt(arrSplit(2), "00.0")
             Case 2 : arrSplit(2) = Fmt(arrSplit(2), "00.00")
-            Case 3 : arrSplit(2) = Fmt(arrSplit(2), "00.0")
+            Case 3 : arrSplit(2) = Fmt(arrSplit(2), "00.000")
             Case 5 : arrSplit(2) = Fmt(arrSplit(2), "00.00000")
         End Select
 
@@ -784,6 +787,7 @@ FmtLatLonErrorMgs:
         Select Case intDot
             Case 0
                 ' A whole number such as "1234" gives "12+34".
+                If Len(strHold) < 2 Then Return "0+0" & strHold
                 Return Left(strHold, Len(strHold) - 2) & "+" & Mid(strHold, Len(strHold) - 1)
             Case 2
                 ' One whole digit is zero-filled: 5.5 gives "0+05.5".
@@ -1277,7 +1281,7 @@ FmtLatLonErrorMgs:
 
         On Error Resume Next
 
-        If UBound(arrItems) - LBound(arrItems) < 2 Then Exit Sub
+        If UBound(arrItems) - LBound(arrItems) < 1 Then Exit Sub
 
         For intCount = LBound(arrItems) + 1 To UBound(arrItems)
             dblThis = arrItems(intCount) 'hold the original data
@@ -1311,7 +1315,7 @@ FmtLatLonErrorMgs:
 
         On Error Resume Next
 
-        If UBound(arrItems) - LBound(arrItems) < 2 Then Exit Sub
+        If UBound(arrItems) - LBound(arrItems) < 1 Then Exit Sub
 
         For intCount = LBound(arrItems) + 1 To UBound(arrItems)
             strHold = arrItems(intCount)
@@ -1376,7 +1380,7 @@ FmtLatLonErrorMgs:
 
         On Error Resume Next
 
-        If UBound(arrItems) - LBound(arrItems) < 2 Then Exit Sub
+        If UBound(arrItems) - LBound(arrItems) < 1 Then Exit Sub
 
         For intCount = LBound(arrItems) + 1 To UBound(arrItems)
             strHold = arrItems(intCount)
@@ -1927,8 +1931,8 @@ SDev2ErrorHandler:
             '---Find the mean, ignoring all rejections
             dblMaxDiff = 0
             For intCount = LBound(arrMeas) To UBound(arrMeas)
-                If Val(arrMeas(intCount)) <> 0 Then
-                    dblTotal = dblTotal + arrMeas(intCount)
+                If arrMeas(intCount) <> "" Then
+                    dblTotal = dblTotal + Val(arrMeas(intCount))
                     intCount2 = intCount2 + 1
                 End If
             Next
@@ -2040,7 +2044,7 @@ ErrorHandler:
                 If Math.Sign(DeltaY) = 1 Then
                     AngRad = Math.PI / 2
                 Else
-                    AngRad = Math.PI * 3 / 2
+                    AngRad = Math.PI / 2
                 End If
             End If
             If Math.Sign(DeltaX) = -1 Then
@@ -3038,8 +3042,9 @@ ErrorHandler:
 
         ErrMsg = ""
 
-        ' Only directions equal to within 1e-8 radian count as parallel.
-        If Math.Abs(AzRad1 - AzRad2) < 0.00000001 Then
+        ' Directions whose difference has a sine within 1e-8 of zero, same or opposite, count as
+        ' parallel.
+        If Math.Abs(Math.Sin(AzRad1 - AzRad2)) < 0.00000001 Then
             ErrMsg = "No intersection"
             Exit Sub
         End If
