@@ -32,7 +32,7 @@ Partial Module modChkDFile
                          "KY", "LA", "MA", "MD", "ME", "MI", "MN", "MO", _
                          "MS", "MT", "NC", "ND", "NE", "NH", "NJ", "NM", _
                          "NV", "NY", "OH", "OK", "OR", "PA", "RI", "SC", _
-                         "SD", "TN", "UT", "VA", "VT", "WA", "WI", "WV", "WY"
+                         "SD", "TN", "TX", "UT", "VA", "VT", "WA", "WI", "WV", "WY"
                         IsValidDatumCombo = True
                     Case Else
                         IsValidDatumCombo = False
