@@ -225,7 +225,7 @@ Partial Module modChkDFile
             ' destroyed (condition X).
             If CCode <> "X" Then
                 Select Case MCode
-                    Case "DA", "DB", "DD", "DE", "DG", "DH", "DJ", "DK", "DM", "Do", "DP", "DQ", "DR", "DS", "DT", "DU", "DV", "DW", "DZ"
+                    Case "DA", "DB", "DD", "DE", "DG", "DH", "DJ", "DK", "DM", "DO", "DP", "DQ", "DR", "DS", "DT", "DU", "DV", "DW", "DZ"
                         PrintLine(F2, "--(WARNING) No stamping found For disk type monument.")
                         PrntSSNWarn(F2)
                 End Select
@@ -605,7 +605,7 @@ Partial Module modChkDFile
                                         PrintLine(F2, "--(ERROR) PR distance units cannot be blank when FPR code is [" & strStbC & "].")
                                         PrntSSNErr(F2)
                                     ElseIf strR = "CM" Then
-                                        If Val(strM) < 0 Or Val(strM) > 999 Then
+                                        If Val(strM) <= 0 Or Val(strM) > 999 Then
                                             PrintLine(F2, "--(ERROR) PR distance [" & strM & "] out of range.  Must be > 0 CM and <= to 999 CM.")
                                             PrntSSNErr(F2)
                                         End If
@@ -763,7 +763,6 @@ Partial Module modChkDFile
                                             PrintLine(F2, TAB(11), "--OR-- FPR code, rod/pipe depth, and rod/pipe depth units must be filled-in.")
                                             PrntSSNErr(F2)
                                         End If
-                                    End If
                                     If strD = "FT" Then
                                         If Val(strR) < 10 Then
                                             PrintLine(F2, "--(ERROR) Invalid setting code [" & Scode & "] for a shallow setting.")
@@ -780,6 +779,7 @@ Partial Module modChkDFile
                                             PrintLine(F2, "--(ERROR) Rod/pipe depth [" & strR & strD & "] is out of range.")
                                             PrntSSNErr(F2)
                                         End If
+                                    End If
                                     End If
                                 End If
                                 If strM = vbNullString Then
@@ -1037,6 +1037,8 @@ Partial Module modChkDFile
                                 PrntSSNWarn(F2)
                             End If
                     End Select
+                    strTmp = Trim$(Mid$(DRec, 468, 8))
+                    If dtMon = Nothing AndAlso strTmp <> vbNullString AndAlso isValidDate(strTmp) Then dtMon = CnvDt2(strTmp)
                     If Trim(strR) = "CGS" Then
                         If MCode = "DV" Then 'CODEMGR-204 'CODEMGR-408
                             PrintLine(F2, "--(WARNING) Organization logo [" & strR & "] is not used with disk type [DV].")
@@ -1054,7 +1056,7 @@ Partial Module modChkDFile
                             PrintLine(F2, "--(WARNING) Organization logo [" & strR & "] is not used with disk type [DB].")
                             PrintLine(F2, TAB(11), "Check disk rubbing or photo to determine correct entry.")
                             PrntSSNWarn(F2)
-                        ElseIf dtMon < #1/1/1970# Then
+                        ElseIf dtMon <> Nothing AndAlso dtMon < #1/1/1970# Then
                             PrintLine(F2, "--(WARNING) Organization logo [" & strR & "] not used before 1/01/1970.")
                             PrintLine(F2, TAB(11), "Check disk rubbing or photo to determine correct entry.")
                             PrntSSNWarn(F2)
