@@ -324,7 +324,7 @@ ChkMkPos_Exit:
             End If
             ' Val reads the leading number, so "0012" gives 12 and passes. Any decimal point is
             ' rejected even when the value is whole, as in "12.0".
-            If Val(strVMark) <= 0 Or InStr(1, strVMark, ".") > 0 Then
+            If Val(strVMark) <= 0 Or InStr(1, strVMark, ".") > 0 Or strVMark Like "*[!0-9]*" Then
                 PrintLine(F2, "--(ERROR) Vertical mark number [" & strVMark & "] is invalid.")
                 PrintLine(F2, VB.TAB(11), "The vertical mark number must be an integer and be greater than zero.")
                 PrntSSNErr(F2)
