@@ -114,7 +114,7 @@ Partial Module modChkDFile
                 PrintLine(F2, "--(WARNING) The letters 'BM' should not appear in designation.")
                 PrntSSNWarn(F2)
             End If
-            If Left(strInput, 10) = "BENCHMARK " Or InStr(1, strInput, " BENCH MARK ") > 0 Or Right(strInput, 11) = " BENCH MARK" Then
+            If Left(strInput, 11) = "BENCH MARK " Or InStr(1, strInput, " BENCH MARK ") > 0 Or Right(strInput, 11) = " BENCH MARK" Then
                 PrintLine(F2, "--(WARNING) The words 'BENCH MARK' should not appear in designation.")
                 PrntSSNWarn(F2)
             End If
