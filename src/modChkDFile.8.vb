@@ -57,6 +57,7 @@ Partial Module modChkDFile
                         Case Else
                             PrintLine(F2, "--(Error) [" & strChar & "] In special application codes Is invalid For")
                             PrintLine(F2, TAB(11), "condition code [" & CCode & "] And monumentation code [" & MCode & "].")
+                            PrntSSNErr(F2)
                     End Select
                 Next i
 
@@ -107,7 +108,11 @@ Partial Module modChkDFile
             End If
 
             If blnC = True Then
-                If VB.Left(T, 2) = "RB" And VB.Mid(T, 5, 2) = State Then blnS = True
+                If VB.Left(T, 2) = "RB" Then
+                    ' The next RB row after the matched state ends that state's rows.
+                    If blnS Then Exit For
+                    If VB.Mid(T, 5, 2) = State Then blnS = True
+                End If
                 If blnS = True Then
                     If VB.Left(T, 2) = "RC" Then
                         ' The first RC row with this FIPS decides the result; a name mismatch is
@@ -188,7 +193,7 @@ Partial Module modChkDFile
                     End If
                 Case "US"
                     Select Case State
-                        Case "AK", "AL", "AR", "As", "AZ", "CA", "CO", "DC", "DE", "FL", "GA", "GU", "HI", "IA", "ID", "IL", "In", "KS", "KY", "LA", "MA", "MD", "Me", "MI", "MN", "MO", "MQ", "MS", "MT", "NC", "ND", "NE", "NH", "NJ", "NM", "NV", "NY", "OH", "OK", "Or", "PA", "PR", "RI", "SC", "SD", "TN", "TX", "UM", "UT", "VA", "VQ", "VT", "WA", "WI", "WV", "WY"
+                        Case "AK", "AL", "AR", "AS", "AZ", "CA", "CO", "DC", "DE", "FL", "GA", "GU", "HI", "IA", "ID", "IL", "IN", "KS", "KY", "LA", "MA", "MD", "ME", "MI", "MN", "MO", "MQ", "MS", "MT", "NC", "ND", "NE", "NH", "NJ", "NM", "NV", "NY", "OH", "OK", "OR", "PA", "PR", "RI", "SC", "SD", "TN", "TX", "UM", "UT", "VA", "VQ", "VT", "WA", "WI", "WV", "WY"
                             PrintLine(F2, "--(Error) County name Is blank.")
                             PrntSSNErr(F2)
                         Case "BQ", "JQ", "TQ", "WQ"
