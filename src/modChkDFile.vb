@@ -162,6 +162,8 @@ Partial Module modChkDFile
 		NumDesc = 0
 		NumErrs = 0
 		NumWarn = 0
+		SSN = 0
+		CCode = ""
 
 		ReDim Desig(1)
 		ReDim Pids(1)
@@ -327,11 +329,12 @@ Partial Module modChkDFile
 					CCode = Mid(Desc, 12, 1)
 
 					ReDim IDBFields(0)
+					dtLastOcc = Nothing
 					' A lookup is made only when there is a PID, the IDB has data and position 579
 					' is not "X".
 					If strPID <> "" And blnNoIntConn = False And Mid(Desc, 579, 1) <> "X" Then
-						' IDBIdx is never reset between headers. Each search starts from the
-						' previous match, and entries before that match are not looked at again.
+						' Each search starts from the first entry of the IDB array.
+						IDBIdx = 0
 						Do While IDBIdx <= UBound(arrIDBData)
 
 							'the following blank rows should not exist in the
@@ -493,6 +496,12 @@ Partial Module modChkDFile
 		'------------------------------------------------------------------------
 		' Check the last descriptive text header
 
+		If blnFirstPass <> True Then
+			Print(F2, "--(WARNING) No parent pid and designation found for reset mark.")
+			PrntSSNWarn(F2)
+			blnFirstPass = True
+		End If
+
 		If SSN > 0 Then
 			If blnPosRecHit(SSN) = False Then
 				PrintLine(F2, "--(ERROR) No position record found.")
@@ -559,11 +568,12 @@ Partial Module modChkDFile
 
 		PrintLine(F2, "")
 		PrintLine(F2, "THE FOLLOWING DESCRIPTIONS WILL NOT BE LOADED:")
+		lngSeqCount = 0
 
 		' Print the descriptions which are not approved for loading
 		For iSSN = 1 To 9999
-			' lngSeqCount is not reset after the first list, so the line breaks in this list
-			' follow on from the count left by the loaded list.
+			' lngSeqCount is reset after the first list, so the line breaks in this list
+			' start from the beginning of a line.
 			If ProjDesc(iSSN) = "X" Then
 				Print(F2, iSSN.ToString("0000") & " ")
 				lngSeqCount = lngSeqCount + 1
