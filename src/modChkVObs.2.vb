@@ -251,7 +251,7 @@ Partial Module modChkVObs
       End If
       If RecNum > 1 Then
         For lin = 1 To UBound(lstSeq) - 1
-          If Mid(lstSeq(lin), 7, 4) = "*41*" Then UnitsPt40 = Mid(lstSeq(lin), 78, 3)
+          If Mid(lstSeq(lin), 1, 4) = "*41*" Then UnitsPt40 = Mid(lstSeq(lin), 72, 3)
           ' Duplicates are judged on column 7 onward, so records that differ only by sequence
           ' number still match. *90* records and records followed by a *42* are exempt.
           If lstSeq(lin) = Mid(strTemp, 7) And LastOINIT = UnitsPt40 Then
@@ -1250,7 +1250,7 @@ Partial Module modChkVObs
                     Call PrntErr(errFN, strTemp, 1, 80, RecNum, errtxt, NumErrs)
                   End If
                 End If
-                RunDate = CDate(strDate & " " & strBeginingTime)
+                If IsDate(strBeginingTime) Then RunDate = CDate(strDate & " " & strBeginingTime)
                 If RunDate < TStartField Then
                   errtxt = "Running date precedes start of field work date in *10* record (" & Format(TStartField, "yyyyMMdd") & ")"
                   Call PrntErr(errFN, strTemp, 11, 6, RecNum, errtxt, NumErrs)
@@ -1536,7 +1536,7 @@ Partial Module modChkVObs
                 errtxt = "Either stadia intercepts or distance must be shown"
                 Call PrntErr(errFN, strTemp, 49, 17, RecNum, errtxt, NumErrs)
               End If
-            ElseIf Trim(Mid(strTemp, 61, 5)) <> "" And blnDL = False Then
+            ElseIf Trim(Mid(strTemp, 61, 5)) <> "" And blnDL = True Then
               errtxt = "Either stadia intercepts or distance must be shown"
               Call PrntErr(errFN, strTemp, 49, 17, RecNum, errtxt, NumErrs)
             End If
