@@ -12,8 +12,8 @@ Partial Module modChkVObs
         PrintLine(F2, Rec)
         ' The carets line up under the faulty columns. For example, StartCol 5 and NumChar 3 give
         ' four spaces and then "^^^", under columns 5 to 7. No caret line is written when StartCol
-        ' is 1 or less or NumChar is 0 or less, so an error starting at column 1 shows no marker.
-        If StartCol > 1 And NumChar > 0 Then PrintLine(F2, Space(StartCol - 1) & New String("^"c, NumChar))
+        ' is less than 1 or NumChar is 0 or less.
+        If StartCol >= 1 And NumChar > 0 Then PrintLine(F2, Space(StartCol - 1) & New String("^"c, NumChar))
         PrintLine(F2, TAB(5), "--(Error) Line " & Format(RecNum, "#####0 ") & ErrMsg)
         PrintLine(F2, "")
         PrintLine(F2, "")
