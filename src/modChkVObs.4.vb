@@ -255,7 +255,7 @@ ErrHandler:
                 Case 32 '--Blank
                 Case 43 '--Plus sign
                     If Iter <= 1 Then Exit Select
-                    If Asc(LastChar) < 48 Or Asc(LastChar) > 57 Or Asc(NextChar) < 48 Or Asc(NextChar) > 57 Then
+                    If Asc(Mid(Rec, Iter - 1, 1)) < 48 Or Asc(Mid(Rec, Iter - 1, 1)) > 57 Or Asc(NextChar) < 48 Or Asc(NextChar) > 57 Then
                         Msg = "A plus sign In designation must be preceded And followed by a digit [0-9]."
                         Call PrntErr(F2, Rec, Iter, 1, RecNum, Msg, NumErrs)
                     End If
@@ -366,7 +366,7 @@ ErrHandler:
         '---------------- Process File -------------------------------------
 
         Do While Not EOF(infilenum)
-            Input(infilenum, strInRec)
+            strInRec = LineInput(infilenum)
             ' The record type is in columns 7-10. All other records are skipped.
             If Mid(strInRec, 7, 4) = "*41*" Or Mid(strInRec, 7, 4) = "*42*" Then
                 At11to16 = Fmt(Mid(strInRec, 17, 4), "0000")    ' Legacy station code
