@@ -465,7 +465,7 @@ Partial Module modChkVObs
 						warning = True
 					End If
 					col36Y = True
-					Warn = False
+					Warn = True
 
 				Case "C"    'collimation record
 
@@ -767,7 +767,7 @@ Partial Module modChkVObs
 								Print(FreeNum, Fmt(i + 1, "####0") & " 44-47 ")
 								PrintLine(FreeNum, "Warning-Ending time < 0500.  May be PM rather than 24-hr time")
 								ObsFields(i) = Left(ObsFields(i), 104) & Fmt(i + 1, "####0")
-								NumErr = NumErr + 1
+								NumWarn = NumWarn + 1
 							End If
 
 						End If
@@ -1025,7 +1025,7 @@ Partial Module modChkVObs
 						' When the next line is a C record, its date (columns 21-26) selects the
 						' instrument entry. Otherwise ColDate keeps the last C date, or today's
 						' date before any C record.
-						If Left(ObsFields(i + 1), 1) = "C" Then
+						If i < UBound(ObsFields) AndAlso Left(ObsFields(i + 1), 1) = "C" Then
 							SS2 = Mid(ObsFields(i + 1), 23, 2) & "/" & Mid(ObsFields(i + 1), 25, 2) & "/" & Mid(ObsFields(i + 1), 21, 2)
 
 							If IsDate(SS2) Then
@@ -1096,7 +1096,7 @@ Partial Module modChkVObs
 					End If
 
 					If Trim(Mid(ObsFields(i), 42, 3)) = "" Then
-						Print(FreeNum, Fmt(i + 1, "####0") & " 42-24 ")
+						Print(FreeNum, Fmt(i + 1, "####0") & " 42-44 ")
 						PrintLine(FreeNum, "Error-Rod 2 code blank")
 						ObsFields(i) = Left(ObsFields(i), 104) & Fmt(i + 1, "####0")
 						NumErr = NumErr + 1
@@ -1382,7 +1382,7 @@ Partial Module modChkVObs
 						Else
 							If Not IsNumeric(Mid(ObsFields(i), 41, 2)) Then
 								Print(FreeNum, Fmt(i + 1, "####0") & " 41-42 ")
-								PrintLine(FreeNum, "Error-Invalid number of backsight measurements")
+								PrintLine(FreeNum, "Error-Invalid number of foresight measurements")
 								ObsFields(i) = Left(ObsFields(i), 104) & Fmt(i + 1, "####0")
 								NumErr = NumErr + 1
 							End If
@@ -1715,7 +1715,7 @@ Partial Module modChkVObs
 							NumWarn = NumWarn + 1
 						End If
 						' The foresight check is skipped for the setup just before the E record.
-						If DDD < 0.5 And Left(ObsFields(i + 1), 1) <> "E" Then
+						If DDD < 0.5 AndAlso (i = UBound(ObsFields) OrElse Left(ObsFields(i + 1), 1) <> "E") Then
 							Print(FreeNum, Fmt(i + 1, "####0") & " 28-34 ")
 							Print(FreeNum, "Warning-Foresight reading (" & Fmt(DDD, "0.00000"))
 							PrintLine(FreeNum, ") below 0.5 meter")
@@ -1789,6 +1789,7 @@ Partial Module modChkVObs
 						If GrPrTemp <> 0 Then Warn = False
 						LastLoPrTemp = GrPrTemp
 					Else
+						Warn = False
 						Print(FreeNum, Fmt(i + 1, "####0") & "       ")
 						Print(FreeNum, "Error-Probe temperature(s) blank")
 						If warning Then Print(FreeNum, " - Run 'Predict Temps' from the tools menu")
