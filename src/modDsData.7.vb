@@ -219,10 +219,12 @@ Partial Module modDsdata
         ' A station with several repeated dates is added once per repeat, so duplicates are
         ' removed here.
         ErrorsChecked = RemDupsAndBlanksInArray(PIDList, True, False)
-        ' intNumPids is set only when the list has two or more entries; otherwise it keeps its
+        ' intNumPids is set only when the list has at least one entry; otherwise it keeps its
         ' incoming value.
         If UBound(PIDList) > 0 Then
             intNumPids = UBound(PIDList) + 1
+        ElseIf UBound(PIDList) = 0 AndAlso PIDList(0) <> "" Then
+            intNumPids = 1
         End If
 
         ATF(strDupRecPidFname, PIDList, "UNIX", ErrMsg, 50)
@@ -264,6 +266,11 @@ Partial Module modDsdata
 
         Do Until EOF(strDatFnum) 'Loop through entire dat file to find any bad chars
             strDatLine = LineInput(strDatFnum)
+            If EOF(strDatFnum) Then
+                If Mid(strDatLine, 8, 1) = "'" Then
+                    LinToCheck = LinToCheck & Mid(strDatLine, 9)
+                End If
+            End If
             If Left(strDatLine, 1) = "1" Or Left(strDatLine, 1) = "*" Or EOF(strDatFnum) Then
                 ' just for the start of record
                 'Note that desc for the final pid in dat file may only show up when EOF comes up
@@ -301,6 +308,7 @@ Partial Module modDsdata
                     Flag_CORS_Occurrence = False
                     LinToCheck = ""
                 End If
+                Flag_CORS_Occurrence = False
                 If frmMain.PB.Value < frmMain.PB.Maximum Then frmMain.PB.Value = frmMain.PB.Value + 1
 
             ElseIf Mid(strDatLine, 8, 7) = "  PID  " Then
@@ -333,6 +341,8 @@ Partial Module modDsdata
         ErrorsChecked = RemDupsAndBlanksInArray(BadCharPIDList, True, False)
         If UBound(BadCharPIDList) > 0 Then
             intNumPids = UBound(BadCharPIDList) + 1
+        ElseIf UBound(BadCharPIDList) = 0 AndAlso BadCharPIDList(0) <> "" Then
+            intNumPids = 1
         End If
 
         ATF(strBadCharPidFName, BadCharPIDList, "UNIX", ErrMsg, 50)
@@ -366,6 +376,11 @@ Partial Module modDsdata
 
         Do Until EOF(strDatFnum) 'Loop through entire dat file to find OPUS mentions
             strTextLine = LineInput(strDatFnum)
+            If EOF(strDatFnum) Then
+                If Mid(strTextLine, 8, 1) = "'" Then
+                    LinToCheck = LinToCheck & Mid(strTextLine, 9)
+                End If
+            End If
             If Left(strTextLine, 1) = "1" Or Left(strTextLine, 1) = "*" Or EOF(strDatFnum) Then
                 ' just for the start of record
                 'Note that desc for the final pid in dat file may only show up when EOF comes up
@@ -406,6 +421,8 @@ Partial Module modDsdata
         ErrorsChecked = RemDupsAndBlanksInArray(OPUSPIDList, True, False)
         If UBound(OPUSPIDList) > 0 Then
             intNumPids = UBound(OPUSPIDList) + 1
+        ElseIf UBound(OPUSPIDList) = 0 AndAlso OPUSPIDList(0) <> "" Then
+            intNumPids = 1
         End If
 
         ATF(strOPUSPidFName, OPUSPIDList, "UNIX", ErrMsg, 50)
