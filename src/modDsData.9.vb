@@ -135,7 +135,7 @@ Partial Module modDsdata
                     blnHasTheWord = False      'Lets the person decide to get rid of the NR if appropriate.
                 End If
             ElseIf Mid(strDataLine, 10, 7) = "HISTORY" Then
-                If Mid(strDataLine, 33, 14) = "MARK Not FOUND" Then blnHasNR = True
+                If Mid(strDataLine, 33, 14) = "MARK NOT FOUND" Then blnHasNR = True
             ElseIf Mid(strDataLine, 8, 1) = "'" Then     'Conclusion of a points units
 
                 If blnHasTheWord And blnHasNR Then
