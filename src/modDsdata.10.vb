@@ -82,6 +82,7 @@ Partial Module modDsdata
             ErrMsg = "Problem Pids" & vbCrLf & ErrMsg
             Exit Sub
         End If
+        ReDim arrTst(0)
 
         fnum = FreeFile()
 
@@ -489,24 +490,24 @@ ErrorHandler:
                 End If
 
                 If isValidPID(arrPIDS(0)) Then
-                    If i > 0 Then
+                    If i > 0 And UBound(arrPIDS) > 0 Then
 
                         For intFirstArrayIndex = LBound(arrTst) To UBound(arrTst)
-                            ' Duplicates are judged on field 3, so the line needs at least four
-                            ' fields. arrTst(0) starts empty, which means a line with an empty
-                            ' field 3 is always removed.
-                            If arrPIDS(3) = arrTst(intFirstArrayIndex) Then
-                                PrintLine(fnum, arrPIDS(3), TAB(8), "Duplicate IID found and removed.")
+                            ' Duplicates are judged on field 1, the IID, so the line needs at least
+                            ' two fields. arrTst(0) starts empty, which means a line with an empty
+                            ' field 1 is always removed.
+                            If arrPIDS(1) = arrTst(intFirstArrayIndex) Then
+                                PrintLine(fnum, arrPIDS(1), TAB(8), "Duplicate IID found and removed.")
                                 arrIng(i) = ""
                             End If
                         Next
 
                     End If
                     ' Only kept lines are recorded, so a removed line never causes later matches.
-                    If arrIng(i) <> "" Then
+                    If arrIng(i) <> "" And UBound(arrPIDS) > 0 Then
                         intArrayIndex = intArrayIndex + 1
                         ReDim Preserve arrTst(intArrayIndex)
-                        arrTst(intArrayIndex) = arrPIDS(3)
+                        arrTst(intArrayIndex) = arrPIDS(1)
                     End If
                 Else
                     arrIng(i) = ""
