@@ -113,7 +113,7 @@ Partial Module modDsdata
         FileClose()
         frmMain.PB.Visible = False
         Dim Removed As Boolean = RemDupsAndBlanksInArray(TempArr, True, False)
-        If UBound(TempArr) > 0 Then intNumPids = UBound(TempArr) + 1
+        If UBound(TempArr) >= 0 AndAlso TempArr(0) <> "" Then intNumPids = UBound(TempArr) + 1
         ATF(strUnkPidFName, TempArr, "UNIX", ErrMsg, 0)
     End Sub
     Public Sub FindKeyWord(ByVal strDatFileName As String, ByVal strKeyWord As String, ByVal strPidFileName As String, ByRef intNumPids As Integer, ByRef Errmsg As String)
@@ -145,7 +145,7 @@ Partial Module modDsdata
         FileClose()
         frmMain.PB.Visible = False
         Dim Removed As Boolean = RemDupsAndBlanksInArray(TempArr, False, False)
-        If UBound(TempArr) > 0 Then intNumPids = UBound(TempArr) + 1
+        If UBound(TempArr) >= 0 AndAlso TempArr(0) <> "" Then intNumPids = UBound(TempArr) + 1
         ATF(strPidFileName, TempArr, "UNIX", Errmsg, 50)
     End Sub
     Public Sub FindSuperSeded(ByVal strDatFileName As String, ByVal strSearch As String, ByRef intNumPids As Integer, ByRef arrPids() As String, ByRef ErrMsg As String)
@@ -182,7 +182,7 @@ Partial Module modDsdata
             ErrMsg = "Unable to sort Pid array"
             Exit Sub
         End If
-        intNumPids = y
+        If y > 0 Then intNumPids = UBound(arrPids) + 1 Else intNumPids = 0
 
     End Sub
     Public Sub FindSeeCondition(ByVal strDatFileName As String, ByRef intNumPids As Integer, ByRef arrPids() As String, ByRef ErrMsg As String)
@@ -243,7 +243,7 @@ Partial Module modDsdata
                 y2 += 1
             End If
         Next
-        If arrPids(0) = "" Then
+        If y2 = 0 Then
             Exit Sub
         End If
         RemDupsAndBlanksInArray(arrPids, True, False)
