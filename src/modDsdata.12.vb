@@ -131,7 +131,7 @@ nxtUpdte:
 			'VALUES AND REMOVE OTHERS
 			'
 			'
-			If InStr(strSaveSent, "Station") > 0 Then blnStation = True
+			If InStr(strSaveSent, "STATION") > 0 Then blnStation = True
 			' The text can be empty here when every slot in the range was blank. The status
 			' becomes "N" and no period is added, but the replacements, the wrap and the rewrite
 			' still run.
@@ -316,7 +316,7 @@ ReIns012:
 				strSaveSent = Replace(strSaveSent, "HEAD WALL", "HEADWALL", 1, -1, CompareMethod.Binary)
 				' Compacts dashes after STAMPED and around "---" so the stamped text stays
 				' attached to the word before it.
-				strSaveSent = Replace(strSaveSent, " STAMPED -- ", "STAMPED---", 1, -1, CompareMethod.Binary)
+				strSaveSent = Replace(strSaveSent, " STAMPED -- ", " STAMPED---", 1, -1, CompareMethod.Binary)
 				strSaveSent = Replace(strSaveSent, " --- ", "---", 1, -1, CompareMethod.Binary)
 				' Single space around the length units. The two-space FEET and FOOT forms below
 				' collapse spacing on one side only.
