@@ -57,10 +57,10 @@ Partial Module modDsdata
         GetIntDsdata1(arrpids, t, sname, 240, ErrMsg)
         ' Drops the progress banner so it does not end up in the saved text.
         t = Replace(t, "Starting Datasheet Retrieval..." + vbCrLf, "")
-        ' The combined file is written in both modes, and a write error stops before any
-        ' splitting.
-        STF(frmMain.FBD1.SelectedPath + "\" + "Datasheets.dat", t, ErrMsg)
-        If ErrMsg <> "" Then Exit Sub
+        ' The combined file is written in both modes, to the last chosen directory. A write error
+        ' stops before any splitting, and in the combined view it is returned after viewing.
+        STF(LastDir + "Datasheets.dat", t, ErrMsg)
+        If ErrMsg <> "" And Oneperfile Then Exit Sub
 
         If Oneperfile Then
             ' A line starting with "1" opens a new datasheet. The lines gathered before it are
@@ -85,7 +85,7 @@ Partial Module modDsdata
                     ' Mid is 1-based. "DESIGNATION" sits in columns 10-20, and the value runs from
                     ' column 25 to the end of the line.
                     If Mid(arrToutput(i), 10, 11) = "DESIGNATION" Then
-                        pid = Trim(Mid(arrToutput(i), 25))
+                        pid = String.Join("_", Trim(Mid(arrToutput(i), 25)).Split(IO.Path.GetInvalidFileNameChars()))
                     ElseIf Mid(arrToutput(i), 8, 5) = "  PID" Then
                         strLeft = Mid(arrToutput(i), 25, 6)
                     End If
@@ -350,6 +350,7 @@ Partial Module modDsdata
 
         For i = LBound(tbOut) To UBound(tbOut)
             dblLat1 = DMSToRad(tbOut(i))
+            If i <= UBound(tbDat) AndAlso tbDat(i) <> "" AndAlso UBound(Split(tbDat(i), "|")) > 31 AndAlso Left(Split(tbDat(i), "|")(31), 1) = "S" Then dblLat1 = -dblLat1
             dblLon1 = DMSToRad(tbPos(i))
             sOut += "PID   | KM  |DIRECTION|" + Fmt3("DESIGNATION", 30) + "|SET BY|DATE SET|M |S |C|REC_BY|DATE REC|ST|CNT|           STAMPING           |  LATITUDE   |   LONGITUDE  " + vbCrLf +
                 New String("-"c, 160) + vbCrLf
