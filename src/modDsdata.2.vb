@@ -623,7 +623,7 @@ Partial Module modDsdata
             Print(FileNum, Desc.DeflecYr)
             If Desc.GModel = "12A " Then
                 Print(FileNum, "A")
-            ElseIf Desc.GModel = "12B" Then
+            ElseIf Desc.GModel = "12B " Then
                 Print(FileNum, "B")
             End If
             PrintLine(FileNum, " derived deflections.")
@@ -747,6 +747,7 @@ Partial Module modDsdata
             ' again here for the address.
             Call UTMConst(UTMZne, tLon, 0)                      '20120423
             Call GPPCTM(UTMZne, tLat, tLon, tUTMN, tUTME, tMerid, tConv)
+            If Desc.Hemi1 = "S" Then tUTMN = 10000000 - tUTMN
             Select Case Desc.HTech
                 Case "X"
                     Call UTM2USNG(Desc.Hemi1, tLat, Mid(UTMZne, 9, 2), tUTME, tUTMN, 1, USNGAddr, ErrMsg)
@@ -876,13 +877,14 @@ Partial Module modDsdata
             FileOpen(MonFile, modWriteDesc.SupportFilePath & "Monument.dat", OpenMode.Input)
             ' Each line of Monument.dat is read as code;text. A line without ";" gives Pos = 0,
             ' and Left(MonLine, -1) then throws. If no code matches, the loop stops at end of file
-            ' with MonLine still holding the last line read, and that line's text is printed.
+            ' and no marker text is printed.
             Do Until EOF(MonFile)
                 MonLine = LineInput(MonFile)
                 Pos = InStr(1, MonLine, ";")
                 MonCode = Left(MonLine, Pos - 1)
                 If MonCode = IPt Then Exit Do
             Loop
+            If MonCode <> IPt Then MonLine = ""
             FileClose(MonFile)
             Print(FileNum, " " & PointID & "_MARKER: " & Desc.SurfMkr & " = ")
             PrintLine(FileNum, UCase(Mid(MonLine, Pos + 1)))
