@@ -109,12 +109,12 @@ Partial Module modDsdata
       DsDataLine = LineInput(lngFileNum)
       If (Left(DsDataLine, 25) = Space(25)) Or (DsDataLine = "") Then
         ' Before the first station, skipped lines still count toward the offset, with 2 added
-        ' for each CR LF.
-        If strDsDataPID = "" Then FilePosition = FilePosition + Len(DsDataLine) + 2
+        ' for each CR LF; after it, they count toward the current block size.
+        If strDsDataPID = "" Then FilePosition = FilePosition + Len(DsDataLine) + 2 Else lngTemp = lngTemp + Len(DsDataLine) + 2
         GoTo 100
       End If
       If Left(DsDataLine, 7) = "PROGRAM" Then
-        If strDsDataPID = "" Then FilePosition = FilePosition + Len(DsDataLine) + 2
+        If strDsDataPID = "" Then FilePosition = FilePosition + Len(DsDataLine) + 2 Else lngTemp = lngTemp + Len(DsDataLine) + 2
         GoTo 100
       End If
       ' A line starting "1    " opens a station block, so the previous station's fields are
@@ -267,7 +267,6 @@ Partial Module modDsdata
     Else
       strPhotoSketch = " "
     End If
-    lngIndex = lngIndex + 1
     ReDim Preserve arrDsDataIndex(lngIndex + 1)
     arrDsDataIndex(lngIndex) = strDsDataPID & " " & strHorzOrder & " " & strVertOrder & " " & strHorzAcc & " " & strVertAcc & " " & Fmt3(strDesignation, 30) & " " _
       & Fmt3(strCounty, 23) & " " & strStatus & " " & strRodProcess & " " & strSpecial & " " & strCorsSite & " " & strSatellite & " " & strMonumentType & " " _
@@ -307,7 +306,7 @@ ErrHandler:
     screen = Join(arrDsDataIndex)
     ' The match is taken as the start of the record, and the two offsets are read relative to
     ' it.
-    Position = InStr(1, screen, strPID, CompareMethod.Binary)
+    Position = InStr(1, "| " & screen, "| " & strPID, CompareMethod.Binary)
     If Position > 0 Then
       DsDataPos = Val(Mid(screen, Position + 134, 9))
       Length = Val(Mid(screen, Position + 322, 9))
