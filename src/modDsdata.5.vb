@@ -18,12 +18,20 @@ Partial Module modDsdata
         JoinedStr = ""
         JoinedStr = Join(arrDsDataIndex, " ")
 
-        Pos = InStr(1, JoinedStr, strPID, CompareMethod.Binary)
+        Pos = 0
+        Dim RecStart As Integer = 1
+        For Each IndexRec As String In arrDsDataIndex
+            If Left(IndexRec, Len(strPID)) = strPID Then
+                Pos = RecStart
+                Exit For
+            End If
+            RecStart = RecStart + Len(IndexRec) + 1
+        Next
 
         ErrMsg = "Unable to open .dat file for writing."
         If Pos > 0 Then
-            ' Offsets are fixed distances from the first place strPID occurs in the space-joined
-            ' index, so a match inside another field gives wrong positions. Binary file positions
+            ' Offsets are fixed distances from the start of the index record that begins with
+            ' strPID in the space-joined index. Binary file positions
             ' are 1-based, hence 0 becomes 1.
             BegPos = Val(Mid(JoinedStr, Pos + 134, 9))
             If BegPos = 0 Then BegPos = 1
@@ -116,6 +124,7 @@ Err_Renamed:
                 If frmMain.PB.Value < frmMain.PB.Maximum Then
                     frmMain.PB.Value += 1
                 End If
+                On Error GoTo Err_Renamed
             End If
 
             ' LineInput already strips the line ending; these remove stray CR LF or lone LF left
@@ -245,7 +254,7 @@ Err_Renamed:
         On Error GoTo Err_Renamed
 
         jStr = Join(arrDsDataIndex, " ")
-        Pos = InStr(1, jStr, strPID, CompareMethod.Binary)
+        Pos = InStr(1, "| " & jStr, "| " & strPID, CompareMethod.Binary)
 
         If Pos > 0 Then
             ' The orders are the characters 7 and 9 positions after the PID's start in the joined
@@ -400,9 +409,10 @@ Err_Renamed:
         End Select
 
         ' Grid azimuth is the geodetic azimuth minus convergence. A single wrap by 2π keeps it
-        ' non-negative; e.g. 0.1 − 0.3 = −0.2 becomes 6.083 rad.
+        ' within 0 to 2π; e.g. 0.1 − 0.3 = −0.2 becomes 6.083 rad.
         GNRad = GeoAzRad - zAzimN
         If GNRad < 0.0# Then GNRad = 6.283185307179586 + GNRad
+        If GNRad >= 6.283185307179586 Then GNRad = GNRad - 6.283185307179586
         RadToDMS(GNRad, GNDegTx, 2, 1, True, False)
         Print(FileNum, " " & PointID + ":" + "SPC " & ZoneTx, TAB(22), "-")
         ' The mark text is cut to 40 characters so it ends before column 66.
