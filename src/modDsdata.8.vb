@@ -146,8 +146,10 @@ getnextline:
             .sbStatusBar.Items(0).Text = "Sorting PIDs..."
             .Refresh()
             blnRemDupsBlanks = RemDupsAndBlanksInArray(ArrPidsBadFormat, True, False)
-            If UBound(ArrPidsBadFormat) > 0 Then
+            If UBound(ArrPidsBadFormat) > 0 OrElse (UBound(ArrPidsBadFormat) = 0 AndAlso ArrPidsBadFormat(0) <> "") Then
                 intNumPids = UBound(ArrPidsBadFormat) + 1
+            Else
+                intNumPids = 0
             End If         '
         End With
         frmMain.sbStatusBar.Items(0).Text = "Creating PID files..."
@@ -288,8 +290,10 @@ getnextline:
             .sbStatusBar.Items(0).Text = "Sorting PIDs..."
             .Refresh()
             blnRemDupsBlanks = RemDupsAndBlanksInArray(ArrPidsBadFormat, True, False)
-            If UBound(ArrPidsBadFormat) > 0 Then
+            If UBound(ArrPidsBadFormat) > 0 OrElse (UBound(ArrPidsBadFormat) = 0 AndAlso ArrPidsBadFormat(0) <> "") Then
                 intNumPids = UBound(ArrPidsBadFormat) + 1
+            Else
+                intNumPids = 0
             End If         '
 
         End With
@@ -361,6 +365,7 @@ getnextline:
             arrBadDesig(intCount) = VB.Left(arrBadDesig(intCount), 6) &
             VB.Left(arrPids(intCount), 10) & VB.Mid(arrBadDesig(intCount), 8)
         Next intCount
+        intNumPids = intBadCount
         ATF(strDNFName, arrBadDesig, "DOS", ErrMsg, 0)
     End Sub
 
@@ -377,7 +382,7 @@ getnextline:
         Dim blnGPS As Boolean, strCurDesig As String = "", strCurPrefix As String = ""
         Dim strCurShtDesig As String = "", strNewDesig As String = ""
         Dim blnRemDupsBlanks As Boolean, intBadCount As Integer = 0
-        Dim strPreviousLine As String = ""
+        Dim strPreviousLine As String = " "
         Dim strLine2 As String
         ErrMsg = ""
         If strDatFilename = "" Then
@@ -398,6 +403,7 @@ getnextline:
 
 
                     strLine2 = strLine
+                    strPreviousLine = strLine2
                     If .PB.Value < .PB.Maximum Then .PB.Value += 1
                 ElseIf VB.Mid(strLine, 8, 7) = "  PID  " Then
                     strPid = VB.Mid(strLine, 25, 6)
@@ -410,8 +416,8 @@ getnextline:
                         arrPids(intBadCount) = strPid
                         intBadCount += 1
                     End If
-                    ' Only apostrophe lines update strPreviousLine, so other lines between two
-                    ' blank description lines do not break the run.
+                    ' Only apostrophe lines and "1" or "*" lines update strPreviousLine, so other
+                    ' lines between two blank description lines do not break the run.
                     strPreviousLine = strLine2
                 Else
                 End If
@@ -419,8 +425,10 @@ getnextline:
             FileClose()
             .PB.Visible = False
             blnRemDupsBlanks = RemDupsAndBlanksInArray(arrPids, True, False)
-            If UBound(arrPids) > 0 Then
+            If UBound(arrPids) > 0 OrElse (UBound(arrPids) = 0 AndAlso arrPids(0) <> "") Then
                 intNumPids = UBound(arrPids) + 1
+            Else
+                intNumPids = 0
             End If
         End With
 
