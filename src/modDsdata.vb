@@ -92,7 +92,12 @@ Err_:
         F1 = FreeFile()
         FileOpen(F1, NdxFile, OpenMode.Input)
         F2 = FreeFile()
-        FileOpen(F2, gblAppDataFolder & "UTMCoords.dat", OpenMode.Output)
+        Try
+            FileOpen(F2, gblAppDataFolder & "UTMCoords.dat", OpenMode.Output)
+        Catch
+            FileClose(F1)
+            Throw
+        End Try
         While Not EOF(F1)
             InSt = LineInput(F1)
             If Trim(InSt) <> "" Then
@@ -126,7 +131,12 @@ Err_:
 
         'Writing the "Cities" file
         FileOpen(F1, SupportFilePath & "\Towns.txt", OpenMode.Input)
-        FileOpen(F2, gblAppDataFolder & "UTMCities.dat", OpenMode.Output)
+        Try
+            FileOpen(F2, gblAppDataFolder & "UTMCities.dat", OpenMode.Output)
+        Catch
+            FileClose(F1)
+            Throw
+        End Try
         While Not EOF(F1)
             InSt = LineInput(F1)
             ' The town layout differs from the index: DDMMSS latitude starts at column 30, DDDMMSS
@@ -236,7 +246,12 @@ Err_:
         F1 = FreeFile()
         FileOpen(F1, SupportFilePath & "\" & strCountryFile, OpenMode.Input)
         F2 = FreeFile()
-        FileOpen(F2, gblAppDataFolder & "UTMCities.dat", OpenMode.Output)
+        Try
+            FileOpen(F2, gblAppDataFolder & "UTMCities.dat", OpenMode.Output)
+        Catch
+            FileClose(F1)
+            Throw
+        End Try
         While Not EOF(F1)
             InSt2 = LineInput(F1)
             LatDeg = Val(Mid(InSt2, 30, 2)) + Val(Mid(InSt2, 32, 2)) / 60 + Val(Mid(InSt2, 34, 2)) / 3600
