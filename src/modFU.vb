@@ -32,7 +32,7 @@ Module modFU
     ''' <summary>
     ''' Writes a per-user FEATURE_BROWSER_EMULATION value for this executable and for its
     ''' .vshost.exe name, chosen from the installed Internet Explorer major version. Every failure,
-    ''' including a missing key or an unsupported version, is swallowed by the empty Catch and
+    ''' including a missing Internet Explorer key or an unsupported version, is swallowed by the empty Catch and
     ''' leaves the registry untouched.
     ''' </summary>
     Public Sub EnsureBrowserEmulationEnabled()
@@ -72,7 +72,7 @@ Module modFU
             Else
                 Throw New Exception("Registry error")
             End If
-            strCurrent = CStr(Registry.CurrentUser.OpenSubKey(strKey).GetValue(strAppName & ".exe"))
+            strCurrent = CStr(Registry.GetValue(strRoot & strKey, strAppName & ".exe", Nothing))
             ' Writes only when the value is missing or differs, so repeated starts leave the key
             ' alone. OrElse keeps CInt from running on Nothing.
             If strCurrent Is Nothing OrElse Not (CInt(strCurrent) = intEmulation) Then
@@ -192,7 +192,7 @@ L0:
                         ' terminator and placed in front of the file text before splitting.
                         If blnAddToArray Then
                             strJoinedText = Join(arrFile, vbLf)
-                            strFiCon = strJoinedText & strFiCon
+                            If strJoinedText <> "" Then strFiCon = strJoinedText & vbLf & strFiCon
                         End If
                         ' Dropping one trailing terminator prevents an empty last element. Only
                         ' one is removed, so a file ending in a blank line still yields one empty
@@ -205,7 +205,7 @@ L0:
                         strFileType = "MAC"
                         If blnAddToArray Then
                             strJoinedText = Join(arrFile, vbCr)
-                            strFiCon = strJoinedText & strFiCon
+                            If strJoinedText <> "" Then strFiCon = strJoinedText & vbCr & strFiCon
                         End If
                         If Right(strFiCon, 1) = vbCr Then
                             strFiCon = Left(strFiCon, Len(strFiCon) - 1)
@@ -216,7 +216,7 @@ L0:
                     strFileType = "UNIX"
                     If blnAddToArray Then
                         strJoinedText = Join(arrFile, vbLf)
-                        strFiCon = strJoinedText & strFiCon
+                        If strJoinedText <> "" Then strFiCon = strJoinedText & vbLf & strFiCon
                     End If
                     If Right(strFiCon, 1) = vbLf Then
                         strFiCon = Left(strFiCon, Len(strFiCon) - 1)
@@ -378,7 +378,7 @@ L0:
                     strEoL = vbCrLf
             End Select
             If intFix = 0 Then
-                intFix = Len(strFileName)
+                intFix = Len(strFileName) + 1
                 strExt = ".txt"
             Else
                 strExt = Mid(strFileName, intFix)
@@ -386,7 +386,7 @@ L0:
             strFilePath = Left(strFileName, intFix - 1)
             FileOpen(intFileNumber, strFilePath & intCounter.ToString & strExt, OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
             For intI = LBound(arrFile) To UBound(arrFile)
-                If (intI + 1) Mod intMaxLines = 0 Then
+                If intI > 0 And intI Mod intMaxLines = 0 Then
                     FileClose(intFileNumber)
                     intCounter = intCounter + 1
                     FileOpen(intFileNumber, strFilePath & intCounter.ToString & strExt, OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
@@ -473,6 +473,7 @@ L0:
             ' The output file is excluded so it is never read while being written.
             If IO.File.Exists(arrFileNames(intI)) And arrFileNames(intI) <> strCombFileName Then
                 ' Errors from FTA go into ErrMsg and are not checked here.
+                strText = {""}
                 FTA(arrFileNames(intI), strText, strFileType, ErrMsg, False)
 
                 For intJ = LBound(strText) To UBound(strText)
@@ -867,7 +868,7 @@ ErrorHandler:
             If h = "." Then u = intI
         Next
         ' No dot makes Ext empty and lets FName run to the end.
-        If u = 0 Then u = Len(FullName) + 1
+        If u = 0 Or u < t Then u = Len(FullName) + 1
         PName = Left(FullName, t)
         FName = Mid(FullName, t + 1, u - t - 1)
         Ext = Mid(FullName, u + 1)
@@ -999,7 +1000,7 @@ L0:
         Else
             strFName = strFileName
             strFName = Replace(strFName, " ", "_")
-            Return strFileName
+            Return strFName
         End If
     End Function
 
@@ -1046,11 +1047,11 @@ L0:
             strPath = ""
         End If
 
-        intExt = InStrRev(strFileName, ".")
+        intExt = InStrRev(strName, ".")
         If intExt > 0 Then
             strName = UCase(Left(strName, intExt - 1))
             strName = Replace(strName, " ", "_")
-            strExt = LCase(Mid(strFileName, intExt + 1))
+            strExt = LCase(Mid(strFileName, Len(strPath) + intExt + 1))
             Return strPath & strName & "." & strExt
         Else
             Return UCase(strName)
@@ -1231,7 +1232,7 @@ L0:
     Public Function KillEmptyFile(ByRef strDirectory As String) As Boolean
         On Error GoTo ErrorHandler
         For Each strFile As String In My.Computer.FileSystem.GetFiles(strDirectory, FileIO.SearchOption.SearchTopLevelOnly)
-            If strFile = "" Then My.Computer.FileSystem.DeleteFile(strFile)
+            If FileLen(strFile) = 0 Then My.Computer.FileSystem.DeleteFile(strFile)
         Next
         Return True
 
@@ -1766,7 +1767,7 @@ L0:
     ''' <summary>
     ''' Deletes the files and subfolders inside each listed folder; the folders themselves remain.
     ''' </summary>
-    Public Sub DeleteTempWindowsFiles(ByVal strDelFoldersAndFiles As String)
+    Public Sub DeleteTempWindowsFiles(ByRef strDelFoldersAndFiles As String)
         Dim strCommonAppData As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
         Dim strLocalAppData As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
         Dim strWinDir As String = Environment.GetEnvironmentVariable("WINDIR", EnvironmentVariableTarget.Machine)
@@ -1824,19 +1825,22 @@ L0:
         End If
     End Sub
 
-    Private Sub DeleteFilesRecursive(ByVal strFolder As String, ByVal strDelFoldersAndFiles As String)
+    Private Sub DeleteFilesRecursive(ByVal strFolder As String, ByRef strDelFoldersAndFiles As String)
         Dim strDir As String = ""
         Dim strFile As String = ""
         Dim S As String = ""
 
-        ' A missing folder or a failed delete ends the work on that folder, and its remaining
-        ' entries stay.
+        ' A missing folder ends the work on that folder, and an entry that cannot be deleted is
+        ' skipped.
         Try
             For Each sub_Dir As String In Directory.GetDirectories(strFolder)
                 strDir = sub_Dir
                 If strDir <> "" Then
-                    Directory.Delete(sub_Dir, True)
-                    strDelFoldersAndFiles = strDelFoldersAndFiles & vbCrLf & strDir
+                    Try
+                        Directory.Delete(sub_Dir, True)
+                        strDelFoldersAndFiles = strDelFoldersAndFiles & vbCrLf & strDir
+                    Catch
+                    End Try
                     strDir = ""
                 End If
             Next
@@ -1844,10 +1848,13 @@ L0:
             For Each foundFile As String In Directory.GetFiles(strFolder)
                 strFile = foundFile
                 If strFile <> "" Then
-                    Dim file As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(foundFile)
-                    S = file.Length.ToString
-                    System.IO.File.Delete(foundFile)
-                    strDelFoldersAndFiles = strDelFoldersAndFiles & vbCrLf & strFile & "  " & S & " bytes"
+                    Try
+                        Dim file As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(foundFile)
+                        S = file.Length.ToString
+                        System.IO.File.Delete(foundFile)
+                        strDelFoldersAndFiles = strDelFoldersAndFiles & vbCrLf & strFile & "  " & S & " bytes"
+                    Catch
+                    End Try
                 End If
             Next
 
@@ -1881,11 +1888,13 @@ L0:
                 strDestFullPath = Replace(strFiles(intI), strSorceFPath, strDestinationFolder)
                 Try
                     File.Move(strFiles(intI), strDestFullPath)
-                Catch
-                    ' Only a failed move onto the same path is reported. Other failures are
-                    ' skipped silently.
+                Catch ex As Exception
+                    ' A failed move onto the same path is reported as already existing, and other
+                    ' failures are reported with their message.
                     If strFiles(intI) = strDestFullPath Then
                         strMsg = strMsg & "File (" & strDestFullPath & ") not moved.  File already exists." & vbCrLf
+                    Else
+                        strMsg = strMsg & "File (" & strFiles(intI) & ") not moved.  " & ex.Message & vbCrLf
                     End If
                 End Try
                 frmMain.PB.Value = intI
