@@ -82,13 +82,14 @@ Module modFormUtil
             "." & My.Application.Info.Version.Minor.ToString("00") & "." & gblRevision
 
         If oForm.WindowState <> FormWindowState.Minimized Then
-            ' Setting keys carry the monitor count, so each monitor setup keeps its own layout.
+            ' Setting keys carry the monitor count for two to four monitors, and no suffix
+            ' otherwise, so each monitor setup keeps its own layout.
             ' With gblMonitors = 2 the keys are Top2, Left2, Width2 and Height2, the same keys
             ' SaveFormLocationSize writes.
-            strTop = "Top" & gblMonitors.ToString
-            strLeft = "Left" & gblMonitors.ToString
-            strWidth = "Width" & gblMonitors.ToString
-            strHeight = "Height" & gblMonitors.ToString
+            strTop = "Top" & If(gblMonitors >= 2 And gblMonitors <= 4, gblMonitors.ToString, "")
+            strLeft = "Left" & If(gblMonitors >= 2 And gblMonitors <= 4, gblMonitors.ToString, "")
+            strWidth = "Width" & If(gblMonitors >= 2 And gblMonitors <= 4, gblMonitors.ToString, "")
+            strHeight = "Height" & If(gblMonitors >= 2 And gblMonitors <= 4, gblMonitors.ToString, "")
 
             oForm.Top = CInt(GetSetting(My.Application.Info.Title, oForm.Name, strTop, "0"))
             oForm.Left = CInt(GetSetting(My.Application.Info.Title, oForm.Name, strLeft, "0"))
@@ -151,13 +152,13 @@ Module modFormUtil
         If oForm.Height > arrScreenBoundsHeight(intCurrentScreen) Then _
             oForm.Height = arrScreenBoundsHeight(intCurrentScreen)
 
-        ' This holds the form's bottom edge, which is compared with the screen's height. With a
-        ' screen Height of 1080, a form at Top 700 with Height 500 has its bottom at 1200, so it
+        ' This holds the form's bottom edge, which is compared with the screen's bottom edge. With a
+        ' screen at Top 0 with Height 1080, a form at Top 700 with Height 500 has its bottom at 1200, so it
         ' is moved up to the screen's top.
         intScreenFormIsOn = oForm.Top + oForm.Height
         'This checks if form is on the current screen. If not the form
         'is moved to the monitor's top.
-        If intScreenFormIsOn > arrScreenBoundsHeight(intCurrentScreen) Then _
+        If intScreenFormIsOn > arrScreenBoundsTop(intCurrentScreen) + arrScreenBoundsHeight(intCurrentScreen) Then _
             oForm.Top = arrScreenBoundsTop(intCurrentScreen)
     End Sub
 
@@ -493,8 +494,10 @@ Module modFormUtil
         Dim Erase_Add As Boolean = True
 
         ' Copy selected text to the clipboard.
-        My.Computer.Clipboard.Clear()
-        My.Computer.Clipboard.SetText(TB.SelectedText)
+        If TB.SelectedText <> "" Then
+            My.Computer.Clipboard.Clear()
+            My.Computer.Clipboard.SetText(TB.SelectedText)
+        End If
         Dim CntrlIns As Boolean
         Dim ShftIns As Boolean
         Dim CtrlD As Boolean
