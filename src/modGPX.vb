@@ -53,11 +53,11 @@ Module modGPX
 		Select Case OutputFileType
 			Case "HH"
 				' Replace swaps every ".gpx" in the path, not just the extension.
-				OutFile = Replace(InpFileName, ".gpx", "-hh.txt")
+				OutFile = Replace(InpFileName, ".gpx", "-hh.txt", 1, -1, CompareMethod.Text)
 			Case "Delimited"
-				OutFile = Replace(InpFileName, ".gpx", "_Delim.txt")
+				OutFile = Replace(InpFileName, ".gpx", "_Delim.txt", 1, -1, CompareMethod.Text)
 			Case Else
-				OutFile = Replace(InpFileName, ".gpx", ".txt")
+				OutFile = Replace(InpFileName, ".gpx", ".txt", 1, -1, CompareMethod.Text)
 		End Select 'OutputFileType
 		
 		If My.Computer.FileSystem.FileExists(OutFile) Then
@@ -72,6 +72,7 @@ Module modGPX
 		SaveSetting(My.Application.Info.Title, "Settings", "RecAgcy", strAgcy)
 		
 		FTA((InpFileName), arrInLines, "", x, False)
+		If x <> "" Then MsgBox(x) : Exit Sub
 		
 		F = FreeFile()
 		FileOpen(F, OutFile, OpenMode.Output)
@@ -260,7 +261,7 @@ EH:
 	''' all found.
 	''' </summary>
 	Public Sub ChkGPXFile(ByRef strGPXFileName As String, ByRef ErrMsg As String)
-		Dim i As Short
+		Dim i As Integer
 		Dim GPXLocsFound As Boolean
 		Dim GPXNameFound As Boolean
 		Dim GPXCmtFound As Boolean
@@ -300,7 +301,7 @@ EH:
 		
 		' When positions are found, the later messages begin with a line break.
 		If Not GPXLocsFound Then ErrMsg = "No way point positions were found in the file."
-		If Not GPXNameFound Then ErrMsg &= vbCrLf & "No PIDs were found in file within <name></name>."
+		If Not GPXPIDFound Then ErrMsg &= vbCrLf & "No PIDs were found in file within <name></name>."
 		If Not GPXCmtFound And Not GPXDescFound Then ErrMsg &= vbCrLf & "No designations were found in the file within <desc></desc> or <cmt></cmt>."
 		
 	End Sub
