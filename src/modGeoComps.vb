@@ -40,7 +40,7 @@ Module modGeoComps
         tmp1 = dbh * (1 - e2)
         'Get deflection of plumb line   not used here.
         tmp2 = 0.0#
-        Elong = (dbh / (1 + ep2 * Math.Pow(Math.Cos(LatRad1), 2) * AzRad))
+        Elong = (dbh / (1 + ep2 * Math.Pow(Math.Cos(LatRad1), 2) * Math.Pow(Math.Cos(AzRad), 2)))
         'get coordinates in geodetic system
         Ns1 = dbh * Math.Cos(LatRad1)
         Zs1 = tmp1 * Math.Sin(LatRad1)
@@ -68,8 +68,8 @@ Module modGeoComps
         LatRad2 = Math.Atan((Rb2 * (1 + ep2)) / (Math.Sqrt(Math.Pow(Nb2, 2) + Math.Pow(Eb2, 2))))
         'get longitude 2
         Dim geocc As Double
-        ' The ratio serves directly as the longitude difference in radians (tan x ≈ x).
-        geocc = -Eb2 / Nb2
+        ' The arctangent of the ratio gives the longitude difference in radians.
+        geocc = Math.Atan(-Eb2 / Nb2)
         LonRad2 = LonRad1 + geocc
 
         Dim B3B, B6B As Double
@@ -317,13 +317,13 @@ Errhappened:
         If (CLon > CO) Then CLon = CLon - TPiR
         If (Math.Abs(CLon) > CO) Then CLon = CLon + TPiR
         ' The default azimuths are π/2 forward and 3π/2 back for a positive longitude difference,
-        ' and the reverse for a negative one. They stand whenever either point's reduced-latitude
-        ' sine is at or below 5e-15.
+        ' and the reverse for a negative one. They stand whenever both points' reduced-latitude
+        ' sines are at or below 5e-15.
         faz = COn
         If (CLon < 0.0#) Then faz = 3 * faz
         baz = faz + CO
         If (baz > TPiR) Then baz = baz - TPiR
-        If ((Math.Abs(sinU1) > 5.0E-15) And (Math.Abs(sinU2) > 5.0E-15)) Then
+        If ((Math.Abs(sinU1) > 5.0E-15) Or (Math.Abs(sinU2) > 5.0E-15)) Then
             SingU2 = Sin * cosu2 / (sinU2 * cosu1 - Cos * sinU1 * cosu2)
             SingU5 = Sin * cosu1 / (sinU1 * cosu2 - Cos * sinU2 * cosu1)
             AU1 = SigmU4 / cosu1
