@@ -21,10 +21,11 @@ Partial Module modGoogle
         ErrMsg = ""
         ' 78 is the column where the name field read below starts.
         Call SortStringList(arrPidList, 78)
-        ' The other file names come from replacing ".kml" in KMLFile, so "x.kml" gives
-        ' "x-Pids.txt", "x.gpx" and "x_SA.txt". The match is case-sensitive.
-        ptFN = Replace(KMLFile, ".kml", "-Pids.txt") : gpxFN = Replace(KMLFile, ".kml", ".gpx") : saFN = Replace(KMLFile, ".kml", "_SA.txt")
+        ' The other file names come from replacing the extension of KMLFile, so "x.kml" gives
+        ' "x-Pids.txt", "x.gpx" and "x_SA.txt".
+        ptFN = IO.Path.ChangeExtension(KMLFile, Nothing) & "-Pids.txt" : gpxFN = IO.Path.ChangeExtension(KMLFile, ".gpx") : saFN = IO.Path.ChangeExtension(KMLFile, Nothing) & "_SA.txt"
         SldPID = VB.FreeFile()
+        Try
         If blnOverwrite = True Then
             FileOpen(SldPID, KMLFile, OpenMode.Output)
         Else
@@ -268,6 +269,12 @@ Partial Module modGoogle
         PrintLine(KMLPID, "</gpx>")
         ' All three files are closed before the PID list is written.
         FileClose(SldPID, KMLPID, SAPID)
+        Catch
+            FileClose(SldPID)
+            If KMLPID <> 0 Then FileClose(KMLPID)
+            If SAPID <> 0 Then FileClose(SAPID)
+            Throw
+        End Try
         ' Blank entries are dropped before the list file is written, and only arrCh is written
         ' out.
         Call RemBlanksInArray(arrPidList, arrCh, ErrMsg)
