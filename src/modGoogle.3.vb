@@ -22,7 +22,7 @@ Partial Module modGoogle
     ' Pro is checked before the standard edition, and the x86 folder before Program Files, so the
     ' first match wins.
     If System.IO.File.Exists("C:\Program Files (x86)\Google\Google Earth Pro\client\googleearth.exe") = True Then
-      ' The trailing space separates the program from its argument.
+      ' The trailing space is trimmed when the program path is quoted for the shell.
       szGoogleEarthFile = "C:\Program Files (x86)\Google\Google Earth Pro\client\googleearth.exe " 'Use Google Earth Pro version
     ElseIf System.IO.File.Exists("C:\Program Files (x86)\Google\Google Earth\client\googleearth.exe") = True Then
       szGoogleEarthFile = "C:\Program Files (x86)\Google\Google Earth\client\googleearth.exe "
@@ -37,7 +37,7 @@ Partial Module modGoogle
 
     ' Quotes are stripped from the file name, and the name is then wrapped in quotes so a path
     ' with spaces arrives as one argument.
-    ourPid = VB.Shell(szGoogleEarthFile & """" & Replace(strKMLFile, """", "") & """", AppWinStyle.NormalFocus)    ' Start Google Earth
+    ourPid = VB.Shell("""" & RTrim(szGoogleEarthFile) & """ " & """" & Replace(strKMLFile, """", "") & """", AppWinStyle.NormalFocus)    ' Start Google Earth
   End Sub
 
 End Module
