@@ -10,12 +10,12 @@ Partial Module modGoogle
     '==========================================================
     Public Sub GoogleLookAt(ByRef F As Integer, ByRef Lat As Double, ByRef Lon As Double, ByRef El As Double, ByRef Heading As Double, ByRef Tilt As Double)
         PrintLine(F, "  <LookAt id=""ID"">")
-        PrintLine(F, "    <longitude>" & Lon.ToString & "</longitude>")
-        PrintLine(F, "    <latitude>" & Lat.ToString & "</latitude>")
+        PrintLine(F, "    <longitude>" & Lon.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</longitude>")
+        PrintLine(F, "    <latitude>" & Lat.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</latitude>")
         PrintLine(F, "    <altitudeMode>relativeToGround</altitudeMode>")
-        PrintLine(F, "    <altitude>" & El.ToString & "</altitude>")
-        PrintLine(F, "    <heading>" & Heading.ToString & "</heading>")
-        PrintLine(F, "    <tilt>" & Tilt.ToString & "</tilt>")
+        PrintLine(F, "    <altitude>" & El.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</altitude>")
+        PrintLine(F, "    <heading>" & Heading.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</heading>")
+        PrintLine(F, "    <tilt>" & Tilt.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</tilt>")
         PrintLine(F, "  </LookAt>")
     End Sub
 	
@@ -40,18 +40,18 @@ Partial Module modGoogle
         'Western longitudes negative
         If strHemi2 = "W" Then LonDeg = -LonDeg
         PrintLine(F, "  <Placemark>")
-        PrintLine(F, "    <name>" & Trim(strTownName) & "</name>")
+        PrintLine(F, "    <name>" & System.Security.SecurityElement.Escape(Trim(strTownName)) & "</name>")
         PrintLine(F, "    <styleUrl>#RedDot</styleUrl>")
         PrintLine(F, "    <Point>")
         ' KML lists longitude before latitude.
-        PrintLine(F, "      <coordinates>" & LonDeg.ToString & "," & LatDeg.ToString & "</coordinates>")
+        PrintLine(F, "      <coordinates>" & LonDeg.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & LatDeg.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</coordinates>")
         PrintLine(F, "    </Point>")
         PrintLine(F, "  </Placemark>")
         Exit Sub
 ErrHandler: 
-        ' FileClose with no argument closes every open file, not just F, so later writes to F
-        ' fail.
-        FileClose()
+        ' Report the error to the caller and close only F.
+        ErrMsg = Err.Description
+        FileClose(F)
         Exit Sub
 
     End Sub
@@ -74,12 +74,15 @@ ErrHandler:
         PrintLine(F, "    <Point>")
         ' The minus flips the sign, so a positive LonDeg is plotted west of Greenwich; LatDeg is
         ' written as given.
-        PrintLine(F, "      <coordinates>" & -LonDeg.ToString & "," & LatDeg.ToString & "</coordinates>")
+        PrintLine(F, "      <coordinates>" & (-LonDeg).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & LatDeg.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</coordinates>")
         PrintLine(F, "    </Point>")
         PrintLine(F, "  </Placemark>")
         Exit Sub
 ErrHandler: 
-        FileClose()
+        strText = Err.Description
+        Dim lngErrNum As Integer = Err.Number
+        FileClose(F)
+        Err.Raise(lngErrNum, , strText)
         Exit Sub
 
     End Sub
