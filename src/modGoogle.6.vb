@@ -403,7 +403,7 @@ Partial Module modGoogle
 
         PrintLine(F, "    <Point>")
         ' KML takes longitude first, then latitude.
-        PrintLine(F, "      <coordinates>" & dblLonDeg.ToString & "," & dblLatDeg.ToString & "</coordinates>")
+        PrintLine(F, "      <coordinates>" & dblLonDeg.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & dblLatDeg.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</coordinates>")
         PrintLine(F, "    </Point>")
         PrintLine(F, "  </Placemark>")
         ' Without this exit the handler would run and overwrite ErrMsg with an empty error
