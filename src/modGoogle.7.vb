@@ -25,8 +25,8 @@ Partial Module modGoogle
             PrintLine(F, "      <tessellate>1</tessellate>")
             PrintLine(F, "      <coordinates>")
             ' KML puts longitude before latitude.
-            PrintLine(F, "        " & Lon1.ToString & "," & Lat1.ToString)
-            PrintLine(F, "        " & Lon2.ToString & "," & Lat2.ToString)
+            PrintLine(F, "        " & Lon1.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Lat1.ToString(System.Globalization.CultureInfo.InvariantCulture))
+            PrintLine(F, "        " & Lon2.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Lat2.ToString(System.Globalization.CultureInfo.InvariantCulture))
             PrintLine(F, "      </coordinates>")
             PrintLine(F, "    </LineString>")
             PrintLine(F, "  </Placemark>")
@@ -57,7 +57,7 @@ L0:
 
     Public Sub GoogleCoordinate(ByRef F As Short, ByRef Lat As Double, ByRef Lon As Double)
 
-        PrintLine(F, "        " & Lon.ToString & "," & Lat.ToString)
+        PrintLine(F, "        " & Lon.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Lat.ToString(System.Globalization.CultureInfo.InvariantCulture))
 
     End Sub
 
@@ -104,13 +104,13 @@ L0:
                             ' Starting at 7 drops the six characters of "<name>". The text is then
                             ' cut at the closing tag and again at the first "&".
                             desig = Mid(s, 7)
-                            desig = UCase(Left(desig, InStr(2, desig, "<") - 1))
+                            desig = UCase(Left(desig, InStr(1, desig, "<") - 1))
                             If InStr(1, desig, "&") > 0 Then desig = Left(desig, InStr(1, desig, "&") - 1)
 
                         Case "styleUrl"
 
                         Case "description"
-                            If InStr(1, s, "PID") > 0 Then pid = Mid(s, InStr(2, s, "PID=") + 4, 6)
+                            If InStr(1, s, "PID=") > 0 Then pid = Mid(s, InStr(1, s, "PID=") + 4, 6)
 
                         Case "coordinates"
                             s = Mid(s, 14) '14 = len("<coordinates>") + 1
@@ -308,7 +308,7 @@ L0:
                             ' The comparison includes the tag, so only neighbours with equal
                             ' coordinates and equal tag are cleared. Cleared entries stay in the
                             ' array as empty strings.
-                            If arrLatLon(i) = arrLatLon(i - 1) Then arrLatLon(i) = ""
+                            If arrLatLon(i) = arrLatLon(i - 1) Then arrLatLon(i - 1) = ""
                         End If
                     End If
                 Next
