@@ -94,7 +94,7 @@ Partial Module modGoogle
 		' before it, so the list is sorted by mark name.
 		modCalcs.SortStringList(arrPidList, 78)
 		
-		For i = LBound(arrPidList) + 2 To UBound(arrPidList)
+		For i = UBound(arrPidList) To LBound(arrPidList) + 2 Step -1
 			' Each entry begins with the 6-character "|....|", so columns 7 to 12 hold the PID.
 			' Duplicates are blanked, not removed, and only when they sit next to each other after
 			' the sort.
@@ -139,7 +139,7 @@ Partial Module modGoogle
 		
 		Dim Sng2, Sng22, i As Integer
 		Dim strData As String
-		Dim intCnt As Short
+		Dim intCnt As Integer
 		Dim arrLL() As String
 		Dim arrCoords() As String
 		Dim sngLat, sngLon As Double
