@@ -19,7 +19,7 @@ Partial Module modIntData
 
         ReDim arrTempPIDs(UBound(arrPIDList))
         ' The batch loop below sends at most 50 requests of 100 PIDs each.
-        If UBound(arrPIDList) > 5000 Then
+        If UBound(arrPIDList) >= 5000 Then
             ErrMsg = "Request exceeds 5000 PIDs"
             Exit Sub
         End If
@@ -92,7 +92,7 @@ Partial Module modIntData
 NextRec:
             ' intCtr still holds the index where the inner loop stopped, so this ends the batches
             ' once the last PID has gone into a request.
-            If intCtr + intPBValue = UBound(arrTempPIDs) Then Exit For
+            If intCtr < 100 AndAlso intCtr + intPBValue = UBound(arrTempPIDs) Then Exit For
             If blnChangPB = True Then
                 ' Maximum was set from the list before duplicates and blanks were removed. The
                 ' guard keeps Value below it.
@@ -311,7 +311,7 @@ NextRec:
             If intLoei > 0 Then strHtml = Left(strHtml, intLoei)
             strText1 &= strHtml
 
-            If intDest + intx >= UBound(arrPIDs) Then
+            If intDest < 100 AndAlso intDest + intx >= UBound(arrPIDs) Then
                 frmMain.sbStatusBar.Items(0).Text = "Download complete"
                 Exit For
             End If
