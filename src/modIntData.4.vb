@@ -338,11 +338,11 @@ Partial Module modIntData
         Dim sngHorAz As Double
         Dim lt As String = "", lon As String = "", n As String = ""
         Dim strLatN As String = "", strLonW As String = "", dirlt As String = "", dirlon As String = ""
-        Dim z As Short
+        Dim z As Integer
         Dim strGETMSG As String = ""
         Dim strSrv As String = "", strDist As String = ""
         Dim strPath As String = ""
-        Dim g As Short, c As Short
+        Dim g As Integer, c As Integer
         Dim gplat, gplong As Double
         Dim sps As Double, lti As Double, lni As Double
         Dim len23 As Double
