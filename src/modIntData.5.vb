@@ -31,7 +31,7 @@ Partial Module modIntData
 		ReDim sNeighbors(0)
 		
 		ErrMsg = ""
-		Call GetIDBData(strChildPid, sPrimaryParentDisc, gblTimeOut, ErrMsg)
+		Call GetIDBData(strChildPid, sPrimaryParentDisc, intTimeOut, ErrMsg)
 		strChildDesig = Trim(sPrimaryParentDisc(2))
 		strLat = Mid(sPrimaryParentDisc(31), 2)
 		strLon = Mid(sPrimaryParentDisc(32), 2)
@@ -481,7 +481,7 @@ Partial Module modIntData
                 arrCtySt(j + i) = Mid(arrFipsDesc(j), 30, 28)
             Next
 
-            If j + i = UBound(arrLatLon27) Then
+            If j + i - 1 >= UBound(arrLatLon27) Then
                 Exit Sub
             End If
 
@@ -491,7 +491,7 @@ Partial Module modIntData
                 frmMain.PB.Value = j + i
             End If
 
-            If j + i > UBound(arrCtySt) Then
+            If i + 1 > UBound(arrCtySt) Then
                 Exit Sub
             End If
 
