@@ -79,7 +79,7 @@ Partial Module modIntData
         '       blnChangePB = True will change the value of the progress bar, otherwise not.
         Dim strData As String = "", strMultiData As String = "", strLatList As String, strLonList As String
         Dim strLatLon As String, intCtr As Integer, intPtCtr As Integer
-        Dim intPidCtr As Integer, dblEnd As Double
+        Dim intPidCtr As Integer
         Dim intLPid As Int32, i As Integer
 
         intLPid = 0
@@ -108,8 +108,8 @@ Partial Module modIntData
                 Do
                     i += 10
                     My.Forms.frmMain.sbStatusBar.Items(0).Text = "Unable to connect.  Retrying in " & i.ToString & " secs."
-                    dblEnd = DateAndTime.Timer + i
-                    Do While DateAndTime.Timer < dblEnd : Loop
+                    Dim swWait As System.Diagnostics.Stopwatch = System.Diagnostics.Stopwatch.StartNew()
+                    Do While swWait.Elapsed.TotalSeconds < i : Application.DoEvents() : System.Threading.Thread.Sleep(50) : Loop
                     GetIntData(strLatLon, strMultiData, gblTimeOut, 0, ErrMsg)
                     If ErrMsg = "" Then strData = strData & strMultiData : i = 0 : Exit Do
                 Loop Until i = 40
@@ -145,6 +145,9 @@ Partial Module modIntData
         For intCtr = LBound(arrRowData) To UBound(arrRowData)
             If Left(arrRowData(intCtr), 3) = "<p>" Then
                 intRowCtr += 1
+                Do While intRowCtr <= UBound(arrLat) AndAlso Trim(arrLat(intRowCtr)) = ""
+                    intRowCtr += 1
+                Loop
             ElseIf Left(arrRowData(intCtr), 8) = "<tr><td>" Then
                 ' A row like "<tr><td>A</td><td>B</td></tr>" becomes "|A|B|".
                 arrRowData(intCtr) = Replace(arrRowData(intCtr), "<tr><td>", "|")
@@ -160,9 +163,8 @@ Partial Module modIntData
         'Created:       08/31/2023
         Dim strData As String = "", strMultiData As String = "", strLat As String, strLonList As String
         Dim strLatLon As String, intCtr As Integer, intPtCtr As Integer
-        Dim dblEnd As Double
         Dim intSearchPtCtr As Int32, i As Integer, j As Integer, intWait As Integer
-        Dim intLPid As Integer
+        Dim intLPid As Integer, intNbrIdx As Integer
         Dim oneNbr As clsNeighbor41, strNbrData As String = ""
 
         ' arrNbrs is resized to match arrLat, which discards its old contents.
@@ -181,9 +183,11 @@ Partial Module modIntData
             strLat = Left(strLat, Len(strLat) - 1) : strLonList = Left(strLonList, Len(strLonList) - 1)
             strLatLon = strLatLon & strLat & "&Lon=" & strLonList & "&output=json"
             GetIntData(strLatLon, strMultiData, gblTimeOut, 3, ErrMsg)
+ParseBatch:
             If ErrMsg = "" Then
                 'Deserialize
                 Dim multiNeighborsJson As Object = JsonConvert.DeserializeObject(Of clsMultineighbor())(strMultiData)
+                intNbrIdx = intSearchPtCtr - 1
                 For i = LBound(multiNeighborsJson) To UBound(multiNeighborsJson)
                     For j = LBound(multiNeighborsJson(i).results) To UBound(multiNeighborsJson(i).results)
                         oneNbr = multiNeighborsJson(i).results(j)
@@ -194,9 +198,11 @@ Partial Module modIntData
                             "|" & oneNbr.Setting & "|" & oneNbr.Condition & "|" & oneNbr.Rec_By & "|" & oneNbr.Rec_Date & "|" & oneNbr.State & "|" & oneNbr.County & "|" & oneNbr.Stamping & _
                             "|" & oneNbr.Latitude & "|" & oneNbr.Longitude & vbCrLf
                     Next
-                    ' The i-th result set is stored at the batch offset plus i, so answers are
-                    ' taken in the order the positions were sent.
-                    arrNbrs(i + intSearchPtCtr) = strNbrData
+                    ' The i-th result set is stored at the i-th non-blank position of the batch, so
+                    ' answers are taken in the order the positions were sent.
+                    intNbrIdx += 1
+                    Do While Trim(arrLat(intNbrIdx)) = "" : intNbrIdx += 1 : Loop
+                    arrNbrs(intNbrIdx) = strNbrData
                     strNbrData = ""
                 Next
             ElseIf (InStr(1, ErrMsg, "null") > 0) Or (InStr(ErrMsg, "Unable to connect") > 0) Then
@@ -205,17 +211,17 @@ Partial Module modIntData
                 Do
                     intWait += 10
                     My.Forms.frmMain.sbStatusBar.Items(0).Text = "Unable to connect.  Retrying in " & intWait.ToString & " secs."
-                    dblEnd = DateAndTime.Timer + intWait
-                    Do While DateAndTime.Timer < dblEnd : Loop
+                    Dim swWait As System.Diagnostics.Stopwatch = System.Diagnostics.Stopwatch.StartNew()
+                    Do While swWait.Elapsed.TotalSeconds < intWait : Application.DoEvents() : System.Threading.Thread.Sleep(50) : Loop
                     GetIntData(strLatLon, strMultiData, gblTimeOut, 0, ErrMsg)
-                    If ErrMsg = "" Then strData = strData & strMultiData : intWait = 0 : Exit Do
+                    If ErrMsg = "" Then strData = strData & strMultiData : intWait = 0 : GoTo ParseBatch
                 Loop Until intWait = 40
                 If intWait = 40 Then Exit Do
             End If
             If ErrMsg <> "" Then Exit Sub
-            ' After a full pass intPtCtr is 100, and after an early exit it is the last index, so
-            ' this ends the loop once the batch reached the end of arrLat.
-            If intPtCtr + intSearchPtCtr >= UBound(arrLat) Then Exit Do
+            ' After a full pass intPtCtr is 100, so only an early exit, at the last index of arrLat,
+            ' ends the loop here.
+            If intPtCtr + intSearchPtCtr >= UBound(arrLat) And intPtCtr < 100 Then Exit Do
             If blnChangePB Then If intCtr + intSearchPtCtr < My.Forms.frmMain.PB.Maximum Then My.Forms.frmMain.PB.Value = intCtr + intSearchPtCtr
             My.Forms.frmMain.sbStatusBar.Items(0).Text = Str(intSearchPtCtr + 100) & " downloaded so far..." : My.Forms.frmMain.Refresh()
             intSearchPtCtr += 100
@@ -361,7 +367,7 @@ Partial Module modIntData
         'Purpose: this routine requests pos, ell ht, acc, and posflags from NGS
 
         Dim intLPid As Int16, intPtCtr As Int16, intSearchPtCtr As Int16, strTmpData As String = "", strPidList As String = ""
-        Dim strDsPidLists As String, dblEnd As Double
+        Dim strDsPidLists As String
 
         'BaseLineInput Data
         ErrMsg = ""
@@ -380,9 +386,13 @@ Partial Module modIntData
                 If Trim(arrPids(intPtCtr + intSearchPtCtr)) <> "" Then strPidList &= arrPids(intPtCtr + intSearchPtCtr) & "+"
                 If intPtCtr + intSearchPtCtr = UBound(arrPids) Then Exit For
             Next intPtCtr
-            strDsPidLists = strDsPidLists & Left(strPidList, Len(strPidList) - 1)
-            'Get station info data from the web for baseline input listing.
-            GetIntData(strDsPidLists, strTmpData, intTimeOut, 3, ErrMsg)
+            If strPidList <> "" Then
+                strDsPidLists = strDsPidLists & Left(strPidList, Len(strPidList) - 1)
+                'Get station info data from the web for baseline input listing.
+                GetIntData(strDsPidLists, strTmpData, intTimeOut, 3, ErrMsg)
+            Else
+                strTmpData = ""
+            End If
             If ErrMsg = "" Then
                 ' strPosData is appended to and never cleared here, so the caller must pass it in
                 ' empty.
@@ -392,12 +402,12 @@ Partial Module modIntData
                 ' strPosData.
                 Exit For
             End If
-            If intPtCtr + intSearchPtCtr >= UBound(arrPids) Then Exit For
+            If intPtCtr + intSearchPtCtr >= UBound(arrPids) And intPtCtr < 100 Then Exit For
             If intPtCtr + intSearchPtCtr < My.Forms.frmMain.PB.Maximum Then My.Forms.frmMain.PB.Value = intPtCtr + intSearchPtCtr
             My.Forms.frmMain.Refresh() : intSearchPtCtr += 100
             ' Two-second pause between batches.
-            dblEnd = DateAndTime.Timer + 2
-            Do While DateAndTime.Timer < dblEnd : Loop
+            Dim swWait As System.Diagnostics.Stopwatch = System.Diagnostics.Stopwatch.StartNew()
+            Do While swWait.Elapsed.TotalSeconds < 2 : Application.DoEvents() : System.Threading.Thread.Sleep(50) : Loop
         Next intLPid
         ' A reply with bare LF line ends is converted to CRLF.
         If InStr(1, strPosData, vbCr) = 0 Then strPosData = Replace(strPosData, vbLf, vbCrLf)
