@@ -63,7 +63,7 @@ Partial Module modIntData
             If InStr(1, strLine, "(", vbBinaryCompare) > 0 Then
                 ' The cut at "(" only feeds the tag test below; the line written to the file is
                 ' the whole original line.
-                strLine = RTrim(Left(strLine, InStr(8, strLine, "(", vbBinaryCompare) - 1))
+                If InStr(8, strLine, "(", vbBinaryCompare) > 0 Then strLine = RTrim(Left(strLine, InStr(8, strLine, "(", vbBinaryCompare) - 1))
             End If
 
             ' Blank lines also pass this test, so they are written and counted as agencies.
@@ -163,7 +163,7 @@ Partial Module modIntData
         End If
         frmMain.sbStatusBar.Items(0).Text = "Getting instrument data..."
 
-        GetIntData(strData, strResults1, gblTimeOut, 3, ErrMsg)
+        GetIntData(strData, strResults1, intTimeOut, 3, ErrMsg)
 
         frmMain.sbStatusBar.Items(0).Text = ""
 
@@ -274,7 +274,7 @@ Partial Module modIntData
 
         frmMain.sbStatusBar.Items(0).Text = "Getting rod data..."
 
-        GetIntData(strData, strResults1, gblTimeOut, 3, ErrMsg)
+        GetIntData(strData, strResults1, intTimeOut, 3, ErrMsg)
 
         frmMain.sbStatusBar.Items(0).Text = ""
 
@@ -494,7 +494,7 @@ Partial Module modIntData
             n = InStr(strResults1, "PROGRAM = ")
             If n > 0 Then 'gets rid of the debugging shtuff on the top
                 strResults1 = Mid(strResults1, n)
-            Else
+            ElseIf ErrMsg = "" Then
                 ErrMsg = "No datasheet data returned!" & vbNewLine &
                 "Try again later."
                 Exit Sub
@@ -506,7 +506,7 @@ Partial Module modIntData
             Else
                 Exit For
             End If
-            If k + offSet = UBound(arrPidList) Then Exit For
+            If k < 100 And k + offSet = UBound(arrPidList) Then Exit For
             offSet = offSet + 100
             If k + offSet < frmMain.PB.Maximum Then frmMain.PB.Value = k + offSet
             frmMain.sbStatusBar.Items(0).Text = Str(offSet) & " downloaded so far..."
