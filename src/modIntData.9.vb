@@ -11,15 +11,15 @@ Partial Module modIntData
 
     ''' <summary>
     ''' The rename request is sent only when IsValidPhotoLoader returns True. Otherwise ErrMsg is
-    ''' set and strResult is left as passed in. The photo names go into the query string exactly as
-    ''' given.
+    ''' set and strResult is left as passed in. The photo names are percent-encoded before they go
+    ''' into the query string.
     ''' </summary>
     Public Sub RenamePhotoOnServer(ByVal strpid As String, ByVal strOldPhotoName As String, ByVal _
         strNewPhotoName As String, ByRef strResult As String, ByRef ErrMsg As String)
         Dim strCmd As Object
         If IsValidPhotoLoader() = True Then
             strCmd = "https://ngsweb.ngs.noaa.gov/ImageTools/RenameImage?p=" & strpid & "&o=" _
-                & strOldPhotoName & "&n=" & strNewPhotoName & "&c=YOUR_ACCESS_CODE"
+                & Uri.EscapeDataString(strOldPhotoName) & "&n=" & Uri.EscapeDataString(strNewPhotoName) & "&c=YOUR_ACCESS_CODE"
             Call GetIntData(strCmd, strResult, gblTimeOut, 0, ErrMsg)
         Else
             ErrMsg = "You don't have permission to rename a photo!"
@@ -157,8 +157,8 @@ Partial Module modIntData
     End Sub
 
     Private Sub UploadFileCallback2(ByVal sender As Object, ByVal e As UploadFileCompletedEventArgs)
-        ' This decodes as UTF-16, not ASCII as UploadFileHttp does.
-        frmMain.sbStatusBar.Items(0).Text = System.Text.Encoding.Unicode.GetString(e.Result)
+        ' This decodes as UTF-8, not ASCII as UploadFileHttp does.
+        frmMain.sbStatusBar.Items(0).Text = System.Text.Encoding.UTF8.GetString(e.Result)
 
     End Sub
 
