@@ -71,8 +71,7 @@ Partial Module modIntData
         Dim StartTime As Date = Now
         Dim strText As String = ""
         Dim intTimeTillRetryEnds As Integer
-        Dim timeout As Single
-        Dim StartPos As Short, EndPos As Short
+        Dim StartPos As Integer, EndPos As Integer
         Dim req As System.Net.HttpWebRequest
         Dim resp As System.Net.HttpWebResponse
         Dim responseStream As StreamReader
@@ -100,16 +99,17 @@ Partial Module modIntData
             ' the program, FTP and WebClient included.
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
-            req = WebRequest.Create(strTXD)
-            req.Proxy.Credentials = CredentialCache.DefaultCredentials
-            req.UserAgent = "Mozilla/5.0 (Windows; U; MSIE 9.0; Windows NT 9.0; en-US)"
-            ' The timeout is given in seconds and the request needs milliseconds. For example, 30
-            ' becomes 30000.
-            req.Timeout = intTimeOut * 1000
-            If req.Timeout = 0 Then req.Timeout = 100000
             ' The loop runs from 0 To intRetrys, so it makes intRetrys + 1 attempts. For example,
             ' 3 retries gives 4 requests.
             For i = 0 To intRetrys
+                ' A new request for each attempt, as a used request only returns its first result.
+                req = WebRequest.Create(strTXD)
+                req.Proxy.Credentials = CredentialCache.DefaultCredentials
+                req.UserAgent = "Mozilla/5.0 (Windows; U; MSIE 9.0; Windows NT 9.0; en-US)"
+                ' The timeout is given in seconds and the request needs milliseconds. For example, 30
+                ' becomes 30000.
+                req.Timeout = intTimeOut * 1000
+                If req.Timeout = 0 Then req.Timeout = 100000
 
                 ErrMsg = ""
                 Try
@@ -186,7 +186,7 @@ Partial Module modIntData
                     ' is "/x/y".
                     StartPos = InStr(1, strRXD, "Status 404 -") + 13
                     EndPos = InStr(StartPos, strRXD, "<")
-                    ErrMsg = "The requested resource (" & Mid(strRXD, StartPos, EndPos - StartPos) & ") is unavailable."
+                    ErrMsg = "The requested resource (" & Mid(strRXD, StartPos, Math.Max(EndPos - StartPos, 0)) & ") is unavailable."
                     Exit For
 
                 ElseIf InStr(1, UCase(strRXD), "RESULT OF STRING CONCATENATION IS TOO LONG") > 0 Then
@@ -231,7 +231,7 @@ Partial Module modIntData
                     ' Adding 7 skips "ERROR:" and one more character. The message is then cut at
                     ' the first line feed and stripped of CR, LF and trailing HTML tags.
                     ErrMsg = Mid(strRXD, InStr(1, UCase(strRXD), "ERROR:") + 7)
-                    ErrMsg = Left(ErrMsg, InStr(2, ErrMsg, vbLf))
+                    If InStr(2, ErrMsg, vbLf) > 0 Then ErrMsg = Left(ErrMsg, InStr(2, ErrMsg, vbLf))
                     ErrMsg = Replace(ErrMsg, vbCr, "")
                     ErrMsg = Replace(ErrMsg, vbLf, "")
                     ErrMsg = Replace(ErrMsg, "</font>", "")
@@ -288,9 +288,11 @@ Partial Module modIntData
                     frmMain.sbStatusBar.Items(0).Text = "Unable to connect.  Retrying in " & intTimeTillRetryEnds.ToString & " sec..."
                     ' Refresh repaints the status text before the wait loop holds the thread.
                     frmMain.Refresh()
-                    timeout = DateAndTime.Timer + intTimeTillRetryEnds
-                    Do While DateAndTime.Timer < timeout
-                        '  Do nothing until elapsed
+                    Dim swWait As System.Diagnostics.Stopwatch = System.Diagnostics.Stopwatch.StartNew()
+                    Do While swWait.Elapsed.TotalSeconds < intTimeTillRetryEnds
+                        '  Keep the window responsive until elapsed
+                        Application.DoEvents()
+                        System.Threading.Thread.Sleep(50)
                     Loop
 
                 End If
@@ -392,6 +394,7 @@ errorhandler:
         Dim Resp As FtpWebResponse = CType(reqFTP.GetResponse(), FtpWebResponse)
         ' For a SIZE request, ContentLength holds the size reported by the server, in bytes.
         lngFileSize = Resp.ContentLength
+        Resp.Close()
         Exit Sub
 
 L0:
@@ -410,8 +413,8 @@ L0:
         ' Notes:
         '*******************************************************************************
 
-        Dim objUri As Uri = New Uri(strURI)
         If strURI = "" Then Exit Sub
+        Dim objUri As Uri = New Uri(strURI)
 
         ' The local file name is used as given. When it is relative, ChDir makes it land in
         ' strDLFolder. If the folder does not exist, the current directory is left as it is.
@@ -425,6 +428,8 @@ L0:
             WC.Headers.Add("User-Agent:Mozilla/5.0 (Windows; U; MSIE 9.0; Windows NT 9.0; en-US)")
             WC.Credentials = New NetworkCredential(strUserName, strPassword)
             If blnAsync = True Then
+                RemoveHandler WC.DownloadProgressChanged, AddressOf DnLdPrgCH
+                RemoveHandler WC.DownloadFileCompleted, AddressOf DnLdCompleted
                 AddHandler WC.DownloadProgressChanged, AddressOf DnLdPrgCH
                 AddHandler WC.DownloadFileCompleted, AddressOf DnLdCompleted
                 frmMain.PB.Visible = True
@@ -438,7 +443,7 @@ L0:
             End If
 
         Catch
-            WC = Nothing
+            WC = New System.Net.WebClient
             ErrMsg = "Unable to connect!"
             frmMain.PB.Visible = False
             frmMain.sbStatusBar.Items(0).Text = "Error encountered."
@@ -581,6 +586,8 @@ L0:
                 strLine = Mid(strLine, InStr(strLine, "/") + 1)
             End While
             arrLines = arr.ToArray
+            listReader.Close()
+            listResp.Close()
         Catch ex As Exception
             ErrMsg = Err.Description
         End Try
@@ -611,6 +618,7 @@ L0:
             ' StatusDescription is the server's text reply to DELE. On an error strStatus is left
             ' unchanged and ErrMsg is set.
             strStatus = listResp.StatusDescription
+            listResp.Close()
 
         Catch ex As Exception
             ErrMsg = Err.Description
