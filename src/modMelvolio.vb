@@ -517,7 +517,7 @@ ReadDESErr:
                     DesEl(SN) = Mid(RT, 2, 10)
                     ' Divides by US survey feet per metre. For example, 100 FT becomes 30.480.
                     If Mid(RT, 12, 2) = "FT" Then DesEl(SN) = Format(Val(DesEl(SN)) / 3.28083333333333#, "###0.000")
-                    If Mid(RT, 29, 1) = "1" Or Mid(RT, 29, 1) = "2" Or Mid(RT, 29, 3) = "3" Then
+                    If Mid(RT, 29, 1) = "1" Or Mid(RT, 29, 1) = "2" Or Mid(RT, 29, 1) = "3" Then
                         blnEBM(SN) = True
                         arrOrder(SN) = CShort(Val(Mid(RT, 29, 1)))
                         arrClass(SN) = CShort(Val(Mid(RT, 30, 1)))
@@ -711,17 +711,19 @@ ReadDESErr:
         ' Rods are read once and cached. RodNum 0 forces a reload, and SerialNo "0" only reloads.
         ' A copy in the working folder is preferred to the support folder.
         If RodsLoaded = False Or RodNum = 0 Then
+            ErrMsg = ""
             If System.IO.File.Exists("Rods.dat") Then
                 FTA("Rods.dat", Rods, z2, ErrMsg, False)
             Else
                 FTA(SupportFilePath & "rods.dat", Rods, z2, ErrMsg, False)
             End If
+            If ErrMsg <> "" Then Exit Sub
             RodsLoaded = True
         End If
 
         If SerialNo = "0" Then Exit Sub
 
-        ' Any load error left in ErrMsg is replaced here. The message is cleared only when a
+        ' A load error returns above, before this point. The message is cleared only when a
         ' serial matches.
         ErrMsg = "Data for rod serial number " & Trim(SerialNo) & " not found in rods.dat file!"
 
@@ -1091,7 +1093,7 @@ ReadDESErr:
                     End If
                     GPPCTM(Zone, cm, ce, ux, uy, ZN, Lon)
                     Print(FN, Format(i, "0000") & " " & Format(ux, "00000000") & " ")
-                    Print(FN, Format(uy, "00000000") & " " & Des(i))
+                    Print(FN, Format(uy, "00000000") & " " & Left(Des(i), 30))
                     PrintLine(FN, TAB(55), "  3 D " & Pid(i))
                 End If
             Next
@@ -1210,7 +1212,7 @@ gblsSortError:
         Dim NewDif As Double
         Dim ElevArr(modWriteDesc.HighSSN) As Double
         Dim FN As Integer
-        Dim i As Short, ElevPtr As Short
+        Dim i As Short, ElevPtr As Short, CmpCount As Short
         Dim strKey As String = ""
         Dim OldOrder As String, OrdCls As String, NewOrder As String, OrdClsKey As String
         Dim ThrdLine As String = ""
@@ -1321,12 +1323,20 @@ gblsSortError:
 
         FindPathTree(EndMark, StartPt, PathList, Dist, TotalDh, ErrMsg)
 
-        If ErrMsg <> "" Then Exit Sub 'shortest path not found
+        If ErrMsg <> "" Then 'shortest path not found
+            FileClose(FN)
+            frmMain.PB.Visible = False
+            frmMain.sbStatusBar.Items(0).Text = ""
+            Exit Sub
+        End If
 
         ' PathList holds 5 characters per mark: a 4-digit SSN and a separator. Under 9 characters
         ' means fewer than two marks; for example, "0012 0034 " is two marks.
         If Len(PathList) < 9 Then
             ErrMsg = "Invalid path: " & PathList
+            FileClose(FN)
+            frmMain.PB.Visible = False
+            frmMain.sbStatusBar.Items(0).Text = ""
         Else
             PrintLine(FN, "")
 
@@ -1352,11 +1362,12 @@ gblsSortError:
             For ElevPtr = LBound(ShortLine) To UBound(ShortLine)
                 SSN = Val(ShortLine(ElevPtr))
                 If ElevPtr = 0 Then
-                    Print(FN, Format(SSN, "0000") & " " & Pid(SSN), TAB(13), Des(SSN))
+                    Print(FN, Format(SSN, "0000") & " " & Pid(SSN), TAB(13), Left(Des(SSN), 30))
                     Print(FN, TAB(51), Fmt(ElevArr(SSN), "###0.00000"))
                     Print(FN, TAB(62), Fmt(DesEl(SSN), "###0.00000"))
                     PrintLine(FN, TAB(73), Fmt((ElevArr(SSN) - Val(DesEl(SSN))) * 1000, "###0.00"))
                     OldLevDh = (ElevArr(SSN) - Val(DesEl(SSN))) * 1000
+                    CmpCount = 1
                     SavePtr = SSN
                 Else
                     ' Only marks with a published elevation are compared. Each is compared with
@@ -1381,11 +1392,12 @@ gblsSortError:
                         End If
 
                         PrintLine(FN, "")
-                        Print(FN, Format(SSN, "0000") & " " & Pid(SSN), TAB(13), Des(SSN))
+                        Print(FN, Format(SSN, "0000") & " " & Pid(SSN), TAB(13), Left(Des(SSN), 30))
                         Print(FN, TAB(51), Fmt(ElevArr(SSN), "###0.00000"))
                         Print(FN, TAB(62), Fmt(DesEl(SSN), "###0.00000"))
                         PrintLine(FN, TAB(73), Fmt((ElevArr(SSN) - Val(DesEl(SSN))) * 1000, "###0.00"))
                         OldLevDh = OldLevDh + ((ElevArr(SSN) - Val(DesEl(SSN))) * 1000)
+                        CmpCount += 1
                         SavePtr = SSN
 
                     End If
@@ -1394,9 +1406,9 @@ gblsSortError:
             Next ElevPtr
 
             PrintLine(FN, "")   'Put the mean difference on file
-            ' After the For loop ElevPtr is UBound + 1, the count of all marks on the path,
-            ' including those skipped for lacking a published elevation.
-            If ElevPtr > 0 Then PrintLine(FN, TAB(13), "Mean difference", TAB(73), Fmt(OldLevDh / ElevPtr, "###0.00"))
+            ' CmpCount is the number of marks compared: the first mark and each later mark
+            ' with a published elevation.
+            If CmpCount > 0 Then PrintLine(FN, TAB(13), "Mean difference", TAB(73), Fmt(OldLevDh / CmpCount, "###0.00"))
             PrintLine(FN, "")
 
             PrintLine(FN, "* - Exceeds allowable for order and class of survey.")
@@ -1433,7 +1445,12 @@ gblsSortError:
                 For i = 0 To UBound(ShortLine) - 1
                     For ElevPtr = i + 1 To UBound(ShortLine)
                         FindPathTree(ShortLine(i), ShortLine(ElevPtr), PathList, Dist, TotalDh, ErrMsg)
-                        If ErrMsg <> "" Then Exit Sub
+                        If ErrMsg <> "" Then
+                            FileClose(FN)
+                            frmMain.PB.Visible = False
+                            frmMain.sbStatusBar.Items(0).Text = ""
+                            Exit Sub
+                        End If
 
                         DltSum1 = LvlDh(ShortLine(i), ShortLine(ElevPtr)) 'normal elevation difference
                         ' This is the published minus observed difference in mm, with the
@@ -1568,7 +1585,7 @@ gblsSortError:
                 Next
 
                 'get the number of bench marks in each class
-                For i = 1 To UBound(ShortLine)
+                For i = 0 To UBound(ShortLine)
                     ' This writes class 1 back into the global arrClass for marks with no class.
                     If arrClass(ShortLine(i)) = 0 Then arrClass(ShortLine(i)) = 1
                     If arrOrder(ShortLine(i)) = 1 And arrClass(ShortLine(i)) = 1 Then FrstCls1 = FrstCls1 + 1
