@@ -36,7 +36,7 @@ Module modPrintUtil
             ' A line over 140 characters is wrapped at the last space within its first 140
             ' characters, and that space is dropped. For example, a 200-character line with a
             ' space at 130 becomes 129 and 70 characters.
-            If Len(arrItems(intctr)) > 140 And InStr(arrItems(intctr), " ") > 1 Then
+            If Len(arrItems(intctr)) > 140 And InStr(arrItems(intctr), " ") > 0 Then
                 strItem = arrItems(intctr)
                 strOut = ""
                 Do Until Len(strItem) <= 140
