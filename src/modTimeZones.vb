@@ -75,7 +75,7 @@ Module modTimeZones
 		
         ' Cached results are reused only when country, state and county all match the last call,
         ' and Indiana is always read again from the file. Every cached letter is cleared before
-        ' the scan, but region is not, so a blank region column keeps the earlier value.
+        ' the scan, and so is region, so a blank region column falls back to the US default.
         If (strCountry <> pastCountry) Or (strState <> pastState) Or (strCounty <> pastCounty Or strState = "IN") Then
             pastCountry = ""
             pastState = ""
@@ -84,6 +84,7 @@ Module modTimeZones
             StartDST = ""
             EndDST = ""
             TZ2_Renamed = ""
+            region = ""
 
             filenumber = FreeFile()
             FileOpen(filenumber, SupportFilePath + "TimeZones.dat", OpenMode.Input)
@@ -294,7 +295,7 @@ Module modTimeZones
         ' day therefore counts as daylight time, and any moment after midnight on the end day
         ' counts as standard time. For example, 10/31/1976 00:00 is daylight and 10/31/1976 08:00
         ' is standard.
-        If dtObs >= TimeStart And dtObs <= TimeEnd Then 'Is DST, so use the DST time zone abbreviations
+        If dtObs >= Date.ParseExact(TimeStart, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) And dtObs <= Date.ParseExact(TimeEnd, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) Then 'Is DST, so use the DST time zone abbreviations
             TZ1 = StartDST
             TZ2 = TZ2_Renamed
             blnDST = True
@@ -311,7 +312,7 @@ Module modTimeZones
             Select Case strCounty
 
                 Case "CLARK", "DEARBORN", "FLOYD", "HARRISON", "OHIO"
-                    If dtObs >= TimeStart And dtObs <= TimeEnd Then
+                    If dtObs >= Date.ParseExact(TimeStart, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) And dtObs <= Date.ParseExact(TimeEnd, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) Then
                         TZ1 = "Q"
                         TZ2 = "Q"
                         blnDST = True
@@ -322,7 +323,7 @@ Module modTimeZones
                     End If
 
                 Case "JASPER", "LAKE", "LAPORTE", "NEWTON", "PORTER", "STARKE", "GIBSON", "POSEY", "SPENCER", "VANDERBURGH", "WARRICK"
-                    If dtObs >= TimeStart And dtObs <= TimeEnd Then
+                    If dtObs >= Date.ParseExact(TimeStart, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) And dtObs <= Date.ParseExact(TimeEnd, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) Then
                         TZ1 = "R"
                         TZ2 = "R"
                         blnDST = True
@@ -497,7 +498,7 @@ Module modTimeZones
                 TZName = "Samoa Standard Time"
 
             Case "Y"
-                TZName = "Wake Standard Time"
+                TZName = "Yankee Time Zone"
 
             Case "Z"
                 TZName = "UTC"
