@@ -90,12 +90,12 @@ Partial Module modTransLate
         ' stream.
         dataIn = Replace(dataIn, vbCr, "")
         dataIn = Replace(dataIn, vbLf, " ")
-        ' Keep only the text between the first "{" and " }".
+        ' Keep only the text between the first "{" and "}".
         If InStr(1, dataIn, "{") > 0 Then
             dataIn = Mid(dataIn, InStr(1, dataIn, "{") + 1)
         End If
         If InStr(1, dataIn, "}") > 0 Then
-            dataIn = Left(dataIn, InStr(1, dataIn, " }") - 1)
+            dataIn = Left(dataIn, InStr(1, dataIn, "}") - 1)
         End If
         ParseData(dataIn, EquipArray, DesigArray)
         ' Only a 7-token equipment record (indexes 1-6) supplies the serials, sngMed and the
@@ -139,7 +139,7 @@ Partial Module modTransLate
             dataIn = Mid(dataIn, InStr(1, dataIn, "{") + 1)
         End If
         If InStr(1, dataIn, "}") > 0 Then
-            dataIn = Left(dataIn, InStr(1, dataIn, " }") - 1)
+            dataIn = Left(dataIn, InStr(1, dataIn, "}") - 1)
         End If
         ParseData(dataIn, EquipArray, DesigArray)
         ' Character 13 fills both the order and the class box.
@@ -208,7 +208,7 @@ Partial Module modTransLate
             dataIn = Mid(dataIn, InStr(1, dataIn, "{") + 1)
         End If
         If InStr(1, dataIn, "}") > 0 Then
-            dataIn = Left(dataIn, InStr(1, dataIn, " }") - 1)
+            dataIn = Left(dataIn, InStr(1, dataIn, "}") - 1)
         End If
         ParseData(dataIn, EquipArray, DesigArray)
         For J1 = 1 To UBound(EquipArray)
@@ -218,6 +218,7 @@ Partial Module modTransLate
                 dblBInt = 0
                 sngTotalPreviousBSToRB2 = 0!
                 sngTotalPreviousBSToRB1 = 0!
+                vblnVorderIs1 = False
                 cntr = cntr + 1
                 strNoteVal = EquipArray(J1)
                 If Len(strNoteVal) = 5 Then strNoteVal = "0" & strNoteVal
@@ -226,8 +227,8 @@ Partial Module modTransLate
                 intGetIBench = Val(dlglvldefaults.cboRdOnMk.Text)
                 ' Run header number cntr reads sum record number cntr, so runs must appear in
                 ' the same order in both files.
-                intSecondID = Val(Mid(FcnDesig(cntr), 48, 1))
-                intFirstID = Val(Mid(FcnDesig(cntr), 50, 1))
+                intFirstID = Val(Mid(FcnDesig(cntr), 48, 1))
+                intSecondID = Val(Mid(FcnDesig(cntr), 50, 1))
                 sngDistFt = Val(Mid(FcnDesig(cntr), 42, 5))
                 Call PrintBRec(fInFile, strComment, strComment, intStaNo, sngDistFt, intFirstID, intSecondID, strStationTo, strNoteVal, intGetIBench, strRdowNme, False)
                 i = 1
@@ -302,6 +303,7 @@ Partial Module modTransLate
 ErrorHandler:    ' Error-handling routine.
         ' With no arguments FileClose shuts every open file, including the partial LVL file.
         FileClose()
+        If ErrMsg = "" Then ErrMsg = Err.Description
         Call SaveErrorInfo(Err.Description, ErrMsg, "modTranslate", "DigiloopKernToLvl")
     End Sub
 
