@@ -199,7 +199,6 @@ Partial Module modTransLate
 		Else
 			ATF(OutFile, strHgz, "DOS", ErrMsg, 0)
 		End If
-		ErrMsg = ""
 	End Sub
 	
 End Module
