@@ -645,10 +645,12 @@ Partial Module modTransLate
                             IntShotKnt = IntShotKnt - 1
                             BSum = BSum - NewStadiaIntvl
                             FSum = FSum - NewStadiaIntvlFS
-                            NewTemp = NewTemp - NewSingleFS
-                            NewInCol3 = NewInCol3 - NewTemp2
-                            NewTally = NewTally - 1
-                            NewTaleveld = NewTaleveld - 1
+                            If strLine = "" Then
+                                NewTemp = NewTemp - NewSingleFS
+                                NewInCol3 = NewInCol3 - NewTemp2
+                                NewTally = NewTally - 1
+                                NewTaleveld = NewTaleveld - 1
+                            End If
                             If Collim > 0 Then
                                 NewBrecV = NewBrecV - ((NewFullBSft + Collim - NewFullFSft - CollimFS) / 2)
                             Else
@@ -711,6 +713,7 @@ Partial Module modTransLate
                                     NewBrecV = 0
                                     BSum = 0
                                     FSum = 0
+                                    IntShotKnt = 0
                                     NewTally = 0
                                     NewTaleveld = 0
                                     NewTemp = 0
