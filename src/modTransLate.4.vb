@@ -32,6 +32,7 @@ Partial Module modTransLate
         ErrMsg = "Unable to open temporary file" & vbCrLf &
                         "in Melvolio directory"
         FileOpen(TempFileHANDLE, RawOutFile, OpenMode.Output)
+        ErrMsg = ""
 
         Do Until EOF(RawFileHANDLE)
             Rec = LineInput(RawFileHANDLE)
@@ -93,7 +94,7 @@ Partial Module modTransLate
 ErrHandler:
         ' This closes every open file, including the output when only the input was opened.
         FileClose() ' Close all files.
-        ErrMsg = Err.Description
+        If ErrMsg = "" Then ErrMsg = Err.Description
         Call SaveErrorInfo(Err.Description, ErrMsg, "modTransLate", "GSI16ToLvl")
 
     End Sub
