@@ -114,8 +114,10 @@ Partial Module modTransLate
 			' Each line holds the observer number in columns 1-3, a code in columns 5-8 and
 			' the name from column 10; both arrays are indexed by that number.
 			rn = Val(Left(obs, 3))
-			ReDim Preserve FrObs(rn)
-			ReDim Preserve FrInit(rn)
+			If rn > UBound(FrObs) Then
+				ReDim Preserve FrObs(rn)
+				ReDim Preserve FrInit(rn)
+			End If
 			FrObs(rn) = Mid(obs, 5, 4)
 			FrInit(rn) = GetFirstLetters(Mid(obs, 10))
 		Loop
@@ -147,9 +149,9 @@ Partial Module modTransLate
 							ReDim Preserve RefTime(Counter)
 							ReDim Preserve FrTemp(Counter)
 							ReDim Preserve FrCode(Counter)
-							' Reorders a year-first date into month/day/year, e.g.
-							' "2021/03/04" becomes "03/04/2021" before the time is appended.
-							RefTime(Counter) = CDate(Mid(InpStr(0), 6, 5) & "/" & Left(InpStr(0), 4) & " " & InpStr(1))
+							' Builds the date from the parts of a year-first date, e.g.
+							' "2021/03/04", and then adds the time.
+							RefTime(Counter) = DateSerial(Val(Left(InpStr(0), 4)), Val(Mid(InpStr(0), 6, 2)), Val(Mid(InpStr(0), 9, 2))).Add(TimeValue(InpStr(1)).TimeOfDay)
 							FrTemp(Counter) = InpStr(3)
 							FrCode(Counter) = InpStr(4)
 						End If
@@ -200,7 +202,10 @@ Partial Module modTransLate
 			If Left(obs, 12) = "InstrumentSN" Then
 				Instrument = GetEData(obs)
 				GetInstData(Instrument, DTFrom, SDate, ErrMsg)
-				If Not ErrMsg = "" Then Exit Sub
+				If Not ErrMsg = "" Then
+					FileClose(LvlFileNumber, ErrFileNumber)
+					Exit Sub
+				End If
 				dlglvldefaults.txtInstSerial.Text = Instrument
 				dlglvldefaults.txtInstCode.Text = Mid(DTFrom, 11, 3)
 				dlglvldefaults.txtStadiaF.Text = Mid(DTFrom, 78, 3)
@@ -214,7 +219,10 @@ Partial Module modTransLate
 				rodser = GetEData(obs)
 				If Not Trim(rodser) = "" Then
 					GetRodData(rodser, 1, DTFrom, ErrMsg)
-					If Not ErrMsg = "" Then Exit Sub
+					If Not ErrMsg = "" Then
+						FileClose(LvlFileNumber, ErrFileNumber)
+						Exit Sub
+					End If
 					dlglvldefaults.txtRod1Serial.Text = rodser
 					dlglvldefaults.txtRod1Code.Text = Mid(DTFrom, 11, 3)
 				End If
@@ -223,7 +231,10 @@ Partial Module modTransLate
 				rodcode = GetEData(obs)
 				If Not Trim(rodcode) = "" Then
 					GetRodData(rodcode, 2, DTFrom, ErrMsg)
-					If Not ErrMsg = "" Then Exit Sub
+					If Not ErrMsg = "" Then
+						FileClose(LvlFileNumber, ErrFileNumber)
+						Exit Sub
+					End If
 					dlglvldefaults.txtRod2Serial.Text = rodcode
 					dlglvldefaults.txtRod2Code.Text = Mid(DTFrom, 11, 3)
 				End If
@@ -278,7 +289,7 @@ Partial Module modTransLate
 					FTime = GetEData(InpStr1(rn + 14))
 					DTFrom = GetEData(InpStr1(rn + 13))
 					FSeq = FSeq + 1
-					SDate = CDate(Mid(DTFrom, 6, 2) & "/" & Mid(DTFrom, 9, 2) & "/" & Left(DTFrom, 4) & " " & FTime)
+					SDate = DateSerial(Val(Left(DTFrom, 4)), Val(Mid(DTFrom, 6, 2)), Val(Mid(DTFrom, 9, 2))).Add(TimeValue(FTime).TimeOfDay)
 					job = Left(FTime, 2) & Mid(FTime, 4, 2)
 					StartIdx = LastIdx
 					' The search resumes at the last match, so the log must be in time order.
@@ -354,6 +365,8 @@ Partial Module modTransLate
 				job = Format(SDate, "HHmm")
 				' An even setup count sets ObsFlag to 1; an odd count leaves it unchanged.
 				If FSeq Mod 2 = 0 Then ObsFlag = 1
+				AvgCT = Space3 / CountCT
+				AvgBC = Space4 / CountBC
 				PrintERec(LvlFileNumber, PtID, tempA, Set1, Set2, job, FSeq, DistDiff, SumDist, Space1, True, AvgCT, AvgBC, ObsFlag, TimeCheck)
 				Space3 = 0
 				Space4 = 0
@@ -383,9 +396,9 @@ Partial Module modTransLate
 							Set1 = Val(Left(DTFrom, 1))
 							Set2 = Val(Right(DTFrom, 1))
 						End If
-						' A numeric observer is used directly as the index into the observer
-						' arrays; otherwise the initials are matched.
-						If IsNumeric(Dte) Then
+						' A numeric observer within the list is used directly as the index into
+						' the observer arrays; otherwise the initials are matched.
+						If IsNumeric(Dte) AndAlso Val(Dte) <= UBound(FrObs) Then
 							ObsInit = FrObs(Val(Dte))
 							Dte = FrInit(Val(Dte))
 						ElseIf Not Trim(Dte) = "" Then
