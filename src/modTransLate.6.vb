@@ -115,6 +115,9 @@ Partial Module modTransLate
             End If
             DLMeasurement = Split(RawData(DL), "<DLMeasurement>")
             SetupNo = 0
+            FS = 0
+            ErrAry = 0
+            FD = 0
             For dl2 = LBound(DLMeasurement) To UBound(DLMeasurement)
                 If InStr(1, DLMeasurement(dl2), "<Type>") > 0 Then
                     StartIndex = InStr(1, DLMeasurement(dl2), "<Type>") + 6
@@ -202,6 +205,7 @@ Partial Module modTransLate
                         Else        'Last Shot in Run is a Foresight
                             SetupNo = SetupNo + 1
                             FS = FS + BS + H4
+                            ErrAry = ErrAry + BS - H4
                             FD = FD + BD - H6
                             PrintSRec(LevelFile, SetupNo, BD, 1, 0, BS, H6, 1, 0, H4, -99, -99, 0, 0, AngBS, AngFS)
                             ClassLine = ""
