@@ -1268,7 +1268,7 @@ checkIfEndLine:
                 If Mid(strRawLine, 37, 2) = "c_" Then
                     ' This is the older-layout Adjustment line, with the same tan * 1000
                     ' result and C-record rewrite as the "For M5" one.
-                    If Mid(strRawLine, 65, 1) = "." Then
+                    If Mid(strRawLine, 49, 1) = "." Then
                         b = DegToRad(Val(Mid(strRawLine, 46, 5)) / 3600)
                     Else
                         b = DMSToRad(Mid(strRawLine, 43, 8))
@@ -1745,7 +1745,8 @@ trap_err:
         'Clean up if an error occurs.
 
         FileClose()
-        ' Errors reached without ErrMsg set are neither shown nor logged.
+        ' Errors reached without ErrMsg set take the error description as ErrMsg.
+        If ErrMsg = "" Then ErrMsg = Err.Description
         If ErrMsg <> "" Then
             MsgBox(Err.Description & vbCrLf & ErrMsg, , "Translate Trimble File")
             SaveErrorInfo(Err.Description, ErrMsg, "modTransLate", "ZeissToLvl")
