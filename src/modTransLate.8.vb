@@ -257,7 +257,7 @@ Partial Module modTransLate
     End Sub
 
     Private Sub PrintZRec(ByVal F2 As Short, ByVal intSetNum As Integer, ByVal strSide As String, ByVal strBSID As String, ByVal strBSScope As String, ByVal strBSTime As String, ByVal strBSZen As String, ByVal strFSID As String, ByVal strFSScope As String, ByVal strFSTime As String, ByVal StrFSZen As String)
-        Print(F2, "R")
+        Print(F2, "Z")
         Print(F2, Fmt(intSetNum, "##0"))                            'setup number
         Print(F2, " " & Fmt3(strSide, 1))                    'R or L
         Print(F2, " " & Fmt3(strBSID, 1))                    'BS ID
