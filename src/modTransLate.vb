@@ -19,7 +19,7 @@ Partial Module modTransLate
 			
 			Case 6 'both temps +
 				
-				If InStr(1, strTempC, "-") > 0 Then
+				If InStr(1, strTempC, "-") > 0 Or Not (strTempC Like "######") Then
 					ErrMsg = "Invalid probe temperature entry."
 				Else
 					' Each bound is two digits plus one decimal, e.g. "123456" gives "12.3" and
