@@ -154,9 +154,9 @@ Partial Module modTransLate
 					Case "--"
 						If Left(ArrLvl(0), 4) = "--01" Then
 							' The field is reordered into DateUsed as YYMMDD, e.g. "031524" gives
-							' "240315". CDate then parses "03/15/24" with the current culture.
+							' "240315", which is then read as a date whatever the culture.
 							DateUsed = Right(ArrLvl(1), 2) & Left(ArrLvl(1), 4)
-							ji = CDate(Mid(DateUsed, 3, 2) & "/" & Mid(DateUsed, 5, 2) & "/" & Left(DateUsed, 2))
+							ji = Date.ParseExact(DateUsed, "yyMMdd", Globalization.CultureInfo.InvariantCulture)
 							line1 = Trim(ArrLvl(2))
 							If IsNumeric(line1) Then
 								' A numeric observer is an index into the Observers.txt tables, so
@@ -179,9 +179,9 @@ Partial Module modTransLate
 							End If
 
 							sTempScale = Trim(ArrLvl(4))
-							' Scale code 0 maps to M and 1 maps to F. Any other value is kept as
+							' Scale code 0 maps to C and 1 maps to F. Any other value is kept as
 							' given.
-							If sTempScale = "0" Then sTempScale = "M"
+							If sTempScale = "0" Then sTempScale = "C"
 							If sTempScale = "1" Then sTempScale = "F"
 							dlglvldefaults.cboTempScale.Text = sTempScale
 						ElseIf Left(ArrLvl(0), 4) = "--02" Then
