@@ -96,13 +96,13 @@ Partial Module modTransLate
         ' ParseData.
         RawContents = Replace(RawContents, ChrW(13), "")
         RawContents = Replace(RawContents, vbLf, " ")
-        ' Only text after the first "{" and before " }" is parsed.
+        ' Only text after the first "{" and before "}" is parsed.
         If InStr(1, RawContents, "{") > 0 Then
 
             RawContents = Mid(RawContents, InStr(1, RawContents, "{") + 1)
         End If
         If InStr(1, RawContents, "}") > 0 Then
-            RawContents = Left(RawContents, InStr(1, RawContents, " }") - 1)
+            RawContents = Left(RawContents, InStr(1, RawContents, "}") - 1)
         End If
 
         ParseData(RawContents, RawArray, RefArray)
@@ -310,6 +310,7 @@ Partial Module modTransLate
 GotError:
         ' With no arguments, FileClose shuts every open file, including the log.
         FileClose()
+        If ErrMsg = "" Then ErrMsg = Err.Description
 
         SaveErrorInfo(Err.Description, ErrMsg, "modTranslate", "DigiLoopToLvl")
     End Sub
