@@ -132,7 +132,7 @@ Partial Module modTransLate
             Exit Sub
         End If
 
-        strFilePath = Replace(frmMain.OFD1.FileName, ".lvl", "rx.rpt")
+        strFilePath = Replace(frmMain.OFD1.FileName, ".lvl", "rx.rpt", 1, -1, CompareMethod.Text)
 
         ' end of get output file path
 
@@ -143,10 +143,10 @@ Partial Module modTransLate
 
             FTA(strLevFilePath, arrLevFile, strErrMessage, ErrMsg, True)
 
-            If InStr(strLevFilePath, "a.lvl") > 0 Then
-                intFileNo = Val(Mid(strLevFilePath, InStr(strLevFilePath, "a.lvl") - 1, 1))
-            ElseIf InStr(strLevFilePath, "b.lvl") > 0 Then
-                intFileNo = Val(Mid(strLevFilePath, InStr(strLevFilePath, "b.lvl") - 1, 1))
+            If InStr(1, strLevFilePath, "a.lvl", CompareMethod.Text) > 0 Then
+                intFileNo = Val(Mid(strLevFilePath, InStr(1, strLevFilePath, "a.lvl", CompareMethod.Text) - 1, 1))
+            ElseIf InStr(1, strLevFilePath, "b.lvl", CompareMethod.Text) > 0 Then
+                intFileNo = Val(Mid(strLevFilePath, InStr(1, strLevFilePath, "b.lvl", CompareMethod.Text) - 1, 1))
             End If
 
             If ErrMsg <> "" Then GoTo RiverCrossingErr
@@ -375,6 +375,9 @@ Partial Module modTransLate
                         If SubSect = "BS" Then
 
                             SepA = Val(Mid(strLine, 8, 7)) 'Field separation
+                            ' Like the set arrays above, the backsight arrays grow to the
+                            ' highest set number read.
+                            If intExtn > UBound(ToA) Then ReDim Preserve ToA(intExtn), FrA(intExtn)
                             strAmp = Mid(strLine, 24, 10)
                             FrA(intExtn) = DMSToRad(strAmp)
                             strAmp = Mid(strLine, 40, 10)
@@ -392,6 +395,7 @@ Partial Module modTransLate
                     Else ' Height angles advancing and receding
                         If Mid(strLine, 3, 1) = "B" Then
                             If Mid(strLine, 5, 2) = "BS" Then
+                                If intExtn > UBound(ToB) Then ReDim Preserve ToB(intExtn), FrB(intExtn)
                                 strAmp = Mid(strLine, 24, 10)
                                 ToB(intExtn) = DMSToRad(strAmp)
                                 strAmp = Mid(strLine, 40, 10)
