@@ -142,7 +142,7 @@ Partial Module modTransLate
                     'Process record w1.
                     If UBound(fields) = 10 Then
                         'GTS300
-                        If Mid(fields(10), 4, 1) = "_" Then endTemps(secIdx) = CSng(Val(Left(fields(10), 3)))
+                        If Mid(fields(10), 4, 1) = "_" Then endTemps(secIdx) = CSng(Val(Left(fields(10), 3)) / 10)
                     ElseIf UBound(fields) = 11 Then
                         'GTS100, 100A & 500
                         tempText2 = fields(11)
