@@ -188,6 +188,7 @@ Partial Module modWriteDesc
             ' The order matters here. DRCode sets ans1 first, a matching RecCode then overrides
             ' it, and empty descriptive text overrides both with "N". A "D" DRCode also forces
             ' Condition to "S", which blanks the receiver fields below.
+            ans1 = ""
             If Desc.DRCode = "D" Then
                 Desc.Condition = "S"
                 ans1 = "C"
