@@ -408,7 +408,7 @@ Partial Module modWriteDesc
                         Temp = Desc.Pid
                     End If
 
-                    For Key = 1 To UBound(arrFiles)
+                    For Key = CShort(LBound(arrFiles)) To CShort(UBound(arrFiles))
                         ArrPht = Split(arrFiles(Key), "-", -1, vbBinaryCompare)
                         ' The part before the first dash is uppercased, so "xx0001-3ne-a.jpg"
                         ' matches a PID of "XX0001".
