@@ -341,7 +341,7 @@ L1:
             End If
             If arrItem(43) = 1 Then
                 RadToDMS(Conv, LatDMS, 2, 1, False, False)
-                Print(F2, LatDMS)
+                Print(F2, LatDMS & "|")
             End If
         End If
         If arrItem(44) = 1 Then
