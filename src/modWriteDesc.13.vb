@@ -11,7 +11,7 @@ Partial Module modWriteDesc
     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Public Sub GetCORSIDs(ByRef DesFName As String, ByVal intTimeOut As Integer, ByRef ErrMsg As String)
         Dim Pids(), Fields(), Pidfields(), PidList() As String
-        Dim id As Short
+        Dim id As Integer
         Dim FN As Short
         Dim ss, st, strCorsIDs, PidStr As String
         Dim url As String
@@ -86,6 +86,7 @@ Partial Module modWriteDesc
         FileClose(FN)
         Exit Sub
 Err_Renamed:
+        ErrMsg = Err.Description
         ' With no argument, FileClose closes every open file.
         FileClose()
         Exit Sub
