@@ -191,7 +191,7 @@ errhand:
                         ErrMsg = ""
                         Exit For
                     Else
-                        ErrMsg = "No match found for " & arrSerFil(j) & vbNewLine & "No stations renumbered"
+                        ErrMsg = "No match found for " & Trim(Desc.Designation) & vbNewLine & "No stations renumbered"
                     End If
                 Next
                 If ErrMsg <> "" Then
@@ -256,6 +256,7 @@ errhand:
         RptFNum = FreeFile()
         FileOpen(RptFNum, strRptFName, OpenMode.Output)
 
+        If File.Exists(strTempDesFName) Then Kill(strTempDesFName)
         TempDesFNum = FreeFile()
         FileOpen(TempDesFNum, strTempDesFName, OpenMode.Random, OpenAccess.Default, OpenShare.Shared, RecLen)
 
@@ -303,18 +304,17 @@ errhand:
 
         FileClose(DesFNum, RptFNum, TempDesFNum)
 
-        ReIndex(DesFile, ErrMsg)
-        If ErrMsg <> "" Then Exit Sub
-
-        ' The original file is deleted only after ReIndex succeeds. On failure, Temp.des is left
-        ' beside it.
+        ' The original file is replaced by Temp.des before the index is rebuilt from it.
         Kill(DesFile)
         Rename(strTempDesFName, DesFile)
+
+        ReIndex(DesFile, ErrMsg)
+        If ErrMsg <> "" Then Exit Sub
 
         frmMain.PB.Visible = False
         Exit Sub
 errhand:
-        FileClose(DesFNum, RptFNum)
+        FileClose(DesFNum, RptFNum, TempDesFNum)
         ErrMsg = Err.Description
 
     End Sub
@@ -425,6 +425,7 @@ errhand:
         ' 2π. For example, 0.1 - 0.3 = -0.2 becomes about 6.083.
         MapAzRad = GeoAzRad - UTMThetaRad
         If MapAzRad < 0 Then MapAzRad += Math.PI * 2
+        If MapAzRad >= Math.PI * 2 Then MapAzRad -= Math.PI * 2
         RadToDMS(MapAzRad, MapAzD_MS, 2, 1, True, False)
         Print(PFileNum, " " & PointID & ":UTM  " & UTMZone, TAB(22), "-")
         Print(PFileNum, TAB(25), Fmt3(AzMk, 40))
