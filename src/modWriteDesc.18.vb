@@ -226,7 +226,7 @@ AddMkrEH:
             ' A one-character buffer makes FileGet read a single character.
             temp = " "
             FileGet(State, temp)
-            If EOF(State) Then Exit Do
+            If EOF(State) AndAlso temp <> "@" Then Exit Do
             MaxLen += 1
             OneRec = OneRec & temp
             If temp = "@" Then
