@@ -289,16 +289,16 @@ Partial Module modWriteDesc
                         End If
                     ElseIf InStr(1, strAbb, "-MM") > 0 Then 'For the last word add the equivalent inches
                         'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
-                        strAbb = strAbb & " (" & (Val(LastWord) / 2.54).ToString("#0") & " INCH"
+                        strAbb = strAbb & " (" & (Val(strJunk) / 25.4).ToString("#0") & " INCH"
                         'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
-                        If Val(LastWord) < 3.9 Or PrevWord = "A" Or PrevWord = "AN" Or PrevWord = "THE" Then
+                        If Val(strJunk) < 39 Or PrevWord = "A" Or PrevWord = "AN" Or PrevWord = "THE" Then
                             strAbb = strAbb & ")"
                         Else
                             strAbb = strAbb & "ES)"
                         End If
                     ElseIf InStr(1, strAbb, "-CM,") > 0 Then 'For the last word add the equivalent inches
                         'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
-                        strAbb = "CM (" & (Val(strJunk) / 2.54).ToString("#0") & " INCH"
+                        strAbb = Replace(strAbb, "-CM,", "-CM") & " (" & (Val(strJunk) / 2.54).ToString("#0") & " INCH"
                         'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         If Val(strJunk) < 3.9 Then
                             strAbb = strAbb & "),"
@@ -333,8 +333,7 @@ Partial Module modWriteDesc
 			' UBound raises an error and the handler below runs.
 			For intcounter = 1 To UBound(AbbPhrase)
 				If AbbPhrase(intcounter) = NewStateAbb Then 'If we have found our abbreviation then replace that abbrev with the new abbreviated version
-					If NewStateAbb = "MT" And Desc.State = "MT" Then NewAbb_Renamed(intcounter) = "MT"
-					strAbb = NewAbb_Renamed(intcounter) 'substitute the abbreviation with another string
+					If NewStateAbb = "MT" And Desc.State = "MT" Then strAbb = "MT" Else strAbb = NewAbb_Renamed(intcounter) 'substitute the abbreviation with another string
 
 					'*******************************************************************************
 					' If there was a comma at the end of the abbreviated word, then put
