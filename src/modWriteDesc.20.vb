@@ -49,7 +49,7 @@ ErrHandler:
             For ii = LBound(strjpg) To UBound(strjpg)
                 ' Lowercased, with underscores turned into spaces, to match the lowercased
                 ' designation.
-                strjpg(ii) = Replace(LCase(strjpg(ii)), "_", " ")
+                strjpg(ii) = Replace(LCase(IO.Path.GetFileName(strjpg(ii))), "_", " ")
             Next ii
 
         End If
@@ -65,7 +65,7 @@ ErrHandler:
         For i = 2 To recs
             FileGet(des, Desc, i)
             strdesg = LCase(Trim(Desc.Designation))
-            strpid = LCase(Desc.Pid)
+            strpid = LCase(Trim(Desc.Pid))
 
             ' Reset for every record so stale photo flags are cleared.
             Desc.Photo = " "
@@ -73,7 +73,7 @@ ErrHandler:
                 If InStr(2, strjpg(ii), "-3") > 0 Then
                     strArr = Split(strjpg(ii), "-")
                     For j = UBound(strArr) To 0 Step -1
-                        If strArr(j) = Desc.Pid Then
+                        If strArr(j) = strpid Then
                             Desc.Photo = "Y"
                         ElseIf strArr(j) = strdesg Then
                             Desc.Photo = "Y"
@@ -98,6 +98,7 @@ ErrHandler:
 ErrHandler:
         ' With no argument, FileClose closes every open file.
         FileClose()
+        ErrMsg = Err.Description
     End Sub
     Public Sub ConvToRecvr(ByRef strDesFName As String, ByRef ErrMsg As String)
         '****Converts a master DES file to a recover DES file
