@@ -142,12 +142,12 @@ Partial Module modWriteDesc
             strLat = Mid(inString, inKnt + 1, 3) & Mid(inString, inKnt + 5, 2)
             ' Fractional minutes become seconds with one decimal. For " N41 40.985'" the fraction
             ' ".985" times 60 is 59.1, giving "N414059.1".
-            strLat = strLat & (Val(Mid(inString, inKnt + 7, 4)) * 60).ToString("00.0")
+            strLat = strLat & (Val(Mid(inString, inKnt + 7, 4)) * 60).ToString("00.0", System.Globalization.CultureInfo.InvariantCulture)
 
         ElseIf InStr(1, inLine, " NDD D   DD.DDD'") > 0 Then
             inKnt = InStr(1, inLine, " NDD D   DD.DDD'")
             strLat = Mid(inString, inKnt + 1, 3) & Mid(inString, inKnt + 9, 2)
-            strLat = strLat & (Val(Mid(inString, inKnt + 11, 4)) * 60).ToString("00.0")
+            strLat = strLat & (Val(Mid(inString, inKnt + 11, 4)) * 60).ToString("00.0", System.Globalization.CultureInfo.InvariantCulture)
 
         ElseIf InStr(1, inLine, "NDD-DD.DDD") > 0 Then
             inKnt = InStr(1, inLine, "NDD-DD.DDD")
@@ -227,7 +227,7 @@ Partial Module modWriteDesc
             strLat = "N" & strLat
 
         ElseIf InStr(1, inLine, "NDDD  DD.DDD'") > 0 Then
-            inKnt = InStr(1, inLine, "NDDD  DD.DDD ")
+            inKnt = InStr(1, inLine, "NDDD  DD.DDD'")
             strLat = Mid(inString, inKnt + 1, 2) & " " & Mid(inString, inKnt + 6, 6)
             inLat = Val(Left(strLat, 2)) + (Val(Mid(strLat, 4, 6)) / 60.0)
             DegToDMS(inLat, strLat, 6, 1, False, False)
@@ -587,6 +587,11 @@ Partial Module modWriteDesc
             strLon = Mid(inString, inKnt + 1, 14)
             inLon = Val(Left(strLon, 3)) + (Val(Mid(strLon, 9, 6)) / 60.0)
             DegToDMS(inLon, strLon, 6, 1, False, True)
+            If inLon < 100 And Left(strLon, 1) <> "0" Then
+                strLon = "W0" & strLon
+            Else
+                strLon = "W" & strLon
+            End If
         ElseIf InStr(1, inLine, "W DDD DD.DDD") > 0 Then
             inKnt = InStr(1, inLine, "W DDD DD.DDD")
             strLon = Mid(inString, inKnt + 2, 12)
@@ -612,40 +617,40 @@ Partial Module modWriteDesc
             ' "W 087 31.368'" gives "W08731" plus 0.368 × 60 = 22.08, formatted as "22.1", so
             ' "W0873122.1".
             strLon = "W" & Mid(inString, inKnt + 2, 3) & Mid(inString, inKnt + 6, 2)
-            strLon = strLon & (Val(Mid(inString, inKnt + 8, 4)) * 60).ToString("00.0")
+            strLon = strLon & (Val(Mid(inString, inKnt + 8, 4)) * 60).ToString("00.0", System.Globalization.CultureInfo.InvariantCulture)
         ElseIf InStr(1, inLine, "W DDD  DD.DDD") > 0 Then
             inKnt = InStr(1, inLine, "W DDD  DD.DDD")
             strLon = "W" & Mid(inString, inKnt + 2, 3) & Mid(inString, inKnt + 7, 2)
-            strLon = strLon & (Val(Mid(inString, inKnt + 9, 4)) * 60).ToString("00.0")
+            strLon = strLon & (Val(Mid(inString, inKnt + 9, 4)) * 60).ToString("00.0", System.Globalization.CultureInfo.InvariantCulture)
 
         ElseIf InStr(1, inLine, " WDDD-DD.DDD") > 0 Then
             inKnt = InStr(1, inLine, " WDDD-DD.DDD")
             strLon = Mid(inString, inKnt + 1, 4) & Mid(inString, inKnt + 6, 2)
-            strLon = strLon & (Val(Mid(inString, inKnt + 8, 4)) * 60).ToString("00.0")
+            strLon = strLon & (Val(Mid(inString, inKnt + 8, 4)) * 60).ToString("00.0", System.Globalization.CultureInfo.InvariantCulture)
         ElseIf InStr(1, inLine, " DDD  DD.DDD'W") > 0 Then
             inKnt = InStr(1, inLine, " DDD  DD.DDD'W")
-            strLon = Mid(inString, inKnt + 1, 3) & Mid(inString, inKnt + 6, 2)
-            strLon = strLon & "W" & (Val(Mid(inString, inKnt + 8, 4)) * 60).ToString("00.0")
+            strLon = "W" & Mid(inString, inKnt + 1, 3) & Mid(inString, inKnt + 6, 2)
+            strLon = strLon & (Val(Mid(inString, inKnt + 8, 4)) * 60).ToString("00.0", System.Globalization.CultureInfo.InvariantCulture)
         ElseIf InStr(1, inLine, " DDD DD.DDDW") > 0 Then
             inKnt = InStr(1, inLine, " DDD DD.DDDW")
-            strLon = Mid(inString, inKnt + 1, 3) & Mid(inString, inKnt + 5, 2)
-            strLon = strLon & "W" & (Val(Mid(inString, inKnt + 7, 4)) * 60).ToString("00.0")
+            strLon = "W" & Mid(inString, inKnt + 1, 3) & Mid(inString, inKnt + 5, 2)
+            strLon = strLon & (Val(Mid(inString, inKnt + 7, 4)) * 60).ToString("00.0", System.Globalization.CultureInfo.InvariantCulture)
         ElseIf InStr(1, inLine, "WDDD  DD.DDD'") > 0 Then
             inKnt = InStr(1, inLine, "WDDD  DD.DDD'")
             strLon = Mid(inString, inKnt, 4) & Mid(inString, inKnt + 6, 2)
-            strLon = strLon & (Val(Mid(inString, inKnt + 8, 4)) * 60).ToString("00.0")
+            strLon = strLon & (Val(Mid(inString, inKnt + 8, 4)) * 60).ToString("00.0", System.Globalization.CultureInfo.InvariantCulture)
         ElseIf InStr(1, inLine, "WDDD DD.DDD") > 0 Then
             inKnt = InStr(1, inLine, "WDDD DD.DDD")
             strLon = Mid(inString, inKnt, 4) & Mid(inString, inKnt + 5, 2)
-            strLon = strLon & (Val(Mid(inString, inKnt + 7, 4)) * 60).ToString("00.0")
+            strLon = strLon & (Val(Mid(inString, inKnt + 7, 4)) * 60).ToString("00.0", System.Globalization.CultureInfo.InvariantCulture)
         ElseIf InStr(1, inLine, "W DD DD.DDD") > 0 Then
             inKnt = InStr(1, inLine, "W DD DD.DDD")
             strLon = "W0" & Mid(inString, inKnt + 2, 2) & Mid(inString, inKnt + 5, 2)
-            strLon = strLon & (Val(Mid(inString, inKnt + 7, 4)) * 60).ToString("00.0")
+            strLon = strLon & (Val(Mid(inString, inKnt + 7, 4)) * 60).ToString("00.0", System.Globalization.CultureInfo.InvariantCulture)
         ElseIf InStr(1, inLine, "W DD  DD.DDD") > 0 Then
             inKnt = InStr(1, inLine, "W DD  DD.DDD")
             strLon = "W0" & Mid(inString, inKnt + 2, 2) & Mid(inString, inKnt + 6, 2)
-            strLon = strLon & (Val(Mid(inString, inKnt + 8, 4)) * 60).ToString("00.0")
+            strLon = strLon & (Val(Mid(inString, inKnt + 8, 4)) * 60).ToString("00.0", System.Globalization.CultureInfo.InvariantCulture)
 
         ElseIf InStr(1, inLine, "WDD DD.DDD") > 0 Then
             inKnt = InStr(1, inLine, "WDD DD.DDD")
@@ -795,7 +800,7 @@ Partial Module modWriteDesc
 
         ElseIf InStr(1, inLine, "DDD DDM DD.DS W") > 0 Then
             inKnt = InStr(1, inLine, "DDD DDM DD.DS W")
-            strLon = "W0" & Mid(inString, inKnt, 13)
+            strLon = "W" & Mid(inString, inKnt, 13)
 
         ElseIf InStr(1, inLine, "DDDD DDM DD.DS W") > 0 Then
             inKnt = InStr(1, inLine, "DDDD DDM DD.DS W")
