@@ -157,6 +157,9 @@ Partial Module modWriteDesc
 
             Next
 
+            ' Nothing was read, so leave the cache unset and try the file again next call.
+            If kk = 0 Then Exit Sub
+
             bh = True
 
         End If
@@ -318,8 +321,8 @@ Partial Module modWriteDesc
 
                     Dim rdr As OleDbDataReader = cmd.ExecuteReader()
                     ' Columns are read by ordinal, so the table's column order is fixed. If no row
-                    ' matches, Item throws. The catch only shows a message, leaving the outputs
-                    ' unset and ErrMsg empty.
+                    ' matches, Item throws. The catch shows a message and sets ErrMsg, leaving the
+                    ' outputs unset.
                     rdr.Read()
                     SPCZone = rdr.Item(12)
                     SPCArea = rdr.Item(14)
@@ -327,6 +330,7 @@ Partial Module modWriteDesc
                     blnOnBdy = rdr.Item(16)
                     rdr.Close()
                 Catch ex As Exception
+                    ErrMsg = ex.Message
                     MsgBox(ex.Message)
                 End Try
             End Using
