@@ -147,9 +147,8 @@ Partial Module modWriteDesc
                 End If
             End If
         Else
-            ' Rebuilt as MM/DD/YYYY for IsDate and CDate, which parse using the current culture's
-            ' date order.
-            strTestDate = Mid(strDate, 5, 2) & "/" & Mid(strDate, 7, 2) & "/" & Left(strDate, 4)
+            ' Rebuilt as YYYY-MM-DD for IsDate and CDate, a form read the same way in every culture.
+            strTestDate = Left(strDate, 4) & "-" & Mid(strDate, 5, 2) & "-" & Mid(strDate, 7, 2)
         End If
 
         'Set the first date we keep records on. 
@@ -528,7 +527,7 @@ NextOne:
         Next
 
         'how many words are the same, vs different
-        If matches / UBound(strVal) > 0.9 Then
+        If matches / (UBound(strVal) + 1) > 0.9 Then
             Return True
         Else
             Return False
