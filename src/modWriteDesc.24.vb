@@ -80,11 +80,11 @@ Partial Module modWriteDesc
 
         'Since this project launched Write Description and this is unique to that project,
         'we are not using the common function of IDMParms.GetIDBFileName(gblIDBDir, HHFile)
-        IDBFile = Replace(HHFile, ".txt", "-idb.txt")
+        IDBFile = Path.ChangeExtension(HHFile, Nothing) & "-idb.txt"
 
         'Since this project launched Write Description and this is unique to that project,
         'we are not using the common function of IDMParms.GetPIDListFileName(gblIDBDir, HHFile)
-        PIDListFile = Replace(HHFile, ".txt", ".dis")
+        PIDListFile = Path.ChangeExtension(HHFile, ".dis")
 
         'Write the idbdata to the idb file for DSC
         ATF(IDBFile, IDBData, TheMessage, ErrMsg, 0)
@@ -164,6 +164,7 @@ Partial Module modWriteDesc
         ' Records are written back to back, so the fixed widths below and the embedded ChrW(0) and
         ' vbLf define the layout.
         FileOpen(intFile, DSCFile, OpenMode.Binary)
+        Try
 
         '  Write the header
         Output = "DN02.01.02" & "HANDHELD" + Fmt(My.Application.Info.Version.Major, "00") + "." + Fmt(My.Application.Info.Version.Minor, "00") + "." + Fmt(gblRevision, "00") + Today.ToString("yyyyMMdd")
@@ -268,7 +269,7 @@ Partial Module modWriteDesc
                 ' Latitude must be a hemisphere letter, DDMMSS, then a point at position 8, e.g.
                 ' "N325452.624". Longitude uses DDDMMSS with the point at position 9, e.g.
                 ' "W0884309.085".
-                If Not IsValidDMS(Mid(LAT, 2), 360) Then
+                If Not IsValidDMS(Mid(LAT, 2), 90) Then
                     strErrors = strErrors & Fmt3(Data(rec), 60) & " >> Invalid latitude <<" & vbNewLine
                     Skip = True
                 ElseIf InStr(1, LAT, ".") <> 8 Then
@@ -339,12 +340,15 @@ Partial Module modWriteDesc
                             If GData(4) = PID Then Exit For
                         End If
                     Next i
-                    If GData(4) <> PID Then
+                    If UBound(GData) < 4 OrElse GData(4) <> PID Then
                         strErrors = strErrors & Fmt3(Data(rec), 60) & ">>No data returned from IDB for this pid<<" & vbNewLine
                         ' Blanking the line drops it when HHFile is rewritten.
                         Data(rec) = ""
                         blnErrFormActive = True
+                        Skip = True
+                        ReDim GData(0)
                     End If
+                    If Not Skip Then
 
                     ' The designation must equal the IDB's trimmed designation exactly.
                     If desig <> Trim(GData(2)) Then
@@ -394,6 +398,7 @@ Partial Module modWriteDesc
 
                     If Math.Abs(G3 - xLon1) > 10 Then
                         strErrors = strErrors & Fmt3(Data(rec), 60) & " >> More than 10 sec from IDB Longitude -" & " " & HHLon & " <<" & vbNewLine
+                    End If
                     End If
 
                 End If
@@ -445,6 +450,7 @@ Partial Module modWriteDesc
                     GetAgcyGrpCode(OrgCode, GrpHdr, AGC)
                 Else
                     AGC = Space(80)
+                    GrpHdr = ""
                 End If
                 ' Record layout: "@", sequence (4), PID (6), condition (1), designation (50).
                 Output = "@" & seq.ToString("0000") & Fmt3(PID, 6) & Fmt3(Condition, 1) & Fmt3(desig, 50)
@@ -470,7 +476,9 @@ Partial Module modWriteDesc
             End If
         Next rec
         ' The DSC file is closed before HHFile is rewritten.
-        FileClose(intFile)
+        Finally
+            FileClose(intFile)
+        End Try
 
         'Remove duplicate entries and blank entries before writing to the original HH file
         DidRemove = RemDupsAndBlanksInArray(Data, True, False)
