@@ -319,6 +319,7 @@ Ex:
         Dim i As Integer
         Dim strTemp As String = ""
         Dim strMapArray() As String
+        Dim strMatch As String = ""
         Dim RadVal As Double
         Dim ContFile As String = ""
 
@@ -374,6 +375,7 @@ Ex:
                                 'Wanting State Code from this record e.g. 24 MD 25 DC
                                 StateCode = Val(Mid(strTemp, 55, 6))
                                 GetQuad = Trim(Mid(strTemp, 78, 35))
+                                strMatch = strTemp
                                 ' A match in state 24 or 25 ends the search at once. Any other
                                 ' match is kept, but the loop goes on, so a later matching sheet
                                 ' replaces it.
@@ -384,7 +386,7 @@ Ex:
                 End If
             Next
             If StateCode > 25 Then
-                GetQuad = Trim(Mid(strTemp, 78, 35))
+                GetQuad = Trim(Mid(strMatch, 78, 35))
             End If
         End If
 Ex:
