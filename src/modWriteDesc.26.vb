@@ -271,14 +271,16 @@ Partial Module modWriteDesc
                     If ErrMsg = "" Then
                         k = Split(strDt, vbNewLine)
                         ' Reads the 39th line of the GetExif text from column 31. If that text has
-                        ' fewer lines, the index error ends the whole run through EndSub.
-                        strDt = Trim(Mid(k(38), 31))
+                        ' fewer lines, the file time is used.
+                        strDt = ""
+                        If UBound(k) >= 38 Then strDt = Trim(Mid(k(38), 31))
                         If IsDate(strDt) Then
                             RenDate = CDate(strDt)
                         Else
                             RenDate = File.GetLastWriteTime(TpathFL(cc))
                         End If
                     Else
+                        ErrMsg = ""
                         RenDate = File.GetLastWriteTime(TpathFL(cc))
                     End If
                 End If
@@ -395,6 +397,7 @@ Partial Module modWriteDesc
                             ' numbers, hence the Trim.
                             PhPosNm = Trim(Str(Val(PhPosNm) + 1))
                             strFNm = UCase(PIDx) & "-" & strPhd & "-" & PhPosNm & "-" & RenDate.ToString("yyyyMMdd") & ext
+                            If RptIncomp Then strFNm = "RE-" & strFNm
                         Loop
                         Rename(PhotoName, strFNm)
                         Print(TfileNm, PhotoName, TAB(58), strFNm, TAB(114), d(cc).ToString("yyyyMMdd"))
