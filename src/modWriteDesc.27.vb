@@ -1,6 +1,7 @@
 Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
+Imports System.Text.RegularExpressions
 Partial Module modWriteDesc
 	
     Public Function IsValidSetting(ByRef MCode As String, ByRef strSetCode As String) As Boolean
@@ -298,26 +299,26 @@ Partial Module modWriteDesc
         If Len(strOutput) > 25 And blnShorten Then
             ' The longer phrases come before their single words, so "REFERENCE MARK" becomes "RM"
             ' rather than "REF MK".
-            strOutput = Replace(strOutput, "REFERENCE MARK", "RM")
-            strOutput = Replace(strOutput, "AZIMUTH", "AZ")
-            strOutput = Replace(strOutput, "BOUNDARY", "BDY")
-            strOutput = Replace(strOutput, "COURTHOUSE", "CTHSE")
-            strOutput = Replace(strOutput, "CUPOLA", "CUP")
-            strOutput = Replace(strOutput, "LIGHTHOUSE", "LH")
-            strOutput = Replace(strOutput, "LOOKOUT TOWER", "LOT")
-            strOutput = Replace(strOutput, "MARK", "MK")
-            strOutput = Replace(strOutput, "MEMORIAL", "MEM")
-            strOutput = Replace(strOutput, "MONUMENT", "MON")
-            strOutput = Replace(strOutput, "NEAR", "NR")
-            strOutput = Replace(strOutput, "REFERENCE", "REF")
-            strOutput = Replace(strOutput, "TANK", "TK")
-            strOutput = Replace(strOutput, "TELEPHONE", "TEL")
-            strOutput = Replace(strOutput, "TELEVISION", "TV")
-            strOutput = Replace(strOutput, "TOWNSHIP", "TWP")
-            strOutput = Replace(strOutput, "TRANSMISSION", "TRANSM")
-            strOutput = Replace(strOutput, "TRAVERSE", "TRAV")
-            strOutput = Replace(strOutput, "VETERANS", "VET")
-            strOutput = Replace(strOutput, "WATER", "W")
+            strOutput = Regex.Replace(strOutput, "\bREFERENCE MARK\b", "RM")
+            strOutput = Regex.Replace(strOutput, "\bAZIMUTH\b", "AZ")
+            strOutput = Regex.Replace(strOutput, "\bBOUNDARY\b", "BDY")
+            strOutput = Regex.Replace(strOutput, "\bCOURTHOUSE\b", "CTHSE")
+            strOutput = Regex.Replace(strOutput, "\bCUPOLA\b", "CUP")
+            strOutput = Regex.Replace(strOutput, "\bLIGHTHOUSE\b", "LH")
+            strOutput = Regex.Replace(strOutput, "\bLOOKOUT TOWER\b", "LOT")
+            strOutput = Regex.Replace(strOutput, "\bMARK\b", "MK")
+            strOutput = Regex.Replace(strOutput, "\bMEMORIAL\b", "MEM")
+            strOutput = Regex.Replace(strOutput, "\bMONUMENT\b", "MON")
+            strOutput = Regex.Replace(strOutput, "\bNEAR\b", "NR")
+            strOutput = Regex.Replace(strOutput, "\bREFERENCE\b", "REF")
+            strOutput = Regex.Replace(strOutput, "\bTANK\b", "TK")
+            strOutput = Regex.Replace(strOutput, "\bTELEPHONE\b", "TEL")
+            strOutput = Regex.Replace(strOutput, "\bTELEVISION\b", "TV")
+            strOutput = Regex.Replace(strOutput, "\bTOWNSHIP\b", "TWP")
+            strOutput = Regex.Replace(strOutput, "\bTRANSMISSION\b", "TRANSM")
+            strOutput = Regex.Replace(strOutput, "\bTRAVERSE\b", "TRAV")
+            strOutput = Regex.Replace(strOutput, "\bVETERANS\b", "VET")
+            strOutput = Regex.Replace(strOutput, "\bWATER\b", "W")
         End If
         strOutput = Trim(strOutput)
         Return strOutput
