@@ -67,9 +67,8 @@ Partial Module modWriteDesc
 
             If isValidPID(Desc.Pid) Then
 
+                blnMksUpdt = False
                 If (blnSkip = False Or Trim(Desc.Latitude) = "") Then
-                    blnMksUpdt = False
-                End If
 
                 For j = LBound(obc) To UBound(obc)
                     ' InStr is only a quick filter, since the PID could appear inside another
@@ -82,6 +81,7 @@ Partial Module modWriteDesc
                         End If
                     End If
                 Next j
+                End If
 
                 If blnMksUpdt = True Then
                     If Trim(Desc.Designation) = "" Then
@@ -217,6 +217,7 @@ Partial Module modWriteDesc
         Call STF(PlyDir & "\IdbRet.txt", strSiteInfo, ErrMsg)
 
         FileOpen(intFileNum, DesFile, OpenMode.Random, OpenAccess.ReadWrite, OpenShare.Shared, recl)
+        Try
         For I = LBound(arrTokens) To UBound(arrTokens)
             ' A "*80*" line in columns 7-10 starts a new mark. It clears the height and accuracy
             ' lines so nothing carries over from the previous mark.
@@ -230,7 +231,8 @@ Partial Module modWriteDesc
 
                 strLineT2 = arrTokens(I)
                 ' An accuracy line counts only if it directly follows the "*86*" line.
-                strLineT3 = arrTokens(I + 1)
+                strLineT3 = ""
+                If I < UBound(arrTokens) Then strLineT3 = arrTokens(I + 1)
 
                 If Mid(strLineT3, 7, 4) <> "*91*" Then
                     strLineT3 = ""
@@ -513,7 +515,9 @@ Partial Module modWriteDesc
             End If
 
         Next I
-        FileClose(intFileNum)
+        Finally
+            FileClose(intFileNum)
+        End Try
 
     End Sub
 
