@@ -68,11 +68,13 @@ If Desc.Restart = "Y" Then blnRestart = True
     If Desc.RPUnits = "FT" Or (Trim(RemNull(Desc.RPUnits)) = "F") Then
       ' Example: 10 divided by 3.2808 gives "3.0".
       Desc.RPDepth = (Val(Desc.RPDepth) / 3.2808).ToString("#0.0")
+      Desc.RPUnits = "M"
       FilePut(DesIn, Desc, i)
     End If
 
     If Desc.SlDepthUnits = "FT" Or (Trim(RemNull(Desc.SlDepthUnits)) = "F") Then
       Desc.SleeveDepth = (Val(Desc.SleeveDepth) / 3.2808).ToString("#0.0")
+      Desc.SlDepthUnits = "M"
       FilePut(DesIn, Desc, i)
     End If
 
