@@ -897,7 +897,7 @@ CheckHdr:
                     Print(F4, Desc.SSNum)
                 End If
                 PrintLine(F4, "  Invalid logo (" & Desc.LogoAgcyCode & ")")
-            ElseIf Desc.MonAgcySymbol = "CGS" And Desc.LogoAgcyCode <> "CGS" Then
+            ElseIf Trim(Desc.MonAgcySymbol) = "CGS" And LogoAgcyCode <> "CGS" Then
                 ' Logo does Not match originating agency
                 If blnUsePid Then
                     Print(F4, Desc.Pid)
@@ -905,7 +905,7 @@ CheckHdr:
                     Print(F4, Desc.SSNum)
                 End If
                 PrintLine(F4, "  Check logo (" & Desc.LogoAgcyCode & ")")
-            ElseIf Desc.MonAgcySymbol = "NGS" And Desc.LogoAgcyCode <> "NGS" Then
+            ElseIf Trim(Desc.MonAgcySymbol) = "NGS" And LogoAgcyCode <> "NGS" Then
                 ' Logo does Not match originating agency
                 If blnUsePid Then
                     Print(F4, Desc.Pid)
