@@ -34,7 +34,7 @@ Partial Module modWriteDesc
             ' Added 30.0.3
         ElseIf InStr(strText, "ROD DRIVEN TO GRADUAL REFUSAL AT A DEPTH OF ") > 0 Then
             i = InStr(strText, "ROD DRIVEN TO GRADUAL REFUSAL AT A DEPTH OF ") + 44
-        ElseIf InStr(strText, "ROD DRIVEN ") > 0 And InStr(strText, "FEET TO REFUSAL") > 0 Then
+        ElseIf InStr(strText, "ROD DRIVEN ") > 0 And InStr(strText, "FEET TO REFUSAL") > 0 And InStr(strText, "ROD DRIVEN TO ") = 0 Then
             i = InStr(strText, "ROD DRIVEN ") + 11
         ElseIf InStr(strText, "ROD DRIVEN TO ") > 0 And InStr(strText, "FEET") > 0 Then
             i = InStr(strText, "ROD DRIVEN TO ") + 14
@@ -58,6 +58,7 @@ Partial Module modWriteDesc
             j = InStr(i, strText, " ") - 1
             ' When no space follows the unit word, the unit ends at the next period instead.
             If j <= 0 Then j = InStr(i, strText, ".") - 1 ' 30.0.3
+            If j < 0 Then j = Len(strText)
             strWord = Mid(strText, i, j - i + 1)
             Select Case strWord
                 Case "FOOT", "FOOT.", "FOOT,", "FEET", "FEET.", "FEET,", "FT", "FT.", "FT,", "FT.,"
@@ -130,6 +131,7 @@ Partial Module modWriteDesc
         ' e.g. MONUMENT DISK PROJECTS 0.4 FEET ABOVE THE GROUND SURFACE, THROUGH A 5-INCH LOGO CAP.
         i = j + 2
         j = InStr(i, Desc.HistoricalText, " ") - 1
+        If j < 0 Then j = Len(Desc.HistoricalText)
 
         strMeasurement = Mid(Desc.HistoricalText, i, j - i + 1)
         Select Case strMeasurement
