@@ -47,8 +47,8 @@ ErrHand:
         If InStr(strDescText, " ") = 0 Then Exit Sub
 
         sVar = Split(strDescText, " ")
-        ' Fewer than five words cannot hold a number followed by "DEG MAG" and a following word.
-        If UBound(sVar) < 4 Then Exit Sub
+        ' Fewer than four words cannot hold a number followed by "DEG MAG" and a following word.
+        If UBound(sVar) < 3 Then Exit Sub
 
         ' These bounds keep x - 1 and x + 2 inside the array.
         For x = LBound(sVar) + 1 To UBound(sVar) - 2
@@ -81,7 +81,7 @@ ErrHand:
         strDescText = Join(sVar, " ")
         ' The two emptied words leave three spaces before "Of" after the join, so they are
         ' collapsed here.
-        strDescText = Replace(strDescText, "   Of ", " Of ")
+        strDescText = Replace(strDescText, "   Of", " Of")
     End Sub
 
     Sub ApostropheToFt(ByRef strDesctext As String)
@@ -174,17 +174,17 @@ ErrHand:
                     ' header.
                     nextRB = InStr(nextRB, strCountryText, vbCrLf) + 2
                     x = InStr(nextRB, strCountryText, "RA*")
-                    If x = 0 Then x = InStr(nextRB, strCountryText, vbCrLf)
+                    If x = 0 Then x = Len(strCountryText) + 1
                     ' Keeps only the lines between this country's header and the next "RA*"
-                    ' marker.
+                    ' marker or the end of the file.
                     strCountryText = Mid(strCountryText, nextRB, x - nextRB)
                     sVar = Split(Mid(strCountryText, 5), "RB*;")
                 Case "County"
                     nextRB = InStr(strCountryText, "RB*;" & strRegion)
                     nextRB = InStr(nextRB, strCountryText, vbCrLf) + 2
                     x = InStr(nextRB, strCountryText, "RB*")
-                    If InStr(nextRB, strCountryText, "RA*") < x Then x = InStr(nextRB, strCountryText, "RA*")
-                    If x = 0 Then x = InStr(nextRB, strCountryText, vbCrLf)
+                    If InStr(nextRB, strCountryText, "RA*") > 0 AndAlso (x = 0 OrElse InStr(nextRB, strCountryText, "RA*") < x) Then x = InStr(nextRB, strCountryText, "RA*")
+                    If x = 0 Then x = Len(strCountryText) + 1
                     ' Keeps only the county lines under the chosen state.
                     strCountryText = Mid(strCountryText, nextRB, x - nextRB)
                     sVar = Split(strCountryText, "RC*;")
