@@ -12,7 +12,7 @@ Partial Module modWriteDesc
         On Error Resume Next
         ' On Error Resume Next stays active for the whole routine, so a statement that throws is
         ' skipped and the next one runs. The errHand label is reached only through the explicit
-        ' GoTo after the file-existence check.
+        ' GoTo statements after the file-existence check and after the bitmap is opened.
         Dim ptyDType As String
 
         ' There is one slot per reported field, indexes 0 to 64. Each tag writes to a fixed slot,
@@ -59,6 +59,7 @@ Partial Module modWriteDesc
         strExifRpt = ""
 
         Dim small As New System.Drawing.Bitmap(strPicFileName)
+        If Err.Number <> 0 Then GoTo errHand
         ' ErrMsg is cleared only after the bitmap is opened. Any message set by the existence
         ' check is therefore never cleared here.
         ErrMsg = ""
@@ -305,9 +306,9 @@ Partial Module modWriteDesc
                 Case 30 'If the GPS receiver made a differential correction Code 1 (xx) is added on the basis of acquired GPS information data, and positional information of a measured reference station and is stored in the same image file.
                     '(36885 tag)
                     sType = "GPS differential correction"
-                    ' The correction code is read as the first 32-bit integer of the item. It is
+                    ' The correction code is read as the first 16-bit integer of the item. It is
                     ' not read as a rational.
-                    ValStr1 = (BitConverter.ToInt32(item, 0)).ToString
+                    ValStr1 = (BitConverter.ToInt16(item, 0)).ToString
                     piTypes(18) = sType & Space(3) & ValStr1
 
                 Case 31
@@ -469,7 +470,7 @@ Partial Module modWriteDesc
 
                 Case 34867 '0x8827(=34867) ISOSpeedRatings Int16 ISO speed
                     sType = "ISO speed"
-                    ValStr1 = BitConverter.ToInt32(item, 0).ToString
+                    ValStr1 = BitConverter.ToUInt16(item, 0).ToString
                     piTypes(36) = sType & Space(21) & ValStr1
 
                 Case 36864 '0x9000(=36864) ExifVer Undefined Exif version
