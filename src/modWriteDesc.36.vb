@@ -46,6 +46,9 @@ Partial Module modWriteDesc
         strOrigText = Replace(strOrigText, "OWNERSHIP - ", "OWNERSHIP--")
         strOrigText = Replace(strOrigText, "OWNERSHIP- ", "OWNERSHIP--")
         strOrigText = Replace(strOrigText, "OWNERSHIP---", "OWNERSHIP--")
+        If strStateFromZip <> "" Then
+            strOrigText = Replace(strOrigText, "OWNERSHIP-" & strStateFromZip, "OWNERSHIP--" & strStateFromZip)
+        End If
         strOrigText = Replace(strOrigText, ". OWNERSHIP--", ".  OWNERSHIP--")
         strOrigText = Replace(strOrigText, ".OWNERSHIP--", ".  OWNERSHIP--")
         strOrigText = Replace(strOrigText, "TRIANGULATION-STATION", "TRIANGULATION STATION")
@@ -61,10 +64,6 @@ Partial Module modWriteDesc
         strOrigText = Replace(strOrigText, "NO.6", "NO. 6")
         strOrigText = Replace(strOrigText, "NO.7", "NO. 7")
         strOrigText = Replace(strOrigText, "NO.8", "NO. 8")
-
-        If strStateFromZip <> "" Then
-            strOrigText = Replace(strOrigText, "OWNERSHIP-" & strStateFromZip, "OWNERSHIP--" & strStateFromZip)
-        End If
 
         ' Trim removes only spaces. Trailing line feeds are stripped here so the loop does not end
         ' with an empty paragraph.
@@ -405,10 +404,12 @@ Partial Module modWriteDesc
             .ShowDialog()
             ' On cancel, arrPids is left unchanged.
             If .Tag = "Canceled" Then
+                .Dispose()
                 Exit Sub
             End If
         End With
         strPids = UCase(frmEdit.txtEdit.Text)
+        frmEdit.Dispose()
         strPids = Replace(strPids, vbCr, "")
         strPids = RemSpaces(strPids)
         If Right(strPids, 1) = vbLf Then
