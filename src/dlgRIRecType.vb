@@ -16,7 +16,7 @@ Friend Class dlgRIRecType
 			Me.Tag = ""
 			Me.Close()
 		ElseIf e.KeyCode = System.Windows.Forms.Keys.F1 Then 
-            System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm\RILoad.htm")
+            System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm", System.Windows.Forms.HelpNavigator.Topic, "RILoad.htm")
         End If
 
     End Sub

@@ -15,7 +15,7 @@ Friend Class dlgSortOpt
             Me.Tag = ""
             Me.Close()
         ElseIf e.KeyCode = Keys.F1 Then
-            System.Windows.Forms.Help.ShowHelp(CType(Me, System.Windows.Forms.Control), My.Application.Info.DirectoryPath & "\Melvolio.chm\Runlist.htm")
+            System.Windows.Forms.Help.ShowHelp(CType(Me, System.Windows.Forms.Control), My.Application.Info.DirectoryPath & "\Melvolio.chm", System.Windows.Forms.HelpNavigator.Topic, "Runlist.htm")
         End If
 
     End Sub

@@ -501,7 +501,7 @@ Vert_Err:
             Tag = "" 'Return Value
             Me.Close()
         ElseIf e.KeyCode = Keys.F1 Then
-            Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm\VertObs.htm#editing_the_bluebook_file")
+            Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm", HelpNavigator.Topic, "VertObs.htm#editing_the_bluebook_file")
         ElseIf e.KeyCode = Keys.Enter Then
             ' Enter only moves on by itself above the last row. On the last row a Tab is sent so
             ' focus leaves the grid. KeyPreview is True, so the form sees the key first.
