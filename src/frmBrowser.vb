@@ -133,7 +133,7 @@ ErrorHandler:
                 If Ctrl Then
                     ' The control's whole Text is copied, not just the selection.
                     If TypeOf ActiveCtrl Is System.Windows.Forms.TextBox Or TypeOf ActiveCtrl Is System.Windows.Forms.ComboBox Or TypeOf ActiveCtrl Is System.Windows.Forms.ListBox Then
-                        My.Computer.Clipboard.SetText(ActiveCtrl.Text)
+                        If ActiveCtrl.Text <> "" Then My.Computer.Clipboard.SetText(ActiveCtrl.Text)
                         e.SuppressKeyPress = True
                     End If
                 End If
@@ -147,7 +147,7 @@ ErrorHandler:
             Case Keys.X
                 If Ctrl Then
                     If TypeOf ActiveCtrl Is System.Windows.Forms.TextBox Or TypeOf ActiveCtrl Is System.Windows.Forms.ComboBox Or TypeOf ActiveCtrl Is System.Windows.Forms.ListBox Then
-                        My.Computer.Clipboard.SetText(ActiveCtrl.Text)
+                        If ActiveCtrl.Text <> "" Then My.Computer.Clipboard.SetText(ActiveCtrl.Text)
                         ActiveCtrl.Text = ""
                         e.SuppressKeyPress = True
                     End If
