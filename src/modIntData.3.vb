@@ -348,7 +348,7 @@ Partial Module modIntData
                 End If
             End If
 
-            If m% + intOffset = UBound(arrPids) Then Exit For
+            If m% < 100 AndAlso m% + intOffset = UBound(arrPids) Then Exit For
 
             ' Same guard as above. Here the progress bar is updated regardless of any flag.
             If m% + intOffset < frmMain.PB.Maximum Then frmMain.PB.Value = m% + intOffset
