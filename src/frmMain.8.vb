@@ -195,6 +195,7 @@ CancelPressed:
         If mnuEdit.Enabled = False Then
             ' The user is asked for a description file only when mnuEdit is disabled.
             GetDescripFname(Dir, FName, Mess)
+            If Mess = "" Then Exit Sub
         End If
 
         Cursor.Current = Cursors.WaitCursor
