@@ -63,9 +63,9 @@ Module modSPath
             LinkType = LineInput(fh)
             If Mid(LinkType, 7, 4) = "*40*" Then
                 If Mid(LinkType, 20, 8) <> e1 Or Mid(LinkType, 32, 8) <> e2 Then
-                    ' Builds month/day/year from the yymmdd in columns 11-16; CDate reads it by
-                    ' the current culture.
-                    dt = CDate(Mid(LinkType, 13, 2) & "/" & Mid(LinkType, 15, 2) & "/" & Mid(LinkType, 11, 2))
+                    ' Builds month/day/year from the yymmdd in columns 11-16, read month first
+                    ' whatever the culture.
+                    dt = DateTime.Parse(Mid(LinkType, 13, 2) & "/" & Mid(LinkType, 15, 2) & "/" & Mid(LinkType, 11, 2), System.Globalization.CultureInfo.InvariantCulture)
                     If Trim(Mid(LinkType, 20, 8)) <> "" Then
                         e1 = Mid(LinkType, 20, 8)
                         GetInstData(e1, strIcp, dt, ErrMsg)

@@ -200,7 +200,7 @@ errbox:
         End If
         ' Worked example: "5JUN98" gives day "05", month "06" and year "1998", which parse as
         ' 06/05/1998.
-        CnvMilDtToDate = CDate(strMonth & "/" & strDay & "/" & strYear)
+        CnvMilDtToDate = DateTime.Parse(strMonth & "/" & strDay & "/" & strYear, System.Globalization.CultureInfo.InvariantCulture)
     End Function
 
     ''' <summary>
