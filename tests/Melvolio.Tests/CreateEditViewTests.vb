@@ -206,6 +206,8 @@ Public Class CreateEditViewTests
         Dim rpt = File.ReadAllText(Path.Combine(dir, "ProjRpt.txt"))
         Assert.Contains("J D SMITH - CHIEF OF PARTY", rpt)
         Assert.Contains("SECTION TEXT 1", rpt)
+        ' The problems question is answered No, so that section says None.
+        Assert.Matches("Problems\s+None\.", rpt)
         ' The statistics and new-minus-old files it lacked were made on the way.
         Assert.True(File.Exists(Path.Combine(dir, "cev.stt")))
     End Sub
@@ -396,6 +398,10 @@ Public Class CreateEditViewTests
         Dim hgz = File.ReadAllLines(Path.Combine(dir, "cev.hgz"))
         Assert.True(Ui.Messages.Contains("Second through last lines deleted!"), String.Join("/", Ui.Messages))
         Assert.Equal("000010*AB*VERTOBS MDOT  MARYLAND DEPARTMENT OF TRANSPORTATION     88    " & Format(Today, "yyyyMMdd"), hgz(0))
+        ' A first line shorter than 72 characters still gets the date in columns 73 to 80.
+        File.WriteAllText(Path.Combine(dir, "cev.hgz"), "000010*AB*VERTOBS MDOT" & vbCrLf & "000020*10*L  27345" & vbCrLf)
+        Ui.Run(Sub() Ui.Main.mnuDel2N.PerformClick())
+        Assert.Equal({"000010*AB*VERTOBS MDOT".PadRight(72) & Format(Today, "yyyyMMdd")}, File.ReadAllLines(Path.Combine(dir, "cev.hgz")))
     End Sub
 
     <Fact>

@@ -139,12 +139,19 @@ Public Class FileJobsTests
         Ui.PickFile(Path.Combine(dir, "sample1.lvl"))
         Reply("3")
         Ui.Answer(Of Melvolio.frmLineInfo)(Sub(f)
+                                                ' Shown, edited, then active again after a switch to another window.
+                                                Dim activate = GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                                activate.Invoke(f, {EventArgs.Empty})
+                                                f.txtChief.Text = "XYZ"
+                                                activate.Invoke(f, {EventArgs.Empty})
                                                 f.txtPart.Text = "3"
                                                 f.cmdOkay.PerformClick()
                                             End Sub)
         Ui.Run(Sub() Ui.Main.mnuImportNormalLvl.PerformClick())
         Assert.Contains("Processing Complete!", Ui.Messages)
         Assert.Contains(File.ReadAllLines(hgz), Function(l) l.Substring(6, 4) = "*10*" AndAlso l.Substring(18, 4).Trim() = "3")
+        ' Start and end dates are those of the B records (15 March 2024), not today; the edit stays.
+        Assert.Contains(File.ReadAllLines(hgz), Function(l) l.Substring(6, 4) = "*10*" AndAlso l.Substring(23, 16) = "2024031520240315" AndAlso l.Substring(53, 3) = "XYZ")
         ' The line dialog is gone and the main window is usable again.
         Ui.Run(Sub() Assert.True(Ui.Main.Enabled))
     End Sub
@@ -317,6 +324,13 @@ Public Class FileJobsTests
                    ' point 1, 39-05-12 N 076-52-30 W, on the saved zone, Maryland 1900 (Lambert, GRS 80).
                    gppc.SelectNextControl(gppc.cboSource, True, True, True, True)
                    Assert.Equal({"157,634.585", "410,814.606"}, {gppc.txtNorth.Text, gppc.txtEast.Text})
+                   ' A latitude with a leading minus, saved to a new point, is stored as southern.
+                   gppc.cboDestination.Text = "0099"
+                   gppc.txtLatitude.Text = "-12-34-56.00000"
+                   gppc.cmdSave.PerformClick()
+                   Dim intAns As Short = 1
+                   Melvolio.modWriteDesc.ReadRecord(Melvolio.modWriteDesc.DesFile, intAns, 99)
+                   Assert.Equal({"0", "123456.00000", "S"}, {intAns.ToString(), Trim(Melvolio.modWriteDesc.Desc.Latitude), Melvolio.modWriteDesc.Desc.Hemi1})
                End Sub)
         Assert.Contains(Ui.Messages, Function(m) m.StartsWith("Pt# 2" & vbCrLf & "Desig L 512"))
         Assert.Contains(Ui.Messages, Function(m) m.Contains("Meters"))
@@ -358,7 +372,11 @@ Public Class FileJobsTests
                    Assert.StartsWith("Computer Information:", info.txtEdit.Text)
                    info.Close()
                    about.btnRegistry.PerformClick()
+                   ' A second click, with the tree still open, shows the keys once under one root.
+                   about.btnRegistry.PerformClick()
                    Dim tree = Melvolio.My.MyProject.Forms.frmTreeView
+                   Assert.Equal(1, tree.TreeView1.Nodes.Count)
+                   Assert.Equal(1, tree.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode)().Count(Function(n) n.Text.ToLower() = "settings"))
                    Assert.True(tree.Visible)
                    Assert.Contains(tree.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode)(), Function(n) n.Text.ToLower() = "settings")
                    tree.Close()
@@ -391,5 +409,20 @@ Public Class FileJobsTests
         ' backward differences; the end line stays last.
         Dim lines = File.ReadAllLines(hgz).Where(Function(l) l.Trim() <> "").Select(Function(l) l.Substring(6))
         Assert.Equal({"*40*241215", "*42*24121500010002Q09000900" & Space(25) & "KM5.345MT-2.99767", "*43*241215000100020900", "*AB*"}, lines.Skip(lines.Count - 4))
+        ' Upper-case extensions: the report goes beside the input, which stays whole.
+        Dim dir2 = Folder("sample.hgz", "sample.des")
+        For Each f In {"241215-1a", "241215-1b"}
+            File.Copy(Path.Combine(Ui.AppDir, "data", "river", f & ".lvl"), Path.Combine(dir2, f & ".LVL"))
+        Next
+        OpenHgz(Path.Combine(dir2, "sample.hgz"), Path.Combine(dir2, "sample.des"))
+        Ui.Reset()
+        Reply("1")
+        Ui.Answer(Of Melvolio.frmLineInfo)(Sub(f) f.cmdOkay.PerformClick())
+        Ui.PickFile("""" & Path.Combine(dir2, "241215-1a.LVL") & """ """ & Path.Combine(dir2, "241215-1b.LVL") & """")
+        Ui.Run(Sub() Ui.Main.mnuImportRiverLvl.PerformClick())
+        Assert.Contains("Done!", Ui.Messages)
+        Assert.StartsWith("I 245", File.ReadAllText(Path.Combine(dir2, "241215-1a.LVL")))
+        Assert.StartsWith("River crossing", File.ReadAllText(Path.Combine(dir2, "241215-1arx.rpt")))
+        Assert.Contains("*42*24121500010002Q09000900", File.ReadAllText(Path.Combine(dir2, "sample.hgz")))
     End Sub
 End Class

@@ -82,6 +82,13 @@ Public Class ToolsTests
         ' included); day 2 starts with a bare I and C line.
         Assert.StartsWith("B JDS MLG    3 M 512 2003", day2(2))
         Assert.Equal(input.Length, day1.Length + day2.Length - 2)
+        ' Split again: day 1 is overwritten, and day 2, whose file now exists, goes whole into one
+        ' lettered file.
+        Ui.PickFile(Path.Combine(dir, "twodays.lvl"))
+        Ui.Press("Overwrite?", "Yes")
+        Click(Ui.Main.mnuSplitLvlFile)
+        Assert.Equal(day2, File.ReadAllLines(Path.Combine(dir, "20240316a.lvl")))
+        Assert.False(File.Exists(Path.Combine(dir, "20240316b.lvl")))
     End Sub
 
     <Fact>
@@ -144,6 +151,13 @@ Public Class ToolsTests
         Assert.Contains("MT112.34600 AB1234", text)
         Assert.Contains("MT114.48048 AB1235", text)
         Assert.Contains("0001,AB1234", File.ReadAllText(Path.Combine(dir, "Data.csv")).Replace(" ", ""))
+        ' A mark with no description elevation gives no shift, so the elevations stay as they are.
+        Ui.Answer(Of Melvolio.frmListView)(Sub(f)
+                                               f.ListView1.Items(2).Selected = True
+                                               f.BeginInvoke(Sub() f.cmdOkay.PerformClick())
+                                           End Sub)
+        Click(Ui.Main.mnuChangeElev)
+        Assert.Equal(text, File.ReadAllText(hgz))
     End Sub
     <Fact>
     Public Sub ChangeSsnsRenumbersToTheDescriptionOrder()
@@ -168,11 +182,30 @@ Public Class ToolsTests
         Dim hgz = Path.Combine(dir, "sample.hgz")
         File.WriteAllText(hgz, File.ReadAllText(hgz).Replace(".012Q08", ".012R08").Replace("0002Q0830", "0002R0830"))
         OpenProject(hgz, Path.Combine(dir, "sample.des"))
+        ' A rod depth in feet: the reindex before the change stores it in metres, with its unit.
+        Ui.Run(Sub()
+                   Dim n = FreeFile()
+                   FileOpen(n, Melvolio.DesFile, OpenMode.Random, , , Len(Melvolio.Desc))
+                   FileGet(n, Melvolio.Desc, 2)
+                   Melvolio.Desc.RPDepth = "10"
+                   Melvolio.Desc.RPUnits = "FT"
+                   FilePut(n, Melvolio.Desc, 2)
+                   FileClose(n)
+               End Sub)
         Click(Ui.Main.mnuChgTZ)
         Dim text = File.ReadAllText(hgz)
         Assert.Contains("155300050      .012Q0815", text)
         Assert.Contains("000090*41*24031500010002Q0830", text)
         Assert.Contains("3 Time zone characters changed.", Ui.Messages)
+        ' A second run leaves the depth as it is.
+        Click(Ui.Main.mnuChgTZ)
+        Ui.Run(Sub()
+                   Dim n = FreeFile()
+                   FileOpen(n, Melvolio.DesFile, OpenMode.Random, , , Len(Melvolio.Desc))
+                   FileGet(n, Melvolio.Desc, 2)
+                   FileClose(n)
+                   Assert.Equal("3.0 M", Trim(Melvolio.Desc.RPDepth) & " " & Trim(Melvolio.Desc.RPUnits))
+               End Sub)
     End Sub
     <Fact>
     Public Sub CorrectUpperProbeTempsAddsTheBias()
@@ -318,6 +351,11 @@ Public Class ToolsTests
                    f.cmdOkay.PerformClick()
                    Assert.Equal("171-40-11", f.lblSunAz.Text)
                    Assert.Equal("74-17-51", f.lblSunAlt.Text)
+                   ' A half-hour offset counts in full: 12:30 local at 4.5 hours is the same 17:00 GMT.
+                   f.txtTime.Text = "12:30:00"
+                   f.txtGMTOffset.Text = "4.5"
+                   f.cmdOkay.PerformClick()
+                   Assert.Equal({"171-40-11", "74-17-51"}, {f.lblSunAz.Text, f.lblSunAlt.Text})
                    f.btnPrint.PerformClick()
                    f.Close()
                End Sub)
@@ -338,8 +376,18 @@ Public Class ToolsTests
                    f.DTP.Value = New Date(2024, 7, 15)
                    Assert.Equal("R Eastern Standard Time", winter)
                    Assert.Equal("Q Eastern Daylight Saving Time", f.txtTZLetter.Text & " " & f.txtTZName.Text)
+                   ' A day-first culture reads the daylight saving dates the same way.
+                   Dim culture = System.Threading.Thread.CurrentThread.CurrentCulture
+                   System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-GB")
+                   f.DTP.Value = New Date(2024, 7, 16)
+                   System.Threading.Thread.CurrentThread.CurrentCulture = culture
+                   Assert.Equal("Q Eastern Daylight Saving Time", f.txtTZLetter.Text & " " & f.txtTZName.Text)
                    ' The country list is loaded from Country.dat.
                    Assert.Contains("US UNITED STATES", f.cboCountry.Items.Cast(Of String)())
+                   ' Mexico, the last country of Country.dat, lists all of its states.
+                   f.cboCountry.Text = "MX"
+                   GetType(Melvolio.frmTimeZoneInfo).GetMethod("cboCountry_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.cboCountry, EventArgs.Empty})
+                   Assert.Equal({"BC BAJA CALIFORNIA", "SO SONORA"}, f.cboState.Items.Cast(Of String)())
                    f.Close()
                End Sub)
     End Sub

@@ -122,6 +122,13 @@ Public Class TranslateCheckTests
                    Assert.Contains("ind", shown(0).txtEdit.Text)
                    shown(0).Close()
                End Sub)
+        ' Cut after its last S record (no E yet), the file is still checked and its list shown.
+        File.WriteAllLines(lvl, lines.Take(Array.FindLastIndex(lines, Function(l) l.StartsWith("S")) + 1))
+        Ui.Reset()
+        Ui.PickFile(lvl)
+        Ui.Run(Sub() Ui.Main.mnuChkLvl.PerformClick())
+        Assert.True(Ui.Messages.Any(Function(m) m.EndsWith(" Warnings found.")), String.Join("/", Ui.Messages))
+        Ui.Run(Sub() Application.OpenForms.OfType(Of Melvolio.frmEdit)().Last(Function(f) f.Text = "Errors and Warnings").Close())
     End Sub
 
     <Fact>
@@ -173,6 +180,18 @@ Public Class TranslateCheckTests
                    Assert.Equal(errText.Replace(vbCrLf, vbLf), shown.Single().txtEdit.Text)
                    shown(0).Close()
                End Sub)
+        ' Designation 1+50 (a plus at column 16) and a *41* with a blank start time are reported; the check goes on.
+        Dim lines = File.ReadAllLines(Path.Combine(dir, "sample.hgz"))
+        Dim i30 = Array.FindIndex(lines, Function(l) Mid(l, 7, 4) = "*30*"), i41 = Array.FindIndex(lines, Function(l) Mid(l, 7, 4) = "*41*")
+        lines(i30) = Left(lines(i30), 14) & "1+50" & Mid(lines(i30), 19)
+        lines(i41) = Left(lines(i41), 25) & "    " & Mid(lines(i41), 30)
+        File.WriteAllLines(Path.Combine(dir, "sample.hgz"), lines)
+        Ui.Run(Sub() Ui.Main.mnuChkVObs.PerformClick())
+        errText = File.ReadAllText(Path.Combine(dir, "sample_hgz.err"))
+        Assert.True(errText.Contains("Line " & (i41 + 1) & " Time blank"), errText)
+        Assert.Contains("END OF ERROR LISTING", errText)
+        Assert.DoesNotContain("plus sign", errText)
+        Ui.Run(Sub() Application.OpenForms.OfType(Of Melvolio.frmEdit)().Last(Function(f) f.Text = "Errors and Warnings").Close())
     End Sub
 
     <Fact>
@@ -198,6 +217,14 @@ Public Class TranslateCheckTests
         Dim lvl = Translate(Function() Ui.Main.mnuMelvoLio, "topcon.lev", "2.5")
         Assert.Equal("20.6  21.6", Mid(Records(lvl, "S").Single(), 51, 10))
         Assert.Equal(0.3124, Val(Mid(Records(lvl, "E").Single(), 66, 10)), 4)
+        ' A GTS300 w record (11 fields) gives its end temperature in tenths too.
+        Dim raw2 = Path.Combine(Path.GetDirectoryName(lvl), "gts300.lev")
+        File.WriteAllText(raw2, File.ReadAllText(Path.Combine(Ui.AppDir, "data", "trans", "topcon.lev")).Replace(",0,0,215_12", ",0,215_12"))
+        Ui.PickFile(raw2)
+        AnswerDefaults()
+        AnswerInput("2.5")
+        Ui.Run(Sub() Ui.Main.mnuMelvoLio.PerformClick())
+        Assert.Equal("21.5", Mid(Records(Path.ChangeExtension(raw2, ".lvl"), "E").Single(), 35, 4))
     End Sub
 
     <Fact>
@@ -275,6 +302,8 @@ Public Class TranslateCheckTests
         Dim lvl = Path.Combine(dir, "kern.lvl")
         Dim b = Records(lvl, "B").Single()
         Assert.Equal("0830 240315", Mid(b, 52, 11))
+        ' The sum record's first and second IDs (1 and 2) keep their order in the B and E records.
+        Assert.Equal("1 2", Mid(b, 48, 3))
         ' The run's observer is 3 (RTK), whose height is 1.48 (observer 1's is 1.55).
         Assert.Equal("RTK", Mid(b, 3, 3))
         Assert.Equal("1.48", Mid(b, 66, 4))
@@ -285,6 +314,7 @@ Public Class TranslateCheckTests
         Assert.Equal("S  1 1.52340", Left(Records(lvl, "S").Single(), 12))
         Dim e = Records(lvl, "E").Single()
         Assert.Equal("0915", Mid(e, 44, 4))
+        Assert.Equal("1 2", Mid(e, 40, 3))
         Assert.Equal(0.3124, Val(Mid(e, 66, 10)), 4)
     End Sub
 

@@ -75,6 +75,8 @@ Public Class WebJobsTests
         ' Every line refers to a style defined in the header.
         Assert.Contains("<styleUrl>#DblRedLin</styleUrl>", strKml)
         Assert.DoesNotContain("<styleUrl>DblRedLin", strKml)
+        ' Brown triangles are brown in KML's aabbggrr order, not light blue.
+        Assert.DoesNotContain("<color>ffffC080</color>", strKml)
     End Sub
 
     <Fact>
@@ -143,8 +145,13 @@ Public Class WebJobsTests
     <Fact>
     Public Sub UpdateCountryWritesStatesAndCounties()
         Ui.Reset()
-        Dim cboState As New ComboBox
-        Dim strDir = RunUpdate(Function() Ui.Main.mnuUpDtCountry, Sub() LoadComboRegion(cboState, "State", "US"))
+        Dim cboState As New ComboBox, cboCounty As New ComboBox
+        Dim strDir = RunUpdate(Function() Ui.Main.mnuUpDtCountry, Sub()
+                                                                      LoadComboRegion(cboState, "State", "US")
+                                                                      LoadComboRegion(cboCounty, "County", "VI")
+                                                                  End Sub)
+        ' The Virgin Islands, the last state before Canada, have no counties: Canada is not one.
+        Assert.Empty(cboCounty.Items)
         Assert.Contains("Update of country.dat file complete!", Ui.Messages)
         ' Only the service lists Texas: the state list the program loads (Setup, Data Set) holds it after the update.
         Assert.Contains("TX TEXAS", cboState.Items.Cast(Of String)())
@@ -437,6 +444,12 @@ Public Class WebJobsTests
         Assert.Equal("FAIRFAX CH", Split(arrData(1), "|")(2))
         Assert.Contains(arrNbrs, Function(n) n.Contains("HV1202") AndAlso n.Contains("OAK RM 1"))
         Assert.Contains("HV1203", arrMulti(0))
+        ' A position without a latitude is not sent; the next one still gets its own neighbors.
+        Dim arrGap(0) As String, strErr6 = ""
+        Ui.Run(Sub() GetNeighborsForAllJSON({"385012.34561", "", "390512.00000"}, {"0771805.12345", "", "0765230.00000"}, arrGap, strErr6, False))
+        Assert.Equal("", strErr6)
+        Assert.True(String.IsNullOrEmpty(arrGap(1)), arrGap(1))
+        Assert.Contains("AB1235", arrGap(2))
         Assert.Contains("HV1206||2016-08-14||HV1206_1.JPG", arrPhotos)
         Assert.Equal(3, arrPhotos.Length)
         ' NAD 27 to NAD 83 moves this position a fraction of a second north and about a second east.
