@@ -49,6 +49,24 @@ Public Class CreateEditViewTests
         ' New 114.48024 against the published 114.480 of 0002.
         Assert.Contains("114.48024  114.48000    0.24", nmo)
         Assert.Contains("L22190, L26004", nmo)
+        ' Described by a .dsc: 0001 first order class 1, 0002 with no published elevation, 0003
+        ' third order. The mean is over the two compared marks, and both are counted.
+        Dim dsc = File.ReadAllLines(Path.Combine(Ui.AppDir, "data", "tools", "sample.dsc")).ToList()
+        dsc.Insert(6, "M 113.45566MT" & Space(15) & "3   ")
+        dsc.Insert(4, "M" & Space(31))
+        dsc.Insert(2, "M 112.34467MT" & Space(15) & "11  ")
+        File.WriteAllLines(Path.Combine(dir, "cev.dsc"), dsc)
+        Ui.Reset()
+        Ui.PickFile(Path.Combine(dir, "cev.hgz"))
+        Ui.PickFile(Path.Combine(dir, "cev.dsc"))
+        Ui.Run(Sub() Ui.Main.mnuFileOpenHgz.PerformClick())
+        Ui.Press("Get L-numbers", "No")
+        Ui.Run(Sub() Ui.Main.mnuCreateNewMinOld.PerformClick())
+        nmo = File.ReadAllText(Path.Combine(dir, "cev.nmo"))
+        Assert.Matches("0001 AB1234 K 512 1998 RESET +112\.34567  112\.34467    1\.00", nmo)
+        Assert.Matches("Mean difference +1\.00\r?\n", nmo)
+        Assert.Matches("First Order Class 1 Bench Marks: 1\r?\n", nmo)
+        Assert.Matches("Third Order Bench Marks: 1\r?\n", nmo)
     End Sub
 
     <Fact>

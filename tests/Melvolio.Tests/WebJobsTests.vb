@@ -344,7 +344,8 @@ Public Class WebJobsTests
     Public Sub EditorDownloadDatasheetsShowsTheSheet()
         Ui.Reset()
         Dim strDir = CopyData()
-        Ui.Run(Sub() Ui.Main.FBD1.SelectedPath = strDir)
+        ' The combined file goes to the folder last chosen for datasheets.
+        SaveSetting("Melvolio", "Settings", "LastDatDirectory", strDir & "\")
         EditorMenu("HV1208", Function(f) f.mnuDSbyPID)
         Dim strText = ViewerText("Datasheet(s)")
         Assert.Contains("DESIGNATION -  K 21", strText)
