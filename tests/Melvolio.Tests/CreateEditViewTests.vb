@@ -49,6 +49,24 @@ Public Class CreateEditViewTests
         ' New 114.48024 against the published 114.480 of 0002.
         Assert.Contains("114.48024  114.48000    0.24", nmo)
         Assert.Contains("L22190, L26004", nmo)
+        ' Described by a .dsc: 0001 first order class 1, 0002 with no published elevation, 0003
+        ' third order. The mean is over the two compared marks, and both are counted.
+        Dim dsc = File.ReadAllLines(Path.Combine(Ui.AppDir, "data", "tools", "sample.dsc")).ToList()
+        dsc.Insert(6, "M 113.45566MT" & Space(15) & "3   ")
+        dsc.Insert(4, "M" & Space(31))
+        dsc.Insert(2, "M 112.34467MT" & Space(15) & "11  ")
+        File.WriteAllLines(Path.Combine(dir, "cev.dsc"), dsc)
+        Ui.Reset()
+        Ui.PickFile(Path.Combine(dir, "cev.hgz"))
+        Ui.PickFile(Path.Combine(dir, "cev.dsc"))
+        Ui.Run(Sub() Ui.Main.mnuFileOpenHgz.PerformClick())
+        Ui.Press("Get L-numbers", "No")
+        Ui.Run(Sub() Ui.Main.mnuCreateNewMinOld.PerformClick())
+        nmo = File.ReadAllText(Path.Combine(dir, "cev.nmo"))
+        Assert.Matches("0001 AB1234 K 512 1998 RESET +112\.34567  112\.34467    1\.00", nmo)
+        Assert.Matches("Mean difference +1\.00\r?\n", nmo)
+        Assert.Matches("First Order Class 1 Bench Marks: 1\r?\n", nmo)
+        Assert.Matches("Third Order Bench Marks: 1\r?\n", nmo)
     End Sub
 
     <Fact>
@@ -206,6 +224,8 @@ Public Class CreateEditViewTests
         Dim rpt = File.ReadAllText(Path.Combine(dir, "ProjRpt.txt"))
         Assert.Contains("J D SMITH - CHIEF OF PARTY", rpt)
         Assert.Contains("SECTION TEXT 1", rpt)
+        ' The problems question is answered No, so that section says None.
+        Assert.Matches("Problems\s+None\.", rpt)
         ' The statistics and new-minus-old files it lacked were made on the way.
         Assert.True(File.Exists(Path.Combine(dir, "cev.stt")))
     End Sub
@@ -396,6 +416,10 @@ Public Class CreateEditViewTests
         Dim hgz = File.ReadAllLines(Path.Combine(dir, "cev.hgz"))
         Assert.True(Ui.Messages.Contains("Second through last lines deleted!"), String.Join("/", Ui.Messages))
         Assert.Equal("000010*AB*VERTOBS MDOT  MARYLAND DEPARTMENT OF TRANSPORTATION     88    " & Format(Today, "yyyyMMdd"), hgz(0))
+        ' A first line shorter than 72 characters still gets the date in columns 73 to 80.
+        File.WriteAllText(Path.Combine(dir, "cev.hgz"), "000010*AB*VERTOBS MDOT" & vbCrLf & "000020*10*L  27345" & vbCrLf)
+        Ui.Run(Sub() Ui.Main.mnuDel2N.PerformClick())
+        Assert.Equal({"000010*AB*VERTOBS MDOT".PadRight(72) & Format(Today, "yyyyMMdd")}, File.ReadAllLines(Path.Combine(dir, "cev.hgz")))
     End Sub
 
     <Fact>
