@@ -392,35 +392,31 @@ Public Class FileJobsTests
 
     <Fact>
     Public Sub RiverCrossingImportAddsTheCrossingRecords()
-        Ui.Reset()
-        Dim dir = Folder("sample.hgz", "sample.des")
+        ' Copies the two sides under the given extension into a new project folder and imports
+        ' them as part 1; gives back the folder.
+        Dim import = Function(ext As String)
+                         Ui.Reset()
+                         Dim d = Folder("sample.hgz", "sample.des")
+                         For Each f In {"241215-1a", "241215-1b"}
+                             File.Copy(Path.Combine(Ui.AppDir, "data", "river", f & ".lvl"), Path.Combine(d, f & ext))
+                         Next
+                         OpenHgz(Path.Combine(d, "sample.hgz"), Path.Combine(d, "sample.des"))
+                         Ui.Reset()
+                         Reply("1")
+                         Ui.Answer(Of Melvolio.frmLineInfo)(Sub(f) f.cmdOkay.PerformClick())
+                         Ui.PickFile("""" & Path.Combine(d, "241215-1a" & ext) & """ """ & Path.Combine(d, "241215-1b" & ext) & """")
+                         Ui.Run(Sub() Ui.Main.mnuImportRiverLvl.PerformClick())
+                         Assert.Contains("Done!", Ui.Messages)
+                         Return d
+                     End Function
+        Dim dir = import(".lvl")
         Dim hgz = Path.Combine(dir, "sample.hgz")
-        For Each f In {"241215-1a.lvl", "241215-1b.lvl"}
-            File.Copy(Path.Combine(Ui.AppDir, "data", "river", f), Path.Combine(dir, f))
-        Next
-        OpenHgz(hgz, Path.Combine(dir, "sample.des"))
-        Ui.Reset()
-        Reply("1")
-        Ui.Answer(Of Melvolio.frmLineInfo)(Sub(f) f.cmdOkay.PerformClick())
-        Ui.PickFile("""" & Path.Combine(dir, "241215-1a.lvl") & """ """ & Path.Combine(dir, "241215-1b.lvl") & """")
-        Ui.Run(Sub() Ui.Main.mnuImportRiverLvl.PerformClick())
-        Assert.Contains("Done!", Ui.Messages)
         ' Side A's mark 1 to side B's mark 2: times, mean distance and the mean of the forward and
         ' backward differences; the end line stays last.
         Dim lines = File.ReadAllLines(hgz).Where(Function(l) l.Trim() <> "").Select(Function(l) l.Substring(6))
         Assert.Equal({"*40*241215", "*42*24121500010002Q09000900" & Space(25) & "KM5.345MT-2.99767", "*43*241215000100020900", "*AB*"}, lines.Skip(lines.Count - 4))
         ' Upper-case extensions: the report goes beside the input, which stays whole.
-        Dim dir2 = Folder("sample.hgz", "sample.des")
-        For Each f In {"241215-1a", "241215-1b"}
-            File.Copy(Path.Combine(Ui.AppDir, "data", "river", f & ".lvl"), Path.Combine(dir2, f & ".LVL"))
-        Next
-        OpenHgz(Path.Combine(dir2, "sample.hgz"), Path.Combine(dir2, "sample.des"))
-        Ui.Reset()
-        Reply("1")
-        Ui.Answer(Of Melvolio.frmLineInfo)(Sub(f) f.cmdOkay.PerformClick())
-        Ui.PickFile("""" & Path.Combine(dir2, "241215-1a.LVL") & """ """ & Path.Combine(dir2, "241215-1b.LVL") & """")
-        Ui.Run(Sub() Ui.Main.mnuImportRiverLvl.PerformClick())
-        Assert.Contains("Done!", Ui.Messages)
+        Dim dir2 = import(".LVL")
         Assert.StartsWith("I 245", File.ReadAllText(Path.Combine(dir2, "241215-1a.LVL")))
         Assert.StartsWith("River crossing", File.ReadAllText(Path.Combine(dir2, "241215-1arx.rpt")))
         Assert.Contains("*42*24121500010002Q09000900", File.ReadAllText(Path.Combine(dir2, "sample.hgz")))
