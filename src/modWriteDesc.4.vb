@@ -113,16 +113,16 @@ Partial Module modWriteDesc
                     FileGet(dscFN, VarString)
                     If VarString <> "A" Then
                         PrintLine(errFN, "Project title record missing!")
-                        ' Scans forward one byte at a time for "@". It stops there and writes
-                        ' record 1 only when project info is imported.
+                        ' Scans forward one byte at a time for "@". It stops there in either case,
+                        ' and writes record 1 only when project info is imported.
                         Do While Not EOF(dscFN)
                             FileGet(dscFN, VarString)
                             If VarString = "@" Then
                                 If blnImportProjInfo = True Then
                                     FilePut(desFN, Desc, 1)
-                                    RecNum = 1
-                                    Exit Do
+                                    If RecNum = 0 Then RecNum = 1
                                 End If
+                                Exit Do
                             End If
                         Loop
                     End If
@@ -152,7 +152,9 @@ Partial Module modWriteDesc
 
                     End If
 
-                    frmMain.PB.Value += 3
+                    If frmMain.PB.Value + 3 <= frmMain.PB.Maximum Then
+                        frmMain.PB.Value += 3
+                    End If
 
                 Case "B"
 
@@ -387,9 +389,9 @@ Partial Module modWriteDesc
                     ' characters.
                     If Len(HstRec) <= 1120 Then
                         HstRec = HstRec & Mid(WrkString, 2, 26) & Mid(WrkString, 34, 30)
-                        ' BoxScore is not written here. It reaches the file only with a later
-                        ' FilePut for the same point.
+                        ' BoxScore is written to the point's record here.
                         Desc.BoxScore = HstRec
+                        FilePut(desFN, Desc, RecordNumber(PtNum))
                     End If
 
                 Case "K"
@@ -413,8 +415,9 @@ Partial Module modWriteDesc
                     Else
                         HistRec = ""
                     End If
-                    ' Each entry takes columns 2-10 and 12-17 of the K record.
-                    HistRec = HistRec & Mid(WrkString, 2, 9) & Mid(WrkString, 12, 6)
+                    ' Each entry takes columns 2-10 and 12-17 of the K record, padded to one
+                    ' 18-character slot.
+                    HistRec = HistRec & (Mid(WrkString, 2, 9) & Mid(WrkString, 12, 6)).PadRight(18)
 
                     ' When there are more than 50 entries, the oldest are dropped.
                     Desc.RecHistory = Right(HistRec, 900)
