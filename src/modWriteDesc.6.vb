@@ -175,7 +175,7 @@ Partial Module modWriteDesc
                             If Trim(Desc.Designation) = Designation Then
                                 If Trim(RemNull(Desc.Latitude)) <> Mid(BFSentence, 45, 6) & "." & Mid(BFSentence, 51, 5) _
                                     Or Desc.Longitude <> Mid(BFSentence, 57, 7) & "." & Mid(BFSentence, 64, 5) Then
-                                    If Desc.VSource <> "A" Then
+                                    If Desc.HSource <> "A" Then
                                         Desc.Latitude = Mid(BFSentence, 45, 6) & "." & Mid(BFSentence, 51, 5)
                                         Desc.Hemi1 = Mid(BFSentence, 56, 1)
                                         Desc.Longitude = Mid(BFSentence, 57, 7) & "." & Mid(BFSentence, 64, 5)
@@ -342,11 +342,11 @@ Partial Module modWriteDesc
                             Desc.HOrder = "0"
                             intPosUpdated += 1
                         End If
-                        ' This assumes the type 86 line for the same station directly follows its
-                        ' type 80 line. Advancing ctr1 here means the loop's Next moves past that
-                        ' line whether or not its serial matches.
-                        ctr1 += 1
-                        If Val(Mid(AryBFile(ctr1), 11, 4)) = recnum Then
+                        ' The type 86 line for the same station is used only when it directly
+                        ' follows its type 80 line. Advancing ctr1 then means the loop's Next moves
+                        ' past that line.
+                        If ctr1 < UBound(AryBFile) AndAlso Mid(AryBFile(ctr1 + 1), 8, 2) = "86" AndAlso Val(Mid(AryBFile(ctr1 + 1), 11, 4)) = recnum Then
+                            ctr1 += 1
                             If Desc.VSource <> "A" Then
                                 Desc.OHt = Mid(AryBFile(ctr1), 17, 4) & "." & Mid(AryBFile(ctr1), 21, 3)
                                 Desc.VSource = Mid(AryBFile(ctr1), 25, 1)
