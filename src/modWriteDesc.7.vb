@@ -100,12 +100,12 @@ Partial Module modWriteDesc
             ' Two passes make sure "TO REACH" starts a new paragraph after a blank line: the first
             ' inserts one break and the second inserts another. Example: ". TO REACH" becomes ". "
             ' & vbCrLf & vbCrLf & "TO REACH". The position is found again because the first insert
-            ' moves the text. "NO TO REACH" and "NEW TO REACH" are left alone.
-            If Not Mid(strOrigText, lngPos - 2, 2) = vbCrLf And Not Mid(strOrigText, lngPos - 3, 2) = "NO" And Not Mid(strOrigText, lngPos - 4, 3) = "NEW" And Not Mid(strOrigText, lngPos - 4, 4) = "THE" Then
+            ' moves the text. "NO TO REACH", "NEW TO REACH" and "THE TO REACH" are left alone.
+            If Not Mid(strOrigText, lngPos - 2, 2) = vbCrLf And Not Mid(strOrigText, lngPos - 3, 2) = "NO" And Not Mid(strOrigText, lngPos - 4, 3) = "NEW" And Not Mid(strOrigText, lngPos - 4, 3) = "THE" Then
                 strOrigText = Left(strOrigText, lngPos - 1) & vbCrLf & Mid(strOrigText, lngPos)
             End If
             lngPos = InStr(1, strOrigText, "TO REACH")
-            If Not Mid(strOrigText, lngPos - 4, 4) = vbCrLf & vbCrLf And Not Mid(strOrigText, lngPos - 3, 2) = "NO" And Not Mid(strOrigText, lngPos - 4, 3) = "NEW" And Not Mid(strOrigText, lngPos - 4, 4) = "THE" Then
+            If Not Mid(strOrigText, lngPos - 4, 4) = vbCrLf & vbCrLf And Not Mid(strOrigText, lngPos - 3, 2) = "NO" And Not Mid(strOrigText, lngPos - 4, 3) = "NEW" And Not Mid(strOrigText, lngPos - 4, 3) = "THE" Then
                 strOrigText = Left(strOrigText, lngPos - 1) & vbCrLf & Mid(strOrigText, lngPos)
             End If
         End If
@@ -713,7 +713,7 @@ NextWord:
         strHold = Replace(strHold, " ON RIGHT", " ON THE RIGHT")                   'V3.5.3.5
         strHold = Replace(strHold, " WITH GROUND", " WITH THE GROUND")             'V3.9.1B.8
         strHold = Replace(strHold, " THAN GROUND", " THAN THE GROUND")             'V3.9.4.1
-        strHold = Replace(strHold, "FROM JUNCTION", " FROM THE JUNCTION")          'V5.0.3.7
+        strHold = Replace(strHold, "FROM JUNCTION", "FROM THE JUNCTION")           'V5.0.3.7
         strHold = Replace(strHold, "FROM INTERSECTION", "FROM THE INTERSECTION")   'V5.0.3.7
         'V2.0.0.1
         strHold = Replace(strHold, "COMPANY ROAD", "COUNTY ROAD")
