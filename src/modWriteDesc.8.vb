@@ -49,7 +49,7 @@ Partial Module modWriteDesc
             DFract = Val(strFract)
         End If
 
-        Integer_Renamed = DFract + Val(strInteger)
+        If Left(strInteger, 1) = "-" Then Integer_Renamed = Val(strInteger) - DFract Else Integer_Renamed = DFract + Val(strInteger)
         strNumber = Integer_Renamed.ToString(DecStr)
     End Sub
 
@@ -86,13 +86,15 @@ Partial Module modWriteDesc
                 .Designation = Vectors(2)
                 k = Vectors(3)
                 If Len(k) > 0 Then
-                    ' Only a value containing a space is split; a single token leaves VMNum empty.
+                    ' Only a value containing a space is split; a single token goes to VMNum whole.
                     If InStr(k, " ") > 0 Then
                         ch = Split(k, " ")
                         .VMNum = ch(0)
                         .VMNum2 = ch(1)
                         If UBound(ch) > 1 Then .VMNum3 = ch(2)
                         If UBound(ch) > 2 Then .VMNum4 = ch(3)
+                    Else
+                        .VMNum = k
                     End If
                 End If
                 .Pid = Vectors(4)
@@ -209,7 +211,7 @@ Partial Module modWriteDesc
         VBFileHndl = FreeFile()
         ' Record length comes from the structure size, so both files use the same layout.
         RecLen = Len(Desc)
-        FileSize = FileLen(DesFile) / RecLen
+        FileSize = FileLen(strDesFName) / RecLen
 
         If FileSize <> 0 Then
 
@@ -243,7 +245,7 @@ Partial Module modWriteDesc
 
             ' The old file is deleted before the temporary file takes its name, so the rename
             ' cannot clash with it.
-            Kill(DesFile)
+            Kill(strDesFName)
             Rename("DesFile.tmp", strDesFName)
 
             ReIndex(strDesFName, ErrMsg)
