@@ -95,7 +95,7 @@ Partial Module modWriteDesc
 		'UPGRADE_WARNING: Get has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="092D9435-7FBE-4241-B1E2-1C824F9B6718"'
 		
 		lngStartup = Len(Desc)
-		MyFileLength = FileLen(DesFile) / lngStartup
+		MyFileLength = FileLen(DesFName) / lngStartup
 		
 		If MyFileLength > 0 Then
 			FileNum = FreeFile
