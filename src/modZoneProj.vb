@@ -94,7 +94,7 @@ Err_Handler: 'Process error for x_combined_factor.
             AkRad = DMSToRad(Mid(ZRec, 57, 5))
             ' A zero latitude in any of the three fields returns before the constants are built,
             ' leaving the outputs unchanged.
-            If Phi1Rad = 0.0# Or Phi2Rad = 0.0# Or AkRad = 0.0# Then Exit Sub
+            If Phi1Rad = 0.0# Or Phi2Rad = 0.0# Or AkRad = 0.0# Then ZoneKy = 0 : Exit Sub
             Q = Qx(Math.Sin(Phi1Rad))
             QAk = Qx(Math.Sin(Phi2Rad))
             Qn = Qx(Math.Sin(AkRad))
@@ -259,8 +259,8 @@ Err_Handler: 'Process error for x_combined_factor.
     End Sub
     ''' <summary>
     ''' Oblique Mercator forward for "OM" records: AB, BB, Scale_Factor, phi_c, AlphaRad and
-    ''' lambda_o from columns 19, 34, 49, 63, 79 and 94, offsets from 123 and 137, and eObliquity in
-    ''' radians from 150.
+    ''' lambda_o from columns 19, 34, 49, 63, 79 and 94, the longitude origin in degrees from 109,
+    ''' offsets from 123 and 137, and eObliquity in radians from 150.
     ''' </summary>
     Public Sub GPPCOM(ByRef ZRec As String, ByRef PhiRad As Double, ByRef LamRad As Double, ByRef North As Double, ByRef East As Double, ByRef ThetaRad As Double, ByRef k As Double)
         If dbla = 0 Then dbla = 6378137.0#                 'Set default major axis If not set.
@@ -285,8 +285,8 @@ Err_Handler: 'Process error for x_combined_factor.
         Northing = Val(Mid(ZRec, 123, 13))
         Easting = Val(Mid(ZRec, 137, 12))
         eObliquity = Val(Mid(ZRec, 150, 18))
-        ' The longitude origin here is a constant, not read from the record.
-        LamRadO = DegToRad(101.51383956)      'Set default longitude origin
+        ' The longitude origin is read in degrees from column 109, as PCGPOM does.
+        LamRadO = DegToRad(Val(Mid(ZRec, 109, 13)))      'Set longitude origin
         B = Math.Sqrt(e2)              'first eccentricity
         L25 = (LamRad - LamRadO) * AB
         ' The same isometric latitude Qx returns for sin φ.
@@ -387,8 +387,7 @@ Err_Handler: 'Process error for x_combined_factor.
         k = sk0 * (1.0# + eta * Math.Pow(B, 2.0#) * k) 'Find k'
     End Sub
     ''' <summary>
-    ''' Besides the GPPCOM columns, this reads the longitude origin in degrees at 109 and A2–A8 at
-    ''' 169, 185, 200 and 212.
+    ''' Besides the GPPCOM columns, this reads A2–A8 at 169, 185, 200 and 212.
     ''' </summary>
     Public Sub PCGPOM(ByRef ZRec As String, ByRef PhiRad As Double, ByRef LamRad As Double, ByRef North As Double, ByRef East As Double, ByRef ThetaRad As Double, ByRef k As Double)
         If dbla = 0 Then dbla = 6378137.0#                 'Set default major axis If not set.
@@ -498,6 +497,7 @@ Err_Handler: 'Process error for x_combined_factor.
                 Case "06", "12", "18", "24", "30", "36", "42", "48", "54", "60"
                     If Norm > 3 Then Norm = Norm + 1
                     If Norm > 9 Then Norm = Norm + 1
+                    If Norm > 17 Then Norm = Norm - 22
                     Row_text = Chr(NIdx + 82)
                     Col_text = Chr(Norm + 69)
             End Select
