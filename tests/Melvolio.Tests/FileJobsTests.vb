@@ -300,7 +300,7 @@ Public Class FileJobsTests
     <Fact>
     Public Sub PlotShowsThePointsWithGppcInversePointDataAndPrint()
         Ui.Reset()
-        Dim dir = Folder("sample.hgz", "sample.des")
+        Dim dir = Folder("sample.hgz", "sample.des", "Zones.txt")
         OpenHgz(Path.Combine(dir, "sample.hgz"), Path.Combine(dir, "sample.des"))
         Ui.Reset()
         Ui.Run(Sub()
@@ -331,6 +331,25 @@ Public Class FileJobsTests
                    Dim intAns As Short = 1
                    Melvolio.modWriteDesc.ReadRecord(Melvolio.modWriteDesc.DesFile, intAns, 99)
                    Assert.Equal({"0", "123456.00000", "S"}, {intAns.ToString(), Trim(Melvolio.modWriteDesc.Desc.Latitude), Melvolio.modWriteDesc.Desc.Hemi1})
+                   ' An oblique Mercator zone of Zones.txt (Alaska 5001 moved 10 degrees east: longitude origin
+                   ' 91.51383956 at column 109) gives the grid of 5001's centre for the moved centre, and back
+                   ' to it (to the 0.00002" the grid's millimetres round off).
+                   Dim keep = Melvolio.SupportFilePath
+                   Melvolio.SupportFilePath = dir & "/"
+                   Dim grid As String(), zone = gppc.cboSPCZone.Text
+                   Try
+                       gppc.cboSPCZone.Text = "XX    9901"
+                       gppc.txtLatitude.Text = "57-00-00.00000"
+                       gppc.txtLongitude.Text = "123-40-00.00000"
+                       gppc.btnGPPC.PerformClick()
+                       grid = {gppc.txtNorth.Text, gppc.txtEast.Text}
+                       gppc.btnPCGP.PerformClick()
+                   Finally
+                       Melvolio.SupportFilePath = keep
+                       gppc.cboSPCZone.Text = zone
+                   End Try
+                   Assert.Equal({"575,097.689", "818,676.734"}, grid)
+                   Assert.Equal({"57-00-00.00000", "123-39-59.99998"}, {gppc.txtLatitude.Text, gppc.txtLongitude.Text})
                End Sub)
         Assert.Contains(Ui.Messages, Function(m) m.StartsWith("Pt# 2" & vbCrLf & "Desig L 512"))
         Assert.Contains(Ui.Messages, Function(m) m.Contains("Meters"))
