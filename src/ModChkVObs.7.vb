@@ -60,7 +60,7 @@ Partial Module modChkVObs
                     ' different message for that field comes between.
                     If ErrMsg <> "" And ErrMsg <> TempInstErr Then
                         TempInstErr = ErrMsg
-                        PrintLine(frNum, CStr(TempInstErr))
+                        PrintLine(frNum, TempInstErr)
                     End If
                 End If
 
@@ -72,7 +72,7 @@ Partial Module modChkVObs
                     GetRodData(RodOneSerial(0), 1, sInst, ErrMsg) 'get the rod 1 data
                     If ErrMsg <> "" And ErrMsg <> TempRodErr1 Then
                         TempRodErr1 = ErrMsg
-                        PrintLine(frNum, CStr(TempRodErr1))
+                        PrintLine(frNum, TempRodErr1)
                     End If
                 End If
 
@@ -84,7 +84,7 @@ Partial Module modChkVObs
                     GetRodData(RodTwoSerial(0), 2, sInst, ErrMsg) 'get the rod 2 data
                     If ErrMsg <> "" And ErrMsg <> TempRodErr2 Then
                         TempRodErr2 = ErrMsg
-                        PrintLine(frNum, CStr(TempRodErr2))
+                        PrintLine(frNum, TempRodErr2)
                     End If
                 End If
             End If
@@ -120,40 +120,40 @@ Err_Routine:
 
         On Error GoTo Err_Routine
 
-        Dim StomB As Short
-        Dim BurnDatesCount As Integer
+        Dim OtherSSN As Short
+        Dim LineDatesCount As Integer
         Dim arr As Integer
-        Dim arrbDates(0) As String
-        Dim toplevl1, endlevl1 As Date
-        Dim StomC As Short
-        Dim burnup As Short
-        Dim bdate, adate As Date
+        Dim arrLineDates(0) As String
+        Dim dtNextStart, dtNextEnd As Date
+        Dim SharedSSN As Short
+        Dim NextSSN As Short
+        Dim dtStart, dtEnd As Date
 
         ErrMsg = ""
         strErrorMsgs = ""
 
         '*************************************************************************************************************
-        ' - Create a string array of each backsight burn start & end date from the raw data in the Bbk() array
+        ' - Create a string array of each line's start & end date from the raw data in the Bbk() array
         '*************************************************************************************************************
         For arr = LBound(arrBbk) To UBound(arrBbk)
 
             'determine whether it is a TBM assignment line
             If Mid(arrBbk(arr), 7, 4) = "*41*" Then
 
-                'add one more backsight burn date to string array
-                BurnDatesCount = BurnDatesCount + 1
+                'add one more line date to string array
+                LineDatesCount = LineDatesCount + 1
 
                 ' Index 0 is left empty and is dropped when the list is compacted below.
-                ReDim Preserve arrbDates(BurnDatesCount)
+                ReDim Preserve arrLineDates(LineDatesCount)
 
-                'move the src and des stomach numbers into the string array
+                'move the src and des station numbers into the string array
                 If Val(VB.Mid(arrBbk(arr), 17, 4)) < Val(VB.Mid(arrBbk(arr), 21, 4)) Then
                     ' The lower number goes first, so a line run in either direction gets the same
                     ' key. For example, "0012" at column 17 and "0005" at column 21 give "0005
                     ' 0012 " followed by the date.
-                    arrbDates(BurnDatesCount) = Mid(arrBbk(arr), 17, 4) & " " & Mid(arrBbk(arr), 21, 4) & " " & Mid(arrBbk(arr), 11, 6)
+                    arrLineDates(LineDatesCount) = Mid(arrBbk(arr), 17, 4) & " " & Mid(arrBbk(arr), 21, 4) & " " & Mid(arrBbk(arr), 11, 6)
                 Else
-                    arrbDates(BurnDatesCount) = Mid(arrBbk(arr), 21, 4) & " " & Mid(arrBbk(arr), 17, 4) & " " & Mid(arrBbk(arr), 11, 6)
+                    arrLineDates(LineDatesCount) = Mid(arrBbk(arr), 21, 4) & " " & Mid(arrBbk(arr), 17, 4) & " " & Mid(arrBbk(arr), 11, 6)
                 End If
 
             End If
@@ -161,110 +161,110 @@ Err_Routine:
         Next
         '*************************************************************************************************************
 
-        If BurnDatesCount < 2 Then Exit Sub
+        If LineDatesCount < 2 Then Exit Sub
 
-        'Sort stom stem and stem stom assigns together
-        SortStringList(arrbDates, 1)
+        'Sort from-to and to-from assigns together
+        SortStringList(arrLineDates, 1)
 
         'If TBMs are listed low then high (such as BC01 FM01 010101) they were compressed to low then high (such as BC01 FM01 010101 121212)
-        For arr = LBound(arrbDates) + 1 To UBound(arrbDates)
+        For arr = LBound(arrLineDates) + 1 To UBound(arrLineDates)
             ' Equal first 9 characters means the same pair of numbers, and the sort has made such
             ' entries adjacent.
-            If Left$(arrbDates(arr - 1), 9) = Left$(arrbDates(arr), 9) Then
+            If Left$(arrLineDates(arr - 1), 9) = Left$(arrLineDates(arr), 9) Then
                 ' Keeps the pair and first date from the previous entry and adds this entry's
                 ' date, giving "low high first last". A third repeat still takes only the first 16
                 ' characters, so the first date survives.
-                arrbDates(arr) = VB.Left$(arrbDates(arr - 1), 16) & " " & Mid$(arrbDates(arr), 11, 6)
-                arrbDates(arr - 1) = ""
+                arrLineDates(arr) = VB.Left$(arrLineDates(arr - 1), 16) & " " & Mid$(arrLineDates(arr), 11, 6)
+                arrLineDates(arr - 1) = ""
             Else
                 ' A pair seen once gets its own date twice. Every entry then ends up 23 characters
                 ' long, with the start date at 11 and the end date at 18.
-                arrbDates(arr) = arrbDates(arr) & " " & Mid$(arrbDates(arr), 11, 6)
+                arrLineDates(arr) = arrLineDates(arr) & " " & Mid$(arrLineDates(arr), 11, 6)
             End If
         Next
 
         'shift the remaining entries up over the emptied ones
-        BurnDatesCount = LBound(arrbDates) - 1
+        LineDatesCount = LBound(arrLineDates) - 1
         ' Starting at LBound-1 lets the first non-empty entry land at index 0, dropping the empty
         ' slot.
-        For arr = LBound(arrbDates) To UBound(arrbDates)
-            If arrbDates(arr) <> "" Then
-                BurnDatesCount = BurnDatesCount + 1
-                arrbDates(BurnDatesCount) = arrbDates(arr)
+        For arr = LBound(arrLineDates) To UBound(arrLineDates)
+            If arrLineDates(arr) <> "" Then
+                LineDatesCount = LineDatesCount + 1
+                arrLineDates(LineDatesCount) = arrLineDates(arr)
             End If
         Next
-        ReDim Preserve arrbDates(BurnDatesCount)
+        ReDim Preserve arrLineDates(LineDatesCount)
 
         ' First pass compares each line with later lines that share its lower number.
-        For arr = LBound(arrbDates) To UBound(arrbDates)
+        For arr = LBound(arrLineDates) To UBound(arrLineDates)
 
-            StomC = Val(Left(arrbDates(arr), 4))
-            StomB = Val(Mid(arrbDates(arr), 6, 4))
-            bdate = CnvDt2(Mid(arrbDates(arr), 11, 6))
-            adate = CnvDt2(Mid(arrbDates(arr), 18, 6))
+            SharedSSN = Val(Left(arrLineDates(arr), 4))
+            OtherSSN = Val(Mid(arrLineDates(arr), 6, 4))
+            dtStart = CnvDt2(Mid(arrLineDates(arr), 11, 6))
+            dtEnd = CnvDt2(Mid(arrLineDates(arr), 18, 6))
 
-            If arr < UBound(arrbDates) Then
-                ' BurnDatesCount is reused as the inner index; the count is not needed past this
+            If arr < UBound(arrLineDates) Then
+                ' LineDatesCount is reused as the inner index; the count is not needed past this
                 ' point.
-                For BurnDatesCount = arr + 1 To UBound(arrbDates)
+                For LineDatesCount = arr + 1 To UBound(arrLineDates)
 
-                    If Val(Left(arrbDates(BurnDatesCount), 4)) = StomC Then
+                    If Val(Left(arrLineDates(LineDatesCount), 4)) = SharedSSN Then
 
-                        burnup = Val(Mid(arrbDates(BurnDatesCount), 6, 4))
-                        toplevl1 = CnvDt2(Mid(arrbDates(BurnDatesCount), 11, 6))
-                        endlevl1 = CnvDt2(Mid(arrbDates(BurnDatesCount), 18, 6))
+                        NextSSN = Val(Mid(arrLineDates(LineDatesCount), 6, 4))
+                        dtNextStart = CnvDt2(Mid(arrLineDates(LineDatesCount), 11, 6))
+                        dtNextEnd = CnvDt2(Mid(arrLineDates(LineDatesCount), 18, 6))
 
                         ' Warns when the later line starts more than 14 days after this one ends,
                         ' or ends more than 14 days before this one starts. For example, an end on
                         ' day 1 and a start on day 16 is 15 days and is reported as "(15 Days)".
-                        If toplevl1 > DateAdd(DateInterval.Day, 14, adate) Then
-                            strErrorMsgs = strErrorMsgs & "    --(WARNING) Leveling date discontinuity " & Format(StomB, "0000") & "-" & Format(StomC, "0000") & "-" & Format(burnup, "0000") & _
-                                " (" & Format(Math.Abs((DateDiff(DateInterval.Day, toplevl1, adate))), "") & " Days)" & vbCrLf
+                        If dtNextStart > DateAdd(DateInterval.Day, 14, dtEnd) Then
+                            strErrorMsgs = strErrorMsgs & "    --(WARNING) Leveling date discontinuity " & Format(OtherSSN, "0000") & "-" & Format(SharedSSN, "0000") & "-" & Format(NextSSN, "0000") & _
+                                " (" & Format(Math.Abs((DateDiff(DateInterval.Day, dtNextStart, dtEnd))), "") & " Days)" & vbCrLf
                             NumWarn = NumWarn + 1
-                        ElseIf DateAdd(DateInterval.Day, 14, endlevl1) < bdate Then
-                            strErrorMsgs = strErrorMsgs & "    --(WARNING) Leveling date discontinuity " & Format(StomB, "0000") & "-" & Format(StomC, "0000") & "-" & Format(burnup, "0000") & _
-                                " (" & Format(Math.Abs((DateDiff(DateInterval.Day, endlevl1, bdate))), "") & " Days)" & vbCrLf
+                        ElseIf DateAdd(DateInterval.Day, 14, dtNextEnd) < dtStart Then
+                            strErrorMsgs = strErrorMsgs & "    --(WARNING) Leveling date discontinuity " & Format(OtherSSN, "0000") & "-" & Format(SharedSSN, "0000") & "-" & Format(NextSSN, "0000") & _
+                                " (" & Format(Math.Abs((DateDiff(DateInterval.Day, dtNextEnd, dtStart))), "") & " Days)" & vbCrLf
                             NumWarn = NumWarn + 1
                         End If
 
                     End If
 
-                Next BurnDatesCount
+                Next LineDatesCount
             End If
 
         Next arr
 
         ' Second pass applies the same test to later lines whose lower number equals this line's
         ' higher number, so the labels swap.
-        For arr = LBound(arrbDates) To UBound(arrbDates)
+        For arr = LBound(arrLineDates) To UBound(arrLineDates)
 
-            StomB = Val(Left(arrbDates(arr), 4))
-            StomC = Val(Mid(arrbDates(arr), 6, 4))
-            bdate = CnvDt2(Mid(arrbDates(arr), 11, 6))
-            adate = CnvDt2(Mid(arrbDates(arr), 18, 6))
+            OtherSSN = Val(Left(arrLineDates(arr), 4))
+            SharedSSN = Val(Mid(arrLineDates(arr), 6, 4))
+            dtStart = CnvDt2(Mid(arrLineDates(arr), 11, 6))
+            dtEnd = CnvDt2(Mid(arrLineDates(arr), 18, 6))
 
-            If arr < UBound(arrbDates) Then
-                For BurnDatesCount = arr + 1 To UBound(arrbDates)
+            If arr < UBound(arrLineDates) Then
+                For LineDatesCount = arr + 1 To UBound(arrLineDates)
 
-                    If Val(Left(arrbDates(BurnDatesCount), 4)) = StomC Then
+                    If Val(Left(arrLineDates(LineDatesCount), 4)) = SharedSSN Then
 
-                        burnup = Val(Mid(arrbDates(BurnDatesCount), 6, 4))
-                        toplevl1 = CnvDt2(Mid(arrbDates(BurnDatesCount), 11, 6))
-                        endlevl1 = CnvDt2(Mid(arrbDates(BurnDatesCount), 18, 6))
+                        NextSSN = Val(Mid(arrLineDates(LineDatesCount), 6, 4))
+                        dtNextStart = CnvDt2(Mid(arrLineDates(LineDatesCount), 11, 6))
+                        dtNextEnd = CnvDt2(Mid(arrLineDates(LineDatesCount), 18, 6))
 
-                        If toplevl1 > DateAdd(DateInterval.Day, 14, adate) Then
-                            strErrorMsgs = strErrorMsgs & "    --(WARNING) Leveling date discontinuity " & Format(StomB, "0000") & "-" & Format(StomC, "0000") & "-" & Format(burnup, "0000") & _
-                                " (" & Format(Math.Abs((DateDiff(DateInterval.Day, toplevl1, adate))), "") & " Days)" & vbCrLf
+                        If dtNextStart > DateAdd(DateInterval.Day, 14, dtEnd) Then
+                            strErrorMsgs = strErrorMsgs & "    --(WARNING) Leveling date discontinuity " & Format(OtherSSN, "0000") & "-" & Format(SharedSSN, "0000") & "-" & Format(NextSSN, "0000") & _
+                                " (" & Format(Math.Abs((DateDiff(DateInterval.Day, dtNextStart, dtEnd))), "") & " Days)" & vbCrLf
                             NumWarn = NumWarn + 1
-                        ElseIf DateAdd(DateInterval.Day, 14, endlevl1) < bdate Then
-                            strErrorMsgs = strErrorMsgs & "    --(WARNING) Leveling date discontinuity " & Format(StomB, "0000") & "-" & Format(StomC, "0000") & "-" & Format(burnup, "0000") & _
-                                " (" & Format(Math.Abs((DateDiff(DateInterval.Day, endlevl1, bdate))), "") & " Days)" & vbCrLf
+                        ElseIf DateAdd(DateInterval.Day, 14, dtNextEnd) < dtStart Then
+                            strErrorMsgs = strErrorMsgs & "    --(WARNING) Leveling date discontinuity " & Format(OtherSSN, "0000") & "-" & Format(SharedSSN, "0000") & "-" & Format(NextSSN, "0000") & _
+                                " (" & Format(Math.Abs((DateDiff(DateInterval.Day, dtNextEnd, dtStart))), "") & " Days)" & vbCrLf
                             NumWarn = NumWarn + 1
                         End If
 
                     End If
 
-                Next BurnDatesCount
+                Next LineDatesCount
             End If
 
         Next arr

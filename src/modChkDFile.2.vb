@@ -126,7 +126,7 @@ Partial Module modChkDFile
 				'Do nothing.  This Accession Prefix (project type) is valid.
 			Case "GPS"
 				'Warn the user if the accession prefix is 'GPS' and the accession number
-				'is blank.  Issue #113.
+				'is blank.
 				If Trim(Mid(DRec, 38, 8)) = "" And blnInHse Then
 					PrintLine(F2, "--(ERROR) Accession prefixes (project types) of 'GPS' must be ")
 					PrintLine(F2, TAB(11), "followed by an accession (project) number 1-5 digits in length.")

@@ -1040,11 +1040,11 @@ Partial Module modChkDFile
                     strTmp = Trim$(Mid$(DRec, 468, 8))
                     If dtMon = Nothing AndAlso strTmp <> vbNullString AndAlso isValidDate(strTmp) Then dtMon = CnvDt2(strTmp)
                     If Trim(strR) = "CGS" Then
-                        If MCode = "DV" Then 'CODEMGR-204 'CODEMGR-408
+                        If MCode = "DV" Then
                             PrintLine(F2, "--(WARNING) Organization logo [" & strR & "] is not used with disk type [DV].")
                             PrintLine(F2, TAB(11), "Check disk rubbing or photo to determine correct entry.")
                             PrntSSNWarn(F2)
-                        ElseIf dtMon > DateAdd("yyyy", 4, dtEndOfValidity) Then '1/1/1974'CODEMGR-207  'CODEMGR-408
+                        ElseIf dtMon > DateAdd("yyyy", 4, dtEndOfValidity) Then '1/1/1974
                             PrintLine(F2, "--(WARNING) Organization logo [" & strR & "] not used after 1/1/1974.")
                             PrintLine(F2, TAB(11), "Check disk rubbing or photo to determine correct entry.")
                             PrntSSNWarn(F2)
@@ -1052,7 +1052,7 @@ Partial Module modChkDFile
                     End If
 
                     If Trim(strR) = "NGS" Then
-                        If MCode = "DB" Then 'CODEMGR-204 --- 'CODEMGR-408
+                        If MCode = "DB" Then
                             PrintLine(F2, "--(WARNING) Organization logo [" & strR & "] is not used with disk type [DB].")
                             PrintLine(F2, TAB(11), "Check disk rubbing or photo to determine correct entry.")
                             PrntSSNWarn(F2)
@@ -1066,7 +1066,7 @@ Partial Module modChkDFile
                         PrintLine(F2, "--(Error) Organization logo code [" & strR & "] Not used On any mark.")
                         PrntSSNErr(F2)
                     End If
-                    If Trim(strR) = "DI" Then 'CODEMGR-204 --- the department is entered below the agency logo (secondary organization listing)
+                    If Trim(strR) = "DI" Then 'the department is entered below the agency logo (secondary organization listing)
                         PrintLine(F2, "--(WARNING) Use agency (USGS, USFS, USFWS, etc.) rather than department (DI).")
                         PrntSSNWarn(F2)
                     ElseIf Trim(strR) = "DOD" Then

@@ -5,7 +5,7 @@ Partial Module modChkDFile
     ''' </summary>
     Private Sub FindBadCharTitle(ByRef strTitle As String, ByRef strBadChar As String, ByRef blnPhone As Boolean, ByRef blnXCRLF As Boolean, ByRef blnGeoPos As Boolean)
         Dim i As Short
-        Dim strCharTmp As String, strASCtmp As Integer
+        Dim strCharTmp As String, intAsc As Integer
         Dim strPrevChar As String = "", blnCROk As Boolean
 
         ' All outputs are reset, so they reflect only this title.
@@ -15,8 +15,8 @@ Partial Module modChkDFile
         strBadChar = ""
 
         For i = 1 To Len(strTitle)
-            strASCtmp = Asc(Mid(strTitle, i, 1))
-            Select Case strASCtmp
+            intAsc = Asc(Mid(strTitle, i, 1))
+            Select Case intAsc
                 Case 10 ' Line Feed
                 Case 13 ' Carriage return
                     ' A carriage return is accepted only when the last character that changed
@@ -83,7 +83,7 @@ Partial Module modChkDFile
     ''' </summary>
     Public Sub FindBadCharDesigAlias(ByRef strType As String, ByRef strInput As String, ByRef strPid As String, ByRef F2 As Short, strCounty As String, strStamping As String, Optional ByVal strRepChar As String = "", Optional ByVal strRptType As String = "N")
         Dim i As Short, f() As String
-        Dim strCharTmp As String = "", strASCtmptmp As Integer = 0, strBadChar As String = ""
+        Dim strCharTmp As String = "", intAsc As Integer = 0, strBadChar As String = ""
         Dim strDate As String = ""
         ' Blank or all-space input also exits here, which keeps the Asc call below from receiving
         ' an empty string.
@@ -170,9 +170,9 @@ Partial Module modChkDFile
                 strCharTmp = " "
             End If
 
-            strASCtmptmp = Asc(Mid(strInput, i, 1))
+            intAsc = Asc(Mid(strInput, i, 1))
 
-            Select Case strASCtmptmp
+            Select Case intAsc
                 Case 32 ' Space
                     If i = 1 Then
                         PrintLine(F2, "--(ERROR) A space cannot be the first character of a " & strType & ".)")

@@ -25,7 +25,7 @@ Partial Module modChkVObs
     Dim AllLeveled(HighSSN) As Boolean
     Dim TC2402 As String = ""
     Dim strCollCorr As String = ""
-    Dim distancular As Double
+    Dim OtherRunDist As Double
     Dim DSA As String = ""
     Dim SStad As Single
     Dim RunDist As Double
@@ -1582,16 +1582,16 @@ Partial Module modChkVObs
                 If Mid(lstSeq(lin), 1, 4) = "*41*" Then
                   If (Val(Mid(lstSeq(lin), 11, 4)) = SPSN And Val(Mid(lstSeq(lin), 15, 4)) = NextSPSN) Or
                      (Val(Mid(lstSeq(lin), 11, 4)) = NextSPSN And Val(Mid(lstSeq(lin), 15, 4)) = SPSN) Then
-                    distancular = ConvToMt(Val(Mid(lstSeq(lin), 55, 5)), DSA)
-                    If distancular = 0 Then
+                    OtherRunDist = ConvToMt(Val(Mid(lstSeq(lin), 55, 5)), DSA)
+                    If OtherRunDist = 0 Then
                       SStad = CSng(Val(Mid(lstSeq(lin), 43, 4)) + Val(Mid(lstSeq(lin), 47, 1)) / 10 + Val(Mid(lstSeq(lin), 48, 4)) + Val(Mid(lstSeq(lin), 52, 1)) / 10)
                       If Mid(lstSeq(lin), 42, 1) = "F" Then
-                        distancular = SStad * StadiaFactor(0) / RodFactor
+                        OtherRunDist = SStad * StadiaFactor(0) / RodFactor
                       ElseIf Mid(lstSeq(lin), 42, 1) = "H" Then
-                        distancular = SStad * 2 * StadiaFactor(0) / RodFactor
+                        OtherRunDist = SStad * 2 * StadiaFactor(0) / RodFactor
                       End If
                     End If
-                    If Math.Abs(RunDist - distancular) / 1000 > 0.1 Then
+                    If Math.Abs(RunDist - OtherRunDist) / 1000 > 0.1 Then
                       errtxt = "Distance > 0.10 km from other runnings"
                       Call PrntWarn(errFN, strTemp, 49, 17, RecNum, errtxt, NumWarn)
                       Exit For

@@ -4,7 +4,7 @@ Imports VB = Microsoft.VisualBasic
 Partial Module modChkVObs
 	
 	'Checks a level observation file
-	Public Sub ChkLvlFile(ByRef LvlFileName As String, ByRef Order As String, ByRef Class_Renamed As String, ByRef NumErr As Short, ByRef NumWarn As Short, ByRef ErrMsg As String)
+	Public Sub ChkLvlFile(ByRef LvlFileName As String, ByRef Order As String, ByRef strClass As String, ByRef NumErr As Short, ByRef NumWarn As Short, ByRef ErrMsg As String)
 
 		' Checks every line in one pass and writes each problem as LINE, COL and message. Section
 		' state lives in the locals below: start point, setup count, and distance, height and
@@ -35,7 +35,7 @@ Partial Module modChkVObs
 		Dim intText As String = ""
 		Dim LineLen As Short
 		Dim LowTemp, MidTemp, SetupMidPrTemp As Single
-		Dim line_Renamed As String = ""
+		Dim strLine As String = ""
 		Dim RecType As String = ""
 		Dim LastRodSetup As String = ""
 		Dim LastInst As String = ""
@@ -52,7 +52,7 @@ Partial Module modChkVObs
 		CollYear = CShort(Val(VB.Right(Format(Today, "yyyy"), 2)))
 
 		warning = True
-		Call GetTolDistLimit(Order, Class_Renamed)
+		Call GetTolDistLimit(Order, strClass)
 		' NumErr is zeroed here, but NumWarn is only ever added to, so the caller must pass it in
 		' as zero.
 		NumErr = 0
@@ -1164,8 +1164,8 @@ Partial Module modChkVObs
 						ObsFields(i) = Left(ObsFields(i), 104) & Fmt(i + 1, "####0")
 						NumErr = NumErr + 1
 					Else
-						Class_Renamed = Mid(ObsFields(i), 76, 1)
-						Call GetTolDistLimit(Order, Class_Renamed)
+						strClass = Mid(ObsFields(i), 76, 1)
+						Call GetTolDistLimit(Order, strClass)
 						If Mid(InstRdg, 22, 3) = "316" Then MinReads = 2
 					End If
 
@@ -1180,8 +1180,8 @@ Partial Module modChkVObs
 						FreeNum2 = CShort(FreeFile())
 						FileOpen(FreeNum2, SupportFilePath & "inst.dat", OpenMode.Input)
 						While Not EOF(FreeNum2)
-							line_Renamed = LineInput(FreeNum2)
-							If Trim(Mid(line_Renamed, 14, 8)) = Trim(Fld5) Then
+							strLine = LineInput(FreeNum2)
+							If Trim(Mid(strLine, 14, 8)) = Trim(Fld5) Then
 								ErrMsg = ""
 								Exit While
 							End If

@@ -583,7 +583,7 @@ Module modTSInterface
                         .Close()
 
                         If Rxd = Left(TXD, 5) Then
-                            MsgBox("Set CR LF ON in TS!", 48, My.Application.Info.Title)
+                            MsgBox("Set CR LF ON in TS!", MsgBoxStyle.Exclamation, My.Application.Info.Title)
                         ElseIf Rxd = "" Then
                             bb = 1
                             GoTo DoError
@@ -1377,7 +1377,7 @@ DoError:
                         .Close()
 
                         If Op = Left(TXD, 5) Then
-                            MsgBox("Set CR LF ON in TS!", 48, My.Application.Info.Title)
+                            MsgBox("Set CR LF ON in TS!", MsgBoxStyle.Exclamation, My.Application.Info.Title)
                         Else
                             GoTo DoError
                         End If
@@ -1755,7 +1755,7 @@ DoError:
                         .Close()
 
                         If Op = Left(TXD, 5) Then
-                            MsgBox("Set CR LF ON in TS!", 48, My.Application.Info.Title)
+                            MsgBox("Set CR LF ON in TS!", MsgBoxStyle.Exclamation, My.Application.Info.Title)
                         Else
                             GoTo DoError
                         End If

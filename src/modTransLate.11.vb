@@ -31,15 +31,15 @@ Partial Module modTransLate
         Dim J1 As Short
         Dim Ndx As Short
         Dim DateToday As Date = Today
-        Dim rdowN(999) As String
-        Dim cblw(999) As String
+        Dim arrObsHt(999) As String
+        Dim arrInitials(999) As String
         Dim AbsFileName As String = ""
         Dim strRodRecord As String = ""
         Dim sngRodConst1, sngRodConst2 As Double
         Dim intGetIBench As Short
         Dim strIBench As String = ""
         Dim sngMed As Double
-        Dim vblnVorderIs1 As Boolean
+        Dim blnFieldRej As Boolean
         Dim TextEdit As String = ""
         Dim strTempScale As String = ""
         Dim cntr As Short
@@ -51,7 +51,7 @@ Partial Module modTransLate
         Dim strStationFrom As String = ""
         Dim strStationTo As String = ""
         Dim strComment As String = ""
-        Dim strRdowNme As String = ""
+        Dim strObsHt As String = ""
         Dim dataIn As String = ""
         ReDim DesigArray(0)
 
@@ -70,8 +70,8 @@ Partial Module modTransLate
         Do Until EOF(fInFile)
             TextEdit = LineInput(fInFile)
             J1 = Val(Left(TextEdit, 3))
-            rdowN(J1) = Mid(TextEdit, 5, 4)
-            cblw(J1) = GetFirstLetters(Mid(TextEdit, 10))
+            arrObsHt(J1) = Mid(TextEdit, 5, 4)
+            arrInitials(J1) = GetFirstLetters(Mid(TextEdit, 10))
         Loop
         FileClose(fInFile)
 
@@ -168,15 +168,15 @@ Partial Module modTransLate
                 ' A numeric comment is an observer index; other text is matched against the
                 ' initials table. A blank comment keeps the observer from the previous record.
                 If IsNumeric(strComment) Then
-                    strRdowNme = rdowN(Val(strComment))
-                    strComment = cblw(Val(strComment))
+                    strObsHt = arrObsHt(Val(strComment))
+                    strComment = arrInitials(Val(strComment))
                 Else
                     If Trim(strComment) = "" Then
                         'comment is blank
                     Else
-                        For Ndx = LBound(cblw) To UBound(cblw)
-                            If cblw(Ndx) = strComment Then
-                                strRdowNme = rdowN(Ndx)
+                        For Ndx = LBound(arrInitials) To UBound(arrInitials)
+                            If arrInitials(Ndx) = strComment Then
+                                strObsHt = arrObsHt(Ndx)
                                 Exit For
                             End If
                         Next
@@ -192,7 +192,7 @@ Partial Module modTransLate
         dlglvldefaults.cboColApp.Text = "N"
 
         ' These records use the values left from the last sum record.
-        Call PrintIRec(fInFile, strRdowNme, strTempScale)
+        Call PrintIRec(fInFile, strObsHt, strTempScale)
         Call PrintCRec(fInFile, strIBench, strNoteVal, sngMed, sngDistFt, strTempScale)
 
         Erase EquipArray
@@ -218,7 +218,7 @@ Partial Module modTransLate
                 dblBInt = 0
                 sngTotalPreviousBSToRB2 = 0!
                 sngTotalPreviousBSToRB1 = 0!
-                vblnVorderIs1 = False
+                blnFieldRej = False
                 cntr = cntr + 1
                 strNoteVal = EquipArray(J1)
                 If Len(strNoteVal) = 5 Then strNoteVal = "0" & strNoteVal
@@ -230,7 +230,7 @@ Partial Module modTransLate
                 intFirstID = Val(Mid(FcnDesig(cntr), 48, 1))
                 intSecondID = Val(Mid(FcnDesig(cntr), 50, 1))
                 sngDistFt = Val(Mid(FcnDesig(cntr), 42, 5))
-                Call PrintBRec(fInFile, strComment, strComment, intStaNo, sngDistFt, intFirstID, intSecondID, strStationTo, strNoteVal, intGetIBench, strRdowNme, False)
+                Call PrintBRec(fInFile, strComment, strComment, intStaNo, sngDistFt, intFirstID, intSecondID, strStationTo, strNoteVal, intGetIBench, strObsHt, False)
                 i = 1
                 ' The run header is 4 tokens.
                 J1 = J1 + 3
@@ -280,7 +280,7 @@ Partial Module modTransLate
                     If gblVOrder = "1" Then
                         ' The flag is set once any setup exceeds 0.15 and is passed to the end
                         ' record.
-                        If sngOldRB1 > 0.15 Or sngOldRB2 > 0.15 Then vblnVorderIs1 = True
+                        If sngOldRB1 > 0.15 Or sngOldRB2 > 0.15 Then blnFieldRej = True
                     End If
                     ' A sight group is 7 tokens.
                     J1 = J1 + 6
@@ -290,7 +290,7 @@ Partial Module modTransLate
                         strStationFrom = Format(Val(Mid(FcnDesig(cntr), 57, 4)), "0000")
                         sngDistFt2 = Val(Mid(FcnDesig(cntr), 62, 5))
                         dblBInt = Val(Mid(FcnDesig(cntr), 75, 10))
-                        Call PrintERec(fInFile, intStaNo, sngDistFt2, intFirstID, intSecondID, strStationFrom, intCirNdx, sngTotalPreviousBSToRB2, sngTotalPreviousBSToRB1, dblBInt, False, dblRodA, dblRodB, 1, vblnVorderIs1)
+                        Call PrintERec(fInFile, intStaNo, sngDistFt2, intFirstID, intSecondID, strStationFrom, intCirNdx, sngTotalPreviousBSToRB2, sngTotalPreviousBSToRB1, dblBInt, False, dblRodA, dblRodB, 1, blnFieldRej)
                         i = 0
                         J1 = J1 + 1
                     End If

@@ -20,8 +20,8 @@ Partial Module modTransLate
         Dim OutLine As String = ""
         Dim P1 As String = ""
         Dim Dir As String = ""
-        Dim LongCtrCur As String = ""
-        Dim Cur As String = ""
+        Dim CurInst As String = ""
+        Dim CurRod As String = ""
         Dim Sfc As String = ""
         Dim Datum As String = ""
         Dim InstDat As String = ""
@@ -29,14 +29,14 @@ Partial Module modTransLate
         Dim Lambda As String = ""
 
         Dim Len1 As Double
-        Dim r6IF As Integer
-        Dim iDiff As Double
-        Dim Sighx As Double
-        Dim Longx As Double
-        Dim SsnP1 As Integer
+        Dim FromSSN As Integer
+        Dim ElevDiff As Double
+        Dim LonRad As Double
+        Dim LatRad As Double
+        Dim ToSSN As Integer
         Dim Grh As Double
-        Dim Ex As Double
-        Dim Ny As Double
+        Dim Northing As Double
+        Dim Easting As Double
         Dim hK As Double
         Dim ZoneNo As Short
         Dim ZonStr As String = ""
@@ -44,13 +44,13 @@ Partial Module modTransLate
         Dim HighLat As Double = 0
         Dim LowLong As Double = 360
         Dim HighLong As Double = 0
-        Dim MidLatDms As Double
-        Dim MidLat As Double
+        Dim MidLonRad As Double
+        Dim MidLon As Double
         Dim xx As String
         Dim VDate As Date
         Dim ElevAdj As Double
-        Dim Exe As Double
-        Dim Nye As Double
+        Dim LonDeg As Double
+        Dim LatDeg As Double
         Dim i As Integer
 
         ReDim inp_file(0)
@@ -101,69 +101,69 @@ Partial Module modTransLate
                     Des(SSN) = Mid$(inp_file(i), 30, 50)
                     LatLon(SSN) = Mid$(inp_file(i), 15, 6) & Mid$(inp_file(i), 22, 7)
                     xx = Mid$(inp_file(i), 15, 6)
-                    Nye = DMSToDeg(xx)
+                    LatDeg = DMSToDeg(xx)
                     xx = Mid$(inp_file(i), 22, 7)
-                    Exe = DMSToDeg(xx)
-                    If Nye < LowLat Then LowLat = Nye
-                    If Nye > HighLat Then HighLat = Nye
-                    If Exe < LowLong Then LowLong = Exe
-                    If Exe > HighLong Then HighLong = Exe
+                    LonDeg = DMSToDeg(xx)
+                    If LatDeg < LowLat Then LowLat = LatDeg
+                    If LatDeg > HighLat Then HighLat = LatDeg
+                    If LonDeg < LowLong Then LowLong = LonDeg
+                    If LonDeg > HighLong Then HighLong = LonDeg
                 Case "31*"
                 Case "40*"
                     xx = Mid$(inp_file(i), 4, 8)
                     VDate = CnvDt2(xx)
                     ' The instrument is looked up only when the identifier in the record changes.
-                    If LongCtrCur <> Trim$(Mid$(inp_file(i), 15, 8)) Then
-                        LongCtrCur = Mid$(inp_file(i), 15, 8)
-                        GetInstData(LongCtrCur, InstDat, VDate, ErrMsg)
+                    If CurInst <> Trim$(Mid$(inp_file(i), 15, 8)) Then
+                        CurInst = Mid$(inp_file(i), 15, 8)
+                        GetInstData(CurInst, InstDat, VDate, ErrMsg)
                         If ErrMsg <> "" Then Exit Sub
                         ElevAdj = Val(Mid$(InstDat, 78, 3))
                     End If
                     ' The rod is looked up only when the identifier in the record changes.
-                    If Cur <> Trim$(Mid$(inp_file(i), 27, 8)) Then
-                        Cur = Trim$(Mid$(inp_file(i), 27, 8))
-                        GetRodData(Cur, 1, RodDat, ErrMsg)
+                    If CurRod <> Trim$(Mid$(inp_file(i), 27, 8)) Then
+                        CurRod = Trim$(Mid$(inp_file(i), 27, 8))
+                        GetRodData(CurRod, 1, RodDat, ErrMsg)
                         If ErrMsg <> "" Then Exit Sub
                         Lambda = Mid$(RodDat, 70, 2)
                     End If
                     If Sfc <> Trim$(Mid$(inp_file(i), 38, 8)) Then
                         Sfc = Trim$(Mid$(inp_file(i), 38, 8))
-                        GetRodData(Cur, 1, RodDat, ErrMsg)
+                        GetRodData(CurRod, 1, RodDat, ErrMsg)
                         If ErrMsg <> "" Then Exit Sub
                     End If
 
                 Case "41*"
-                    r6IF = Val(Mid$(inp_file(i), 12, 4))
-                    SsnP1 = Val(Mid$(inp_file(i), 16, 4))
+                    FromSSN = Val(Mid$(inp_file(i), 12, 4))
+                    ToSSN = Val(Mid$(inp_file(i), 16, 4))
                     P1 = Mid$(inp_file(i), 57, 2)
                     Len1 = Val(Mid$(inp_file(i), 59, 5))
                     Len1 = ConvToMt(Len1, P1)
                     Dir = Mid$(inp_file(i), 64, 2)
-                    iDiff = Val(Mid$(inp_file(i), 66, 10))
+                    ElevDiff = Val(Mid$(inp_file(i), 66, 10))
                 Case "42*"
-                    r6IF = Val(Mid$(inp_file(i), 12, 4))
-                    SsnP1 = Val(Mid$(inp_file(i), 16, 4))
+                    FromSSN = Val(Mid$(inp_file(i), 12, 4))
+                    ToSSN = Val(Mid$(inp_file(i), 16, 4))
                     P1 = Mid$(inp_file(i), 57, 2)
                     Len1 = Val(Mid$(inp_file(i), 59, 5))
                     Len1 = ConvToMt(Len1, P1)
                     Dir = Mid$(inp_file(i), 64, 2)
-                    iDiff = Val(Mid$(inp_file(i), 66, 10))
+                    ElevDiff = Val(Mid$(inp_file(i), 66, 10))
                 Case "43*"
                     If Mid$(inp_file(i), 42, 1) = " " Then
                         ' The six fields are read as thousandths and added to the difference, so
                         ' 1234 in one field adds 1.234. A non-blank column 42 drops the whole
                         ' observation.
-                        iDiff = iDiff + Val(Mid$(inp_file(i), 43, 7)) / 1000# + Val(Mid$(inp_file(i), 51, 7)) / 1000# + Val(Mid$(inp_file(i), 59, 6)) / 1000# + Val(Mid$(inp_file(i), 65, 6)) / 1000# + Val(Mid$(inp_file(i), 71, 6)) / 1000# + Val(Mid$(inp_file(i), 77, 6)) / 1000#
+                        ElevDiff = ElevDiff + Val(Mid$(inp_file(i), 43, 7)) / 1000# + Val(Mid$(inp_file(i), 51, 7)) / 1000# + Val(Mid$(inp_file(i), 59, 6)) / 1000# + Val(Mid$(inp_file(i), 65, 6)) / 1000# + Val(Mid$(inp_file(i), 71, 6)) / 1000# + Val(Mid$(inp_file(i), 77, 6)) / 1000#
                         If intMode = 0 Then
                             ' Station numbers are zero-padded to four digits, so station 12 is
                             ' written as 0012.
-                            OutLine = "L " & Fmt(r6IF, "0000") & "-" & Fmt(SsnP1, "0000") & " "
+                            OutLine = "L " & Fmt(FromSSN, "0000") & "-" & Fmt(ToSSN, "0000") & " "
                         ElseIf intMode = 1 Then
-                            OutLine = "L " & PID(r6IF) & "-" & PID(SsnP1) & " "
+                            OutLine = "L " & PID(FromSSN) & "-" & PID(ToSSN) & " "
                         End If
-                        OutLine = OutLine & Fmt(iDiff, "###0.00000") & " "
+                        OutLine = OutLine & Fmt(ElevDiff, "###0.00000") & " "
                         OutLine = OutLine & Fmt(Len1, "###0") & " "
-                        OutLine = OutLine & "'" & Des(SsnP1)
+                        OutLine = OutLine & "'" & Des(ToSSN)
                         LineStr = LineStr & OutLine & vbCrLf
                     End If
                 Case "44*"
@@ -216,22 +216,22 @@ Partial Module modTransLate
         Next
         ' The zone comes from the midpoint of the longitude range, so 77.5 and 78.5 give 78.0,
         ' converted to radians.
-        MidLat = (LowLong + HighLong) / 2
-        MidLatDms = DegToRad(MidLat)
-        UTMConst(ZonStr, MidLatDms, ZoneNo)
+        MidLon = (LowLong + HighLong) / 2
+        MidLonRad = DegToRad(MidLon)
+        UTMConst(ZonStr, MidLonRad, ZoneNo)
         For SSN = LowSSN To HighSSN
             If LatLon(SSN) <> "" Then
                 ' The first six characters come from columns 15-20 of the station record and the
                 ' rest from columns 22-28.
                 xx = Left$(LatLon(SSN), 6)
-                Longx = DMSToRad(xx)
+                LatRad = DMSToRad(xx)
                 xx = Mid$(LatLon(SSN), 7)
-                Sighx = DMSToRad(xx)
-                GPPCTM(ZonStr, Longx, Sighx, Ex, Ny, Grh, hK)
+                LonRad = DMSToRad(xx)
+                GPPCTM(ZonStr, LatRad, LonRad, Northing, Easting, Grh, hK)
                 If intMode = 0 Then
-                    OutLL = OutLL & "C " & SSN.ToString & " " & Fmt(Ex, "########") & " " & Fmt(Ny, "########") & vbCrLf
+                    OutLL = OutLL & "C " & SSN.ToString & " " & Fmt(Northing, "########") & " " & Fmt(Easting, "########") & vbCrLf
                 ElseIf intMode = 1 Then
-                    OutLL = OutLL & "C " & PID(SSN) & " " & Fmt(Ex, "########") & " " & Fmt(Ny, "########") & vbCrLf
+                    OutLL = OutLL & "C " & PID(SSN) & " " & Fmt(Northing, "########") & " " & Fmt(Easting, "########") & vbCrLf
                 End If
             End If
         Next

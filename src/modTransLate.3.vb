@@ -33,7 +33,7 @@ Partial Module modTransLate
         Dim NewTemp As Double
         Dim NewInCol3 As Double
         Dim NewTally As Short
-        Dim NewTaleveld As Short
+        Dim NewTally2 As Short
         Dim TempKnt As Integer
         Dim NewTempScaleF As Short
         Dim SetUpCount As Short
@@ -601,7 +601,7 @@ Partial Module modTransLate
                             NewTemp2 = Val(Microsoft.VisualBasic.Mid(InFileB(FirstFileReadJ + 1), 39, 9)) / 10
                             IntTemp = NewTemp2
                             NewInCol3 = NewInCol3 + NewTemp2
-                            NewTaleveld = NewTaleveld + 1
+                            NewTally2 = NewTally2 + 1
                             FirstFileReadJ = FirstFileReadJ + 1
                             strLine = ""
                             If Microsoft.VisualBasic.Mid(strLineA, 14, 2) = "99" Then 'Sun/wind found
@@ -649,7 +649,7 @@ Partial Module modTransLate
                                 NewTemp = NewTemp - NewSingleFS
                                 NewInCol3 = NewInCol3 - NewTemp2
                                 NewTally = NewTally - 1
-                                NewTaleveld = NewTaleveld - 1
+                                NewTally2 = NewTally2 - 1
                             End If
                             If Collim > 0 Then
                                 NewBrecV = NewBrecV - ((NewFullBSft + Collim - NewFullFSft - CollimFS) / 2)
@@ -699,8 +699,8 @@ Partial Module modTransLate
                                     If NewTally = 0 Then
                                         NewTally = 1
                                     End If
-                                    If NewTaleveld = 0 Then
-                                        NewTaleveld = 1
+                                    If NewTally2 = 0 Then
+                                        NewTally2 = 1
                                     End If
                                     If CodePointNum > 0 Then
                                         PointNum = CodePointNum
@@ -708,14 +708,14 @@ Partial Module modTransLate
                                     NewTotal = BSum - FSum
                                     NewMean = BSum + FSum
                                     NewInCol1 = NewTemp / NewTally
-                                    NewInCol2 = NewInCol3 / NewTaleveld
+                                    NewInCol2 = NewInCol3 / NewTally2
                                     PrintERec(LvlFileNum, PointNum, IntTemp, FSFlag(SetUpCount), BSFlag(SetUpCount), IntInCol1, IntShotKnt, NewTotal, NewMean, NewBrecV, blnTemp, NewInCol1, NewInCol2, NewTempScaleF, StadiaBSMinusFS)
                                     NewBrecV = 0
                                     BSum = 0
                                     FSum = 0
                                     IntShotKnt = 0
                                     NewTally = 0
-                                    NewTaleveld = 0
+                                    NewTally2 = 0
                                     NewTemp = 0
                                     NewInCol3 = 0
                                     NewTempScaleF = 1
@@ -918,8 +918,8 @@ Partial Module modTransLate
                                             If NewTally = 0 Then
                                                 NewTally = 1
                                             End If
-                                            If NewTaleveld = 0 Then
-                                                NewTaleveld = 1
+                                            If NewTally2 = 0 Then
+                                                NewTally2 = 1
                                             End If
                                             If CodePointNum > 0 Then
                                                 PointNum = CodePointNum
@@ -927,14 +927,14 @@ Partial Module modTransLate
                                             NewTotal = BSum - FSum
                                             NewMean = BSum + FSum
                                             NewInCol1 = NewTemp / NewTally
-                                            NewInCol2 = NewInCol3 / NewTaleveld
+                                            NewInCol2 = NewInCol3 / NewTally2
                                             PrintERec(LvlFileNum, PointNum, IntTemp, FSFlag(SetUpCount), BSFlag(SetUpCount), IntInCol1, IntShotKnt, NewTotal, NewMean, NewBrecV, blnTemp, NewInCol1, NewInCol2, NewTempScaleF, StadiaBSMinusFS)
                                             NewBrecV = 0
                                             BSum = 0
                                             FSum = 0
                                             IntShotKnt = 0
                                             NewTally = 0
-                                            NewTaleveld = 0
+                                            NewTally2 = 0
                                             NewTemp = 0
                                             NewInCol3 = 0
                                             NewTempScaleF = 1
@@ -955,8 +955,8 @@ Partial Module modTransLate
             If NewTally = 0 Then
                 NewTally = 1
             End If
-            If NewTaleveld = 0 Then
-                NewTaleveld = 1
+            If NewTally2 = 0 Then
+                NewTally2 = 1
             End If
             If CodePointNum > 0 Then
                 PointNum = CodePointNum
@@ -964,12 +964,12 @@ Partial Module modTransLate
             NewTotal = BSum - FSum
             NewMean = BSum + FSum
             NewInCol1 = NewTemp / NewTally
-            NewInCol2 = NewInCol3 / NewTaleveld
+            NewInCol2 = NewInCol3 / NewTally2
             PrintERec(LvlFileNum, PointNum, IntTemp, FSFlag(SetUpCount), BSFlag(SetUpCount), IntInCol1, IntShotKnt, NewTotal, NewMean, NewBrecV, blnTemp, NewInCol1, NewInCol2, NewTempScaleF, StadiaBSMinusFS)
             BSum = 0
             FSum = 0
             NewTally = 0
-            NewTaleveld = 0
+            NewTally2 = 0
             NewTemp = 0
             NewInCol3 = 0
             CodePointNum = 0

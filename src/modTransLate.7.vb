@@ -32,7 +32,7 @@ Partial Module modTransLate
         Dim fsRead2 As Double
         Dim fsRead1 As Double
         Dim intIPointCntr As Integer
-        Dim tapeTemp As Double
+        Dim instElev As Double
         Dim flagWriteInst As Short
         Dim flagMultStadBS As Short
         Dim countBSHt As Short
@@ -482,13 +482,13 @@ Partial Module modTransLate
                                             'Station is repeated; totals are not changed.
                                         Else
                                             'Average the two readings of each sight.
-                                            tapeTemp = elevDiff + (bsRead1 + bsRead2) / 2
+                                            instElev = elevDiff + (bsRead1 + bsRead2) / 2
                                             ' This is the mean of each pair. Example: backsights
                                             ' 1.50000 and 1.50020 average 1.50010, foresights
                                             ' 1.20000 and 1.20010 average 1.20005, and elevDiff
                                             ' grows by 0.30005. Only the first distance of each
                                             ' sight is summed.
-                                            elevDiff = tapeTemp - (fsRead1 + fsRead2) / 2
+                                            elevDiff = instElev - (fsRead1 + fsRead2) / 2
                                             bsDistSum = bsDistSum + bsDist1
                                             fsDistSum = fsDistSum + fsDist1
                                             ' SDev2 takes the two counts separately, so the
@@ -562,8 +562,8 @@ Partial Module modTransLate
                                             ' The foresight line is not skipped here. When the
                                             ' loop reaches it, the Rf mark keeps it out of the
                                             ' Rb branch.
-                                            tapeTemp = elevDiff + bsRead1
-                                            elevDiff = tapeTemp - fsRead1
+                                            instElev = elevDiff + bsRead1
+                                            elevDiff = instElev - fsRead1
 
                                             bsDistSum = bsDistSum + bsDist1
                                             fsDistSum = fsDistSum + fsDist1
@@ -617,8 +617,8 @@ Partial Module modTransLate
                                                         End If
                                                     Loop
 
-                                                    tapeTemp = elevDiff + bsRead1
-                                                    elevDiff = tapeTemp - fsRead1
+                                                    instElev = elevDiff + bsRead1
+                                                    elevDiff = instElev - fsRead1
                                                     bsDistSum = bsDistSum + bsDist1
                                                     fsDistSum = fsDistSum + fsDist1
 
@@ -671,8 +671,8 @@ Partial Module modTransLate
                                                     iPoints = iPoints + 3
 
                                                     'Average the two readings of each sight.
-                                                    tapeTemp = elevDiff + (bsRead1 + bsRead2) / 2
-                                                    elevDiff = tapeTemp - (fsRead1 + fsRead2) / 2
+                                                    instElev = elevDiff + (bsRead1 + bsRead2) / 2
+                                                    elevDiff = instElev - (fsRead1 + fsRead2) / 2
 
                                                     bsDistSum = bsDistSum + bsDist1
                                                     fsDistSum = fsDistSum + fsDist1
@@ -1565,11 +1565,11 @@ checkIfEndLine:
                         bsSDev1 = Val(Mid(strRawLine, 72, 7)) * 1000
                     End If
 
-                    ' tapeTemp carries the running difference plus this backsight forward to
+                    ' instElev carries the running difference plus this backsight forward to
                     ' the Rf line, which may come several loop passes later. It must not be
                     ' overwritten in between, or elevDiff at the foresight is computed from
                     ' the wrong base.
-                    tapeTemp = elevDiff + bsRead1
+                    instElev = elevDiff + bsRead1
 
                     ' With a time at columns 23 to 30, the count is at columns 31 to 32;
                     ' otherwise it is at 30 to 31.
@@ -1693,9 +1693,9 @@ checkIfEndLine:
                         fsSDev1 = Val(Mid(strRawLine, 72, 7)) * 1000
                     End If
 
-                    ' Example: with elevDiff 0.5 and backsight 1.2, tapeTemp is 1.7; a
+                    ' Example: with elevDiff 0.5 and backsight 1.2, instElev is 1.7; a
                     ' foresight of 0.9 makes elevDiff 0.8.
-                    elevDiff = tapeTemp - fsRead1
+                    elevDiff = instElev - fsRead1
 
                     If Mid(strRawLine, 25, 1) = ":" And Mid(strRawLine, 28, 1) = ":" Then
                         fsCount1 = Val(Mid(strRawLine, 31, 1))

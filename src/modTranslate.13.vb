@@ -23,7 +23,7 @@ Partial Module modTransLate
         Dim intBS2 As Integer
         Dim arrLevFile() As String
         Dim DHA(5) As Double 'Instrument target distances
-        Dim RodsepS1(5) As Double 'Elevation differences
+        Dim dblElevDiffs(5) As Double 'Elevation differences
         Dim ToA(4), FrA(4), FrB(4), ToB(4) As Double 'Height angles
         Dim dblA1(), dblA2(), dblB1(), dblB2(), dblC1(), dblC2(), dblD1(), dblD2() As Double
         Dim bln1stBS As Boolean
@@ -286,10 +286,10 @@ Partial Module modTransLate
                         RiverCrossingRes = strLine
                         ' Index 0 holds BM A values and index 1 holds BM B values: metres from
                         ' columns 72–80 and kilometres from columns 82–86.
-                        RodsepS1(0) = Val(Mid(strLine, 72, 9))
+                        dblElevDiffs(0) = Val(Mid(strLine, 72, 9))
                         DHA(0) = Val(Mid(strLine, 82, 5))
                         Print(intLevFile, "From BM A to Lower Target A: ")
-                        Print(intLevFile, Fmt(RodsepS1(0), "#0.00000") & " M")
+                        Print(intLevFile, Fmt(dblElevDiffs(0), "#0.00000") & " M")
                         PrintLine(intLevFile, "  Distance = " & DHA(0) & " KM")
                         PrintLine(intLevFile, "")
 
@@ -297,10 +297,10 @@ Partial Module modTransLate
 
                         RiverCrossingResB = strLine
 
-                        RodsepS1(1) = Val(Mid(strLine, 72, 9))
+                        dblElevDiffs(1) = Val(Mid(strLine, 72, 9))
                         DHA(1) = Val(Mid(strLine, 82, 5))
                         Print(intLevFile, "From BM B to Lower Target B: ")
-                        Print(intLevFile, Fmt(RodsepS1(1), "#0.00000") & " M")
+                        Print(intLevFile, Fmt(dblElevDiffs(1), "#0.00000") & " M")
                         PrintLine(intLevFile, "  Distance = " & DHA(1) & " KM")
                         PrintLine(intLevFile, "")
 
@@ -430,22 +430,22 @@ Partial Module modTransLate
         RadToDMS(ToB(0), strAmp, 2, 1, False, False)
         PrintLine(intLevFile, "Mean upper BS B side: " & strAmp)
 
-        CompDistHtDiff(ToA(0), FrA(0), SepA, DHA(2), RodsepS1(2), ErrMsg)
+        CompDistHtDiff(ToA(0), FrA(0), SepA, DHA(2), dblElevDiffs(2), ErrMsg)
 
         If ErrMsg <> "" Then GoTo RiverCrossingErr
 
         PrintLine(intLevFile, "")
         PrintLine(intLevFile, "Target Sep A: " & (SepA.ToString & " M"))
         PrintLine(intLevFile, "Dist from inst A to Target A: " & Fmt(DHA(2), "0.000") & " KM")
-        PrintLine(intLevFile, "Elev diff inst A to Lower Target A: " & Fmt(RodsepS1(2), "#0.00000") & " M")
+        PrintLine(intLevFile, "Elev diff inst A to Lower Target A: " & Fmt(dblElevDiffs(2), "#0.00000") & " M")
 
-        CompDistHtDiff(FrB(0), ToB(0), SepB, DHA(3), RodsepS1(3), ErrMsg)
+        CompDistHtDiff(FrB(0), ToB(0), SepB, DHA(3), dblElevDiffs(3), ErrMsg)
 
         If ErrMsg <> "" Then GoTo RiverCrossingErr
 
         PrintLine(intLevFile, "Target Sep B " & (SepB.ToString & " M"))
         PrintLine(intLevFile, "Dist from inst B to Target B: " & Fmt(DHA(3), "0.000") & " KM")
-        PrintLine(intLevFile, "Elev diff inst B to Lower Target B: " & Fmt(RodsepS1(3), "#0.00000") & " M")
+        PrintLine(intLevFile, "Elev diff inst B to Lower Target B: " & Fmt(dblElevDiffs(3), "#0.00000") & " M")
         PrintLine(intLevFile, "")
 
         ' Compute distances and differences for each set 
@@ -484,8 +484,8 @@ Partial Module modTransLate
         PrintLine(intLevFile, "Mean elevation difference from inst B to target A: " & Fmt(dblC2(0), "#0.00000") & " M")
         MeanDblArray(dblD2)
         PrintLine(intLevFile, "Mean distance from inst B to target A: " & Fmt(dblD2(0), "0.000") & " KM")
-        RodsepS1(4) = dblC1(0) 'Retained Value 
-        RodsepS1(5) = dblC2(0) 'Retained Value 
+        dblElevDiffs(4) = dblC1(0) 'Retained Value 
+        dblElevDiffs(5) = dblC2(0) 'Retained Value 
 
         ' Near-side legs plus the mean of the two cross-river distances, e.g.
         ' 0.200+0.050+(0.500+0.520)/2+0.150 = 0.910 KM.
@@ -494,12 +494,12 @@ Partial Module modTransLate
 
         ' Forwards and backwards differences
 
-        ForwardDiff = RodsepS1(0) - RodsepS1(2) + dblC1(0) - RodsepS1(1)
+        ForwardDiff = dblElevDiffs(0) - dblElevDiffs(2) + dblC1(0) - dblElevDiffs(1)
         PrintLine(intLevFile, "Elevation difference forward: " & Fmt(ForwardDiff, "#0.00000"))
 
-        ' With the same values, RodsepS1(3)=0.35000 and dblC2(0)=0.55000 give -0.8+0.35-0.55+1.2 =
+        ' With the same values, dblElevDiffs(3)=0.35000 and dblC2(0)=0.55000 give -0.8+0.35-0.55+1.2 =
         ' 0.20000 M, which agrees with the forward value.
-        BackwardDiff = (-RodsepS1(1)) + RodsepS1(3) - dblC2(0) + RodsepS1(0)
+        BackwardDiff = (-dblElevDiffs(1)) + dblElevDiffs(3) - dblC2(0) + dblElevDiffs(0)
         PrintLine(intLevFile, "Elevation difference backward: " & Fmt(BackwardDiff, "#0.00000"))
 
         ' Residuals and corrections 

@@ -20,7 +20,7 @@ Partial Module modTransLate
 		Dim tLProbeHt, tFProbeHt As Single
 		Dim tLUnits, tLAngle As Short
 		Dim tLSN As String = ""
-		Dim tDate_Renamed As String = ""
+		Dim tDate As String = ""
 		Dim tDateVal As Date
 		Dim PointFromDesFile As Short
 		Dim tPMCode As Short
@@ -118,7 +118,7 @@ Partial Module modTransLate
 					tLUnits = Val(Mid(tTempS, 49, 1))
 					tLAngle = Val(Mid(tTempS, 50, 1))
 					tLSN = Mid(tTempS, 51, 4)
-					tDate_Renamed = Mid(tTempS, 55, 6)
+					tDate = Mid(tTempS, 55, 6)
 					tPMCode = Val(Mid(tTempS, 61, 1)) ' (1= normal, 2= severe)
 					If DesFile <> "" Then
 						ClearDescVariable()
@@ -127,7 +127,7 @@ Partial Module modTransLate
 						' The time zone is looked up only when ReadRecord sets PointFromDesFile to
 						' 0.
 						If PointFromDesFile = 0 Then
-							tDateVal = CnvDt2(tDate_Renamed)
+							tDateVal = CnvDt2(tDate)
 							GetTZ(Desc.Country, Desc.State, Desc.County, tDateVal, tSTZ, tTZ, AnswerTZ, ErrMsg)
 							If Trim(tSTZ) <> "" Then dlglvldefaults.cboTimeZone.Text = tSTZ
 						End If
@@ -137,11 +137,11 @@ Partial Module modTransLate
 						ChgInst = False
 					End If
 					If DoCRec Then
-						PrintCRec(FN, tLSN, tDate_Renamed, tC4Ht, tLProbeHt, tVMtd)
+						PrintCRec(FN, tLSN, tDate, tC4Ht, tLProbeHt, tVMtd)
 						DoCRec = False
 					End If
 					' Prevents a B4 from printing 2 times.
-					If Mid(FileInfoRec, 7, 2) <> "B4" Then PrintBRec(FN, tObserver, CrewChar, tPN, tLProbeHt, tLUnits, tLAngle, tLSN, tDate_Renamed, tPMCode, tInst, PrintBackSight)
+					If Mid(FileInfoRec, 7, 2) <> "B4" Then PrintBRec(FN, tObserver, CrewChar, tPN, tLProbeHt, tLUnits, tLAngle, tLSN, tDate, tPMCode, tInst, PrintBackSight)
 					' From column 62 the fields describe the foresight point, so the E record uses
 					' this point.
 					tPN = Val(Mid(tTempS, 62, 4))
@@ -160,7 +160,7 @@ Partial Module modTransLate
 					dlglvldefaults.txtInstCode.Text = Mid(tTempS, 9, 3)
 					dlglvldefaults.txtInstSerial.Text = Mid(tTempS, 12, 8)
 					tLSN = Mid(tTempS, 20, 4)
-					tDate_Renamed = Mid(tTempS, 24, 6)
+					tDate = Mid(tTempS, 24, 6)
 					' C4 and C5 carry the height at different columns.
 					If Mid(tTempS, 7, 2) = "C4" Then
 						tC4Ht = Val(Mid(tTempS, 192, 6))
@@ -279,7 +279,7 @@ Partial Module modTransLate
 					End If
 					If PrintSideShot Then ' Starting new setup, add to cumulative variables to get average.
 						tPreCorrRRS = tPreCorrRRS + tBSDt + tFSDt
-						tTInst = CDbl(tTInst + tBSHt - tFSHt)
+						tTInst = tTInst + tBSHt - tFSHt
 					End If
 					' A section ends when the point number reaches tCS or the next line is not an
 					' S2 record.
