@@ -755,7 +755,7 @@ Err_SaveToHGZ:
                 ' BLANK  UNDERGROUND WITHIN REGULATIONS
 
                 VERT = {Desc.UID, Desc.Designation, Desc.Pid,
-                        Desc.Alias_Renamed, Desc.Country, Desc.State,
+                        Desc.AliasName, Desc.Country, Desc.State,
                         Desc.County, Desc.Satellite, Desc.MonAgcySymbol, Desc.MonDate,
                         Desc.VMNum, Desc.RcvrAgcySymbol, Desc.RcvrDate, Desc.Condition, Desc.SurfMkr, Desc.SurfMag,
                         Desc.StabOver, Desc.SurfSet, Desc.SurfSetPhrase, Desc.LogoAgcyCode, Desc.Stamping, Desc.UdgMkr,
@@ -765,7 +765,7 @@ Err_SaveToHGZ:
                 Dim VERT2() As String
 
                 VERT2 = {Desc2.UID, Desc2.Designation, Desc2.Pid,
-                        Desc2.Alias_Renamed, Desc2.Country, Desc2.State,
+                        Desc2.AliasName, Desc2.Country, Desc2.State,
                         Desc2.County, Desc2.Satellite, Desc2.MonAgcySymbol, Desc2.MonDate,
                         Desc2.VMNum, Desc2.RcvrAgcySymbol, Desc2.RcvrDate, Desc2.Condition, Desc2.SurfMkr, Desc2.SurfMag,
                         Desc2.StabOver, Desc2.SurfSet, Desc2.SurfSetPhrase, Desc2.LogoAgcyCode, Desc2.Stamping, Desc2.UdgMkr,

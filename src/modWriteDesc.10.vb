@@ -263,14 +263,14 @@ Partial Module modWriteDesc
             ' the condition.
             If InStr(DesFile, "-ma.des") > 0 Then
                 'This section applies to Marker Attrib. file
-                If Trim(RemNull(Desc.Designation)) = Trim(RemNull(Desc.Alias_Renamed)) Then
-                    Desc.Alias_Renamed = "!"
-                ElseIf Trim(RemNull(Desc.Alias_Renamed)) = Trim(RemNull(Desc.Designation)) & " " & Trim(RemNull(Desc.MonDate)) Then
-                    Desc.Alias_Renamed = "!"
-                ElseIf Trim(RemNull(Desc.Alias_Renamed)) = _
+                If Trim(RemNull(Desc.Designation)) = Trim(RemNull(Desc.AliasName)) Then
+                    Desc.AliasName = "!"
+                ElseIf Trim(RemNull(Desc.AliasName)) = Trim(RemNull(Desc.Designation)) & " " & Trim(RemNull(Desc.MonDate)) Then
+                    Desc.AliasName = "!"
+                ElseIf Trim(RemNull(Desc.AliasName)) = _
                     Trim(RemNull(Desc.Designation)) & "," & Trim(RemNull(Desc.Designation)) & _
                             " " & Trim(RemNull(Desc.MonDate)) Then
-                    Desc.Alias_Renamed = "!"
+                    Desc.AliasName = "!"
                 End If
             ElseIf Desc.Condition = "N" Or Desc.DRCode = "N" Then
                 Desc.Application = Space(5)
@@ -369,19 +369,19 @@ Partial Module modWriteDesc
                 VerOrder = Space(80)
                 strCOP = Space(3)
                 Desc.RcvrDate = Space(8)
-                If Trim(Desc.Alias_Renamed) = Trim(Desc.Designation) Then
-                    Desc.Alias_Renamed = "!"
+                If Trim(Desc.AliasName) = Trim(Desc.Designation) Then
+                    Desc.AliasName = "!"
                 End If
             End If
 
             ' An alias that contains a comma is dropped entirely, including the combined forms not
             ' caught above.
-            If InStr(Desc.Alias_Renamed, ",") > 0 Then Desc.Alias_Renamed = ""
+            If InStr(Desc.AliasName, ",") > 0 Then Desc.AliasName = ""
 
             ' Every field has a fixed width, so the columns depend on each width here. temp1 (1
             ' char) and temp2 (4 chars) were padded earlier. The last field is intRec - 1, which
             ' counts stations after the header record; for example, record 2 gives "0001".
-            Str02 = ("@") & Fmt3(Desc.SSNum, 4) & Fmt3(Desc.Pid, 6) & Fmt3(Desc.Condition, 1) & Fmt3(Desc.Designation, 50) & Fmt3(Desc.Alias_Renamed, 50) & Fmt3(Desc.Stamping, 50) & Fmt3(Desc.Quad, 35) & Fmt3(Desc.Application, 5) & Fmt3(Desc.Satellite, 1) & Fmt3(Desc.Country, 2) & Fmt3(Desc.State, 2) & Fmt3(strCnty, 3) & Fmt3(Desc.County, 25) & Fmt3(Desc.SurfCat, 1) & Fmt3(Desc.SurfMkr, 2) & Fmt3(Desc.SurfSet, 2) & Fmt3(Desc.SurfSetPhrase, 32) & Fmt3(Desc.StabOver, 1) & Fmt3(Desc.SurfMag, 1) & Fmt3(Desc.RFP, 1) & Fmt3(Desc.RFPHeight, 4) & Fmt3(Desc.RFPUnits, 2) & Fmt3(Desc.RPDepth, 4) & Fmt5(Desc.RPUnits, 2) & Fmt3(Desc.SleeveDepth, 4) & Fmt3(Desc.SlDepthUnits, 2) & Fmt3(ans2, 1) & Fmt3(Desc.LogoAgcyCode, 6) & Fmt3(ans, 80) & Fmt3(strCode, 1) & Fmt3(Desc.MonAgcySymbol, 6) & Fmt3(RecItem, 80) & Fmt3(Desc.MonDate, 8) & Fmt3(HorOrder, 1) & Fmt3(Desc.RcvrAgcySymbol, 6) & Fmt3(VerOrder, 80) & Fmt3(strCOP, 3) & Fmt3(Desc.RcvrDate, 8) & temp1 & temp2 & RecTyp & Fmt3(ans1, 1) & ("N") & (intRec - 1).ToString("0000")
+            Str02 = ("@") & Fmt3(Desc.SSNum, 4) & Fmt3(Desc.Pid, 6) & Fmt3(Desc.Condition, 1) & Fmt3(Desc.Designation, 50) & Fmt3(Desc.AliasName, 50) & Fmt3(Desc.Stamping, 50) & Fmt3(Desc.Quad, 35) & Fmt3(Desc.Application, 5) & Fmt3(Desc.Satellite, 1) & Fmt3(Desc.Country, 2) & Fmt3(Desc.State, 2) & Fmt3(strCnty, 3) & Fmt3(Desc.County, 25) & Fmt3(Desc.SurfCat, 1) & Fmt3(Desc.SurfMkr, 2) & Fmt3(Desc.SurfSet, 2) & Fmt3(Desc.SurfSetPhrase, 32) & Fmt3(Desc.StabOver, 1) & Fmt3(Desc.SurfMag, 1) & Fmt3(Desc.RFP, 1) & Fmt3(Desc.RFPHeight, 4) & Fmt3(Desc.RFPUnits, 2) & Fmt3(Desc.RPDepth, 4) & Fmt5(Desc.RPUnits, 2) & Fmt3(Desc.SleeveDepth, 4) & Fmt3(Desc.SlDepthUnits, 2) & Fmt3(ans2, 1) & Fmt3(Desc.LogoAgcyCode, 6) & Fmt3(ans, 80) & Fmt3(strCode, 1) & Fmt3(Desc.MonAgcySymbol, 6) & Fmt3(RecItem, 80) & Fmt3(Desc.MonDate, 8) & Fmt3(HorOrder, 1) & Fmt3(Desc.RcvrAgcySymbol, 6) & Fmt3(VerOrder, 80) & Fmt3(strCOP, 3) & Fmt3(Desc.RcvrDate, 8) & temp1 & temp2 & RecTyp & Fmt3(ans1, 1) & ("N") & (intRec - 1).ToString("0000")
             FilePut(OutFile, Str02)
 
             If Trim(RemNull(Desc.UdgMkr)) <> "" Then

@@ -141,7 +141,7 @@ Partial Module modWriteDesc
             Exit Sub
         End If
 
-        On Error GoTo L1
+        On Error GoTo ErrHandler
 
         F1 = FreeFile()
         FileOpen(F1, DesFile, OpenMode.Random, , OpenShare.Shared, Len(Desc))
@@ -153,13 +153,13 @@ Partial Module modWriteDesc
             If RecordNumber(I) > 0 Then
                 FileGet(F1, Desc, RecordNumber(I))
                 Lat = DMSToRad(Desc.Latitude)
-                If ErrMsg <> "" Then GoTo L1
+                If ErrMsg <> "" Then GoTo ErrHandler
                 Lat = RadToDeg(Lat)
                 Lon = DMSToRad(Desc.Longitude)
                 Lon = RadToDeg(Lon)
                 ' Any hemisphere other than "E", including blank, is treated as west.
                 If Desc.Hemi2 <> "E" Then Lon = -Lon
-                If ErrMsg <> "" Then GoTo L1
+                If ErrMsg <> "" Then GoTo ErrHandler
                 ' POI lines are longitude first, then latitude, then name.
                 PrintLine(F2, Lon.ToString("####.00000") & "," & Lat.ToString("#0.00000") & "," & Trim$(RemNull(Desc.Designation)))
             End If
@@ -168,7 +168,7 @@ Partial Module modWriteDesc
         Exit Sub
 
 ' Err.Description is placed before any message already in ErrMsg, and all open files are closed.
-L1:
+ErrHandler:
         FileClose()
         ErrMsg = Err.Description & vbCrLf & ErrMsg
     End Sub

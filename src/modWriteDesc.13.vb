@@ -25,7 +25,7 @@ Partial Module modWriteDesc
         ReDim Pidfields(0)
         ReDim PidList(0)
 
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrHandler
         Dim i As Short
         Dim TotalRecords As Integer
         Dim j As Integer
@@ -85,7 +85,7 @@ Partial Module modWriteDesc
         Next j
         FileClose(FN)
         Exit Sub
-Err_Renamed:
+ErrHandler:
         ErrMsg = Err.Description
         ' With no argument, FileClose closes every open file.
         FileClose()

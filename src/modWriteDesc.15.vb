@@ -304,17 +304,17 @@ GetHighestSSNEr:
                 ' For example, SSN "0012" with Offset 100 becomes "0112". A sum outside the Int16
                 ' range raises an error. Records already written stay renumbered, and the reports
                 ' stop at that record.
-                NewSSN = CType(NewSSN + Offset, Int16)
+                NewSSN = NewSSN + Offset
                 Desc.SSNum = NewSSN.ToString("0000")
                 FilePut(FNoDes, Desc, tiRecNo)
                 Print(FNoRpt, tiRecNo.ToString, TAB(12), Left(Desc.Designation, 40))
                 ' The old SSN is rebuilt as new minus Offset, since Desc already holds the new
                 ' value.
-                Print(FNoRpt, TAB(53), CType(NewSSN - Offset, Int16).ToString("0000"))
+                Print(FNoRpt, TAB(53), (NewSSN - Offset).ToString("0000"))
                 PrintLine(FNoRpt, TAB(65), NewSSN.ToString("0000"))
                 Print(FNoSpr, tiRecNo.ToString & ",")
                 Print(FNoSpr, Trim(Desc.Designation) & ",")
-                Print(FNoSpr, CType(NewSSN - Offset, Int16).ToString("0000") & ",")
+                Print(FNoSpr, (NewSSN - Offset).ToString("0000") & ",")
                 PrintLine(FNoSpr, NewSSN.ToString("0000"))
             Next
         End If

@@ -114,7 +114,7 @@ errhand:
                             cSSNum = Desc.SSNum
                             ' The new SSN is taken as text from columns 11-14 of the matched line.
                             Desc.SSNum = Mid$(arrBFile(j), 11, 4)
-                            FilePut(DesFNum, Desc, CInt(i))
+                            FilePut(DesFNum, Desc, i)
                             Print(RptFNum, i.ToString, TAB(12), Left$(Desc.Designation, 40))
                             Print(RptFNum, TAB(53), cSSNum)
                             PrintLine(RptFNum, TAB(65), Desc.SSNum)

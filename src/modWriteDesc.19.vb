@@ -12,8 +12,7 @@ Partial Module modWriteDesc
 		' PrevWord carries the LastWord of the previous call into the next one. LastWord is ByRef,
 		' so the caller's variable also receives the joined fraction, the split number or ")".
 		Static AbbPhrase() As String
-		'UPGRADE_NOTE: NewAbb was upgraded to NewAbb_Renamed. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9E4979A-37FA-4718-9994-97DD76ED70A7"'
-		Static NewAbb_Renamed() As String
+		Static NewAbb() As String
 		Static blnLoaded As Boolean
 		Static PrevWord As String = ""
 		Dim intcounter As Short
@@ -38,7 +37,7 @@ Partial Module modWriteDesc
 		strJunk = ""
 		strLastWordB4Junk = ""
 
-		On Error GoTo label1
+		On Error GoTo ErrHandler
 		'************************************************************************************************************
 		'Open Abbreviation table file (file contains abbreviation list)
 		If blnLoaded = False Then
@@ -51,9 +50,9 @@ Partial Module modWriteDesc
 				If Left(strlastwordwitheend, 1) <> "*" Then
 					intcounter = intcounter + 1
 					ReDim Preserve AbbPhrase(intcounter)
-					ReDim Preserve NewAbb_Renamed(intcounter)
+					ReDim Preserve NewAbb(intcounter)
 					AbbPhrase(intcounter) = Trim(Left(strlastwordwitheend, 19))
-					NewAbb_Renamed(intcounter) = Trim(Mid(strlastwordwitheend, 21))
+					NewAbb(intcounter) = Trim(Mid(strlastwordwitheend, 21))
 				End If
 			Loop 
 			FileClose(intFileNum)
@@ -333,7 +332,7 @@ Partial Module modWriteDesc
 			' UBound raises an error and the handler below runs.
 			For intcounter = 1 To UBound(AbbPhrase)
 				If AbbPhrase(intcounter) = NewStateAbb Then 'If we have found our abbreviation then replace that abbrev with the new abbreviated version
-					If NewStateAbb = "MT" And Desc.State = "MT" Then strAbb = "MT" Else strAbb = NewAbb_Renamed(intcounter) 'substitute the abbreviation with another string
+					If NewStateAbb = "MT" And Desc.State = "MT" Then strAbb = "MT" Else strAbb = NewAbb(intcounter) 'substitute the abbreviation with another string
 
 					'*******************************************************************************
 					' If there was a comma at the end of the abbreviated word, then put
@@ -390,7 +389,7 @@ Partial Module modWriteDesc
 		'********************************************************
 		'***** Error handler - handle "File not found" error
 		' If the file goes missing just tell the user that it went MIA
-label1: 
+ErrHandler: 
 		' Any runtime error in this function ends up here, not only a missing file. The message is
 		' shown, PrevWord is not updated and no result is assigned.
 		MsgBox(Err.Description)

@@ -238,7 +238,7 @@ Partial Module modWriteDesc
                             .Pack = VB.Mid(BbkTextLine, 63, 4)
                         End With
                     Case 15
-                        Desc.Alias_Renamed = VB.Mid(BbkTextLine, 11, 40)
+                        Desc.AliasName = VB.Mid(BbkTextLine, 11, 40)
                     Case 20
                         'Monument and marker visit dates.
                         With Desc

@@ -95,11 +95,11 @@ Partial Module modWriteDesc
                 Return False
         End Select
     End Function
-    Private bf() As String
+    Private arrStateNames() As String
 
-    Private bg() As String
+    Private arrStateAbbs() As String
 
-    Private bh As Boolean
+    Private blnStatesLoaded As Boolean
     Sub GetState(ByRef strText As String, ByRef strStateAbbr As String, ByRef ErrMsg As String)
     '****************************************
     '*  Match the state text field with the *
@@ -116,9 +116,9 @@ Partial Module modWriteDesc
         filetext = ""
         ErrMsg = ""
 
-        ' Country.dat is read once per run and cached in bg and bf. Later changes to
+        ' Country.dat is read once per run and cached in arrStateAbbs and arrStateNames. Later changes to
         ' SupportFilePath or the file are not seen.
-        If bh = False Then
+        If blnStatesLoaded = False Then
 
             filename = SupportFilePath & "Country.dat"
             Call FTS(filename, filetext, ErrMsg)
@@ -131,36 +131,36 @@ Partial Module modWriteDesc
             For i = 1 To UBound(ttarray)
                 kk = kk + 1
 
-                ReDim Preserve bg(kk)
+                ReDim Preserve arrStateAbbs(kk)
 
-                ReDim Preserve bf(kk)
+                ReDim Preserve arrStateNames(kk)
 
-                bg(kk) = Left$(ttarray(i), 2)
-                bf(kk) = Mid$(ttarray(i), 4, 60)
-                bf(kk) = UCase(Trim(bf(kk)))
+                arrStateAbbs(kk) = Left$(ttarray(i), 2)
+                arrStateNames(kk) = Mid$(ttarray(i), 4, 60)
+                arrStateNames(kk) = UCase(Trim(arrStateNames(kk)))
                 ' Stripping these prefixes leaves the bare region name, so it can match inside the
                 ' state text.
-                bf(kk) = Replace(bf(kk), "UNIDENTIFIED PROVINCE IN ", "")
-                bf(kk) = Replace(bf(kk), "UNIDENTIFIED PROVINCE OF ", "")
-                bf(kk) = Replace(bf(kk), "UNIDENTIFIED REGION OF ", "")
-                bf(kk) = Replace(bf(kk), "UNIDENTIFIED DISTRICT OF ", "")
-                bf(kk) = Replace(bf(kk), "UNIDENTIFIED DEPARTMENT OF ", "")
-                bf(kk) = Replace(bf(kk), "UNIDENTIFIED COUNTY OF ", "")
-                bf(kk) = Replace(bf(kk), "UNIDENTIFIED EMIRATE OF ", "")
-                bf(kk) = Replace(bf(kk), "UNIDENTIFIED DEPENDENCY OF ", "")
-                bf(kk) = Replace(bf(kk), "UNIDENTIFIED REGION OF ", "")
-                bf(kk) = Replace(bf(kk), "UNIDENTIFIED PARISH OF ", "")
-                bf(kk) = Replace(bf(kk), "UNIDENTIFIED QUARTER OF ", "")
-                bf(kk) = Replace(bf(kk), "UNIDENTIFIED REPUBLIC OF THE ", "")
-                bf(kk) = Replace(bf(kk), "UNIDENTIFIED PROVINCE IN ", "")
-                bf(kk) = Replace(bf(kk), " TERRITORY", "")
+                arrStateNames(kk) = Replace(arrStateNames(kk), "UNIDENTIFIED PROVINCE IN ", "")
+                arrStateNames(kk) = Replace(arrStateNames(kk), "UNIDENTIFIED PROVINCE OF ", "")
+                arrStateNames(kk) = Replace(arrStateNames(kk), "UNIDENTIFIED REGION OF ", "")
+                arrStateNames(kk) = Replace(arrStateNames(kk), "UNIDENTIFIED DISTRICT OF ", "")
+                arrStateNames(kk) = Replace(arrStateNames(kk), "UNIDENTIFIED DEPARTMENT OF ", "")
+                arrStateNames(kk) = Replace(arrStateNames(kk), "UNIDENTIFIED COUNTY OF ", "")
+                arrStateNames(kk) = Replace(arrStateNames(kk), "UNIDENTIFIED EMIRATE OF ", "")
+                arrStateNames(kk) = Replace(arrStateNames(kk), "UNIDENTIFIED DEPENDENCY OF ", "")
+                arrStateNames(kk) = Replace(arrStateNames(kk), "UNIDENTIFIED REGION OF ", "")
+                arrStateNames(kk) = Replace(arrStateNames(kk), "UNIDENTIFIED PARISH OF ", "")
+                arrStateNames(kk) = Replace(arrStateNames(kk), "UNIDENTIFIED QUARTER OF ", "")
+                arrStateNames(kk) = Replace(arrStateNames(kk), "UNIDENTIFIED REPUBLIC OF THE ", "")
+                arrStateNames(kk) = Replace(arrStateNames(kk), "UNIDENTIFIED PROVINCE IN ", "")
+                arrStateNames(kk) = Replace(arrStateNames(kk), " TERRITORY", "")
 
             Next
 
             ' Nothing was read, so leave the cache unset and try the file again next call.
             If kk = 0 Then Exit Sub
 
-            bh = True
+            blnStatesLoaded = True
 
         End If
 
@@ -170,14 +170,14 @@ Partial Module modWriteDesc
             ' look for the state abbreviation
 
             ' scan through the array and return the state abbreviation
-            For i = LBound(bg) To UBound(bg)
+            For i = LBound(arrStateAbbs) To UBound(arrStateAbbs)
 
                 ' Names are upper case and InStr is case-sensitive, so strText must be upper case
                 ' to match. The first entry contained in the text wins, so file order decides
                 ' between overlapping names.
-                If bf(i) <> "" And InStr(1, strText, bf(i)) > 0 Then
+                If arrStateNames(i) <> "" And InStr(1, strText, arrStateNames(i)) > 0 Then
                     ' return the state abbreviation
-                    strStateAbbr = bg(i)
+                    strStateAbbr = arrStateAbbs(i)
                     Exit For
                 End If
 
@@ -187,11 +187,11 @@ Partial Module modWriteDesc
 
             ' scan through the array
 
-            For i = LBound(bg) To UBound(bg)
+            For i = LBound(arrStateAbbs) To UBound(arrStateAbbs)
 
-                If bg(i) = strStateAbbr Then
+                If arrStateAbbs(i) = strStateAbbr Then
                     ' return the state name
-                    strText = bf(i)
+                    strText = arrStateNames(i)
                     Exit For
                 End If
             Next
@@ -497,7 +497,7 @@ Partial Module modWriteDesc
         Desc2.Designation = ttarray(2)
         Desc2.VMNum = ttarray(3)
         Desc2.Pid = ttarray(4)
-        Desc2.Alias_Renamed = ttarray(5)
+        Desc2.AliasName = ttarray(5)
         Desc2.Country = ttarray(6)
         Desc2.State = ttarray(7)
         Desc2.County = ttarray(8)

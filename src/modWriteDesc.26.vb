@@ -54,13 +54,13 @@ Partial Module modWriteDesc
             gblPhotoDir = gblPhotoDir & "\"
         End If
         If Trim(gblPhotoDir) = "" Or Trim(gblPhotoDir) = "\" Then
-            msg = 7
+            msg = MsgBoxResult.No
         Else
             msg = MsgBox(gblPhotoDir & vbNewLine & "Is this the correct photo directory?", vbYesNo, "Rename Photos")
         End If
-        ' 7 is the MsgBox No result. An empty directory is forced to 7 so the folder browser
+        ' An empty directory is forced to No so the folder browser
         ' opens.
-        If msg = 7 Then ' No
+        If msg = MsgBoxResult.No Then ' No
             If frmMain.FBD1.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 gblPhotoDir = frmMain.FBD1.SelectedPath.ToString & "\"
             Else

@@ -44,7 +44,7 @@ Partial Module modWriteDesc
 				Desc.Designation = MkrA(2)
 				Desc.VMNum = MkrA(3)
 				Desc.Pid = MkrA(4)
-				Desc.Alias_Renamed = MkrA(5)
+				Desc.AliasName = MkrA(5)
 				Desc.Country = MkrA(6)
 				Desc.State = MkrA(7)
 				Desc.County = MkrA(8)

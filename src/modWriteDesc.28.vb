@@ -21,17 +21,17 @@ Partial Module modWriteDesc
         Dim recl As Long
         Dim NumRecs As Long
         Dim tmp() As String
-        Dim obc() As String
-        Dim strPids() As String
-        Dim strton() As String
+        Dim arrIDBData() As String
+        Dim arrSSN() As String
+        Dim arrPids() As String
         Dim j As Short
         Dim blnMksUpdt As Boolean
         Dim blnCanUpdt As Boolean
-        Dim strHTab As String = ""
+        Dim strPids As String = ""
         ReDim tmp(0)
-        ReDim obc(0)
-        ReDim strPids(0)
-        ReDim strton(0)
+        ReDim arrIDBData(0)
+        ReDim arrSSN(0)
+        ReDim arrPids(0)
 
 
         recl = Len(Desc)
@@ -49,11 +49,11 @@ Partial Module modWriteDesc
         frmMain.PB.Visible = True
         frmMain.sbStatusBar.Items.Item(1).Text = "Getting pos for non-pub marks"
 
-        Call GetAllPids(DesFile, strPids, strton, strHTab, ErrMsg, False)
+        Call GetAllPids(DesFile, arrSSN, arrPids, strPids, ErrMsg, False)
 
         If ErrMsg <> "" Then Exit Sub
 
-        Call GetIDBDataForAllJson(strton, obc, gblTimeOut, ErrMsg, False)
+        Call GetIDBDataForAllJson(arrPids, arrIDBData, gblTimeOut, ErrMsg, False)
 
         If ErrMsg <> "" Then Exit Sub
 
@@ -70,11 +70,11 @@ Partial Module modWriteDesc
                 blnMksUpdt = False
                 If (blnSkip = False Or Trim(Desc.Latitude) = "") Then
 
-                For j = LBound(obc) To UBound(obc)
+                For j = LBound(arrIDBData) To UBound(arrIDBData)
                     ' InStr is only a quick filter, since the PID could appear inside another
                     ' field. The exact compare on field 4 decides the match.
-                    If InStr(1, obc(j), Desc.Pid) > 0 Then
-                        tmp = Split(obc(j), "|")
+                    If InStr(1, arrIDBData(j), Desc.Pid) > 0 Then
+                        tmp = Split(arrIDBData(j), "|")
                         If tmp(4) = Desc.Pid Then
                             blnMksUpdt = True
                             Exit For

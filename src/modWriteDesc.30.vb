@@ -264,7 +264,7 @@ Partial Module modWriteDesc
                                         End If
                                         Desc.VMNum = NAVD(3)
                                         Desc.Pid = NAVD(4)
-                                        Desc.Alias_Renamed = NAVD(5)
+                                        Desc.AliasName = NAVD(5)
 
                                         'Country
                                         'If we have a value in the database use it

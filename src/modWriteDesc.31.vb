@@ -37,7 +37,7 @@ Partial Module modWriteDesc
                     Desc.Designation = arrTempData(2)
                     Desc.VMNum = arrTempData(3)
                     Desc.Pid = arrTempData(4)
-                    Desc.Alias_Renamed = arrTempData(5)
+                    Desc.AliasName = arrTempData(5)
                     Desc.Country = arrTempData(6)
                     ' These globals keep the country and state of the last record read, not of any
                     ' one PID.

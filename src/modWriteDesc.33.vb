@@ -65,7 +65,7 @@ Partial Module modWriteDesc
                     ' 3.2808333 is feet per metre for the US survey foot, so 16 FEET gives 4.877
                     ' m, formatted "4.9".
                     dblRPDepthM = Val(strDepthM) / 3.2808333333333333
-                    strDepthM = Fmt(CDbl(dblRPDepthM), "#0.0") ' was in.decpl=1 30.0.3
+                    strDepthM = Fmt(dblRPDepthM, "#0.0") ' was in.decpl=1 30.0.3
                 Case "M", "M.", "METER", "METER.", "METERS", "METERS." ' Added 30.0.3
                 Case Else
                     strDepthM = ""
@@ -139,17 +139,17 @@ Partial Module modWriteDesc
                 ' Dividing by 0.0328083 feet per centimetre converts feet to centimetres, so 0.4
                 ' FEET gives 12.19, formatted "12".
                 dblFPRHeightCM = Val(strFPRHeightCM) / 0.032808333333333335
-                strFPRHeightCM = Fmt(CDbl(dblFPRHeightCM), "##0") ' was in.decpl=1, then 29.0.3 "##0.0" ' Changed in.decpl to 1 29.0.1 ' Changed commas at end to periods 29.0.2
+                strFPRHeightCM = Fmt(dblFPRHeightCM, "##0") ' was in.decpl=1, then 29.0.3 "##0.0" ' Changed in.decpl to 1 29.0.1 ' Changed commas at end to periods 29.0.2
             Case "INCHES", "INCHES.", "INCH", "INCH." ' 29.0.3
                 ' 6 INCHES gives 15.24, formatted "15".
                 dblFPRHeightIN = Val(strFPRHeightCM) * 2.54
-                strFPRHeightCM = Fmt(CDbl(dblFPRHeightIN), "##0")
+                strFPRHeightCM = Fmt(dblFPRHeightIN, "##0")
             Case "CM", "CM." ' 29.0.2
                 dblFPRHeightCM = Val(strFPRHeightCM) ' 29.0.2
-                strFPRHeightCM = Fmt(CDbl(dblFPRHeightCM), "##0")
+                strFPRHeightCM = Fmt(dblFPRHeightCM, "##0")
             Case "M", "M.", "METER", "METER.", "METERS", "METERS." ' Added 30.0.3
                 dblFPRHeightCM = Val(strFPRHeightCM) * 100
-                strFPRHeightCM = Fmt(CDbl(dblFPRHeightCM), "##0")
+                strFPRHeightCM = Fmt(dblFPRHeightCM, "##0")
             Case Else
                 strFPRHeightCM = ""
         End Select

@@ -16,7 +16,7 @@ Partial Module modWriteDesc
         <VBFixedString(6)> Dim Pid As String
         <VBFixedString(1)> Dim Condition As String
         <VBFixedString(50)> Dim Designation As String
-        <VBFixedString(50)> Dim Alias_Renamed As String
+        <VBFixedString(50)> Dim AliasName As String
         <VBFixedString(50)> Dim Stamping As String
         <VBFixedString(35)> Dim Quad As String
         <VBFixedString(4)> Dim QuadMapYr As String

@@ -214,7 +214,7 @@ Partial Module modWriteDesc
                         .Pid = Mid(WrkString, 6, 6)
                         .Condition = Mid(WrkString, 12, 1)
                         .Designation = Mid(WrkString, 13, 50)
-                        .Alias_Renamed = Mid(WrkString, 63, 50)
+                        .AliasName = Mid(WrkString, 63, 50)
                         .Stamping = Mid(WrkString, 113, 50)
                         .Quad = Mid(WrkString, 163, 35)
                         .Application = Mid(WrkString, 198, 5)

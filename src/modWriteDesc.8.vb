@@ -15,7 +15,7 @@ Partial Module modWriteDesc
 
         ' Numbers are held as Single, so the result carries single precision before rounding to
         ' Decimals places.
-        Dim DFract, Numerator, Denominator, Integer_Renamed As Single
+        Dim DFract, Numerator, Denominator, sngNumber As Single
         Dim strFract, strInteger, DecStr As String
         Dim Dash, Slash As Short
         strFract = ""
@@ -49,8 +49,8 @@ Partial Module modWriteDesc
             DFract = Val(strFract)
         End If
 
-        If Left(strInteger, 1) = "-" Then Integer_Renamed = Val(strInteger) - DFract Else Integer_Renamed = DFract + Val(strInteger)
-        strNumber = Integer_Renamed.ToString(DecStr)
+        If Left(strInteger, 1) = "-" Then sngNumber = Val(strInteger) - DFract Else sngNumber = DFract + Val(strInteger)
+        strNumber = sngNumber.ToString(DecStr)
     End Sub
 
     ''' <param name="strPID">PID being passed</param>
@@ -98,7 +98,7 @@ Partial Module modWriteDesc
                     End If
                 End If
                 .Pid = Vectors(4)
-                .Alias_Renamed = Vectors(5)
+                .AliasName = Vectors(5)
                 .Country = Vectors(6)
                 .State = Vectors(7)
                 .County = Vectors(8)

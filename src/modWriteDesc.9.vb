@@ -28,7 +28,7 @@ Partial Module modWriteDesc
         Dim FoundDate As Date
         Dim Counter As Short
         Dim SetCode As Short
-        Dim Year_Renamed As Short
+        Dim intPos As Short
         Dim i As Integer
         Dim HistSub As String = ""
         Dim RecHist As String = ""
@@ -50,7 +50,7 @@ Partial Module modWriteDesc
         Found = False
         Desc.SpecCS = ""
         Desc.Application = ""
-        Desc.Alias_Renamed = ""
+        Desc.AliasName = ""
 
         'loop through the document to get the data
         For i = PidStart To UBound(arrDSht)
@@ -200,10 +200,10 @@ Partial Module modWriteDesc
                                     ' For "ANYTOWN (1985)" this gives Quad "ANYTOWN" and QuadMapYr
                                     ' "1985". Without a parenthesis the whole rest of the line is
                                     ' the quad name.
-                                    Year_Renamed = InStr(1, Temp1, "(")
-                                    If Year_Renamed > 0 Then
-                                        Desc.QuadMapYr = Mid$(Temp1, Year_Renamed + 1, 4)
-                                        Desc.Quad = Trim(Left$(Temp1, Year_Renamed - 1))
+                                    intPos = InStr(1, Temp1, "(")
+                                    If intPos > 0 Then
+                                        Desc.QuadMapYr = Mid$(Temp1, intPos + 1, 4)
+                                        Desc.Quad = Trim(Left$(Temp1, intPos - 1))
                                     Else
                                         Desc.Quad = Trim(Mid$(TempString1, 25))
                                     End If
@@ -530,9 +530,9 @@ Partial Module modWriteDesc
                             ' This phrase spans two lines, so PrevRow must hold the line just
                             ' before. The agency text runs from column 29 up to " in ".
                             If InStr(1, PrevRow, "horizontal coordinates") > 0 And InStr(1, TempString1, "and adjusted") > 0 Then
-                                Year_Renamed = InStr(1, TempString1, " in ")
-                                If Year_Renamed > 1 Then
-                                    Temp1 = Left$(TempString1, Year_Renamed)
+                                intPos = InStr(1, TempString1, " in ")
+                                If intPos > 1 Then
+                                    Temp1 = Left$(TempString1, intPos)
                                     TempString2 = Mid$(Temp1, 29)
 
                                     GetAgcyGrpCode(Agcy, agcycop, TempString2)
@@ -540,7 +540,7 @@ Partial Module modWriteDesc
 
                                     ' The date follows " in ", with periods removed, so "June
                                     ' 2012." becomes "June 2012" before IsDate.
-                                    Temp = Mid$(TempString1, Year_Renamed + 4)
+                                    Temp = Mid$(TempString1, intPos + 4)
                                     Temp = Replace(Temp, ".", "")
                                     If IsDate(Temp) Then
                                         FoundDate = Temp
@@ -566,13 +566,13 @@ Partial Module modWriteDesc
                             ElseIf InStr(9, PrevRow, "orthometric height") > 0 And El And InStr(9, TempString1, "adjusted") > 0 Then
                                 ' Here the adjustment date is on the following line after ".in ",
                                 ' while the agency text starts at column 25 of the current line.
-                                Year_Renamed = InStr(1, NextRow, ".in ")
+                                intPos = InStr(1, NextRow, ".in ")
                                 Desc.VObsDt = "" 'set date to blank but don't null
                                 TempString2 = Mid$(TempString1, 25)
                                 GetAgcyGrpCode(Agcy, agcycop, TempString2)
                                 Desc.VAdjAgcy = Agcy
-                                If Year_Renamed > 0 Then
-                                    Temp = Mid$(NextRow, Year_Renamed + 4)
+                                If intPos > 0 Then
+                                    Temp = Mid$(NextRow, intPos + 4)
                                     Temp = Replace(Temp, ".", "")
                                     If IsDate(Temp) Then
                                         FoundDate = Temp

@@ -366,7 +366,7 @@ ReadFileErr:
 		
 		With Desc
 			.AccScaled = ""
-			.Alias_Renamed = ""
+			.AliasName = ""
 			.Application = ""
 			.BoxScore = ""
 			.Condition = ""
@@ -534,7 +534,7 @@ ReadFileErr:
 		
 		With Desc2
 			.AccScaled = ""
-			.Alias_Renamed = ""
+			.AliasName = ""
 			.Application = ""
 			.BoxScore = ""
 			.Condition = ""
