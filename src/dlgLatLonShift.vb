@@ -20,14 +20,14 @@ Friend Class dlgLatLonShift
     ''' the box from also handling the key.
     ''' </summary>
     Private Sub dlgLatLonShift_KeyDown(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        Dim AltPressed As Boolean
+        Dim CtrlPressed As Boolean
         Dim ctl_GotFocus As System.Windows.Forms.Control 'get last active control
         ctl_GotFocus = Me.ActiveControl
         ' True only when Ctrl alone is held; Ctrl+Shift or Alt combinations do not match.
-        If CBool(eventArgs.Modifiers = Keys.Control) Then
-            AltPressed = True
+        If eventArgs.Modifiers = Keys.Control Then
+            CtrlPressed = True
         Else
-            AltPressed = False
+            CtrlPressed = False
         End If
         Select Case eventArgs.KeyCode
 
@@ -39,7 +39,7 @@ Friend Class dlgLatLonShift
                 Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Windesc.chm", HelpNavigator.Topic, "GeoFwdInv.htm")
 
             Case Keys.C
-                If AltPressed Then
+                If CtrlPressed Then
                     ' Copies the whole text of the control, not just the selection.
                     If (TypeOf ctl_GotFocus Is TextBox) Or (TypeOf ctl_GotFocus Is ComboBox) Or (TypeOf ctl_GotFocus Is ListBox) Then
                         If ctl_GotFocus.Text <> "" Then My.Computer.Clipboard.SetText(ctl_GotFocus.Text)
@@ -48,7 +48,7 @@ Friend Class dlgLatLonShift
                 End If
 
             Case Keys.V
-                If AltPressed Then
+                If CtrlPressed Then
                     If (TypeOf ctl_GotFocus Is TextBox) Or (TypeOf ctl_GotFocus Is ComboBox) Or (TypeOf ctl_GotFocus Is ListBox) Then
                         ctl_GotFocus.Text = My.Computer.Clipboard.GetText
                         eventArgs.SuppressKeyPress = True
@@ -56,7 +56,7 @@ Friend Class dlgLatLonShift
                 End If
 
             Case Keys.X
-                If AltPressed Then
+                If CtrlPressed Then
                     If (TypeOf ctl_GotFocus Is TextBox) Or (TypeOf ctl_GotFocus Is ComboBox) Or (TypeOf ctl_GotFocus Is ListBox) Then
                         If ctl_GotFocus.Text <> "" Then My.Computer.Clipboard.SetText(ctl_GotFocus.Text)
                         ctl_GotFocus.Text = ""

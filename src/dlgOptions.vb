@@ -7,7 +7,7 @@ Imports VB = Microsoft.VisualBasic
 Friend Class dlgOptions
 	
 	
-	Private Sub CancelButton_Renamed_Click(ByVal Sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
+	Private Sub btnCancel_Click(ByVal Sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
 		Me.Tag = ""
 		' Close on a modal form only hides it, so the caller can still read Tag.
 		Me.Close()

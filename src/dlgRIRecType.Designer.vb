@@ -22,7 +22,7 @@
 	Public WithEvents optRC As System.Windows.Forms.RadioButton
 	Public WithEvents optRI As System.Windows.Forms.RadioButton
 	Public WithEvents optII As System.Windows.Forms.RadioButton
-	Public WithEvents CancelButton_Renamed As System.Windows.Forms.Button
+	Public WithEvents Cancel_Button As System.Windows.Forms.Button
 	Public WithEvents OKButton As System.Windows.Forms.Button
 	Public WithEvents lblRecType As System.Windows.Forms.Label
 	'NOTE: The following procedure is required by the Windows Form Designer
@@ -36,7 +36,7 @@
         Me.optRC = New System.Windows.Forms.RadioButton()
         Me.optRI = New System.Windows.Forms.RadioButton()
         Me.optII = New System.Windows.Forms.RadioButton()
-        Me.CancelButton_Renamed = New System.Windows.Forms.Button()
+        Me.Cancel_Button = New System.Windows.Forms.Button()
         Me.OKButton = New System.Windows.Forms.Button()
         Me.lblRecType = New System.Windows.Forms.Label()
         Me.SuspendLayout()
@@ -111,18 +111,18 @@
         Me.optII.Text = "II - Instrument Index and Calibration"
         Me.optII.UseVisualStyleBackColor = False
         '
-        'CancelButton_Renamed
+        'Cancel_Button
         '
-        Me.CancelButton_Renamed.BackColor = System.Drawing.SystemColors.Control
-        Me.CancelButton_Renamed.Cursor = System.Windows.Forms.Cursors.Default
-        Me.CancelButton_Renamed.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.CancelButton_Renamed.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.CancelButton_Renamed.Location = New System.Drawing.Point(296, 96)
-        Me.CancelButton_Renamed.Name = "CancelButton_Renamed"
-        Me.CancelButton_Renamed.Size = New System.Drawing.Size(81, 25)
-        Me.CancelButton_Renamed.TabIndex = 1
-        Me.CancelButton_Renamed.Text = "Cancel"
-        Me.CancelButton_Renamed.UseVisualStyleBackColor = False
+        Me.Cancel_Button.BackColor = System.Drawing.SystemColors.Control
+        Me.Cancel_Button.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Cancel_Button.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Cancel_Button.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Cancel_Button.Location = New System.Drawing.Point(296, 96)
+        Me.Cancel_Button.Name = "Cancel_Button"
+        Me.Cancel_Button.Size = New System.Drawing.Size(81, 25)
+        Me.Cancel_Button.TabIndex = 1
+        Me.Cancel_Button.Text = "Cancel"
+        Me.Cancel_Button.UseVisualStyleBackColor = False
         '
         'OKButton
         '
@@ -159,7 +159,7 @@
         Me.Controls.Add(Me.optRC)
         Me.Controls.Add(Me.optRI)
         Me.Controls.Add(Me.optII)
-        Me.Controls.Add(Me.CancelButton_Renamed)
+        Me.Controls.Add(Me.Cancel_Button)
         Me.Controls.Add(Me.OKButton)
         Me.Controls.Add(Me.lblRecType)
         Me.Cursor = System.Windows.Forms.Cursors.Default

@@ -4,7 +4,7 @@ Imports VB = Microsoft.VisualBasic
 Friend Class dlgRIRecType
 	Inherits System.Windows.Forms.Form
 	
-	Private Sub CancelButton_Renamed_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton_Renamed.Click
+	Private Sub Cancel_Button_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
 		Me.Tag = "" ' disallow RILoad
 		Me.Close()
     End Sub

@@ -23,7 +23,7 @@ Partial Class dlgSortOpt
     Public WithEvents Option1_2 As System.Windows.Forms.RadioButton
     Public WithEvents Option1_1 As System.Windows.Forms.RadioButton
     Public WithEvents Option1_0 As System.Windows.Forms.RadioButton
-    Public WithEvents CancelButton_Renamed As System.Windows.Forms.Button
+    Public WithEvents Cancel_Button As System.Windows.Forms.Button
     Public WithEvents OKButton As System.Windows.Forms.Button
     Public WithEvents Label1 As System.Windows.Forms.Label
     'NOTE: The following procedure is required by the Windows Form Designer
@@ -39,7 +39,7 @@ Partial Class dlgSortOpt
         Me.Option1_2 = New System.Windows.Forms.RadioButton()
         Me.Option1_1 = New System.Windows.Forms.RadioButton()
         Me.Option1_0 = New System.Windows.Forms.RadioButton()
-        Me.CancelButton_Renamed = New System.Windows.Forms.Button()
+        Me.Cancel_Button = New System.Windows.Forms.Button()
         Me.OKButton = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.SuspendLayout()
@@ -143,18 +143,18 @@ Partial Class dlgSortOpt
         Me.Option1_0.Text = "From SPSN"
         Me.Option1_0.UseVisualStyleBackColor = False
         '
-        'CancelButton_Renamed
+        'Cancel_Button
         '
-        Me.CancelButton_Renamed.BackColor = System.Drawing.SystemColors.Control
-        Me.CancelButton_Renamed.Cursor = System.Windows.Forms.Cursors.Default
-        Me.CancelButton_Renamed.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.CancelButton_Renamed.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.CancelButton_Renamed.Location = New System.Drawing.Point(192, 120)
-        Me.CancelButton_Renamed.Name = "CancelButton_Renamed"
-        Me.CancelButton_Renamed.Size = New System.Drawing.Size(81, 25)
-        Me.CancelButton_Renamed.TabIndex = 4
-        Me.CancelButton_Renamed.Text = "Cancel"
-        Me.CancelButton_Renamed.UseVisualStyleBackColor = False
+        Me.Cancel_Button.BackColor = System.Drawing.SystemColors.Control
+        Me.Cancel_Button.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Cancel_Button.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Cancel_Button.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Cancel_Button.Location = New System.Drawing.Point(192, 120)
+        Me.Cancel_Button.Name = "Cancel_Button"
+        Me.Cancel_Button.Size = New System.Drawing.Size(81, 25)
+        Me.Cancel_Button.TabIndex = 4
+        Me.Cancel_Button.Text = "Cancel"
+        Me.Cancel_Button.UseVisualStyleBackColor = False
         '
         'OKButton
         '
@@ -194,7 +194,7 @@ Partial Class dlgSortOpt
         Me.Controls.Add(Me.Option1_2)
         Me.Controls.Add(Me.Option1_1)
         Me.Controls.Add(Me.Option1_0)
-        Me.Controls.Add(Me.CancelButton_Renamed)
+        Me.Controls.Add(Me.Cancel_Button)
         Me.Controls.Add(Me.OKButton)
         Me.Controls.Add(Me.Label1)
         Me.Cursor = System.Windows.Forms.Cursors.Default

@@ -2,7 +2,7 @@ Friend Class dlgSortOpt
     Inherits System.Windows.Forms.Form
     Public Option1 As New Collection
 
-    Private Sub CancelButton_Renamed_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton_Renamed.Click
+    Private Sub Cancel_Button_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         Me.Tag = ""
         Me.Close()
     End Sub

@@ -159,7 +159,7 @@ Friend Class frmAbout
     End Sub
     Private Sub btnClearReg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearReg.Click
 
-        On Error GoTo err_Renamed
+        On Error GoTo ErrHandler
 
         '    10-21-2005 clears registry settings
 
@@ -180,7 +180,7 @@ Friend Class frmAbout
         dlgSplashMsg.lblMsg.Text = "Done!"
         dlgSplashMsg.Show()
         Exit Sub
-err_Renamed:
+ErrHandler:
         MsgBox(Err.Description)
         SaveErrorInfo(Err.Description, "", Me.Name, "btnClearReg.Click")
     End Sub

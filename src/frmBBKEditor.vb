@@ -348,7 +348,7 @@ ErrorHandler:
 	Private Sub cmdSave_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
 		Dim I As Short
 		Dim strRecord As String
-		Dim sngRecNum As Integer
+		Dim intRecNum As Integer
 		Dim strRecType As String
 		strRecord = ""
 		strRecType = ""
@@ -359,11 +359,11 @@ ErrorHandler:
 		' "Record Number = " is 16 characters, so the number starts at position 17. For example,
 		' "Record Number = 000123" gives 123, which is written back as "000123". An Integer holds
 		' any six-digit number.
-		sngRecNum = Val(Mid(DGV1.Rows(0).Cells(0).Value, 17))
+		intRecNum = Val(Mid(DGV1.Rows(0).Cells(0).Value, 17))
 		' Every layout starts "nnnnnn*tt*", filling columns 1-10, so fields begin at column 11, as
 		' Mid(Record, 11, ...) assumes. Each Fmt3 width below must equal the matching Mid length
 		' in SetUpForm, or every later field moves.
-		strRecord = Fmt(sngRecNum, "000000") & "*" & strRecType & "*"
+		strRecord = Fmt(intRecNum, "000000") & "*" & strRecType & "*"
 
 		Select Case strRecType
 			Case "10"
@@ -632,7 +632,7 @@ ErrorHandler:
 			Case Else
 
 				' The prefix is rebuilt from the bare type cell, not from the last two characters.
-				strRecord = Fmt(sngRecNum, "000000") & "*" & Fmt3(DGV1.Rows(0).Cells(1).Value, 2) & "*"
+				strRecord = Fmt(intRecNum, "000000") & "*" & Fmt3(DGV1.Rows(0).Cells(1).Value, 2) & "*"
 				' A project title record has 7 rows and a short record has 1, so the row count
 				' picks the layout.
 				If DGV1.Rows.Count > 5 Then

@@ -483,7 +483,7 @@ ErrorHandler:
     Private Sub btnNeighbor_Click(sender As Object, e As EventArgs) Handles btnNeighbor.Click
         Dim ErrMsg As String = ""
         Dim j, pid As Integer
-        Dim i As String = ""
+        Dim strNeighbors As String = ""
         Dim P() As String
         Dim idbArr() As String
         Dim nbrArr() As String
@@ -563,13 +563,13 @@ ErrorHandler:
                         nbrArr = Split(NbrLines(j), "|")
                         ' Every neighbour line needs at least 17 fields. A shorter line raises an
                         ' error and all text built so far is lost.
-                        i = i & nbrArr(1) & " " & nbrArr(3) & " " & Fmt3(nbrArr(4), 30) & " " & Fmt3(nbrArr(5), 6) & " " & Fmt3(nbrArr(6), 8) & " " & Fmt3(nbrArr(10), 6) & " " & Fmt3(nbrArr(11), 8) & " " & Fmt3(nbrArr(9), 1) & " " & Fmt3(nbrArr(15), 13) & " " & nbrArr(16) & vbCrLf
+                        strNeighbors = strNeighbors & nbrArr(1) & " " & nbrArr(3) & " " & Fmt3(nbrArr(4), 30) & " " & Fmt3(nbrArr(5), 6) & " " & Fmt3(nbrArr(6), 8) & " " & Fmt3(nbrArr(10), 6) & " " & Fmt3(nbrArr(11), 8) & " " & Fmt3(nbrArr(9), 1) & " " & Fmt3(nbrArr(15), 13) & " " & nbrArr(16) & vbCrLf
                     End If
                 Next
             End If
         Next
 
-        ViewFile(i, False, 0, "Neighbors", "D", False, True, False)
+        ViewFile(strNeighbors, False, 0, "Neighbors", "D", False, True, False)
 
         Exit Sub
 

@@ -423,7 +423,7 @@ ErrHandler:
 
         Select Case KeyAscii
             ' 0, backspace and space pass unchanged.
-            Case 0, 8, Is = Keys.Space 'ignore
+            Case 0, Is = Keys.Back, Is = Keys.Space 'ignore
             Case Is = Keys.Return       'Enter key was pressed
                 ' Enter moves to the next field instead of adding a line break.
                 SendKeys.Send("{tab}")

@@ -18,7 +18,7 @@ Partial Class frmEdit
 	'Required by the Windows Form Designer
 	Private components As System.ComponentModel.IContainer
 	Public ToolTip1 As System.Windows.Forms.ToolTip
-	Public WithEvents CancelButton_Renamed As System.Windows.Forms.Button
+	Public WithEvents Cancel_Button As System.Windows.Forms.Button
 	Public WithEvents txtFind As System.Windows.Forms.TextBox
 	Public WithEvents txtReplace As System.Windows.Forms.TextBox
 	Public WithEvents cmdFindNext As System.Windows.Forms.Button
@@ -109,7 +109,7 @@ Partial Class frmEdit
         Me.cdl1Font = New System.Windows.Forms.FontDialog()
         Me.fraSearchNReplace = New System.Windows.Forms.GroupBox()
         Me.btnGotoLine = New System.Windows.Forms.Button()
-        Me.CancelButton_Renamed = New System.Windows.Forms.Button()
+        Me.Cancel_Button = New System.Windows.Forms.Button()
         Me.txtFind = New System.Windows.Forms.TextBox()
         Me.txtReplace = New System.Windows.Forms.TextBox()
         Me.cmdFindNext = New System.Windows.Forms.Button()
@@ -200,7 +200,7 @@ Partial Class frmEdit
         Me.fraSearchNReplace.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.fraSearchNReplace.BackColor = System.Drawing.SystemColors.Control
         Me.fraSearchNReplace.Controls.Add(Me.btnGotoLine)
-        Me.fraSearchNReplace.Controls.Add(Me.CancelButton_Renamed)
+        Me.fraSearchNReplace.Controls.Add(Me.Cancel_Button)
         Me.fraSearchNReplace.Controls.Add(Me.txtFind)
         Me.fraSearchNReplace.Controls.Add(Me.txtReplace)
         Me.fraSearchNReplace.Controls.Add(Me.cmdFindNext)
@@ -230,19 +230,19 @@ Partial Class frmEdit
         Me.btnGotoLine.Text = "Goto"
         Me.btnGotoLine.UseVisualStyleBackColor = False
         '
-        'CancelButton_Renamed
+        'Cancel_Button
         '
-        Me.CancelButton_Renamed.BackColor = System.Drawing.SystemColors.Control
-        Me.CancelButton_Renamed.Cursor = System.Windows.Forms.Cursors.Default
-        Me.CancelButton_Renamed.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.CancelButton_Renamed.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.CancelButton_Renamed.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.CancelButton_Renamed.Location = New System.Drawing.Point(216, 72)
-        Me.CancelButton_Renamed.Name = "CancelButton_Renamed"
-        Me.CancelButton_Renamed.Size = New System.Drawing.Size(81, 25)
-        Me.CancelButton_Renamed.TabIndex = 4
-        Me.CancelButton_Renamed.Text = "Cancel"
-        Me.CancelButton_Renamed.UseVisualStyleBackColor = False
+        Me.Cancel_Button.BackColor = System.Drawing.SystemColors.Control
+        Me.Cancel_Button.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Cancel_Button.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Cancel_Button.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Cancel_Button.Location = New System.Drawing.Point(216, 72)
+        Me.Cancel_Button.Name = "Cancel_Button"
+        Me.Cancel_Button.Size = New System.Drawing.Size(81, 25)
+        Me.Cancel_Button.TabIndex = 4
+        Me.Cancel_Button.Text = "Cancel"
+        Me.Cancel_Button.UseVisualStyleBackColor = False
         '
         'txtFind
         '
@@ -821,7 +821,7 @@ Partial Class frmEdit
         'frmEdit
         '
         Me.BackColor = System.Drawing.SystemColors.Control
-        Me.CancelButton = Me.CancelButton_Renamed
+        Me.CancelButton = Me.Cancel_Button
         Me.ClientSize = New System.Drawing.Size(693, 383)
         Me.Controls.Add(Me.pnlOkCancel)
         Me.Controls.Add(Me.sb)

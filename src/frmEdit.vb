@@ -56,7 +56,7 @@ Friend Class frmEdit
 
     End Function
 
-    Private Sub CancelButton_Renamed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton_Renamed.Click
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         fraSearchNReplace.Visible = False
 
         'move the textbox towards top
@@ -762,7 +762,7 @@ L0:
         ' Lines are padded with spaces to 104 characters so every Mid call below reads inside the
         ' string. Longer lines are cut to 104 unless they start with "P".
         For i = LBound(arrdata) To UBound(arrdata)
-            If Len(CStr(arrdata(i))) < 104 Then
+            If Len(arrdata(i)) < 104 Then
                 arrdata(i) = arrdata(i) & Space(104 - Len(arrdata(i)))
             ElseIf Not Microsoft.VisualBasic.Left(arrdata(i), 1) = "P" Then
                 arrdata(i) = Microsoft.VisualBasic.Left(arrdata(i), 104)

@@ -28,7 +28,7 @@ Partial Friend Class frmGPPC
         Dim ssnum, tempzn As String
         Dim tempoht, tempelips, thgt As Double
         Dim Ssnum2 As Short
-        Dim ans As Short
+        Dim intError As Short
 
         Dim LatitudeDD, LongitudeDDD As String
         LatitudeDD = ""
@@ -46,8 +46,8 @@ Partial Friend Class frmGPPC
         ' Only point numbers 1 to 9999 are looked up. A non-numeric entry gives 0 and is ignored.
         If Ssnum2 > 0 And Ssnum2 < 10000 Then
             'If point does not exist then return 
-            ReadRecord(DesFile, ans, Ssnum2) 'Call record No. SSNum
-            If ans > 0 Then
+            ReadRecord(DesFile, intError, Ssnum2) 'Call record No. SSNum
+            If intError > 0 Then
                 Exit Sub
             Else
                 LatitudeDD = Trim$(Desc.Latitude)
@@ -147,7 +147,7 @@ ErrHandler:
     ''' file.
     ''' </summary>
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
-        Dim ans As Short
+        Dim intError As Short
         Dim exists As Boolean
         Dim sdes, tempz, temphgt, tempehgt, slat, tlng As String
         Dim tempIns, szone As String
@@ -180,8 +180,8 @@ ErrHandler:
         szone = UCase$(Trim$(cboSPCZone.Text))
         ssnum2 = Val(cboDestination.Text)
         ClearDescVariable()
-        ReadRecord(DesFile, ans, ssnum2)
-        If ans = 0 Then
+        ReadRecord(DesFile, intError, ssnum2)
+        If intError = 0 Then
             exists = False
         Else
             exists = True
@@ -333,15 +333,15 @@ ErrHandler:
         CheckKeyPress(eventArgs, 8)
     End Sub
     Private Sub frmGPPC_Load(eventSender As Object, eventArgs As EventArgs) Handles Me.Load
-        Dim zonefile, ans As String
+        Dim zonefile, ErrMsg As String
         Dim setzone As String
-        ans = ""
+        ErrMsg = ""
         setzone = ""
         On Error GoTo ErrHandler
         Call LoadFormLocationSize(Me)
         zonefile = SupportFilePath & "Zones.txt"
-        Call LoadComboPart(zonefile, cboSPCZone, 1, 10, ans)
-        If ans <> "" Then
+        Call LoadComboPart(zonefile, cboSPCZone, 1, 10, ErrMsg)
+        If ErrMsg <> "" Then
             GoTo ErrHandler
         End If
 
@@ -357,8 +357,8 @@ ErrHandler:
         ' FileClose with no arguments closes every file opened through FileOpen, so no handle
         ' stays open after a failed load.
         FileClose()
-        MsgBox(Err.Description & vbCrLf & ans, MsgBoxStyle.Critical)
-        SaveErrorInfo(Err.Description, ans, Me.Name, "Mybase.Load")
+        MsgBox(Err.Description & vbCrLf & ErrMsg, MsgBoxStyle.Critical)
+        SaveErrorInfo(Err.Description, ErrMsg, Me.Name, "Mybase.Load")
 
     End Sub
     Private Sub frmGPPC_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
@@ -465,9 +465,9 @@ ErrHandler:
         If Trim$(txtLongitude.Text) = "" Then Exit Sub
 
         TempLatDms = txtLatitude.Text
-        phi = CDbl(DMSToRad(TempLatDms))
+        phi = DMSToRad(TempLatDms)
         TempLatDms = txtLongitude.Text
-        glam = CDbl(DMSToRad(TempLatDms))
+        glam = DMSToRad(TempLatDms)
         elip_hgt = Val(txtEllipHt.Text)
         If OptUTM.Checked Then
             cboSPCZone.Visible = False

@@ -532,22 +532,21 @@ Vert_Err:
         Dim strRecType As String = ""
         Dim shtCodeNo As Short
         Dim strEquipDesc As String = ""
-        ' intCol holds the current row index, not a column.
-        Dim intCol As Integer = DGV1.CurrentCell.RowIndex
-        Dim intLen As Integer = Len(DGV1.Rows.Item(intCol).Cells(1).Value)
+        Dim intRow As Integer = DGV1.CurrentCell.RowIndex
+        Dim intLen As Integer = Len(DGV1.Rows.Item(intRow).Cells(1).Value)
         On Error Resume Next ' VB.net does not fail to find the error w/o this
         Dim v As Double
     Select Case Strings.Right(DGV1.Rows.Item(0).Cells(1).Value, 1)
         Case "B"
-            If intCol = 3 Then
+            If intRow = 3 Then
                 ' A non-numeric entry makes this CType fail. Under Resume Next the assignment is
                 ' skipped, so shtCodeNo stays 0 and 0 is passed to Des.
-                shtCodeNo = CType(DGV1.Rows.Item(intCol).Cells(1).Value, Short)
+                shtCodeNo = CType(DGV1.Rows.Item(intRow).Cells(1).Value, Short)
                 ' Standard Height of Inst
                 DGV1.Rows.Item(4).Cells(1).Value = Des(shtCodeNo)
             End If
         Case "C"
-            If intCol = 5 Then
+            If intRow = 5 Then
                 If Strings.Right(CType(DGV1.Rows.Item(5).Cells(1).Value, String), 1) = "S" Then
                     ' Val reads the leading number and stops at the "S". Example: "10S" gives 10.
                     v = Val(CType(DGV1.Rows.Item(5).Cells(1).Value, String))
@@ -557,18 +556,18 @@ Vert_Err:
                 End If
             End If
         Case "E"
-            If intCol = 1 Then
+            If intRow = 1 Then
                 'Convert Type of Scale
-                shtCodeNo = CType(DGV1.Rows.Item(intCol).Cells(1).Value, Short)
+                shtCodeNo = CType(DGV1.Rows.Item(intRow).Cells(1).Value, Short)
                 DGV1.Rows.Item(2).Cells(1).Value = Des(shtCodeNo)
             End If
         Case "R"
-            If intCol = 3 Then
+            If intRow = 3 Then
                 ' Standard Height of Inst
-                shtCodeNo = CType(DGV1.Rows.Item(intCol).Cells(1).Value, Short)
+                shtCodeNo = CType(DGV1.Rows.Item(intRow).Cells(1).Value, Short)
                 DGV1.Rows.Item(4).Cells(1).Value = Des(shtCodeNo)
-            ElseIf intCol = 5 Then
-                shtCodeNo = CType(DGV1.Rows.Item(intCol).Cells(1).Value, Short)
+            ElseIf intRow = 5 Then
+                shtCodeNo = CType(DGV1.Rows.Item(intRow).Cells(1).Value, Short)
                 DGV1.Rows.Item(6).Cells(1).Value = Des(shtCodeNo)
             End If
         Case "S"
@@ -576,9 +575,9 @@ Vert_Err:
             Dim astrEdit() As String = {"1", "3", "8", "2", "4", "5", "8", "2", "4", "5", "5", "5", "6", "6", "7", "7", "5", "5"}
             ' This only beeps. The over-long value stays in the cell, and the S save formats it as
             ' it is.
-            If intLen > CType(astrEdit(intCol), Integer) Then Beep()
+            If intLen > CType(astrEdit(intRow), Integer) Then Beep()
         Case "T"
-            If intCol = 2 Then
+            If intRow = 2 Then
                 ' Val turns non-numeric input into 0, so GetEquipData is still called, with a JSI
                 ' of 0.
                 Dim JSI = CInt(Val(CType(DGV1.Rows.Item(2).Cells(1).Value, String)))
@@ -642,18 +641,18 @@ Vert_Err:
     End Sub
 
     Private Sub TextBox_KeyPress(sender As Object, e As KeyPressEventArgs)
-        Dim intCol As Integer = DGV1.CurrentRow.Index
+        Dim intRow As Integer = DGV1.CurrentRow.Index
         ' The row index is used directly as the position in strKeySet, so data row 1 reads the
         ' first character.
-        Dim shtCharNum As Integer = CInt(Val(Mid(strKeySet, intCol, 1)))
+        Dim intKeySet As Integer = CInt(Val(Mid(strKeySet, intRow, 1)))
         ' Letter classes go past 9. Val of a letter gives 0, so each letter is mapped here: T 10,
         ' E 11, W 12, H 13, F 14. Any other letter stays at 0.
-        If Mid(strKeySet, intCol, 1) = "T" Then shtCharNum = 10
-        If Mid(strKeySet, intCol, 1) = "E" Then shtCharNum = 11
-        If Mid(strKeySet, intCol, 1) = "W" Then shtCharNum = 12
-        If Mid(strKeySet, intCol, 1) = "H" Then shtCharNum = 13
-        If Mid(strKeySet, intCol, 1) = "F" Then shtCharNum = 14
-        CheckKeyPress(e, CShort(shtCharNum))
+        If Mid(strKeySet, intRow, 1) = "T" Then intKeySet = 10
+        If Mid(strKeySet, intRow, 1) = "E" Then intKeySet = 11
+        If Mid(strKeySet, intRow, 1) = "W" Then intKeySet = 12
+        If Mid(strKeySet, intRow, 1) = "H" Then intKeySet = 13
+        If Mid(strKeySet, intRow, 1) = "F" Then intKeySet = 14
+        CheckKeyPress(e, CShort(intKeySet))
         ' Handled is set from blnFlag after CheckKeyPress runs, so it replaces any Handled value
         ' that call set. The flag is then reset so only the one space is swallowed.
         e.Handled = blnFlag

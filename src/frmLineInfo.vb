@@ -9,14 +9,14 @@ Friend Class frmLineInfo
 		' An empty Tag means the entries were not accepted. Nothing is saved. Close, not Hide:
 		' the dialog instance is kept either way, and Mono leaves the main window disabled after
 		' a hidden dialog.
-		Me.Tag = CStr("")
+		Me.Tag = ""
 		Me.Close()
 	End Sub
 	
 	Private Sub cmdOkay_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles cmdOkay.Click
 		
 		' Only the first character after trimming is checked, so an empty part number is accepted.
-		If Microsoft.VisualBasic.Left(Trim(txtPart.Text), 1) = CStr("0") Then
+		If Microsoft.VisualBasic.Left(Trim(txtPart.Text), 1) = "0" Then
 			MsgBox("Error-Part number cannot begin with '0'", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly)
 			Exit Sub
 		End If
@@ -28,7 +28,7 @@ Friend Class frmLineInfo
 		SaveSetting(My.Application.Info.Title, "Settings", "Accession", Trim(txtAccession.Text))
 		' The caller reads Tag to tell Okay from Cancel. Closing a modal dialog keeps the instance,
 		' so its fields can still be read.
-		Me.Tag = CStr("Okay")
+		Me.Tag = "Okay"
 		Me.Close()
 		
 	End Sub
@@ -49,9 +49,9 @@ Friend Class frmLineInfo
 		If blnFieldsFilled Then Exit Sub
 		blnFieldsFilled = True
 		txtState.Text = GetSetting(My.Application.Info.Title, "Settings", "State", "  ")
-		txtChief.Text = CStr(GetSetting(My.Application.Info.Title, "Settings", "COP", "   "))
-		txtRunning.Text = CStr(GetSetting(My.Application.Info.Title, "Settings", "Running", "2"))
-		txtAccession.Text = CStr(GetSetting(My.Application.Info.Title, "Settings", "Accession", "00000"))
+		txtChief.Text = GetSetting(My.Application.Info.Title, "Settings", "COP", "   ")
+		txtRunning.Text = GetSetting(My.Application.Info.Title, "Settings", "Running", "2")
+		txtAccession.Text = GetSetting(My.Application.Info.Title, "Settings", "Accession", "00000")
 		On Error GoTo ErrorHandler
 		' Both ends start outside any real date, so only B record dates set the range. With no file
 		' or no B records, start and end are both today.
@@ -140,7 +140,7 @@ ErrorHandler:
 	''' </summary>
 	Private Sub frmLineInfo_KeyDown(ByVal Sender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 		If eventArgs.KeyCode = System.Windows.Forms.Keys.Escape Then
-			Me.Tag = CStr("")
+			Me.Tag = ""
 			Me.Close()
 		ElseIf eventArgs.KeyCode = System.Windows.Forms.Keys.F1 Then 
 			System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\Melvolio.chm", System.Windows.Forms.HelpNavigator.Topic, "welcome.htm")
@@ -151,11 +151,11 @@ ErrorHandler:
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         LoadFormLocationSize(Me)
 		' Activated runs after Load and refills these fields with its own defaults.
-		txtAccession.Text = CStr(GetSetting(My.Application.Info.Title, "Settings", "Accession", ""))
-        txtChief.Text = CStr(GetSetting(My.Application.Info.Title, "Settings", "COP", ""))
-        txtClass.Text = CStr(GetSetting(My.Application.Info.Title, "Settings", "Class", ""))
-        txtOrder.Text = CStr(GetSetting(My.Application.Info.Title, "Settings", "Order", ""))
-        txtState.Text = CStr(GetSetting(My.Application.Info.Title, "Settings", "State", ""))
+		txtAccession.Text = GetSetting(My.Application.Info.Title, "Settings", "Accession", "")
+        txtChief.Text = GetSetting(My.Application.Info.Title, "Settings", "COP", "")
+        txtClass.Text = GetSetting(My.Application.Info.Title, "Settings", "Class", "")
+        txtOrder.Text = GetSetting(My.Application.Info.Title, "Settings", "Order", "")
+        txtState.Text = GetSetting(My.Application.Info.Title, "Settings", "State", "")
     End Sub
 	
 	Private Sub txtAccession_KeyPress(ByVal Sender As Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtAccession.KeyPress

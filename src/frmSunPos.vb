@@ -17,21 +17,21 @@ Friend Class frmSunPos
     End Sub
 
     Public Sub cmdOkay_Click(ByVal Sender As Object, ByVal e As System.EventArgs) Handles cmdOkay.Click
-        Dim Year_Renamed As Double
-        Dim Month_Renamed As Double, Day_Renamed As Double
+        Dim dblYear As Double
+        Dim dblMonth As Double, dblDay As Double
         Dim MyDateTime As Date
         Dim JD As Double, RtASC As Double, Decl As Double, SunDist As Double, Sunaz As Double
-        Dim LMST As Double, HrAngle As Double, I As Double, TimeStr As String = ""
+        Dim LMST As Double, MoonAz As Double, GMTOffset As Double, TimeStr As String = ""
         Dim rad2 As Double, T As Double, Latit As Double, PhiF As Double
-        Dim alt As Double, moonaz As Double, Azimuth As String = ""
+        Dim SunZen As Double, MoonZen As Double, Azimuth As String = ""
         ' Input fields must be valid.
         ' All values represent the date of the observation.
 
         MyDateTime = Me.DTP1.Value
-        Year_Renamed = MyDateTime.Year
-        Month_Renamed = MyDateTime.Month
-        Day_Renamed = MyDateTime.Day
-        If Month_Renamed < 1 Or Month_Renamed > 12 Or Day_Renamed < 1 Or Day_Renamed > 31 Then
+        dblYear = MyDateTime.Year
+        dblMonth = MyDateTime.Month
+        dblDay = MyDateTime.Day
+        If dblMonth < 1 Or dblMonth > 12 Or dblDay < 1 Or dblDay > 31 Then
             VB.MsgBox("Invalid date!")
         Else
             'Time field.  May be decimal hours or hh:mm:ss.  May not be blank.
@@ -43,13 +43,13 @@ Friend Class frmSunPos
                 ' If the time is over 24 hours, then break it up into
                 ' days and hours, such that 25.6 becomes 1 day and 1.6
                 ' hours.
-                I = Val(Me.txtGMTOffset.Text)
+                GMTOffset = Val(Me.txtGMTOffset.Text)
                 ' The offset is GMT minus local, so adding it turns local hours into GMT hours.
                 ' For example, 20.0 + 5 gives 25.0, which the step below turns into 1.0 on the
                 ' next day.
-                T = T + I
-                MyDateTime = DateSerial(CInt(Year_Renamed), CInt(Month_Renamed), CInt(Day_Renamed))
-                Dim FirstDayOfYear As DateTime = DateSerial(CInt(Year_Renamed), 1, 1)
+                T = T + GMTOffset
+                MyDateTime = DateSerial(CInt(dblYear), CInt(dblMonth), CInt(dblDay))
+                Dim FirstDayOfYear As DateTime = DateSerial(CInt(dblYear), 1, 1)
                 ' This is the day of the year counted from Jan 1 = 1, so Feb 1 = 32. It is taken
                 ' from the local date, before any rollover to the next day.
                 lblJDay.Text = (DateDiff(DateInterval.Day, FirstDayOfYear, MyDateTime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1).ToString
@@ -66,20 +66,20 @@ Friend Class frmSunPos
                 ' Convert from date format to Julian Date.
                 GetJulian(MyDateTime, JD, T)
                 ' Invoke the Astro5 function in module modAstroComps.
-                modAstroComps.Astro5(MyDateTime, T, Latit, PhiF, LMST, RtASC, SunDist, Sunaz, alt, HrAngle, moonaz, Decl)
+                modAstroComps.Astro5(MyDateTime, T, Latit, PhiF, LMST, RtASC, SunDist, Sunaz, SunZen, MoonAz, MoonZen, Decl)
                 modCalcs.RadToDMS(Sunaz, Azimuth, 3, 0, False, False)
                 lblSunAz.Text = Azimuth
 
                 ' Compute Altitude
-                modCalcs.RadToDMS(Math.PI / 2 - alt, Azimuth, 3, 0, False, False)
+                modCalcs.RadToDMS(Math.PI / 2 - SunZen, Azimuth, 3, 0, False, False)
                 lblSunAlt.Text = Azimuth
 
                 ' Compute Moon position.
-                modCalcs.RadToDMS(HrAngle, Azimuth, 3, 0, False, False)
+                modCalcs.RadToDMS(MoonAz, Azimuth, 3, 0, False, False)
                 lblMoonAz.Text = Azimuth
 
                 ' Compute Altitude
-                modCalcs.RadToDMS(Math.PI / 2 - moonaz, Azimuth, 3, 0, False, False)
+                modCalcs.RadToDMS(Math.PI / 2 - MoonZen, Azimuth, 3, 0, False, False)
                 lblMoonAlt.Text = Azimuth
                 ' Settings are saved only after a successful compute. An invalid date or time
                 ' saves nothing.
