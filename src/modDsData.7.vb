@@ -238,7 +238,7 @@ Partial Module modDsdata
         Dim Flag_CORS_Occurrence As Boolean
         Dim Num As Integer
         Dim strDatLine As String = ""
-        Dim strDatFnum As Integer
+        Dim intDatFnum As Integer
         Dim ErrorsChecked As Boolean
         Dim strTmp As String = ""
         Dim CurrentPID As String = ""
@@ -253,8 +253,8 @@ Partial Module modDsdata
             Exit Sub
         End If
 
-        strDatFnum = FreeFile()
-        FileOpen(strDatFnum, strDatFilename, OpenMode.Input)
+        intDatFnum = FreeFile()
+        FileOpen(intDatFnum, strDatFilename, OpenMode.Input)
 
         ' The report file is created even when no station is found.
         OutFnum = FreeFile()
@@ -264,14 +264,14 @@ Partial Module modDsdata
         frmMain.PB.Value = 0
         frmMain.PB.Maximum = UBound(arrDsDataIndex) + 1
 
-        Do Until EOF(strDatFnum) 'Loop through entire dat file to find any bad chars
-            strDatLine = LineInput(strDatFnum)
-            If EOF(strDatFnum) Then
+        Do Until EOF(intDatFnum) 'Loop through entire dat file to find any bad chars
+            strDatLine = LineInput(intDatFnum)
+            If EOF(intDatFnum) Then
                 If Mid(strDatLine, 8, 1) = "'" Then
                     LinToCheck = LinToCheck & Mid(strDatLine, 9)
                 End If
             End If
-            If Left(strDatLine, 1) = "1" Or Left(strDatLine, 1) = "*" Or EOF(strDatFnum) Then
+            If Left(strDatLine, 1) = "1" Or Left(strDatLine, 1) = "*" Or EOF(intDatFnum) Then
                 ' just for the start of record
                 'Note that desc for the final pid in dat file may only show up when EOF comes up
                 If LinToCheck <> "" Then
@@ -355,7 +355,7 @@ Partial Module modDsdata
         Dim NumBadCharPIDs As Integer
         Dim CurrentPID As String = ""
         Dim strTextLine As String = ""
-        Dim strDatFnum As Integer
+        Dim intDatFnum As Integer
         Dim OPUSPIDList(0) As String
         Dim ErrorsChecked As Boolean
         Dim LastLin As String = ""
@@ -367,21 +367,21 @@ Partial Module modDsdata
             Exit Sub
         End If
 
-        strDatFnum = FreeFile()
-        FileOpen(strDatFnum, strDatFilename, OpenMode.Input)
+        intDatFnum = FreeFile()
+        FileOpen(intDatFnum, strDatFilename, OpenMode.Input)
 
         frmMain.PB.Visible = True
         frmMain.PB.Value = 0
         frmMain.PB.Maximum = UBound(arrDsDataIndex) + 1
 
-        Do Until EOF(strDatFnum) 'Loop through entire dat file to find OPUS mentions
-            strTextLine = LineInput(strDatFnum)
-            If EOF(strDatFnum) Then
+        Do Until EOF(intDatFnum) 'Loop through entire dat file to find OPUS mentions
+            strTextLine = LineInput(intDatFnum)
+            If EOF(intDatFnum) Then
                 If Mid(strTextLine, 8, 1) = "'" Then
                     LinToCheck = LinToCheck & Mid(strTextLine, 9)
                 End If
             End If
-            If Left(strTextLine, 1) = "1" Or Left(strTextLine, 1) = "*" Or EOF(strDatFnum) Then
+            If Left(strTextLine, 1) = "1" Or Left(strTextLine, 1) = "*" Or EOF(intDatFnum) Then
                 ' just for the start of record
                 'Note that desc for the final pid in dat file may only show up when EOF comes up
                 If LinToCheck <> "" Then

@@ -313,8 +313,8 @@ Partial Module modDsdata
         Dim lon2 As Double
         Dim msg As String = ""
         Dim tbDat(0) As String
-        Dim tbOut(0) As String
-        Dim tbPos(0) As String
+        Dim arrLat(0) As String
+        Dim arrLon(0) As String
         Dim arrNeighb(0) As String
         Dim avAzimuth() As String
         Dim avDist(0) As String
@@ -322,8 +322,8 @@ Partial Module modDsdata
         ' An empty first PID means nothing was selected.
         If arrPids(0) = "" Then Exit Sub
         If UBound(arrPids) > 0 Then
-            ReDim tbOut(UBound(arrPids))
-            ReDim tbPos(UBound(arrPids))
+            ReDim arrLat(UBound(arrPids))
+            ReDim arrLon(UBound(arrPids))
             ReDim arrNeighb(UBound(arrPids))
         End If
 
@@ -338,20 +338,20 @@ Partial Module modDsdata
                 resParts = Split(tbDat(i), "|")
                 ' Index 32 is needed. Otherwise this station's position stays Nothing.
                 If UBound(resParts) > 31 Then
-                    tbOut(i) = Mid(resParts(31), 2)
-                    tbPos(i) = Mid(resParts(32), 2)
+                    arrLat(i) = Mid(resParts(31), 2)
+                    arrLon(i) = Mid(resParts(32), 2)
                 End If
             End If
         Next
 
         If dblMaxDist <= 0 Then dblMaxDist = 3000
-        GetNeighborsForAllJSON(tbOut, tbPos, arrNeighb, ErrMsg, True)
+        GetNeighborsForAllJSON(arrLat, arrLon, arrNeighb, ErrMsg, True)
         If ErrMsg <> "" Then Exit Sub
 
-        For i = LBound(tbOut) To UBound(tbOut)
-            dblLat1 = DMSToRad(tbOut(i))
+        For i = LBound(arrLat) To UBound(arrLat)
+            dblLat1 = DMSToRad(arrLat(i))
             If i <= UBound(tbDat) AndAlso tbDat(i) <> "" AndAlso UBound(Split(tbDat(i), "|")) > 31 AndAlso Left(Split(tbDat(i), "|")(31), 1) = "S" Then dblLat1 = -dblLat1
-            dblLon1 = DMSToRad(tbPos(i))
+            dblLon1 = DMSToRad(arrLon(i))
             sOut += "PID   | KM  |DIRECTION|" + Fmt3("DESIGNATION", 30) + "|SET BY|DATE SET|M |S |C|REC_BY|DATE REC|ST|CNT|           STAMPING           |  LATITUDE   |   LONGITUDE  " + vbCrLf +
                 New String("-"c, 160) + vbCrLf
             avAzimuth = Split(arrNeighb(i), vbCrLf)
@@ -378,7 +378,7 @@ Partial Module modDsdata
                 If DublDist < 1 Then s = "000-00-00"
                 ' The radius is inclusive.
                 If dblMaxDist >= DublDist Then
-                    avAzimuth(j) = Fmt3(sdAry(1), 6) + "|" + CDbl(DublDist / 1000).ToString("0.000") + "|" + Fmt3(s, 9) + "|" +
+                    avAzimuth(j) = Fmt3(sdAry(1), 6) + "|" + (DublDist / 1000).ToString("0.000") + "|" + Fmt3(s, 9) + "|" +
                         Fmt3(sdAry(4), 30) + "|" + Fmt3(sdAry(5), 6) + "|" + Fmt3(sdAry(6), 8) + "|" + Fmt3(sdAry(7), 2) + "|" +
                         Fmt3(sdAry(8), 2) + "|" + Fmt3(sdAry(9), 1) + "|" + Fmt3(sdAry(10), 6) + "|" + Fmt3(sdAry(11), 8) + "|" +
                         Fmt3(sdAry(12), 2) + "|" + Fmt3(sdAry(13), 3) + "|" +

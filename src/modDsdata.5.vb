@@ -11,7 +11,7 @@ Partial Module modDsdata
         Dim TextLength As Integer = Nothing
         Dim Blanks As String = ""
 
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrHandler
 
         ErrMsg = ""
 
@@ -60,7 +60,7 @@ Partial Module modDsdata
 
         Exit Sub
 
-Err_Renamed:
+ErrHandler:
         ErrMsg = Err.Description
         ' FileClose with no arguments closes every file the program has open, not just this one.
         FileClose()
@@ -71,7 +71,7 @@ Err_Renamed:
         ErrMsg = "Unable to open .dat file for writing."
         '*******************************************************
 
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrHandler
         '*******************************************************
         Dim fn As Short = CShort(FreeFile())
         FileOpen(fn, DatFile, OpenMode.Append, OpenAccess.Default, OpenShare.Default)
@@ -82,7 +82,7 @@ Err_Renamed:
         ErrMsg = ""
         Exit Sub
 
-Err_Renamed:
+ErrHandler:
         FileClose()
         MsgBox(ErrMsg & vbCrLf & Err.Description)
     End Sub
@@ -94,7 +94,7 @@ Err_Renamed:
         Dim OutFn As Short
         Dim oneLine As String = ""
 
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrHandler
 
         ErrMsg = "Unable to open .dat file for reading."
         InFn = CShort(FreeFile())
@@ -124,7 +124,7 @@ Err_Renamed:
                 If frmMain.PB.Value < frmMain.PB.Maximum Then
                     frmMain.PB.Value += 1
                 End If
-                On Error GoTo Err_Renamed
+                On Error GoTo ErrHandler
             End If
 
             ' LineInput already strips the line ending; these remove stray CR LF or lone LF left
@@ -152,7 +152,7 @@ Err_Renamed:
 
         Exit Sub
 
-Err_Renamed:
+ErrHandler:
         FileClose()
         frmMain.PB.Visible = False
         frmMain.ToolStripStatusLabel1.Text = ""
@@ -251,7 +251,7 @@ Err_Renamed:
         HO = " "
         Vo = " "
 
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrHandler
 
         jStr = Join(arrDsDataIndex, " ")
         Pos = InStr(1, "| " & jStr, "| " & strPID, CompareMethod.Binary)
@@ -268,7 +268,7 @@ Err_Renamed:
 
         Exit Sub
 
-Err_Renamed:
+ErrHandler:
         ErrMsg = Err.Description
     End Sub
 

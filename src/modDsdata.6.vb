@@ -175,7 +175,7 @@ Partial Module modDsdata
         Dim Slat, Slon As Double
         Dim slaz, sloz As Double
         Dim dpid As String
-        Dim FoundHeader As Boolean
+        Dim NeedHeader As Boolean
         Dim HA As Double
         Dim BackAz As Double
         Dim Rcode As Short
@@ -191,13 +191,13 @@ Partial Module modDsdata
 
         Dim strUTMSkip As String = ""
 
-        FoundHeader = True
+        NeedHeader = True
 
         ' Saves the station number now, because every FileGet below overwrites the shared Desc
         ' record.
         SSNum1 = Val(Desc.SSNum)
 
-        Dim strNextStartDate As String
+        Dim strAzMkDesig As String
 
         Dim dsorsz As Integer
         dsorsz = Len(Desc)
@@ -233,7 +233,7 @@ Partial Module modDsdata
                 If SSNum2 <> SSNum1 And Desc.HSource = "A" Then
                     ' Keeps the mark's designation before Desc is reloaded with the station record
                     ' further down.
-                    strNextStartDate = Trim(RemNull(Desc.Designation))
+                    strAzMkDesig = Trim(RemNull(Desc.Designation))
 
                     sz = Trim(Desc.Latitude)
                     slaz = DMSToRad(sz)
@@ -251,12 +251,12 @@ Partial Module modDsdata
                     ' are listed.
                     If s > 100 And s < 1000 Then
                         ' The header is printed once, for the first qualifying mark only.
-                        If FoundHeader Then
+                        If NeedHeader Then
                             'Print point id header
                             PrintLine(PFileNum, " " & PointID)
                             Print(PFileNum, " " & PointID & ":", TAB(33), "Azimuth Mark(s)")
                             PrintLine(PFileNum, TAB(66), "Grid Az")
-                            FoundHeader = False
+                            NeedHeader = False
                         End If
                         'reload the station record and print azimuths for its SPC zones
 
@@ -269,27 +269,27 @@ Partial Module modDsdata
                         End If
 
                         If Trim(RemNull(Desc.SPCSZone1)) <> "" Then
-                            PrintAzimuths(PointID, Desc.SPCSZone1, Slat, Slon, HA, strNextStartDate, PFileNum)
+                            PrintAzimuths(PointID, Desc.SPCSZone1, Slat, Slon, HA, strAzMkDesig, PFileNum)
                         End If
 
                         If Trim(RemNull(Desc.SPCSZone2)) <> "" Then
-                            PrintAzimuths(PointID, Desc.SPCSZone2, Slat, Slon, HA, strNextStartDate, PFileNum)
+                            PrintAzimuths(PointID, Desc.SPCSZone2, Slat, Slon, HA, strAzMkDesig, PFileNum)
                         End If
 
                         If Trim(RemNull(Desc.SPCSZone3)) <> "" Then
-                            PrintAzimuths(PointID, Desc.SPCSZone3, Slat, Slon, HA, strNextStartDate, PFileNum)
+                            PrintAzimuths(PointID, Desc.SPCSZone3, Slat, Slon, HA, strAzMkDesig, PFileNum)
                         End If
 
                         If Trim(RemNull(Desc.SPCSZone4)) <> "" Then
-                            PrintAzimuths(PointID, Desc.SPCSZone4, Slat, Slon, HA, strNextStartDate, PFileNum)
+                            PrintAzimuths(PointID, Desc.SPCSZone4, Slat, Slon, HA, strAzMkDesig, PFileNum)
                         End If
 
                         If Trim(RemNull(Desc.SPCSZone5)) <> "" Then
-                            PrintAzimuths(PointID, Desc.SPCSZone5, Slat, Slon, HA, strNextStartDate, PFileNum)
+                            PrintAzimuths(PointID, Desc.SPCSZone5, Slat, Slon, HA, strAzMkDesig, PFileNum)
                         End If
 
                         'Write UTM Az
-                        PrintUTMAz(PointID, UTMZone, UTMThetaRad, HA, strNextStartDate, PFileNum)
+                        PrintUTMAz(PointID, UTMZone, UTMThetaRad, HA, strAzMkDesig, PFileNum)
                     End If
                 End If
             Next x

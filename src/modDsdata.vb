@@ -77,15 +77,15 @@ Err_:
         Dim strSC As String = ""
         Dim centralmeridian, meridianconvergence, pointscale, IsNorth, evalue, nvalue As Double
         Dim SelectedStateLine As String
-        Dim lat2, lon2, lat1, lon1 As Double
+        Dim CenLon, lon2, lat1, lon1 As Double
         Dim minlat, minlon, maxlat, maxlon As Double
         GetLatLonLimits2(minlat, minlon, maxlat, maxlon)
         ' The midpoint of the longitude limits, in radians, is passed to UTMConst. Every point
         ' below is projected with the one UTMZone value that follows this call.
-        lat2 = (minlon + maxlon) / 2
+        CenLon = (minlon + maxlon) / 2
         Dim ZoneNumberIn As Short = 0
-        Dim Lat2Rad As Double = DegToRad(lat2)
-        Call UTMConst(UTMZone, Lat2Rad, ZoneNumberIn)
+        Dim CenLonRad As Double = DegToRad(CenLon)
+        Call UTMConst(UTMZone, CenLonRad, ZoneNumberIn)
 
         SelectedStateLine = " "
 
@@ -177,7 +177,7 @@ Err_:
         Dim strEW As String = ""
         Dim strSC As String = ""
         Dim centralmeridian, meridianconvergence, pointscale, IsNorth, evalue, nvalue As Double
-        Dim Lat, Lon, LatDeg, LonDeg, lat2, lon2, lat1, lon1 As Double
+        Dim Lat, Lon, LatDeg, LonDeg, CenLon, lon2, lat1, lon1 As Double
         Dim minlat As Double = 90
         Dim maxlat As Double
         Dim minlon As Double = 360
@@ -203,10 +203,10 @@ Err_:
                 If maxlon < LonDeg Then maxlon = LonDeg
             End If
         Next
-        lat2 = (minlon + maxlon) / 2
+        CenLon = (minlon + maxlon) / 2
         Dim ZoneNumberIn As Short = 0
-        Dim Lat2Rad As Double = DegToRad(lat2)
-        Call UTMConst(UTMZone, Lat2Rad, ZoneNumberIn)
+        Dim CenLonRad As Double = DegToRad(CenLon)
+        Call UTMConst(UTMZone, CenLonRad, ZoneNumberIn)
         strSC = " "
         Dim StctrStr As String
         F2 = FreeFile()

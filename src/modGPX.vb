@@ -8,7 +8,7 @@ Module modGPX
 	''' </summary>
 	Public Sub ConvertGPXToHH(ByRef OutputFileType As String)
 		
-		Dim x As String
+		Dim ErrMsg As String
 		Dim InpFileName As String
 		Dim CurGPXPrimary As String
 		Dim CurGPXSecondary As String
@@ -18,7 +18,7 @@ Module modGPX
 		Dim cv As Double
 		Dim s3 As Short
 		Dim ln As String
-		Dim val_Renamed As Short
+		Dim intAnswer As Short
 		Dim F As Integer
 		Dim strElev As String
 		Dim strHemi1 As String
@@ -30,8 +30,8 @@ Module modGPX
 		Dim strAgcy As String
 		
 		
-		Dim strHDDDC As String
-		Dim strHDDDLow As String
+		Dim strLatDMS As String
+		Dim strLonDMS As String
 		Dim sLat As String
 		Dim sLon As String
 		
@@ -61,8 +61,8 @@ Module modGPX
 		End Select 'OutputFileType
 		
 		If My.Computer.FileSystem.FileExists(OutFile) Then
-			val_Renamed = MsgBox("File exists." & vbCrLf & "Overwrite?", MsgBoxStyle.YesNo, "Convert .gpx File to " & OutputFileType)
-			If val_Renamed = vbNo Then Exit Sub
+			intAnswer = MsgBox("File exists." & vbCrLf & "Overwrite?", MsgBoxStyle.YesNo, "Convert .gpx File to " & OutputFileType)
+			If intAnswer = vbNo Then Exit Sub
 		End If
 		
 		' GEOCAC is the default until an agency is entered. The entry is saved as the next
@@ -71,8 +71,8 @@ Module modGPX
 		strAgcy = UCase(InputBox("Enter Agency Symbol:", "Convert .gpx File to " & OutputFileType, strAgcy))
 		SaveSetting(My.Application.Info.Title, "Settings", "RecAgcy", strAgcy)
 		
-		FTA((InpFileName), arrInLines, "", x, False)
-		If x <> "" Then MsgBox(x) : Exit Sub
+		FTA((InpFileName), arrInLines, "", ErrMsg, False)
+		If ErrMsg <> "" Then MsgBox(ErrMsg) : Exit Sub
 		
 		F = FreeFile()
 		FileOpen(F, OutFile, OpenMode.Output)
@@ -148,12 +148,12 @@ Module modGPX
 					sLon = "E"
 				End If
 
-				Call RadToDMS(ch, strHDDDC, 4, 1, False, False)
-				Call RadToDMS(cv, strHDDDLow, 1, 4, False, True)
+				Call RadToDMS(ch, strLatDMS, 4, 1, False, False)
+				Call RadToDMS(cv, strLonDMS, 1, 4, False, True)
 				
 				' Record layout: name|desc|latHemi, then lat|lonHemi+lon|, then HH2|agency.
 				PrintLine(F, strName & "|" & strDesc & "|" & sLat)
-				PrintLine(F, strHDDDC & "|" & sLon & strHDDDLow & "|")
+				PrintLine(F, strLatDMS & "|" & sLon & strLonDMS & "|")
 				PrintLine(F, "HH2|" & strAgcy)
 				
 			End If

@@ -107,7 +107,7 @@ Partial Module modGoogle
 		
 		Dim i, CircPos As Short
 		Dim strData As String = ""
-		Dim sng1 As Short
+		Dim intMaxSSN As Short
 		Dim strCircName As String = ""
 		
 		For i = LBound(arrGoogleKml) To UBound(arrGoogleKml)
@@ -123,8 +123,8 @@ Partial Module modGoogle
 				CircPos = InStr(1, strData, ">") + 1
 				strCircName = Mid(strData, CircPos, 6)
 				If Left(strCircName, 2) = "--" Then
-					If Val(Mid(strCircName, 3, 4)) > sng1 Then
-						sng1 = CShort(Val(Mid(strCircName, 3, 4)))
+					If Val(Mid(strCircName, 3, 4)) > intMaxSSN Then
+						intMaxSSN = CShort(Val(Mid(strCircName, 3, 4)))
 					End If
 				End If
 				
@@ -132,7 +132,7 @@ Partial Module modGoogle
 			
 		Next i
 		
-		GetHighestSSNFromKML = sng1
+		GetHighestSSNFromKML = intMaxSSN
 		
 	End Function
 	Public Sub GooglePlotCoBdy(ByRef F As Short, ByRef arrBdyFile() As String, ByRef strCoName As String, ByRef MinLat As Double, ByRef MaxLat As Double, ByRef MinLon As Double, ByRef MaxLon As Double, ByRef CenLat As Double, ByRef CenLon As Double)

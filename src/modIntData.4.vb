@@ -346,12 +346,12 @@ Partial Module modIntData
         Dim gplat, gplong As Double
         Dim sps As Double, lti As Double, lni As Double
         Dim len23 As Double
-        Dim blah() As String
+        Dim arrPid() As String
         Dim lines() As String
         Dim ulat, ulon As Double
         Dim dt As String, coord As String, azMin As String, azSec As String
         Dim desc As String = "", slat As String = "", slon As String = "", bmark As String = ""
-        ReDim blah(0)
+        ReDim arrPid(0)
 
         Dim UrlNgs As String = ""
 
@@ -370,8 +370,8 @@ Partial Module modIntData
         z = InStrRev(strGETMSG, "|")
         'if no box score found, scan the in-house data
         If c = 0 And z = 0 And blnInHse Then
-            blah(0) = strPID
-            strGETMSG = ScanIDB(blah)
+            arrPid(0) = strPID
+            strGETMSG = ScanIDB(arrPid)
             c = InStr(1, strGETMSG, "|")
             z = InStrRev(strGETMSG, "|")
         End If

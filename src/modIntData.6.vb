@@ -15,7 +15,7 @@ Partial Module modIntData
     Dim strNbrData As String
     Dim Json As String
     Dim neighbors As List(Of clsNeighbor41)
-    Dim known As Double, kaz As Double, krange As Double
+    Dim dblDist As Double, dblBkAz As Double, dblAz As Double
     Dim dblNbrLat As Double, dblNbrLon As Double
     dblLatRad = DMSToRad(strLat) : dblLonRad = DMSToRad(strLon)
 
@@ -42,17 +42,17 @@ Partial Module modIntData
         dblNbrLat = DMSToRad(Mid(neighbor.Latitude, 2))
         dblNbrLon = DMSToRad(Mid(neighbor.Longitude, 2))
         ' Both longitudes are negated alike, so the two points share one sign convention.
-        GeoInv2(dblLatRad, -dblLonRad, dblNbrLat, -dblNbrLon, krange, kaz, known, ErrMsg)
-        RadToDMS(krange, strDistAz, 3, 0, False, True)
+        GeoInv2(dblLatRad, -dblLonRad, dblNbrLat, -dblNbrLon, dblAz, dblBkAz, dblDist, ErrMsg)
+        RadToDMS(dblAz, strDistAz, 3, 0, False, True)
         ' A value under 1 replaces the angle text with a fixed zero angle.
-        If known < 1 Then strDistAz = "000-00-00"
+        If dblDist < 1 Then strDistAz = "000-00-00"
         If blnGetUID Then
           arrNbrs(intLoopCtr) = Fmt3(neighbor.PID, 6) & "|" & Fmt3(neighbor.VM_NO, 6) & "|" & neighbor.UID & "|" & _
                 Fmt3(neighbor.Designation, 30) & "|" & Fmt3(neighbor.Set_By, 6) & "|" & Fmt3(neighbor.Date_Set, 8) & "|" & Fmt3(neighbor.Mark_Code, 2) & "|" & Fmt3(neighbor.Setting, 2) & "|" & _
                 Fmt3(neighbor.Condition, 1) & "|" & Fmt3(neighbor.Rec_By, 6) & "|" & Fmt3(neighbor.Rec_Date, 8) & "|" & Fmt3(neighbor.State, 2) & "|" & Fmt3(neighbor.County, 3) & "|" & Fmt3(neighbor.Stamping, 30)
         Else
-          ' known is divided by 1000 and shown with three decimals, so 2500 is written as 2.500.
-          arrNbrs(intLoopCtr) = Fmt3(neighbor.PID, 6) & "|" & Fmt(known / 1000, "0.000") & "|" & Fmt3(strDistAz, 9) & "|" & _
+          ' dblDist is divided by 1000 and shown with three decimals, so 2500 is written as 2.500.
+          arrNbrs(intLoopCtr) = Fmt3(neighbor.PID, 6) & "|" & Fmt(dblDist / 1000, "0.000") & "|" & Fmt3(strDistAz, 9) & "|" & _
                 Fmt3(neighbor.Designation, 30) & "|" & Fmt3(neighbor.Set_By, 6) & "|" & Fmt3(neighbor.Date_Set, 8) & "|" & Fmt3(neighbor.Mark_Code, 2) & "|" & Fmt3(neighbor.Setting, 2) & "|" & _
                 Fmt3(neighbor.Condition, 1) & "|" & Fmt3(neighbor.Rec_By, 6) & "|" & Fmt3(neighbor.Rec_Date, 8) & "|" & Fmt3(neighbor.State, 2) & "|" & Fmt3(neighbor.County, 3) & "|" & Fmt3(neighbor.Stamping, 30)
         End If

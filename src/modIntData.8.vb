@@ -514,13 +514,13 @@ NextZ:
         '
         ' Purpose: Use to obtain a computer's public IP
         '
-        Dim strClient As New System.Net.WebClient()
-        Dim strDataStream As Stream
-        Dim strReader As StreamReader
+        Dim wcClient As New System.Net.WebClient()
+        Dim objDataStream As Stream
+        Dim objReader As StreamReader
         Dim strResponse As String
 
 
-        strClient.Headers.Add("user-agent", "Mozilla/4.0 (compatible; MSIE 6.0; Windows NT 5.2; .NET CLR1.0.3705;)")
+        wcClient.Headers.Add("user-agent", "Mozilla/4.0 (compatible; MSIE 6.0; Windows NT 5.2; .NET CLR1.0.3705;)")
 
         Dim Proxy As System.Net.IWebProxy
         Dim strURL As String = "http://checkip.dyndns.org/"
@@ -528,18 +528,18 @@ NextZ:
         Proxy = System.Net.WebRequest.GetSystemWebProxy
         ' Goes through the system proxy with the current user's network credentials.
         Proxy.Credentials = CredentialCache.DefaultNetworkCredentials
-        strClient.Proxy = Proxy
+        wcClient.Proxy = Proxy
 
         'Downloads the requested resource as a stream.
-        'The stream will be assigned to the strDataStream
+        'The stream will be assigned to the objDataStream
         Try
-            strDataStream = strClient.OpenRead(strURL)
-            strReader = New StreamReader(strDataStream)
-            strResponse = strReader.ReadToEnd()
+            objDataStream = wcClient.OpenRead(strURL)
+            objReader = New StreamReader(objDataStream)
+            strResponse = objReader.ReadToEnd()
 
             'Close reader and stream.
-            strDataStream.Close()
-            strReader.Close()
+            objDataStream.Close()
+            objReader.Close()
         Catch ex As Exception
             ' On any failure the exception message is returned in place of an address, so callers
             ' must check the text.

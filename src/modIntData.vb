@@ -690,11 +690,11 @@ errorhandler:
         Dim arrPhotoNamez(0) As String
         Dim arrItems() As String
         Dim i As Integer
-        Dim strOK As Boolean = True
+        Dim blnChangPB As Boolean = True
 
         ReDim arrPhotoNames(0)
         arrPidNames(0) = strPid
-        GetIntPhotoListForAll(arrPidNames, arrPhotoNamez, intTimeOut, ErrMsg, strOK, False)
+        GetIntPhotoListForAll(arrPidNames, arrPhotoNamez, intTimeOut, ErrMsg, blnChangPB, False)
         For i = LBound(arrPhotoNamez) To UBound(arrPhotoNamez)
             ' Each entry is pipe-delimited and the photo name is the fifth field, so every entry
             ' must have at least five fields.

@@ -24,8 +24,8 @@ Module modSPath
         Dim Digit As String = ""
         Dim Node As New clsPathSNode
         Dim ot As Single
-        Dim strPreMile As Single
-        Dim strPostMile As Single
+        Dim sngPreMile As Single
+        Dim sngPostMile As Single
         Dim fh As Short
         Dim ft As Short
         Dim j As Short
@@ -87,14 +87,14 @@ Module modSPath
                 End If
             ElseIf Mid(LinkType, 7, 4) = "*41*" Or Mid(LinkType, 7, 4) = "*42*" Then 'generate cell records from betas
                 If Mid(LinkType, 61, 5) = "     " Then
-                    strPreMile = CSng(Val(Mid(LinkType, 49, 4)) + Val(Mid(LinkType, 53, 1)) / 10)
-                    strPostMile = CSng(Val(Mid(LinkType, 54, 4)) + Val(Mid(LinkType, 58, 1)) / 10)
+                    sngPreMile = CSng(Val(Mid(LinkType, 49, 4)) + Val(Mid(LinkType, 53, 1)) / 10)
+                    sngPostMile = CSng(Val(Mid(LinkType, 54, 4)) + Val(Mid(LinkType, 58, 1)) / 10)
                     If Mid(LinkType, 48, 1) = "F" Then
                         ' Worked example: pre 12.3, post 11.7, code 100, Ratio 100 gives 24 * 100
                         ' / 100000 = 0.024. An "H" record doubles it.
-                        ot = (strPreMile + strPostMile) * sngIcpCode / (Ratio * 1000)
+                        ot = (sngPreMile + sngPostMile) * sngIcpCode / (Ratio * 1000)
                     ElseIf Mid(LinkType, 48, 1) = "H" Then
-                        ot = (strPreMile + strPostMile) * sngIcpCode * 2 / (Ratio * 1000)
+                        ot = (sngPreMile + sngPostMile) * sngIcpCode * 2 / (Ratio * 1000)
                     End If
                     ' Write the computed value into the blank field so later steps read every
                     ' distance from the same columns. Only five characters are replaced, so
@@ -211,7 +211,7 @@ Module modSPath
         For ft = 1 To i
             Nd = New clsPathSNode
             With Nd
-                .Id = CShort(ft)
+                .Id = ft
                 .SSN = arrSSN(ft)
                 .X = LoR(CType(Val(arrSSN(ft)), Integer))
                 .Y = LaR(CType(Val(arrSSN(ft)), Integer))
