@@ -220,8 +220,8 @@ ErrHnd:
 		MsgVal = CShort(MsgBox("Do you work in Northfield Headquarters?", _
 			 MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "Check D-File"))
 
-		' 6 is the Yes result. The default button is No.
-		If MsgVal = 6 Then
+		' The default button is No.
+		If MsgVal = MsgBoxResult.Yes Then
 			mbNGSHQ = True
 		Else
 			mbNGSHQ = False
@@ -235,7 +235,7 @@ ErrHnd:
 
 		' Unix conversion happens only when there are no errors and the answer was Yes. BbkObsFile
 		' takes precedence over RstObsFile.
-		If ErrCount = 0 And MsgVal = 6 Then
+		If ErrCount = 0 And MsgVal = MsgBoxResult.Yes Then
 			If BbkObsFile <> "" Then
 				DOSToUnix(BbkObsFile, DosName)
 				' When DosName is non-empty, it is shown in place of the default conversion

@@ -5,32 +5,32 @@ Partial Public Class frmMain
     Private Sub mnuConvTimeHGZ_Click(sender As Object, e As EventArgs) Handles mnuConvTimeHGZ.Click
         'Hours before 5:00 are taken as afternoon hours: add 12
         Dim nChanged As Short
-        Dim ibbb, ipeil As Short
+        Dim intInFile, intOutFile As Short
         Dim OpIn$ = ""
-        Dim Hr, gbhou As Short
+        Dim Hr, OldHr As Short
         Dim linep$ = ""
 
         On Error GoTo locerr
-        ibbb = FreeFile()
-        FileOpen(ibbb, BbkObsFile, OpenMode.Input)
+        intInFile = FreeFile()
+        FileOpen(intInFile, BbkObsFile, OpenMode.Input)
 
-        ipeil = FreeFile()
+        intOutFile = FreeFile()
         ' Output mode truncates any temp file left by an earlier run.
-        FileOpen(ipeil, gblAppDataFolder & "temp.hgz", OpenMode.Output)
-        Do Until EOF(ibbb)
+        FileOpen(intOutFile, gblAppDataFolder & "temp.hgz", OpenMode.Output)
+        Do Until EOF(intInFile)
             'Input from prolev file
-            linep$ = LineInput(ibbb)
+            linep$ = LineInput(intInFile)
 
             ' Columns 7 to 10 hold the record code; lines with any other code are copied through
             ' unchanged.
             Select Case Mid(linep$, 7, 4)
                 Case "*40*"
                     'Convert sta time
-                    gbhou = Val(Mid(linep$, 71, 2))
+                    OldHr = Val(Mid(linep$, 71, 2))
                     ' Hours already moved are 12 to 16 and never below 5, so running the command
                     ' again changes nothing more.
-                    If Trim$(Mid(linep$, 71, 2)) <> "" AndAlso gbhou < 5 Then
-                        Hr = gbhou + 12
+                    If Trim$(Mid(linep$, 71, 2)) <> "" AndAlso OldHr < 5 Then
+                        Hr = OldHr + 12
                         'Hence get a new time
                         Mid(linep$, 71, 2) = Format$(Hr, "00")
                         nChanged += 1S
@@ -38,33 +38,33 @@ Partial Public Class frmMain
 
                 ' These records carry two times, so one line can add 2 to the count.
                 Case "*41*", "*42*"
-                    gbhou = Val(Mid(linep$, 26, 2))
-                    If gbhou < 5 Then
-                        Hr = gbhou + 12
+                    OldHr = Val(Mid(linep$, 26, 2))
+                    If OldHr < 5 Then
+                        Hr = OldHr + 12
                         'Hence get a new time
                         Mid(linep$, 26, 2) = Format$(Hr, "00")
                         nChanged += 1S
                     End If
-                    gbhou = Val(Mid(linep$, 30, 2))
-                    If gbhou < 5 Then
-                        Hr = gbhou + 12
+                    OldHr = Val(Mid(linep$, 30, 2))
+                    If OldHr < 5 Then
+                        Hr = OldHr + 12
                         'Hence get a new time
                         Mid(linep$, 30, 2) = Format$(Hr, "00")
                         nChanged += 1S
                     End If
                 Case "*43*"
-                    gbhou = Val(Mid(linep$, 25, 2))
-                    If gbhou < 5 Then
-                        Hr = gbhou + 12
+                    OldHr = Val(Mid(linep$, 25, 2))
+                    If OldHr < 5 Then
+                        Hr = OldHr + 12
                         'Hence get a new time
                         Mid(linep$, 25, 2) = Format$(Hr, "00")
                         nChanged += 1S
                     End If
 
             End Select
-            PrintLine(ipeil, linep$)
+            PrintLine(intOutFile, linep$)
         Loop
-        FileClose(ibbb, ipeil)
+        FileClose(intInFile, intOutFile)
 
         ' The source is deleted only after the temp file is fully written and closed; an error
         ' before this point leaves it untouched.
@@ -86,9 +86,9 @@ locerr:
         'C column 16
         'E column 44
         Dim nChanged As Short
-        Dim ibbb, ipeil As Short
+        Dim intInFile, intOutFile As Short
         Dim OpIn$ = ""
-        Dim Hr, gbhou As Short
+        Dim Hr, OldHr As Short
         Dim linep$ = ""
         Dim lastdir$ = ""
         On Error GoTo locerr
@@ -116,45 +116,45 @@ locerr:
         'So when opened, it is remembered
         SaveSetting(My.Application.Info.Title, "Settings", "LastDirectory", lastdir$)
 
-        ibbb = FreeFile()
-        FileOpen(ibbb, OpIn$, OpenMode.Input)
-        ipeil = FreeFile()
-        FileOpen(ipeil, gblAppDataFolder & "temp.lvl", OpenMode.Output)
-        Do Until EOF(ibbb)
+        intInFile = FreeFile()
+        FileOpen(intInFile, OpIn$, OpenMode.Input)
+        intOutFile = FreeFile()
+        FileOpen(intOutFile, gblAppDataFolder & "temp.lvl", OpenMode.Output)
+        Do Until EOF(intInFile)
             'Input from prolev file
-            linep$ = LineInput(ibbb)
+            linep$ = LineInput(intInFile)
             ' The record type is the first character; other lines are copied through unchanged.
             Select Case Strings.Left(linep$, 1)
                 Case "B"
                     'Backsight
-                    gbhou = Val(Mid(linep$, 52, 2))
-                    If gbhou < 5 Then
-                        Hr = gbhou + 12
+                    OldHr = Val(Mid(linep$, 52, 2))
+                    If OldHr < 5 Then
+                        Hr = OldHr + 12
                         'Hence get a new time
                         Mid(linep$, 52, 2) = Format$(Hr, "00")
                         nChanged += 1S
                     End If
                 Case "C"
-                    gbhou = Val(Mid(linep$, 16, 2))
-                    If gbhou < 5 Then
-                        Hr = gbhou + 12
+                    OldHr = Val(Mid(linep$, 16, 2))
+                    If OldHr < 5 Then
+                        Hr = OldHr + 12
                         'Hence get a new time
                         Mid(linep$, 16, 2) = Format$(Hr, "00")
                         nChanged += 1S
                     End If
                 Case "E"
                     'Foresight/intermediate sights may have a time
-                    gbhou = Val(Mid(linep$, 44, 2))
-                    If Trim$(Mid(linep$, 44, 2)) <> "" AndAlso gbhou < 5 Then
-                        Hr = gbhou + 12
+                    OldHr = Val(Mid(linep$, 44, 2))
+                    If Trim$(Mid(linep$, 44, 2)) <> "" AndAlso OldHr < 5 Then
+                        Hr = OldHr + 12
                         'Hence get a new time
                         Mid(linep$, 44, 2) = Format$(Hr, "00")
                         nChanged += 1S
                     End If
             End Select
-            PrintLine(ipeil, linep$)
+            PrintLine(intOutFile, linep$)
         Loop
-        FileClose(ibbb, ipeil)
+        FileClose(intInFile, intOutFile)
         ' The original is replaced only after the temp file is complete and closed.
         Kill(OpIn$)
 

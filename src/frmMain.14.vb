@@ -32,7 +32,7 @@ Partial Public Class frmMain
         Dim intNextPointNum As Short
         Dim sngObsElev As Single
         Dim strSpace As String = ""
-        Dim NewText As String = ""
+        Dim strFileType As String = ""
         ReDim BBK(0)
         ReDim Elev(0)
         intError = 0
@@ -40,7 +40,7 @@ Partial Public Class frmMain
         ReDim LevLineExists(0)
         ReDim StopRunning(0)
 
-        FTA(BbkObsFile, BBK, NewText, strError, False)
+        FTA(BbkObsFile, BBK, strFileType, strError, False)
         If strError <> "" Then GoTo ReadBbKObsError
         Dim intPointer As Integer
         ' Seeds for the first pass. Point number 0 can raise HighPt but never lowers LowPt.

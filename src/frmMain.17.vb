@@ -206,12 +206,12 @@ ErrHandler:
     End Sub
 
     Private Sub EditHgzFile(ByRef strFileName As String)
-        Dim TextAr(0) As String, strMessage As String = "", strTitle As String = ""
+        Dim TextAr(0) As String, strFileType As String = "", ErrMsg As String = ""
         Dim FF As Short
 
         ' A missing file ends here silently, and the editor is not shown.
         If My.Computer.FileSystem.FileExists(strFileName) Then
-            Call FTA(strFileName, TextAr, strMessage, strTitle, False)
+            Call FTA(strFileName, TextAr, strFileType, ErrMsg, False)
             frmEdit.txtEdit.Text = Join(TextAr, vbCrLf)
             With frmEdit
                 .ChangesNotSaved = False

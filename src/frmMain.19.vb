@@ -157,7 +157,7 @@ Partial Public Class frmMain
         Dim SSN As Short
         Dim strBM() As String
         Dim strD As String = ""
-        Dim strDesFile As String = ""
+        Dim strFileType As String = ""
         Dim strIDBData() As String
         Dim strID As String = ""
         Dim strOutPut() As String
@@ -171,7 +171,7 @@ Partial Public Class frmMain
         ReDim strOutPut(0)
 
         'Fill abs array
-        FTA(BbkObsFile, strBM, strDesFile, ErrMsg, False)
+        FTA(BbkObsFile, strBM, strFileType, ErrMsg, False)
         If ErrMsg <> "" Then Exit Sub
 
         frmSelectPoints.lstPoints.Items.Clear()
@@ -336,7 +336,7 @@ ErrHandler:
         Dim K As Short
         Dim dblForeRange(3) As Double
         Dim strTBMID As String = ""
-        Dim strTBMDesc As String = ""
+        Dim strFileType As String = ""
         Dim strCertFlag As String = ""
         Dim dblBackRange(3) As Double
 
@@ -352,7 +352,7 @@ ErrHandler:
         If MsgBox("Change *90* series records?",
            vbYesNo, "Edit Reset Observations") = vbYes Then
 
-            FTA(RstObsFile, strArr, strTBMDesc, ErrMsg, False)
+            FTA(RstObsFile, strArr, strFileType, ErrMsg, False)
             If ErrMsg <> "" Then GoTo ErrHandler
 
             For K = LBound(strArr) To UBound(strArr)
@@ -375,7 +375,7 @@ ErrHandler:
             Next
 
             'Write to existing file.
-            ATF(RstObsFile, strArr, strTBMDesc, ErrMsg, 0)
+            ATF(RstObsFile, strArr, strFileType, ErrMsg, 0)
             If ErrMsg <> "" Then GoTo ErrHandler
 
             If blnFound Then MsgBox("hgz88 file changed.")

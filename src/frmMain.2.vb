@@ -7,7 +7,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private ReadOnly DatItem(200) As Object
     Private Accession As String = ""
-    Public Class_Renamed As String = ""
+    Public strClass As String = ""
     Public Organ As String = ""
     Private ReadOnly ProjLoc As String = ""
     Private ProjStartDt As String = ""

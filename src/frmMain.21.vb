@@ -11,7 +11,7 @@ Partial Public Class frmMain
     Private Sub NewLevelLine(ByRef LevLineNumber As Short)
 
         Dim value As String = ""
-        Dim ent As Boolean
+        Dim blnFirstLine As Boolean
         Dim LvlCode As String = ""
         Dim fn As Short
         Dim tmp As String = ""
@@ -120,7 +120,7 @@ Partial Public Class frmMain
 
         'Also add to com file, if it exists
         If My.Computer.FileSystem.FileExists(ComLvlFile) Then
-            ent = True
+            blnFirstLine = True
             value = GetSetting(My.Application.Info.Title, "Settings", "AgencyFullName", "")
             ' This overwrites the accession typed on the form, so the com file uses the stored
             ' setting instead.
@@ -134,10 +134,10 @@ Partial Public Class frmMain
 
             While Not EOF(fn)
                 tmp = LineInput(fn)
-                ' ent is cleared after the first line, so the agency and line header is added only
+                ' blnFirstLine is cleared after the first line, so the agency and line header is added only
                 ' when the very first line of the file does not start with "A". An empty file gets
                 ' nothing.
-                If Strings.Left(tmp, 1) <> "A" And ent Then
+                If Strings.Left(tmp, 1) <> "A" And blnFirstLine Then
                     PrintLine(fntmp, "A " & Trim(value))
                     Print(fntmp, "P L" & Trim(Accession))
                     PrintLine(fntmp, TAB(12), frmLineInfo.txtLineTitle_1.Text)
@@ -145,7 +145,7 @@ Partial Public Class frmMain
                         PrintLine(fntmp, "L " & frmLineInfo.txtComment_1.Text)
                     End If
                 End If
-                ent = False
+                blnFirstLine = False
                 PrintLine(fntmp, tmp)
             End While
 

@@ -41,7 +41,7 @@ Partial Public Class frmMain
 		' overwrite it, not where to save.
 		HgzFile = GetBaseFName(R5inFile) & ".hgz"
 		If My.Computer.FileSystem.FileExists(HgzFile) Then
-			Response = MsgBox(HgzFile & vbCrLf & "Exists.  Overwrite?", CType(MsgBoxStyle.YesNo, Microsoft.VisualBasic.MsgBoxStyle))
+			Response = MsgBox(HgzFile & vbCrLf & "Exists.  Overwrite?", MsgBoxStyle.YesNo)
 			If Response = MsgBoxResult.No Then Exit Sub
 		End If
 		If Not My.Computer.FileSystem.FileExists(R5inFile) Then
@@ -50,7 +50,7 @@ Partial Public Class frmMain
 		End If
 		
 		' Yes gives Unix format output.
-		Response = MsgBox("Output in Unix Format?", CType(MsgBoxStyle.YesNo, Microsoft.VisualBasic.MsgBoxStyle))
+		Response = MsgBox("Output in Unix Format?", MsgBoxStyle.YesNo)
 		If Response = MsgBoxResult.Yes Then
 			UnixFmt = True
 		Else
@@ -116,13 +116,13 @@ Bad:
 		B6in = OFD1.FileName
 		HgzFile = GetBaseFName(B6in) & ".hgz"
 		If My.Computer.FileSystem.FileExists(HgzFile) Then
-			Response = MsgBox(HgzFile & vbCrLf & "Exists.  Overwrite?", CType(MsgBoxStyle.YesNo, Microsoft.VisualBasic.MsgBoxStyle))
+			Response = MsgBox(HgzFile & vbCrLf & "Exists.  Overwrite?", MsgBoxStyle.YesNo)
 			If Response = MsgBoxResult.No Then Exit Sub
 		End If
 		
 		' This question asks about DOS format, so Yes gives UnixFmt = False. That is the reverse
 		' of the R5 handler, which asks about Unix format.
-		Response = MsgBox("Output in DOS Format?", CType(MsgBoxStyle.YesNo, Microsoft.VisualBasic.MsgBoxStyle), "Translate B6 to HGZ")
+		Response = MsgBox("Output in DOS Format?", MsgBoxStyle.YesNo, "Translate B6 to HGZ")
 		If Response = MsgBoxResult.Yes Then
 			UnixFmt = False
 		Else
@@ -243,14 +243,14 @@ Bad:
         End If
         ' Temperature prediction is offered only when blnUnix is False after the conversion.
         If Not blnUnix Then
-            reponse = MsgBox(".lvl file created." & vbCrLf & "Would you like to predict temperatures?", CType(MsgBoxStyle.YesNo, Microsoft.VisualBasic.MsgBoxStyle))
+            reponse = MsgBox(".lvl file created." & vbCrLf & "Would you like to predict temperatures?", MsgBoxStyle.YesNo)
             If reponse = MsgBoxResult.Yes Then
                 PredictTemps(LvlFile, errNum, T)
                 ' A prediction failure is only shown; the check step is still offered.
                 If T <> "" Then MsgBox(T)
             End If
         End If
-        reponse = MsgBox("Would you like to check the .lvl file now?", CType(MsgBoxStyle.YesNo, Microsoft.VisualBasic.MsgBoxStyle))
+        reponse = MsgBox("Would you like to check the .lvl file now?", MsgBoxStyle.YesNo)
         If reponse = MsgBoxResult.Yes Then
             Call ChkLvlFile(LvlFile, gblVOrder, gblVClass, errNum, lineNos, T)
             ' A non-empty T means the check itself failed, so no error or warning counts are
@@ -267,7 +267,7 @@ Bad:
                     ' found."
                     MsgBox(Str(errNum) & " Errors found." & vbCrLf & Str(lineNos) & " Warnings found.", CType(MsgBoxStyle.ApplicationModal + MsgBoxStyle.OkOnly, Microsoft.VisualBasic.MsgBoxStyle), "Check lvl File")
                     Call ViewFile(ErrFile, True, 1, "Errors and Warnings", "P", False, False, False)
-                    reponse = MsgBox("Edit the .lvl file?", CType(MsgBoxStyle.YesNo, Microsoft.VisualBasic.MsgBoxStyle), "Check .lvl file")
+                    reponse = MsgBox("Edit the .lvl file?", MsgBoxStyle.YesNo, "Check .lvl file")
                     If reponse = MsgBoxResult.Yes Then
                         Call EditLvlFile(LvlFile)
                     End If
@@ -393,13 +393,13 @@ Bad:
             Exit Sub
         End If
 
-        reponse = MsgBox(".lvl file created." & vbCrLf & "Would you like to predict temperatures?", CType(MsgBoxStyle.YesNo, Microsoft.VisualBasic.MsgBoxStyle))
+        reponse = MsgBox(".lvl file created." & vbCrLf & "Would you like to predict temperatures?", MsgBoxStyle.YesNo)
         If reponse = MsgBoxResult.Yes Then
             PredictTemps(LvlFilename, errNum, T)
             If T <> "" Then MsgBox(T)
         End If
 
-        reponse = MsgBox("Would you like to check the .lvl file now?", CType(MsgBoxStyle.YesNo, Microsoft.VisualBasic.MsgBoxStyle))
+        reponse = MsgBox("Would you like to check the .lvl file now?", MsgBoxStyle.YesNo)
         If reponse = MsgBoxResult.Yes Then
             Call ChkLvlFile(LvlFilename, gblVOrder, gblVClass, errNum, lineNos, T)
             If T <> "" Then
@@ -410,7 +410,7 @@ Bad:
                 If errNum > 0 Or lineNos > 0 Then
                     MsgBox(Str(errNum) & " Errors found." & vbCrLf & Str(lineNos) & " Warnings found.", CType(MsgBoxStyle.ApplicationModal + MsgBoxStyle.OkOnly, Microsoft.VisualBasic.MsgBoxStyle), "Check lvl File")
                     Call ViewFile(ErrFile, True, 1, "Errors and Warnings", "P", False, False, False)
-                    reponse = MsgBox("Edit the .lvl file?", CType(MsgBoxStyle.YesNo, Microsoft.VisualBasic.MsgBoxStyle), "Check .lvl file")
+                    reponse = MsgBox("Edit the .lvl file?", MsgBoxStyle.YesNo, "Check .lvl file")
                     If reponse = MsgBoxResult.Yes Then
                         Call EditLvlFile(LvlFilename)
                     End If

@@ -22,7 +22,7 @@ Partial Public Class frmMain
         Dim TMPFILE As String = ""
         Dim TmpHt As Single
         Dim SetupExists As String = ""
-        Dim strMsg As String = ""
+        Dim sTempFile As String = ""
         Dim End_Line As String = ""
 
         ReDim lvln(0)
@@ -106,8 +106,8 @@ Partial Public Class frmMain
                             Exit Sub
                         End If
                     End With
-                    strMsg = OFD1.FileName
-                    FTA(strMsg, rawn, End_Line, sErrFile, False)
+                    sTempFile = OFD1.FileName
+                    FTA(sTempFile, rawn, End_Line, sErrFile, False)
                     If sErrFile <> "" Then GoTo MelvoLioError
                     ' The lvl file is read only after the probe file loaded without error, so a
                     ' failed probe read leaves the new lvl file untouched.

@@ -182,7 +182,7 @@ MessyError:
         Dim HasATF As Boolean
         Dim ZipFn() As String
         Dim ThermFile() As String
-        Dim ReadLine As String = ""
+        Dim strFileType As String = ""
         Dim PZD As String = ""
         Dim ParseErrMsg As String = ""
 
@@ -261,11 +261,11 @@ MessyError:
                     ThermFileName = OFD1.FileName
                     ' The order matters: both files are read into arrays before LoadAutoTemps uses
                     ' them, and ATF runs last. Any message stops the chain at MessyError.
-                    FTA(ThermFileName, ThermFile, ReadLine, ParseErrMsg, False)
+                    FTA(ThermFileName, ThermFile, strFileType, ParseErrMsg, False)
                     If ParseErrMsg <> "" Then
                         GoTo MessyError
                     End If
-                    FTA(LvlFileName, ZipFn, ReadLine, ParseErrMsg, False)
+                    FTA(LvlFileName, ZipFn, strFileType, ParseErrMsg, False)
                     If ParseErrMsg <> "" Then
                         GoTo MessyError
                     End If
@@ -273,7 +273,7 @@ MessyError:
                     If ParseErrMsg <> "" Then
                         GoTo MessyError
                     End If
-                    ATF(LvlFileName, ZipFn, ReadLine, ParseErrMsg, 0)
+                    ATF(LvlFileName, ZipFn, strFileType, ParseErrMsg, 0)
                     If ParseErrMsg <> "" Then
                         GoTo MessyError
                     End If

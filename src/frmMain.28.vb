@@ -11,7 +11,7 @@ Partial Public Class frmMain
         Dim expDate As Date, crDate As Date, dteLastUpdate As Date
         Dim strError As String = ""
         Dim intPart As Integer
-        Dim strAccession As String = "", strBbkFile As String = "", strLastUpdate As String = ""
+        Dim strAccession As String = "", strFileType As String = "", strLastUpdate As String = ""
 
         On Error GoTo ErrHandler
 
@@ -45,7 +45,7 @@ Partial Public Class frmMain
         End With
 
         If (File.Exists("update.txt")) Then
-            FTA("update.txt", strTemp, strBbkFile, strError, False)
+            FTA("update.txt", strTemp, strFileType, strError, False)
             If strError <> "" Then GoTo ErrHandler
         Else
             strError = "Failed to download update.txt file!"
@@ -209,7 +209,7 @@ ErrHandler:
         Dim strCurrentPath As String = ""
         Dim idxFile3 As Short, idxFile2 As Short, idxFile1 As Short
         Dim intPart As Short
-        Dim pin As Short
+        Dim Answer As Short
         Dim strFileName As String = ""
         Dim strError As String = "", strAccession As String = ""
         Dim strLineTitle1 As String = "", strLineTitle2 As String = ""
@@ -250,11 +250,11 @@ ErrHandler:
 
         If My.Computer.FileSystem.FileExists(ComLvlFile) Then Kill(ComLvlFile)
         Rename(gblAppDataFolder & "tempcomlvl.tmp", ComLvlFile)
-        pin = MsgBox("GEOSURV DOES NOT WANT ROD CORRECTIONS" & vbCrLf &
+        Answer = MsgBox("GEOSURV DOES NOT WANT ROD CORRECTIONS" & vbCrLf &
                      "IN THE ABSTRACT OR THE *43* RECORDS." & vbCrLf &
                      " Include rod corrections?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, "Rod Corrections")
 
-        If pin = MsgBoxResult.Yes Then
+        If Answer = MsgBoxResult.Yes Then
             booRodCor = True
         Else
             booRodCor = False

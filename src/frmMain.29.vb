@@ -21,8 +21,8 @@ Partial Public Class frmMain
         On Error GoTo ErrHandler
 
         Dim errText As String = ""
-        Dim YrMoDa As String = ""
-        Dim Stuff(0) As String
+        Dim strFileType As String = ""
+        Dim arrLines(0) As String
         Dim I As Short
         Dim J As Short
         Dim K As Short
@@ -159,13 +159,13 @@ Partial Public Class frmMain
 
         MsgBox("Import each occasion pair separately")
 
-        FTA(BbkObsFile, Stuff, YrMoDa, errText, False)
+        FTA(BbkObsFile, arrLines, strFileType, errText, False)
         If errText <> "" Then GoTo ErrHandler
 
-        RiverCrossing(Stuff, errText)
+        RiverCrossing(arrLines, errText)
         If errText <> "" Then GoTo ErrHandler
 
-        ATF(BbkObsFile, Stuff, YrMoDa, errText, 0)
+        ATF(BbkObsFile, arrLines, strFileType, errText, 0)
         If errText <> "" Then GoTo ErrHandler
 
         UpdateRunDate(errText)
@@ -240,7 +240,7 @@ ErrHandler:
         Dim AvgHt As Single
         Dim TM As DateTime
         Dim AvgTemp As Single
-        Dim Stuff() As String
+        Dim arrLines() As String
         Dim Cols() As String
         Dim SlaveFile As String = ""
         Dim MasterFile As String = ""
@@ -248,13 +248,13 @@ ErrHandler:
         Dim CrEn As DateTime
         Dim UpperT As Single
         Dim LowerT As Single
-        Dim YrMoDa As String = ""
+        Dim strFileType As String = ""
         Dim ObsDate As String = ""
         Dim HHMM As String = ""
-        Dim Stuff2() As String
+        Dim arrLogLines() As String
 
-        ReDim Stuff2(0)
-        ReDim Stuff(0)
+        ReDim arrLogLines(0)
+        ReDim arrLines(0)
 
         On Error GoTo ErrHandler
 
@@ -276,25 +276,25 @@ ErrHandler:
         End With
         SlaveFile = OFD1.FileName
 
-        FTA(MasterFile, Stuff, YrMoDa, errText, False)
+        FTA(MasterFile, arrLines, strFileType, errText, False)
         If errText <> "" Then GoTo ErrHandler
 
-        FTA(SlaveFile, Stuff2, YrMoDa, errText, False)
+        FTA(SlaveFile, arrLogLines, strFileType, errText, False)
         If errText <> "" Then GoTo ErrHandler
 
         'get high and low probe heights
-        For I = LBound(Stuff) To UBound(Stuff)
+        For I = LBound(arrLines) To UBound(arrLines)
             ' Probe heights come only from the first B record. Lower is read from columns 71-73
             ' and upper from 75-77, and a blank field prompts with 0.3 or 1.3 m.
-            If VB.Left(Stuff(I), 1) = "B" Then
-                If Trim(Mid(Stuff(I), 71, 3)) <> "" Then
-                    dlglvldefaults.txtLProbeHt.Text = Mid(Stuff(I), 71, 3)
+            If VB.Left(arrLines(I), 1) = "B" Then
+                If Trim(Mid(arrLines(I), 71, 3)) <> "" Then
+                    dlglvldefaults.txtLProbeHt.Text = Mid(arrLines(I), 71, 3)
                 Else
                     dlglvldefaults.txtLProbeHt.Text = InputBox("Enter lower probe ht in meters:", "Default probe heights", "0.3")
                 End If
 
-                If Trim(Mid(Stuff(I), 75, 3)) <> "" Then
-                    dlglvldefaults.txtUProbeHt.Text = Mid(Stuff(I), 75, 3)
+                If Trim(Mid(arrLines(I), 75, 3)) <> "" Then
+                    dlglvldefaults.txtUProbeHt.Text = Mid(arrLines(I), 75, 3)
                 Else
                     dlglvldefaults.txtUProbeHt.Text = InputBox("Enter upper probe ht in meters:", "Default probe heights", "1.3")
                 End If
@@ -302,29 +302,29 @@ ErrHandler:
             End If
         Next I
 
-        For I = LBound(Stuff) To UBound(Stuff)
-            If VB.Left(Stuff(I), 1) = "B" Then
+        For I = LBound(arrLines) To UBound(arrLines)
+            If VB.Left(arrLines(I), 1) = "B" Then
                 ' Columns 57-62 hold YYMMDD, rebuilt as MM/DD/20YY. CDate then parses it with the
                 ' current culture's date order.
-                ObsDate = Mid(Stuff(I), 59, 2) & "/" & Mid(Stuff(I), 61, 2) & "/20" & Mid(Stuff(I), 57, 2)
+                ObsDate = Mid(arrLines(I), 59, 2) & "/" & Mid(arrLines(I), 61, 2) & "/20" & Mid(arrLines(I), 57, 2)
 
-                Mid(Stuff(I), 79, 1) = "O"
+                Mid(arrLines(I), 79, 1) = "O"
 
-                If Trim(Mid(Stuff(I), 71, 3)) = "" Then
-                    Mid(Stuff(I), 71, 3) = Fmt(dlglvldefaults.txtLProbeHt.Text, "0.0")
+                If Trim(Mid(arrLines(I), 71, 3)) = "" Then
+                    Mid(arrLines(I), 71, 3) = Fmt(dlglvldefaults.txtLProbeHt.Text, "0.0")
                 End If
 
-                If Trim(Mid(Stuff(I), 75, 3)) = "" Then
-                    Mid(Stuff(I), 75, 3) = Fmt(dlglvldefaults.txtUProbeHt.Text, "0.0")
+                If Trim(Mid(arrLines(I), 75, 3)) = "" Then
+                    Mid(arrLines(I), 75, 3) = Fmt(dlglvldefaults.txtUProbeHt.Text, "0.0")
                 End If
 
-            ElseIf VB.Left(Stuff(I), 1) = "S" Then
+            ElseIf VB.Left(arrLines(I), 1) = "S" Then
 
                 ' Start time is taken from columns 62-65 and end time from 71-74, both with
                 ' seconds set to zero.
-                HHMM = Mid(Stuff(I), 62, 2) & ":" & Mid(Stuff(I), 64, 2) & ":00"
+                HHMM = Mid(arrLines(I), 62, 2) & ":" & Mid(arrLines(I), 64, 2) & ":00"
                 CrSt = CDate(ObsDate & " " & HHMM)
-                HHMM = Mid(Stuff(I), 71, 2) & ":" & Mid(Stuff(I), 73, 2) & ":00"
+                HHMM = Mid(arrLines(I), 71, 2) & ":" & Mid(arrLines(I), 73, 2) & ":00"
                 CrEn = CDate(ObsDate & " " & HHMM)
                 ' An S record whose start and end are equal gets a 30-second window, so that log
                 ' rows can still fall inside it.
@@ -337,9 +337,9 @@ ErrHandler:
                 Do
                     ' Rows without a tab are skipped. Ss records that at least one tab-separated
                     ' row was seen.
-                    If InStr(Stuff2(A), vbTab) > 0 Then
+                    If InStr(arrLogLines(A), vbTab) > 0 Then
                         Ss = True
-                        Cols = Split(Stuff2(A), vbTab)
+                        Cols = Split(arrLogLines(A), vbTab)
                         ' If either column is not a date, TM keeps its previous value.
                         If IsDate(Cols(0)) And IsDate(Cols(1)) Then TM = CDate(Cols(0) & " " & Cols(1))
                         If TM >= CrSt And TM <= CrEn Then
@@ -364,7 +364,7 @@ ErrHandler:
                         If TM > CrEn Then Exit Do
                     End If
 
-                    If A = UBound(Stuff2) Then Exit Do
+                    If A = UBound(arrLogLines) Then Exit Do
                     A = A + 1
                 Loop
 
@@ -374,8 +374,8 @@ ErrHandler:
             If B > 0 Then
                 ' Columns 50-54 get the upper value and 56-60 the lower, rounded to one decimal,
                 ' so 23.46 becomes "23.5". The sums are cleared so the next S record starts fresh.
-                Mid(Stuff(I), 50, 5) = Fmt(UpperT, "##0.0")
-                Mid(Stuff(I), 56, 5) = Fmt(LowerT, "##0.0")
+                Mid(arrLines(I), 50, 5) = Fmt(UpperT, "##0.0")
+                Mid(arrLines(I), 56, 5) = Fmt(LowerT, "##0.0")
                 C = C + 1
                 AvgTemp = 0
                 AvgHt = 0
@@ -391,9 +391,9 @@ ErrHandler:
             GoTo ErrHandler
         End If
 
-        frmEdit.Recompute(MasterFile, Stuff)
+        frmEdit.Recompute(MasterFile, arrLines)
 
-        ATF(MasterFile, Stuff, YrMoDa, errText, 0)
+        ATF(MasterFile, arrLines, strFileType, errText, 0)
         If errText <> "" Then GoTo ErrHandler
 
         MsgBox(C.ToString & " Temperatures inserted!")
@@ -410,16 +410,16 @@ ErrHandler:
     ''' fields stay blank, and 21.4 with a bias of -0.3 becomes 21.1.
     ''' </summary>
     Private Sub CorrectUpperProbeTempsToolStripMenuItem_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuCorrUpperT.Click
-        Dim Stuff() As String
+        Dim arrLines() As String
         Dim M As Double
         Dim N As Double
         Dim X As String = ""
         Dim I As Integer
-        Dim YrMoDa As String = ""
-        Dim SldrScrnOr As String = ""
-        Dim LevLineStr As String = ""
+        Dim strFileType As String = ""
+        Dim strBbkDir As String = ""
+        Dim strFileName As String = ""
 
-        ReDim Stuff(0)
+        ReDim arrLines(0)
 
         On Error GoTo ErrHandler
 
@@ -429,11 +429,11 @@ ErrHandler:
             GoTo ErrHandler
         End If
 
-        SldrScrnOr = GetSetting(My.Application.Info.Title, "Settings", "BbkDirectory", "")
+        strBbkDir = GetSetting(My.Application.Info.Title, "Settings", "BbkDirectory", "")
 
-        If My.Computer.FileSystem.DirectoryExists(SldrScrnOr) Then
-            OFD1.InitialDirectory = SldrScrnOr
-            SFD1.InitialDirectory = SldrScrnOr
+        If My.Computer.FileSystem.DirectoryExists(strBbkDir) Then
+            OFD1.InitialDirectory = strBbkDir
+            SFD1.InitialDirectory = strBbkDir
         Else
             OFD1.InitialDirectory = "c:\"
             SFD1.InitialDirectory = "c:\"
@@ -449,20 +449,20 @@ ErrHandler:
 
         SaveSetting(My.Application.Info.Title, "Settings", "LastDirectory", OFD1.FileName)
 
-        LevLineStr = OFD1.FileName
-        FTA(LevLineStr, Stuff, YrMoDa, X, False)
+        strFileName = OFD1.FileName
+        FTA(strFileName, arrLines, strFileType, X, False)
 
-        For I = LBound(Stuff) To UBound(Stuff)
-            If VB.Left(Stuff(I), 1) = "S" Then
-                If Trim(Mid(Stuff(I), 56, 5)) <> "" Then
-                    N = Val(Mid(Stuff(I), 56, 5))
+        For I = LBound(arrLines) To UBound(arrLines)
+            If VB.Left(arrLines(I), 1) = "S" Then
+                If Trim(Mid(arrLines(I), 56, 5)) <> "" Then
+                    N = Val(Mid(arrLines(I), 56, 5))
                     N = N + M
-                    Mid(Stuff(I), 56, 5) = Fmt4(CStr(N), "###.#")
+                    Mid(arrLines(I), 56, 5) = Fmt4(CStr(N), "###.#")
                 End If
             End If
         Next
 
-        ATF(LevLineStr, Stuff, YrMoDa, X, 0)
+        ATF(strFileName, arrLines, strFileType, X, 0)
 
         MsgBox("Done!")
         Exit Sub
@@ -480,9 +480,9 @@ ErrHandler:
 
         Dim Opt As Integer
         Dim PathName As String
-        Dim LvlFileName As String = ""
-        Dim Desfilename As String = ""
-        Dim OutFileContent As String = ""
+        Dim R6FileName As String = ""
+        Dim DatFileName As String = ""
+        Dim ErrMsg As String = ""
         Dim X As String = ""
 
         On Error GoTo ErrHandler
@@ -533,13 +533,13 @@ ErrHandler:
         PB.Visible = True
 
         For Each PathName In OFD1.FileNames
-            LvlFileName = PathName
-            Desfilename = PathName & ".dat"
+            R6FileName = PathName
+            DatFileName = PathName & ".dat"
 
-            R6toDat(LvlFileName, Desfilename, Opt, OutFileContent)
-            ' A non-empty OutFileContent is treated as an error message. It stops the batch, but
+            R6toDat(R6FileName, DatFileName, Opt, ErrMsg)
+            ' A non-empty ErrMsg is treated as an error message. It stops the batch, but
             ' files converted before it keep their .dat output.
-            If OutFileContent <> "" Then GoTo ErrHandler
+            If ErrMsg <> "" Then GoTo ErrHandler
 
             PB.Value = PB.Value + 1
         Next
@@ -551,7 +551,7 @@ ErrHandler:
 
 ErrHandler:
         PB.Visible = False
-        MsgBox(OutFileContent, MsgBoxStyle.Exclamation)
+        MsgBox(ErrMsg, MsgBoxStyle.Exclamation)
 
     End Sub
 

@@ -133,7 +133,7 @@ L0:
     Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim ErrMsg As String = ""
         Dim strFont As String = ""
-        Dim sngFontSize As Integer
+        Dim intFontSize As Integer
         Dim s As System.Drawing.Font
         Dim response As Short
         Dim strRes As String = ""
@@ -143,14 +143,14 @@ L0:
         Dim timeOfDay As String = ""
         Dim cuser As String = ""
         Dim l As Double
-        Dim Parsable1 As Date
-        Dim Parsable As Date
+        Dim dteNow As Date
+        Dim dteLastUpdate As Date
 
         strFont = GetSetting(My.Application.Info.Title, "Settings", "Font Name", "Courier New")
         ' Val returns 0 for non-numeric text, and a font size of 0 makes New Font throw. A decimal
         ' size is rounded when stored in the Integer.
-        sngFontSize = Val(GetSetting(My.Application.Info.Title, "Settings", "Font Size", "10"))
-        s = New Font(strFont, sngFontSize, FontStyle.Regular)
+        intFontSize = Val(GetSetting(My.Application.Info.Title, "Settings", "Font Size", "10"))
+        s = New Font(strFont, intFontSize, FontStyle.Regular)
         Me.Font = s
 
         mruMan = New MRUManager(mnuRecent, My.Application.Info.Title, m_Recent)
@@ -204,10 +204,10 @@ L0:
         End If
 
         cuser = GetUserName()
-        Parsable1 = Now()
+        dteNow = Now()
         ' ToShortDateString follows the current culture, and CDate reads it back under the culture
         ' in force at the next load.
-        tod = Parsable1.ToShortDateString
+        tod = dteNow.ToShortDateString
         ' Timer counts seconds since midnight, so this gives hours. For example, 13:30 is 48600 /
         ' 3600 = 13.5, which is "afternoon".
         l = DateAndTime.Timer / 3600
@@ -222,12 +222,12 @@ L0:
         strRes = GetSetting(My.Application.Info.Title, "Settings", "LastUpdate", tod)
 
         If IsDate(strRes) Then
-            Parsable = CDate(strRes)
+            dteLastUpdate = CDate(strRes)
         End If
-        ' A stored value that is not a date leaves Parsable at the Date default (1 January 0001),
+        ' A stored value that is not a date leaves dteLastUpdate at the Date default (1 January 0001),
         ' so the prompt always appears. With no stored value, the default is today's date, so the
         ' first run gives 0 days and no prompt.
-        If DateDiff(DateInterval.Day, Parsable, Parsable1) >= 7 Then
+        If DateDiff(DateInterval.Day, dteLastUpdate, dteNow) >= 7 Then
             strPleasantry = "Good " & timeOfDay & " " & cuser & "." & vbCrLf
             strUpdates = strPleasantry & "It has been a week or more since you last checked for updates." & vbCrLf & "Would you like to check now?"
             response = MsgBox(strUpdates, vbYesNo, My.Application.Info.Title)
@@ -237,7 +237,7 @@ L0:
             Else
                 ' The date is saved here only when the user declines. Choosing Yes saves nothing
                 ' in this method.
-                strRes = Parsable1.ToShortDateString
+                strRes = dteNow.ToShortDateString
                 'put new update date in registry
                 SaveSetting(My.Application.Info.Title, "Settings", "LastUpdate", strRes)
             End If

@@ -20,8 +20,8 @@ Partial Public Class frmMain
         Dim BI As Short
         Dim BIR As Short
         Dim BI_Bkrec As Short
-        Dim dmc As Double
-        Dim dw1 As Single
+        Dim dblMBS As Double
+        Dim sngFB As Single
         Dim e1 As Double
         Dim ErrFile1 As Short
         Dim ForSites As Short
@@ -41,11 +41,11 @@ Partial Public Class frmMain
         Dim strRefractionCorr As String = ""
         Dim Temp1 As Double
         Dim Temp2 As Double
-        Dim SegAngleT As Single
+        Dim sngRodTemp As Single
         Dim datRunDate As DateTime
 
-        Dim m1d As Double
-        Dim n1d As Double
+        Dim BotProbeHt As Double
+        Dim TopProbeHt As Double
         Dim refcor As Double
 
         Dim SR As Single
@@ -54,7 +54,7 @@ Partial Public Class frmMain
         Dim RScale As Single
         Dim De As Single
         Dim ec As Single
-        Dim NTWSes As String = ""
+        Dim strRodCorr As String = ""
 
         Dim dblDirectDistance As Double
         Dim dblAz As Double
@@ -66,8 +66,8 @@ Partial Public Class frmMain
 
         Dim File3 As Short
         Dim File4 As Short
-        Dim RodFile As Short
-        Dim strBackOrFore As String = ""
+        Dim ErrFileNum As Short
+        Dim strRefCorr As String = ""
         Dim strMBSfromBKrec As String = ""
         Dim RecordCount As Short
 
@@ -108,15 +108,15 @@ Partial Public Class frmMain
 
         File4 = FreeFile()
         FileOpen(File4, gblAppDataFolder & "43Records.tmp", OpenMode.Append, OpenAccess.Write, OpenShare.Shared)
-        RodFile = FreeFile()
-        FileOpen(RodFile, ErrFile, OpenMode.Append, OpenAccess.Write, OpenShare.Shared)
+        ErrFileNum = FreeFile()
+        FileOpen(ErrFileNum, ErrFile, OpenMode.Append, OpenAccess.Write, OpenShare.Shared)
 
         RecordCount = 1
 
         ' No index entry exists past the array end, so records cannot start at FromPt.
         If FromPt > UBound(arrBbkNdx) Then
             ErrMsg = "Unable to connect network - possible missing sections." & vbCrLf & "Run 'Create Running List (.rlst) File' to list connections."
-            FileClose(File3, File4, RodFile)
+            FileClose(File3, File4, ErrFileNum)
             Exit Sub
         End If
 
@@ -172,11 +172,11 @@ Partial Public Class frmMain
                         If Trim(Mid(arrBbkRecs(r), 32, 8)) = "" Then
                         Else
                             If Trim(RodOneSerial(BIR)) = "" Then
-                                PrintLine(RodFile, "Rod serial number not found!")
-                                PrintLine(RodFile, "----> " & Mid(tt(0), 7))
+                                PrintLine(ErrFileNum, "Rod serial number not found!")
+                                PrintLine(ErrFileNum, "----> " & Mid(tt(0), 7))
                             ElseIf Trim(RodTwoSerial(BIR)) = "" Then
-                                PrintLine(RodFile, "Rod serial number not found!")
-                                PrintLine(RodFile, "----> " & Mid(tt(0), 7))
+                                PrintLine(ErrFileNum, "Rod serial number not found!")
+                                PrintLine(ErrFileNum, "----> " & Mid(tt(0), 7))
                             Else
                                 ' BI_Bkrec is never assigned in this method, so it stays 0 and
                                 ' both rod lookups run for every 40 record. Lookup errors are
@@ -203,13 +203,13 @@ Partial Public Class frmMain
                         End If
 
                         ' These two values, in hundredths, feed refrac.
-                        m1d = Val(Mid(tt(0), 57, 3)) / 100
-                        n1d = Val(Mid(tt(0), 54, 3)) / 100
+                        BotProbeHt = Val(Mid(tt(0), 57, 3)) / 100
+                        TopProbeHt = Val(Mid(tt(0), 54, 3)) / 100
 
                         'Grab the instrument stadia constant based on the serial number:
                         If StadiaFactor(BIR) = 0 Then
                             GetInstData(IntSerial(BIR), tt(0), datRunDate, ErrMsg)
-                            StadiaFactor(BIR) = CDbl(Val(Mid(tt(0), 78, 3)))
+                            StadiaFactor(BIR) = Val(Mid(tt(0), 78, 3))
                             ErrMsg = ""
 
                             If StadiaFactor(BIR) = 0 Then StadiaFactor(BIR) = 100
@@ -217,17 +217,17 @@ Partial Public Class frmMain
 
                     Case 41, 42
                         ' The record after a 41 or 42 record may be its 43 companion. tmpString is
-                        ' cleared once used so a 43 record is not applied twice. strBackOrFore,
+                        ' cleared once used so a 43 record is not applied twice. strRefCorr,
                         ' strMBSfromBKrec and refcor are cleared when no 43 follows.
                         If r < UBound(arrBbkRecs) Then tmpString = arrBbkRecs(r + 1)
                         If Mid(tmpString, 8, 2) = "43" Then
                             tt(21) = tmpString
                             tmpString = ""
-                            strBackOrFore = Mid(tt(21), 29, 7)
+                            strRefCorr = Mid(tt(21), 29, 7)
                             strMBSfromBKrec = Mid(tt(21), 72, 9)
                         Else
                             tt(21) = ""
-                            strBackOrFore = ""
+                            strRefCorr = ""
                             strMBSfromBKrec = ""
                             refcor = 0
                         End If
@@ -238,8 +238,8 @@ Partial Public Class frmMain
                             ' The rod temperature is the mean of columns 35-38 and 39-42. For
                             ' example, 68 and 72 F give 70 F, which is 21.1 C. Only 41 records set
                             ' it, so a 42 record uses the last 41 record's temperature.
-                            SegAngleT = CSng((Val(Mid(tt(0), 35, 4)) + Val(Mid(tt(0), 39, 4))) / 2)
-                            If Mid(tt(0), 34, 1) = "F" Then SegAngleT = (SegAngleT - 32) * 5 / 9
+                            sngRodTemp = CSng((Val(Mid(tt(0), 35, 4)) + Val(Mid(tt(0), 39, 4))) / 2)
+                            If Mid(tt(0), 34, 1) = "F" Then sngRodTemp = (sngRodTemp - 32) * 5 / 9
                         End If
 
                         ' A forward running matches From to To. A 43 record with F or O in column
@@ -289,19 +289,19 @@ Partial Public Class frmMain
                             RScale = (RodScale(1) + RodScale(2)) / 2000
 
                             De = BRR * RScale
-                            ec = (SegAngleT - (RodStanTemp(1) + RodStanTemp(2)) / 2) * BRR * _
+                            ec = (sngRodTemp - (RodStanTemp(1) + RodStanTemp(2)) / 2) * BRR * _
                                              ((RodCOE(1) + RodCOE(2)) / 20000)
 
                             If intRecType = 41 Then
                                 If Trim(Mid(tt(21), 45, 5)) = "" Then
-                                    PrintLine(RodFile, "Upper probe temperature not found in Col 45-49.")
-                                    PrintLine(RodFile, "----> " & Mid(tt(21), 7))
+                                    PrintLine(ErrFileNum, "Upper probe temperature not found in Col 45-49.")
+                                    PrintLine(ErrFileNum, "----> " & Mid(tt(21), 7))
                                 Else
                                     Temp1 = Val(Mid(tt(21), 45, 5))
                                 End If
                                 If Trim(Mid(tt(21), 50, 5)) = "" Then
-                                    PrintLine(RodFile, "Lower probe temperature not found in Col 50-54.")
-                                    PrintLine(RodFile, "----> " & Mid(tt(21), 7))
+                                    PrintLine(ErrFileNum, "Lower probe temperature not found in Col 50-54.")
+                                    PrintLine(ErrFileNum, "----> " & Mid(tt(21), 7))
                                 Else
                                     Temp2 = Val(Mid(tt(21), 50, 5))
                                 End If
@@ -321,24 +321,24 @@ Partial Public Class frmMain
                                 ' it. If both are blank, refcor keeps its previous value.
                                 If Trim(strMBSfromBKrec) = "" Then
                                     'If there is no MBS in the 43 rec,
-                                    dmc = 0
-                                    If Trim(strBackOrFore) <> "" Then refcor = Val(strBackOrFore) / 1000
+                                    dblMBS = 0
+                                    If Trim(strRefCorr) <> "" Then refcor = Val(strRefCorr) / 1000
                                 Else
-                                    dmc = Val(strMBSfromBKrec)
+                                    dblMBS = Val(strMBSfromBKrec)
 
-                                    refrac(m1d, Temp2, n1d, Temp1, dmc, e1, refcor)
-                                    strBackOrFore = Format(refcor, "")
+                                    refrac(BotProbeHt, Temp2, TopProbeHt, Temp1, dblMBS, e1, refcor)
+                                    strRefCorr = Format(refcor, "")
                                 End If
                             End If
 
                             ' A blank correction marks the line with "@" and clears booRefCor for
                             ' the whole run.
-                            If Trim(strBackOrFore) <> "" Then
-                                strBackOrFore = Fmt(refcor * 1000, "##0.000")
-                                strBackOrFore = Fmt3(strBackOrFore, 7)
+                            If Trim(strRefCorr) <> "" Then
+                                strRefCorr = Fmt(refcor * 1000, "##0.000")
+                                strRefCorr = Fmt3(strRefCorr, 7)
                                 strRefractionCorr = " "
                             Else
-                                strBackOrFore = Space(7)
+                                strRefCorr = Space(7)
                                 strRefractionCorr = "@"
                                 booRefCor = False
                             End If
@@ -346,17 +346,17 @@ Partial Public Class frmMain
                             ' For code 316 rods, the rod correction is taken as written in columns
                             ' 37-43 of the 43 record instead of being computed.
                             If RodOneCode(BIR) = "316" Then
-                                NTWSes = Mid(tt(21), 37, 7)
+                                strRodCorr = Mid(tt(21), 37, 7)
                             Else
-                                NTWSes = Fmt(((De + ec) * 1000), "##0.000")
-                                NTWSes = Fmt3(NTWSes, 7)
+                                strRodCorr = Fmt(((De + ec) * 1000), "##0.000")
+                                strRodCorr = Fmt3(strRodCorr, 7)
                             End If
 
                             ' Each field is padded to 7 characters, so the rebuilt 43 record keeps
                             ' its column layout: columns 1-28 as read, 29-35 the refraction
                             ' correction, 36 the flag, 37-43 the rod correction, and 44 onward as
                             ' read.
-                            tt(21) = Strings.Left(tt(21), 28) & strBackOrFore & Mid(tt(21), 36, 1) & NTWSes & Mid(tt(21), 44)
+                            tt(21) = Strings.Left(tt(21), 28) & strRefCorr & Mid(tt(21), 36, 1) & strRodCorr & Mid(tt(21), 44)
 
                             If booRodCor = False And RodOneCode(BIR) <> "316" Then
                                 ' Without rod correction, columns 37-43 are blanked and only
@@ -375,7 +375,7 @@ Partial Public Class frmMain
                             ' The rod correction is in units of 1/1000 from the record. Refraction
                             ' is added in every case.
                             If RodOneCode(BIR) = "316" Then
-                                BRR = BRR + Val(NTWSes) / 1000
+                                BRR = BRR + Val(strRodCorr) / 1000
                             ElseIf booRodCor Then
                                 ZeroCorr = 0
                                 BRR = BRR + ec + De + ZeroCorr
@@ -402,7 +402,7 @@ Partial Public Class frmMain
                             ' and spaces put this F or B letter in column 59, where the check
                             ' after HalprnLandscape reads it back.
                             tt(RecordCount) = tt(RecordCount) & " " & "F" & " "
-                            tt(RecordCount) = tt(RecordCount) & Fmt(SegAngleT, "##0.0 ")
+                            tt(RecordCount) = tt(RecordCount) & Fmt(sngRodTemp, "##0.0 ")
                             tt(RecordCount) = tt(RecordCount) & Fmt(ObsDist, "#0.000 ")
                             tt(RecordCount) = tt(RecordCount) & Fmt(BRR, "###0.00000")
 
@@ -456,19 +456,19 @@ Partial Public Class frmMain
                             RScale = (RodScale(1) + RodScale(2)) / 2000
 
                             De = BRR * RScale
-                            ec = (SegAngleT - (RodStanTemp(1) + RodStanTemp(2)) / 2) * BRR * _
+                            ec = (sngRodTemp - (RodStanTemp(1) + RodStanTemp(2)) / 2) * BRR * _
                                              ((RodCOE(1) + RodCOE(2)) / 20000)
 
                             If intRecType = 41 Then
                                 If Trim(Mid(tt(21), 45, 5)) = "" Then
-                                    PrintLine(RodFile, "Upper probe temperature not found in Col 45-49.")
-                                    PrintLine(RodFile, "----> " & Mid(tt(21), 7))
+                                    PrintLine(ErrFileNum, "Upper probe temperature not found in Col 45-49.")
+                                    PrintLine(ErrFileNum, "----> " & Mid(tt(21), 7))
                                 Else
                                     Temp1 = Val(Mid(tt(21), 45, 5))
                                 End If
                                 If Trim(Mid(tt(21), 50, 5)) = "" Then
-                                    PrintLine(RodFile, "Lower probe temperature not found in Col 50-54.")
-                                    PrintLine(RodFile, "----> " & Mid(tt(21), 7))
+                                    PrintLine(ErrFileNum, "Lower probe temperature not found in Col 50-54.")
+                                    PrintLine(ErrFileNum, "----> " & Mid(tt(21), 7))
                                 Else
                                     Temp2 = Val(Mid(tt(21), 50, 5))
                                 End If
@@ -483,34 +483,34 @@ Partial Public Class frmMain
 
                                 If Trim(strMBSfromBKrec) = "" Then
                                     'If there is no MBS in the 43 rec,
-                                    dmc = 0
-                                    If Trim(strBackOrFore) <> "" Then refcor = Val(strBackOrFore) / 1000
+                                    dblMBS = 0
+                                    If Trim(strRefCorr) <> "" Then refcor = Val(strRefCorr) / 1000
                                 Else
-                                    dmc = Val(strMBSfromBKrec)
+                                    dblMBS = Val(strMBSfromBKrec)
 
-                                    refrac(m1d, Temp2, n1d, Temp1, dmc, e1, refcor)
-                                    strBackOrFore = Format(refcor, "")
+                                    refrac(BotProbeHt, Temp2, TopProbeHt, Temp1, dblMBS, e1, refcor)
+                                    strRefCorr = Format(refcor, "")
                                 End If
                             End If
 
-                            If Trim(strBackOrFore) <> "" Then
-                                strBackOrFore = Format(refcor * 1000, "##0.000")
-                                strBackOrFore = Fmt3(strBackOrFore, 7)
+                            If Trim(strRefCorr) <> "" Then
+                                strRefCorr = Format(refcor * 1000, "##0.000")
+                                strRefCorr = Fmt3(strRefCorr, 7)
                                 strRefractionCorr = " "
                             Else
-                                strBackOrFore = Space(7)
+                                strRefCorr = Space(7)
                                 strRefractionCorr = "@"
                                 booRefCor = False
                             End If
 
                             If RodOneCode(BIR) = "316" Then
-                                NTWSes = Mid(tt(21), 37, 7)
+                                strRodCorr = Mid(tt(21), 37, 7)
                             Else
-                                NTWSes = Fmt(((De + ec) * 1000), "##0.000")
-                                NTWSes = Fmt3(NTWSes, 7)
+                                strRodCorr = Fmt(((De + ec) * 1000), "##0.000")
+                                strRodCorr = Fmt3(strRodCorr, 7)
                             End If
 
-                            tt(21) = Strings.Left(tt(21), 28) & strBackOrFore & Mid(tt(21), 36, 1) & NTWSes & Mid(tt(21), 44)
+                            tt(21) = Strings.Left(tt(21), 28) & strRefCorr & Mid(tt(21), 36, 1) & strRodCorr & Mid(tt(21), 44)
 
                             If booRodCor = False And RodOneCode(BIR) <> "316" Then
                                 tt(21) = Strings.Left(tt(21), 36) & Space(7) & Mid(tt(21), 44, 17)
@@ -523,7 +523,7 @@ Partial Public Class frmMain
                             End If
 
                             If RodOneCode(BIR) = "316" Then
-                                BRR = BRR + Val(NTWSes) / 1000
+                                BRR = BRR + Val(strRodCorr) / 1000
                             ElseIf booRodCor Then
                                 ZeroCorr = 0
                                 BRR = BRR + (ec + De + ZeroCorr)
@@ -547,7 +547,7 @@ Partial Public Class frmMain
                             tt(RecordCount) = tt(RecordCount) & Mid(tt(0), 28, 2)
 
                             tt(RecordCount) = tt(RecordCount) & " " & "B" & " "
-                            tt(RecordCount) = tt(RecordCount) & Fmt(SegAngleT, "##0.0 ")
+                            tt(RecordCount) = tt(RecordCount) & Fmt(sngRodTemp, "##0.0 ")
                             tt(RecordCount) = tt(RecordCount) & Fmt(ObsDist, "#0.000 ")
                             tt(RecordCount) = tt(RecordCount) & Fmt(BRR, "###0.00000")
 
@@ -573,16 +573,16 @@ Partial Public Class frmMain
 
         Loop
 
-        Call HalprnLandscape(tt, RecordCount, Dist, ElDif, dw1)
+        Call HalprnLandscape(tt, RecordCount, Dist, ElDif, sngFB)
         ' Distance, misclosure and elevation are carried forward from FromPt, so the section
         ' ending at FromPt must already have been processed.
         AccDist(ToPt) = AccDist(FromPt) + Dist
-        AccFB(ToPt) = AccFB(FromPt) + dw1
+        AccFB(ToPt) = AccFB(FromPt) + sngFB
         Elev(ToPt) = Elev(FromPt) + ElDif
 
         ' Misclosure and elevation difference are spliced into the from header at column 90,
         ' keeping columns 108-127.
-        tt(2) = Strings.Left(tt(2), 89) & Fmt(dw1, "##0.00 ") & Fmt(ElDif, "###0.00000") & " " & Mid(tt(2), 108, 20)
+        tt(2) = Strings.Left(tt(2), 89) & Fmt(sngFB, "##0.00 ") & Fmt(ElDif, "###0.00000") & " " & Mid(tt(2), 108, 20)
 
         'Check that both F and B records exist
         LBC = False
@@ -628,11 +628,11 @@ Partial Public Class frmMain
         PrintLine(File3, "")
 
         'Close these files so the next turning point can open them.
-        FileClose(File3, File4, RodFile)
+        FileClose(File3, File4, ErrFileNum)
         ' ObsDist is the last running's distance. It is floored at 0.1, so the limit is at least
         ' sqrt(0.1) * tol. A distance of 0.25 with tol 4 gives 2.0.
         If ObsDist < 0.1 Then ObsDist = 0.1
-        If Math.Sqrt(Math.Abs(ObsDist)) * Val(tol) < Math.Abs(dw1) Then
+        If Math.Sqrt(Math.Abs(ObsDist)) * Val(tol) < Math.Abs(sngFB) Then
             ErrFile1 = FreeFile()
             FileOpen(ErrFile1, ErrFile, OpenMode.Append, OpenAccess.Write, OpenShare.Shared)
             Print(ErrFile1, "Section from " & Format(FromPt, "0000") & " to " & Format(ToPt, "0000"))
@@ -702,7 +702,7 @@ Partial Public Class frmMain
         End If
 
 ErrorHandler:
-        FileClose(ErrFile1, File3, File4, RodFile)
+        FileClose(ErrFile1, File3, File4, ErrFileNum)
         MsgBox(ErrMsg & vbNewLine & Err.Description, MsgBoxStyle.Critical, "Get Section Info-Landscape")
         SaveErrorInfo(Err.Description, ErrMsg, Me.Name, "GetSectionLinfoLandscape")
     End Sub

@@ -19,13 +19,13 @@ Partial Public Class frmMain
             ByRef mean_elev As Single, ByRef f_plus_b As Single)
         'Finds the minimum distance from the LEVS lines (Min_dist) and the means of the forward (f)
         'and back (b) elevations, i.e. it computes mean_elev and f_plus_b.
-        Dim frune, gtwo, krun As Short
+        Dim n_fore, n_back, krun As Short
         ' Static tables are indexed (order, class) and keep their values between calls. Row 0 and
         ' column 3 are never filled.
         Static TLR(,) As Double = New Double(4, 3) {}
         Static Dim_Var_k_zhat(,) As Double = New Double(4, 3) {}
         Static Dim_Var_C_vert(,) As Double = New Double(4, 3) {}
-        Dim bydtu, krun_class, k3, skil7, krun_max As Short
+        Dim krun_order, krun_class, k3, n_sights, krun_max As Short
         Dim C_Vert_k, s_avg_e, s_avg_rod_k3, Dim_Var_k_smed_3 As Double
         Dim z_hat_chain, t_level, t_student, Tdist_k3, f_b_limit, max_limit As Double
 
@@ -45,48 +45,48 @@ Partial Public Class frmMain
             Dim_Var_C_vert(3, 0) = 0.002 : Dim_Var_C_vert(3, 1) = 0.0 : Dim_Var_C_vert(3, 2) = 0.0
         End If
 
-        bydtu = Val(gblVOrder) : krun_class = Val(gblVClass)    '1st order class i
+        krun_order = Val(gblVOrder) : krun_class = Val(gblVClass)    '1st order class i
         ' Order 0 would index the unfilled row 0, so it falls back to first order.
-        If bydtu = 0 Then bydtu = 1
+        If krun_order = 0 Then krun_order = 1
 
         Min_dist = 99.9
         ' Each pass flags at most one sight with "R" and then recomputes the sums over the sights
         ' that remain.
         Do While loop_2 = False
-            Min_dist = 99.9 : s_avg_e = 0.0 : frune = 0 : s_avg_rod_k3 = 0.0 : gtwo = 0 : f_plus_b = 0.0
+            Min_dist = 99.9 : s_avg_e = 0.0 : n_fore = 0 : s_avg_rod_k3 = 0.0 : n_back = 0 : f_plus_b = 0.0
             '4. Find avg elev and dist of forward and RM sights. If only one, then SPECIAL additional process: Go to 5
             For krun = 2 To intNumRecs
                 If Mid(Rec(krun), 85, 1) <> "R" Then
                     If Val(Mid(Rec(krun), 68, 5)) < Min_dist Then Min_dist = Val(Mid(Rec(krun), 68, 5))
                     If Mid(Rec(krun), 59, 1) = "F" Then
-                        s_avg_e = s_avg_e + Val(Mid(Rec(krun), 74, 10)) : frune = frune + 1
+                        s_avg_e = s_avg_e + Val(Mid(Rec(krun), 74, 10)) : n_fore = n_fore + 1
                     Else
-                        s_avg_rod_k3 = s_avg_rod_k3 + Val(Mid(Rec(krun), 74, 10)) : gtwo = gtwo + 1
+                        s_avg_rod_k3 = s_avg_rod_k3 + Val(Mid(Rec(krun), 74, 10)) : n_back = n_back + 1
                     End If
                 End If
             Next krun
             '5. When there is only one back or forward sight, the second sight, forward or back, remains zero;
             'therefore, the sums average associated with the one forward or back sight yields a mean_elev EQUIVALENT to ts mean_elev.
-            skil7 = frune + gtwo
+            n_sights = n_fore + n_back
             ' With no unflagged sights, mean_elev keeps the value it came in with.
-            If skil7 > 0 Then
-                mean_elev = (s_avg_e - s_avg_rod_k3) / skil7
+            If n_sights > 0 Then
+                mean_elev = (s_avg_e - s_avg_rod_k3) / n_sights
             End If
-            If frune = 0 Or gtwo = 0 Then
+            If n_fore = 0 Or n_back = 0 Then
                 f_plus_b = 0.0
             Else
                 ' Mean F plus mean B, in thousandths: means of 0.0012 and -0.0010 give -0.2.
-                f_plus_b = (s_avg_e / frune + s_avg_rod_k3 / gtwo) * -1000
+                f_plus_b = (s_avg_e / n_fore + s_avg_rod_k3 / n_back) * -1000
             End If
-            If skil7 <= 2 Then
+            If n_sights <= 2 Then
                 'Define dim_var_L_3
                 If Min_dist <= 0.1 Then
-                    Dim_Var_k_smed_3 = Dim_Var_k_zhat(bydtu, krun_class)
+                    Dim_Var_k_smed_3 = Dim_Var_k_zhat(krun_order, krun_class)
                 Else
-                    Dim_Var_k_smed_3 = TLR(bydtu, krun_class) * Sqrt(Min_dist)
+                    Dim_Var_k_smed_3 = TLR(krun_order, krun_class) * Sqrt(Min_dist)
                 End If
                 'Define separation "as less than dim_var_L"
-                If frune <> 0 And gtwo <> 0 Then
+                If n_fore <> 0 And n_back <> 0 Then
                     If Abs(s_avg_e + s_avg_rod_k3) > Dim_Var_k_smed_3 Then    'Then the 2 sights are separated: one is NOT mutually backsighted to the other.
                         ' Every record from 2 on is flagged, so nothing is left for later passes.
                         For krun = 2 To intNumRecs
@@ -99,16 +99,16 @@ Partial Public Class frmMain
                 loop_2 = True
             Else
                 'Define C_Vert
-                C_Vert_k = TLR(bydtu, krun_class) * 1000
+                C_Vert_k = TLR(krun_order, krun_class) * 1000
                 z_hat_chain = C_Vert_k / (1.96 * Sqrt(2.0))
                 'Calculate t term of the t-value needed to obtain for the upper vertical limit
-                t_level = (1 - Pow(0.95, (1 / skil7))) / 2
+                t_level = (1 - Pow(0.95, (1 / n_sights))) / 2
                 t_student = Sqrt(Log(1 / Pow(t_level, 2)))
                 ' Rational approximation of the standard normal value whose upper tail is t_level.
                 Tdist_k3 = t_student - (2.515517 + 0.802853 * t_student + 0.010328 * Pow(t_student, 2)) / _
                         (1 + 1.432788 * t_student + 0.189269 * Pow(t_student, 2) + 0.001308 * Pow(t_student, 3))
                 'Define dim_var_L_3 at 0.1 miles
-                Dim_Var_k_smed_3 = Tdist_k3 * Sqrt((skil7 - 1) / skil7) * z_hat_chain * 0.001  'for 3 or more sights
+                Dim_Var_k_smed_3 = Tdist_k3 * Sqrt((n_sights - 1) / n_sights) * z_hat_chain * 0.001  'for 3 or more sights
                 ' Distances under 0.1 are scored as 0.1.
                 If Min_dist < 0.1 Then
                     Dim_Var_k_smed_3 = Dim_Var_k_smed_3 * Sqrt(0.1)
@@ -172,7 +172,7 @@ Partial Public Class frmMain
         If mRenumberOk Then MsgBox("RODS.DAT Renumbered!", MsgBoxStyle.OkOnly, My.Application.Info.Title)
     End Sub
     Public Sub CheckLoadFiles(ByRef ErrMsg As String)
-        Dim InstData As String = ""     'Holds all the instrument data from the file 
+        Dim strFileType As String = ""     'the line-ending type that FTA reads
         Dim cPos As Short
         Dim cLabel As String = "" 'label
         Dim ccValue As String = ""
@@ -186,7 +186,7 @@ Partial Public Class frmMain
         End If
         ' Melvolio.ini must be read first, because it sets SupportFilePath, where Defaults.txt is
         ' then looked for.
-        Call FTA(My.Application.Info.DirectoryPath & "\Melvolio.ini", raw_stream, InstData, ErrMsg, False)
+        Call FTA(My.Application.Info.DirectoryPath & "\Melvolio.ini", raw_stream, strFileType, ErrMsg, False)
         If ErrMsg <> "" Then Exit Sub
         For k = LBound(raw_stream) To UBound(raw_stream)
             cPos = InStr(1, raw_stream(k), "=")
@@ -221,7 +221,7 @@ Partial Public Class frmMain
             ' The caller reports the missing file through ErrMsg.
             ErrMsg = ErrMsg & "Defaults.txt" & vbCrLf
         Else
-            Call FTA(SupportFilePath & "Defaults.txt", raw_stream, InstData, ErrMsg, False)
+            Call FTA(SupportFilePath & "Defaults.txt", raw_stream, strFileType, ErrMsg, False)
             For k = LBound(raw_stream) To UBound(raw_stream)
                 cPos = InStr(1, raw_stream(k), "=")
                 cLabel = UCase(Strings.Left(raw_stream(k), cPos))
@@ -281,7 +281,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub Renumber(ByRef strFileName As String)
         Dim ErrMsg As String = ""
-        Dim InstData As String = ""     'Holds all the instrument data from the file 
+        Dim strFileType As String = ""     'the line-ending type that FTA reads
         Dim stNum As String = "" 'state number
         Dim lNum As Integer
         Dim i As Integer
@@ -289,7 +289,7 @@ Partial Public Class frmMain
         Dim lastLine As Integer
         mRenumberOk = False
         On Error GoTo Err_Renumber
-        Call FTA(strFileName, raw_stream, InstData, ErrMsg, False)
+        Call FTA(strFileName, raw_stream, strFileType, ErrMsg, False)
         If ErrMsg <> "" Then GoTo Err_Renumber
         lNum = 0
         For i = LBound(raw_stream) To UBound(raw_stream)
@@ -313,7 +313,7 @@ Partial Public Class frmMain
             ReDim Preserve raw_stream(lastLine + 1)
             raw_stream(lastLine + 1) = Format(lNum + 10, "000000") & "*" & stNum & "*"
         End If
-        Call ATF(strFileName, raw_stream, InstData, ErrMsg, 0)
+        Call ATF(strFileName, raw_stream, strFileType, ErrMsg, 0)
         ' Success leaves here, before the handler. An ErrMsg from FTA jumps to the handler with no
         ' runtime error set.
         If ErrMsg = "" Then mRenumberOk = True : Exit Sub

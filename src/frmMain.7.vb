@@ -24,7 +24,7 @@ Partial Public Class frmMain
         Dim arr(9999) As Short
         Dim Desc As String = ""
         Dim llRec As String = ""
-        Dim i, n, x1, y1, PidsDesAdded, SSNtoAdd As Short
+        Dim i, n, x1, y1, PidsDesAdded, PartNum As Short
         Dim inPart, EndRecord, DummyCount As Short
         Dim dir(10) As Double
         Dim AzElement As String = ""
@@ -35,7 +35,7 @@ Partial Public Class frmMain
         Dim CurrentSSN() As String
         Dim Pid As String = ""
         Dim Pid_od As String = ""
-        Dim desFile As String = ""
+        Dim ErrMsg As String = ""
 
         ' These start with one element before being passed on, which drops the 9999-element sizes
         ' declared above.
@@ -46,7 +46,7 @@ Partial Public Class frmMain
         On Error GoTo err_handler
 
         ' Val returns 0 for a cancelled or non-numeric entry.
-        SSNtoAdd = Val(InputBox("Enter level part number:", "Add Dummy Point", ""))
+        PartNum = Val(InputBox("Enter level part number:", "Add Dummy Point", ""))
 
         Dim des_dir As String = GetSetting(My.Application.Info.Title, "Settings", "DesDirectory", "")
         If FileIO.FileSystem.DirectoryExists(des_dir) Then
@@ -75,10 +75,10 @@ Partial Public Class frmMain
 
         bbkfile = OFD1.FileName
 
-        ' A non-empty desFile after reading is shown as a message and stops the run.
-        ReadDFile(bbkfile, desFile)
-        If desFile <> "" Then
-            MsgBox(desFile)
+        ' A non-empty ErrMsg after reading is shown as a message and stops the run.
+        ReadDFile(bbkfile, ErrMsg)
+        If ErrMsg <> "" Then
+            MsgBox(ErrMsg)
             Exit Sub
         End If
 
@@ -92,7 +92,7 @@ Partial Public Class frmMain
             ' belong to the chosen part.
             Select Case Mid(Pid_od, 8, 2)
                 Case "10"
-                    If (Val(Mid(Pid_od, 19, 4)) = SSNtoAdd) Or (SSNtoAdd = 0) Then
+                    If (Val(Mid(Pid_od, 19, 4)) = PartNum) Or (PartNum = 0) Then
                         inPart = 1
                     Else
                         inPart = 0
@@ -141,8 +141,8 @@ Partial Public Class frmMain
 
         FileClose(x1)
 
-        CreateBbkArray(BbkRecs, IndexToD, desFile)
-        BuildNeighbor(SSNtoAdd, dbmatrix, k, EndRecord, CurrentSSN, n, BbkRecs)
+        CreateBbkArray(BbkRecs, IndexToD, ErrMsg)
+        BuildNeighbor(PartNum, dbmatrix, k, EndRecord, CurrentSSN, n, BbkRecs)
 
         ' A k of 10000 is treated as no running records.
         If k = 10000 Then
@@ -274,9 +274,9 @@ err_handler:
         ' With no arguments, FileClose closes every open file, including one opened for append.
         FileClose()
 
-        MsgBox(Err.Description & vbCrLf & desFile, MsgBoxStyle.Exclamation, "mnuAddDummyDesc")
+        MsgBox(Err.Description & vbCrLf & ErrMsg, MsgBoxStyle.Exclamation, "mnuAddDummyDesc")
 
-        SaveErrorInfo(Err.Description, desFile, Me.Name, "mnuAddDummyDesc.Click")
+        SaveErrorInfo(Err.Description, ErrMsg, Me.Name, "mnuAddDummyDesc.Click")
 
 
     End Sub
@@ -354,7 +354,7 @@ err_handler:
                         k = k + 1
                         ReDim Preserve Currentpid(k)
                         ' Each mismatch grows the list by one and is reported after the copy.
-                        Currentpid(k) = CShort(i) 'Not inserted in D-file
+                        Currentpid(k) = i 'Not inserted in D-file
                     End If
 
                 Case "*90*", "*92*"

@@ -16,13 +16,13 @@ Partial Public Class frmMain
         Dim Sup() As Short
         Dim counter As Short, temp As Short, cont As Boolean
         Dim CountHgz As Short
-        Dim Str9() As String, Desig As String = ""
+        Dim arrRestart() As String, strFileType As String = ""
         Dim File1 As Short, File2 As Short, Trans As String = "", Dir As String
         Dim Str As String = "", StrDesig As String = "", Mess As String = "", strPid As String = ""
         Dim strUID As String = ""
         Dim intSSN As Short, intCount As Short, intSeqNum As Short
         Dim DisplayMess As String = ""
-        ReDim Str9(0) : Dir = ""
+        ReDim arrRestart(0) : Dir = ""
         On Error GoTo CancelPressed
 
         Dir = GetSetting(My.Application.Info.Title, "Settings", "LastDesDirectory", "")
@@ -57,11 +57,11 @@ Partial Public Class frmMain
 
         ReDim Preserve Sup(0)
         Trans = OFD1.FileName
-        FTA(Trans, Str9, Desig, Mess, False)
+        FTA(Trans, arrRestart, strFileType, Mess, False)
         If Mess <> "" Then GoTo CancelPressed
 
-        For counter = LBound(Str9) To UBound(Str9)
-            Str = Str9(counter)
+        For counter = LBound(arrRestart) To UBound(arrRestart)
+            Str = arrRestart(counter)
             ' A restart row counts only if columns 1-4 hold the SSN, columns 5-6 are blank and
             ' columns 7-12 hold a PID. Rows that don't fit this layout are skipped.
             If Trim$(VB.Left(Str, 4)) <> "" And Mid(Str, 5, 2) = "  " And Trim$(Mid(Str, 7, 6)) <> "" Then
@@ -401,16 +401,16 @@ CancelPressed:
 
     Private Sub mnuChangeElev_Click(sender As System.Object, e As System.EventArgs) Handles mnuChangeElev.Click
         Dim strDesc As String = ""
-        Dim temp6 As String = ""
+        Dim ErrMsg As String = ""
 
         On Error GoTo CancelPressed
 
         ' A UNIX-format observation file is converted first. If the conversion reports a message,
         ' the list form is not opened.
         If FType(BbkObsFile) = "TEXT - UNIX" Then
-            Call UTD(BbkObsFile, temp6)
-            If temp6 <> "" Then
-                MsgBox(temp6)
+            Call UTD(BbkObsFile, ErrMsg)
+            If ErrMsg <> "" Then
+                MsgBox(ErrMsg)
                 Exit Sub
             End If
         End If
@@ -423,8 +423,8 @@ CancelPressed:
 
 CancelPressed:
         FileClose()
-        MsgBox(Err.Description & vbCrLf & temp6, MsgBoxStyle.Exclamation, "mnuChangeElev.Click")
-        SaveErrorInfo(Err.Description, temp6, Me.Name, "mnuChangeElev.Click")
+        MsgBox(Err.Description & vbCrLf & ErrMsg, MsgBoxStyle.Exclamation, "mnuChangeElev.Click")
+        SaveErrorInfo(Err.Description, ErrMsg, Me.Name, "mnuChangeElev.Click")
         Exit Sub
     End Sub
 

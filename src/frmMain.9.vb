@@ -266,7 +266,7 @@ EH:     FileClose()
     Sub EditFile(ByRef FName As String, ByRef intWidth As Short, Optional ByRef EditFileMode As String = "")
         On Error GoTo EH
         Dim fnum, x As Short
-        Dim brake As Integer
+        Dim intLastLine As Integer
         Dim TextFile() As String
         If My.Computer.FileSystem.FileExists(FName) Then '    IF FILE DOESN'T EXIST THEN '              EXIT
             fnum = FreeFile() '                           OPEN THE NEXT FREE FILENUMBER
@@ -283,12 +283,12 @@ EH:     FileClose()
             frmEdit.EditFileName = FName '                                RECORD FILENAME HERE
             TextFile = Split(frmEdit.txtEdit.Text, vbNewLine) '      SPLIT FILE INTO A VECTOR
             ' UBound of the split gives the line count minus one.
-            brake = UBound(TextFile) '                                   FIND HOW MANY LINES ARE IN IT ON SCREEN
+            intLastLine = UBound(TextFile) '                                   FIND HOW MANY LINES ARE IN IT ON SCREEN
             If frmEdit.WindowState = FormWindowState.Normal Then '                THE NORMAL SIZE STATE
-                ' For example, for an 80-column file of 20 lines (brake = 19), the size requested
+                ' For example, for an 80-column file of 20 lines (intLastLine = 19), the size requested
                 ' is (85 * 8) by (24 * 17), or 680 by 408. A maximized or minimized editor keeps
                 ' its state.
-                frmEdit.SizeForm((intWidth + 5) * 8, (brake + 5) * 17, False, True, False) '                               SIZE IT BASED ON THE CHARACTER WIDTH OF FILE
+                frmEdit.SizeForm((intWidth + 5) * 8, (intLastLine + 5) * 17, False, True, False) '                               SIZE IT BASED ON THE CHARACTER WIDTH OF FILE
             End If
             ' ShowDialog is modal, so EditFile returns only after the editor closes.
             frmEdit.ShowDialog() '                                         THEN SHOW THE FORM
@@ -308,7 +308,7 @@ EH:     FileClose()
     End Sub
 
     Private Sub mnuChgTZ_Click(sender As Object, e As EventArgs) Handles mnuChgTZ.Click
-        Dim trecls As Boolean
+        Dim blnDST As Boolean
         Dim recnum As Short
         Dim recs() As String
         Dim ssn(HighSSN) As String
@@ -412,7 +412,7 @@ EH:     FileClose()
                                 End If
                             End If
                         End If
-                        Call GetTZ(cntry, st, cnty, formDate, tz, DST, trecls, msg)
+                        Call GetTZ(cntry, st, cnty, formDate, tz, DST, blnDST, msg)
 
                         'CHANGE FIELD AND ADD TO COUNTER
                         If tz <> "" And Mid(recs(recnum), 70, 1) <> tz Then numChgd += 1
