@@ -7,7 +7,7 @@ Option Explicit On
 Module modAbstract
 	
 	Public Sub GetLevelSpurs(ByRef Index As Short, ByRef SegStartPt As Short, ByRef SegEndPt As Short, ByRef TotSeg As Short, ByRef SprLvl As Short, ByRef LoopCode() As Short, ByRef LineOrder() As Short, ByRef RunThrough() As Boolean, ByRef SpurCode() As String, ByRef SpurLevel() As Short, ByRef SegPath() As String)
-		On Error GoTo Err_Renamed
+		On Error GoTo ErrHandler
 		
 		Dim Lvl As Short
 		
@@ -35,7 +35,7 @@ Module modAbstract
 		Exit Sub
 		
 ' After an error, Index, LineOrder and RunThrough keep whatever was set before the failure.
-Err_Renamed: 
+ErrHandler: 
 		MsgBox(Err.Description, MsgBoxStyle.OKOnly, "Get Level Spurs")
 		SaveErrorInfo(Err.Description, "", "modAbstract", "GetLevelSpurs")
 		

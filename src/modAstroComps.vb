@@ -4,8 +4,8 @@ Option Compare Binary
 Module modAstroComps
 	
 	''' <summary>
-	''' The sun is computed once, at the mid-time of the run. ThetaDeg (in degrees), Fang and
-	''' DistMet from GeoInv are also passed to getdt4.
+	''' The sun is computed once, at the mid-time of the run. ThetaDeg (in degrees) and DistM
+	''' from GeoInv are also passed to getdt4.
 	''' </summary>
 	Public Sub Predict(ByRef LatRad1 As Double, ByRef LonRad1 As Double, ByRef LatRad2 As Double, ByRef LonRad2 As Double, ByRef LocDate As Date, ByRef TZone As String, ByRef STime As Double, ByRef ETime As Double, ByRef MeanTemp As Double, ByRef MeanElev As Double, ByRef WCode As Short, ByRef SCode As Short, ByRef top_temp As Double, ByRef bot_temp As Double)
 		Dim RunTime As Double
@@ -24,18 +24,18 @@ Module modAstroComps
 		Dim A As Double
 		Dim b As Double
 		
-		Dim Fang As Double
+		Dim DistM As Double
 		Dim ThetaDeg As Double
-		Dim DistMet As Double
+		Dim BkAzRad As Double
 		
-		Dim LocLocTime As Date
+		Dim GmtDate As Date
 		
-		Dim TluY As Integer
+		Dim DayOfYear As Integer
 		
-		GeoInv(LatRad1, LonRad1, LatRad2, LonRad2, ThetaDeg, DistMet, Fang)
-		' The forward step is given half of Fang from the first point. Its SunLat and Lam become
+		GeoInv(LatRad1, LonRad1, LatRad2, LonRad2, ThetaDeg, BkAzRad, DistM)
+		' The forward step is given half of DistM from the first point. Its SunLat and Lam become
 		' the Lat and Lon used for the sun.
-		GeoFwd(LatRad1, LonRad1, SunLat, Lam, ThetaDeg, DistMet, Fang / 2)
+		GeoFwd(LatRad1, LonRad1, SunLat, Lam, ThetaDeg, BkAzRad, DistM / 2)
 		ThetaDeg = RadToDeg(ThetaDeg)
 		Lat = RadToDeg(SunLat)
 		Lon = RadToDeg(Lam)
@@ -45,19 +45,19 @@ Module modAstroComps
 		
 		FirstDay = DateSerial(Year(LocDate), 1, 1)
 		' Day of year with 1 January as 1, e.g. 1 February gives 32.
-		TluY = DateDiff(DateInterval.Day, FirstDay, LocDate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1
+		DayOfYear = DateDiff(DateInterval.Day, FirstDay, LocDate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1
 		
 		'Get GMT time
-		day_time(LocDate, RunTime, TZone, gmt, LocLocTime)
+		day_time(LocDate, RunTime, TZone, gmt, GmtDate)
 		
 		'Get Julian day number
-		GetJulian(LocLocTime, JulianDay, gmt)
+		GetJulian(GmtDate, JulianDay, gmt)
 		
 		'Get sun position
 		GetSunPos(JulianDay, Lat, Lon, A, b, RtAscen, Sun_Decl)
 		
 		'Get T_All
-		getdt4(ThetaDeg, A, b, Sun_Decl, MeanTemp, MeanElev, Fang, gmt, Lat, Lon, TluY, SCode, WCode, bot_temp, top_temp)
+		getdt4(ThetaDeg, A, b, Sun_Decl, MeanTemp, MeanElev, DistM, gmt, Lat, Lon, DayOfYear, SCode, WCode, bot_temp, top_temp)
 		
 	End Sub
 	''' <summary>

@@ -31,7 +31,7 @@ Module modCalcs
         ' Accepts degrees, minutes and seconds, returns the angle in degrees
 
         Dim sngHold As Double
-        Dim intMinus As Boolean
+        Dim blnMinus As Boolean
         Dim arrStrings() As String
         Dim intLen As Short
         Dim strTemp As String = ""
@@ -51,12 +51,12 @@ Module modCalcs
 
         '---Check for a minus
         If Left(strTemp, 1) = "-" Then
-            intMinus = True
+            blnMinus = True
             ' Only a leading "-" sets the sign. It is stripped before the separator test so it
             ' can't be taken for a dash separator.
             strTemp = Mid(strTemp, 2)
         Else
-            intMinus = False
+            blnMinus = False
         End If
 
         '---Define the sign separating the degrees, minutes and seconds
@@ -127,7 +127,7 @@ Module modCalcs
             sngHold = Val(strD) + Val(strM) / 60 + Val(strS) / 3600
 
             '---Add in the minus
-            If intMinus = True Then sngHold = -sngHold
+            If blnMinus = True Then sngHold = -sngHold
 
             '---All done, return the decimal value
             Return sngHold
@@ -390,7 +390,7 @@ Module modCalcs
                     ' gives " 2.5  ".
                     If NumDec(FormatStr, False) > NumDec(strHold, False) Then
                         '---We have a decimal point, but the number of decimals is too short
-                        strHold = strHold & Space(CShort(NumDec(FormatStr, False) - NumDec(strHold, False)))
+                        strHold = strHold & Space(NumDec(FormatStr, False) - NumDec(strHold, False))
                     End If
                 End If
             End If
@@ -514,7 +514,7 @@ FmtLatLonErrorMgs:
 
     Function FmtLatOrLon(ByRef strHemi As String, ByVal strLatOrLon As String, ByVal strFormat As String, ByVal intNumDec As Short) As String
         Dim arrSplit() As String
-        Dim intSign As Short
+        Dim intPos As Short
         Dim strMinWhole As String = ""
         Dim strMinDec As String = ""
         Dim strSecWhole As String = ""
@@ -563,12 +563,12 @@ FmtLatLonErrorMgs:
             ReDim arrSplit(2)
 
             '---Convert ##°##'##.# or ##°##'##"
-            intSign = InStr(strLatOrLon, Chr(248))
-            arrSplit(0) = Left(strLatOrLon, intSign - 1)
-            strLatOrLon = Mid(strLatOrLon, intSign + 1)
+            intPos = InStr(strLatOrLon, Chr(248))
+            arrSplit(0) = Left(strLatOrLon, intPos - 1)
+            strLatOrLon = Mid(strLatOrLon, intPos + 1)
 
-            intSign = InStr(strLatOrLon, "'")
-            arrSplit(1) = Left(strLatOrLon, intSign - 1)
+            intPos = InStr(strLatOrLon, "'")
+            arrSplit(1) = Left(strLatOrLon, intPos - 1)
 
             '---Check for a decimal minute
             If InStr(arrSplit(1), ".") > 0 Then
@@ -576,20 +576,20 @@ FmtLatLonErrorMgs:
                 arrSplit(2) = (Val(arrSplit(2)) * 60).ToString
                 arrSplit(1) = Left(arrSplit(1), InStr(arrSplit(1), ".") - 1)
             Else
-                strLatOrLon = Mid(strLatOrLon, intSign + 1)
-                intSign = InStr(strLatOrLon, """")
-                If intSign > 0 Then arrSplit(2) = Left(strLatOrLon, intSign - 1) Else arrSplit(2) = strLatOrLon
+                strLatOrLon = Mid(strLatOrLon, intPos + 1)
+                intPos = InStr(strLatOrLon, """")
+                If intPos > 0 Then arrSplit(2) = Left(strLatOrLon, intPos - 1) Else arrSplit(2) = strLatOrLon
             End If
         ElseIf InStr(strLatOrLon, Chr(176)) > 1 Then
             ReDim arrSplit(2)
 
             '---Convert ##X##'## or ##X##'##
-            intSign = InStr(strLatOrLon, Chr(176))
-            arrSplit(0) = Left(strLatOrLon, intSign - 1)
-            strLatOrLon = Mid(strLatOrLon, intSign + 1)
+            intPos = InStr(strLatOrLon, Chr(176))
+            arrSplit(0) = Left(strLatOrLon, intPos - 1)
+            strLatOrLon = Mid(strLatOrLon, intPos + 1)
 
-            intSign = InStr(strLatOrLon, "'")
-            arrSplit(1) = Left(strLatOrLon, intSign - 1)
+            intPos = InStr(strLatOrLon, "'")
+            arrSplit(1) = Left(strLatOrLon, intPos - 1)
 
             '---Check for a decimal minute
             If InStr(arrSplit(1), ".") > 0 Then
@@ -597,9 +597,9 @@ FmtLatLonErrorMgs:
                 arrSplit(2) = (Val(arrSplit(2)) * 60).ToString
                 arrSplit(1) = Left(arrSplit(1), InStr(arrSplit(1), ".") - 1)
             Else
-                strLatOrLon = Mid(strLatOrLon, intSign + 1)
-                intSign = InStr(strLatOrLon, """")
-                If intSign > 0 Then arrSplit(2) = Left(strLatOrLon, intSign - 1) Else arrSplit(2) = strLatOrLon
+                strLatOrLon = Mid(strLatOrLon, intPos + 1)
+                intPos = InStr(strLatOrLon, """")
+                If intPos > 0 Then arrSplit(2) = Left(strLatOrLon, intPos - 1) Else arrSplit(2) = strLatOrLon
             End If
         ElseIf InStr(strLatOrLon, "-") > 1 Then
             ' A "-", "," or space after the first character splits the text directly into parts.
@@ -1051,7 +1051,7 @@ FmtLatLonErrorMgs:
         ' Accepts degrees, minutes and seconds, returns the angle in radians
 
         Dim sngHold As Double
-        Dim intMinus As Boolean
+        Dim blnMinus As Boolean
         Dim intLen As Short
         Dim strTemp As String
         Dim strD As String = ""
@@ -1071,12 +1071,12 @@ FmtLatLonErrorMgs:
             ' A leading "S" or "E" makes the value negative, while "N" or "W" is only stripped.
             ' West therefore comes back positive and east negative.
             strTemp = Mid(strTemp, 2)
-            intMinus = True
+            blnMinus = True
         ElseIf Left(strTemp, 1) = "N" Or Left(strTemp, 1) = "W" Then
             strTemp = Mid(strTemp, 2)
-            intMinus = False
+            blnMinus = False
         Else
-            intMinus = False
+            blnMinus = False
         End If
 
         '---Define the sign separating the degrees, minutes and seconds
@@ -1147,7 +1147,7 @@ FmtLatLonErrorMgs:
             sngHold = Val(strD) + Val(strM) / 60 + Val(strS) / 3600
 
             '---Add in the minus
-            If intMinus Then sngHold = -sngHold
+            If blnMinus Then sngHold = -sngHold
 
             '---All done, return the decimal value
             Return DegToRad(sngHold)
@@ -1161,28 +1161,28 @@ FmtLatLonErrorMgs:
     ''' </summary>
     Public Function CompassDir(ByRef AzRad As Double) As String
         ' Half a sector, 11.25°. North is split into 0 to 11.25° and 348.75 to 360°.
-        Const XX As Double = Math.PI / 16
+        Const HalfSector As Double = Math.PI / 16
 
         '---Returns a compass direction (north, east, etc.) given an azimuth in radians
 
         CompassDir = ""
-        If AzRad >= 0 And AzRad < XX Then CompassDir = "N"
-        If AzRad >= XX And AzRad < XX * 3 Then CompassDir = "NNE"
-        If AzRad >= XX * 3 And AzRad < XX * 5 Then CompassDir = "NE"
-        If AzRad >= XX * 5 And AzRad < XX * 7 Then CompassDir = "ENE"
-        If AzRad >= XX * 7 And AzRad < XX * 9 Then CompassDir = "E"
-        If AzRad >= XX * 9 And AzRad < XX * 11 Then CompassDir = "ESE"
-        If AzRad >= XX * 11 And AzRad < XX * 13 Then CompassDir = "SE"
-        If AzRad >= XX * 13 And AzRad < XX * 15 Then CompassDir = "SSE"
-        If AzRad >= XX * 15 And AzRad < XX * 17 Then CompassDir = "S"
-        If AzRad >= XX * 17 And AzRad < XX * 19 Then CompassDir = "SSW"
-        If AzRad >= XX * 19 And AzRad < XX * 21 Then CompassDir = "SW"
-        If AzRad >= XX * 21 And AzRad < XX * 23 Then CompassDir = "WSW"
-        If AzRad >= XX * 23 And AzRad < XX * 25 Then CompassDir = "W"
-        If AzRad >= XX * 25 And AzRad < XX * 27 Then CompassDir = "WNW"
-        If AzRad >= XX * 27 And AzRad < XX * 29 Then CompassDir = "NW"
-        If AzRad >= XX * 29 And AzRad < XX * 31 Then CompassDir = "NNW"
-        If AzRad >= XX * 31 And AzRad < Math.PI * 2 Then CompassDir = "N"
+        If AzRad >= 0 And AzRad < HalfSector Then CompassDir = "N"
+        If AzRad >= HalfSector And AzRad < HalfSector * 3 Then CompassDir = "NNE"
+        If AzRad >= HalfSector * 3 And AzRad < HalfSector * 5 Then CompassDir = "NE"
+        If AzRad >= HalfSector * 5 And AzRad < HalfSector * 7 Then CompassDir = "ENE"
+        If AzRad >= HalfSector * 7 And AzRad < HalfSector * 9 Then CompassDir = "E"
+        If AzRad >= HalfSector * 9 And AzRad < HalfSector * 11 Then CompassDir = "ESE"
+        If AzRad >= HalfSector * 11 And AzRad < HalfSector * 13 Then CompassDir = "SE"
+        If AzRad >= HalfSector * 13 And AzRad < HalfSector * 15 Then CompassDir = "SSE"
+        If AzRad >= HalfSector * 15 And AzRad < HalfSector * 17 Then CompassDir = "S"
+        If AzRad >= HalfSector * 17 And AzRad < HalfSector * 19 Then CompassDir = "SSW"
+        If AzRad >= HalfSector * 19 And AzRad < HalfSector * 21 Then CompassDir = "SW"
+        If AzRad >= HalfSector * 21 And AzRad < HalfSector * 23 Then CompassDir = "WSW"
+        If AzRad >= HalfSector * 23 And AzRad < HalfSector * 25 Then CompassDir = "W"
+        If AzRad >= HalfSector * 25 And AzRad < HalfSector * 27 Then CompassDir = "WNW"
+        If AzRad >= HalfSector * 27 And AzRad < HalfSector * 29 Then CompassDir = "NW"
+        If AzRad >= HalfSector * 29 And AzRad < HalfSector * 31 Then CompassDir = "NNW"
+        If AzRad >= HalfSector * 31 And AzRad < Math.PI * 2 Then CompassDir = "N"
 
     End Function
 
@@ -2084,13 +2084,13 @@ ErrorHandler:
 
         Dim intChrCnt As Short
         Dim blnReturn As Boolean
-        Dim intLen As Short
+        Dim intChrCode As Short
 
         blnReturn = True
 
         For intChrCnt = 1 To Len(strTemp)
-            intLen = Asc(Mid(strTemp, intChrCnt, 1))
-            If intLen < 65 Or intLen > 90 Then
+            intChrCode = Asc(Mid(strTemp, intChrCnt, 1))
+            If intChrCode < 65 Or intChrCode > 90 Then
                 blnReturn = False
                 Exit For
             End If
@@ -2166,7 +2166,7 @@ ErrorHandler:
     ''' <summary>
     ''' "North Base Line" gives "NBL". Empty parts from doubled spaces add nothing.
     ''' </summary>
-    Public Function GetFirstLetters(ByRef InputString_Renamed As String) As String
+    Public Function GetFirstLetters(ByRef strInput As String) As String
 
         Dim I As Short
         Dim ss() As String
@@ -2174,7 +2174,7 @@ ErrorHandler:
 
         hold = ""
 
-        ss = Split(InputString_Renamed, " ")
+        ss = Split(strInput, " ")
 
         For I = LBound(ss) To UBound(ss)
             ss(I) = Left(ss(I), 1)
@@ -2645,15 +2645,15 @@ ErrorHandler:
         '  remove that for other strings?).
 
         Dim ss() As String
-        Dim U_Case As String
+        Dim strLower As String
         Dim Temp As Short
 
         If Len(strTitle) = 0 Then Tcase = "" : Exit Function
         ' Everything is lowercased first, so "ABC" gives "Abc".
-        U_Case = LCase(strTitle)
+        strLower = LCase(strTitle)
 
-        If InStr(1, U_Case, " ") > 0 Then
-            ss = Split(U_Case, " ")
+        If InStr(1, strLower, " ") > 0 Then
+            ss = Split(strLower, " ")
 
             For Temp = LBound(ss) To UBound(ss)
                 Select Case ss(Temp)
@@ -2669,9 +2669,9 @@ ErrorHandler:
             Next Temp
 
             Tcase = Join(ss, " ")
-        ElseIf InStr(1, U_Case, "\") > 0 Then
+        ElseIf InStr(1, strLower, "\") > 0 Then
             ' Backslash segments are capitalised only when the text has no space.
-            ss = Split(U_Case, "\")
+            ss = Split(strLower, "\")
 
             For Temp = LBound(ss) To UBound(ss)
                 Mid(ss(Temp), 1, 1) = UCase(Mid(ss(Temp), 1, 1))
@@ -2679,7 +2679,7 @@ ErrorHandler:
 
             Tcase = Join(ss, "\")
         Else
-            Tcase = UCase(Left(U_Case, 1)) & Mid(U_Case, 2)
+            Tcase = UCase(Left(strLower, 1)) & Mid(strLower, 2)
         End If
 
     End Function 'Function Tcase

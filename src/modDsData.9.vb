@@ -86,7 +86,7 @@ Partial Module modDsdata
     '=======================================================================================
     Public Sub FindLandMarkNR(ByVal strDatFileName As String, ByVal strNoMkPidFName As String, ByRef intNumPids As Integer, ByRef ErrMsg As String)
         '=======================================================================================
-        'Finds points with designations that resemble SET landmarks (Tank, Toew, Mast, etc.),
+        'Finds points with designations that resemble SET landmarks (Tank, Tower, Mast, etc.),
         '   that have nmoments NR attached.
         '   Writes Pids to arrPids().
         Dim arrPids(0) As String     'Variable length array of pids

@@ -984,17 +984,17 @@ L0:
     ''' anywhere makes it the separator instead of "\".
     ''' </summary>
     Public Function FixFName(ByRef strFileName As String) As String
-        Dim intExt As Short
+        Dim intSlash As Short
         Dim strFName As String
         Dim strFPath As String = ""
         If InStr(1, strFileName, "/") > 0 Then
-            intExt = InStrRev(strFileName, "/")
+            intSlash = InStrRev(strFileName, "/")
         Else
-            intExt = InStrRev(strFileName, "\")
+            intSlash = InStrRev(strFileName, "\")
         End If
-        If intExt > 0 Then
-            strFPath = Left(strFileName, intExt)
-            strFName = Mid(strFileName, intExt + 1)
+        If intSlash > 0 Then
+            strFPath = Left(strFileName, intSlash)
+            strFName = Mid(strFileName, intSlash + 1)
             strFName = Replace(strFName, " ", "_")
             Return strFPath & strFName
         Else
@@ -1063,13 +1063,13 @@ L0:
     ''' neither, the whole string is returned.
     ''' </summary>
     Public Function GetFNameExt(ByRef strFileName As String) As String
-        Dim intExt As Short
+        Dim intSlash As Short
         If InStr(1, strFileName, "/") > 0 Then
-            intExt = InStrRev(strFileName, "/")
+            intSlash = InStrRev(strFileName, "/")
         Else
-            intExt = InStrRev(strFileName, "\")
+            intSlash = InStrRev(strFileName, "\")
         End If
-        Return Mid(strFileName, intExt + 1)
+        Return Mid(strFileName, intSlash + 1)
     End Function
 
     'Sort the lines of a text file or any file with lines terminated by a line feed
@@ -1079,7 +1079,7 @@ L0:
         Dim strFiCon As String = ""
         Dim strFileArr() As String
         Dim strLastLine As String = ""
-        Dim blnDos As Boolean
+        Dim blnUnix As Boolean
 
         ErrMsg = ""
         On Error GoTo ErrorHandler
@@ -1100,10 +1100,10 @@ L0:
         ' are split and written with LF, and a CR-only file is treated as one line.
         If InStr(strFiCon, vbCrLf) > 0 Then
             strFileArr = Split(strFiCon, vbCrLf)
-            blnDos = False
+            blnUnix = False
         Else
             strFileArr = Split(strFiCon, vbLf)
-            blnDos = True
+            blnUnix = True
         End If
         SortStringList(strFileArr, 1)
         FileOpen(intFNum1, strFileName, OpenMode.Output)
@@ -1112,7 +1112,7 @@ L0:
             ' file can shrink.
             If strFileArr(intK) <> strLastLine Then
                 If Trim(strFileArr(intK)) <> "" Then
-                    If blnDos Then
+                    If blnUnix Then
                         Print(intFNum1, strFileArr(intK) & vbLf)
                     Else
                         PrintLine(intFNum1, strFileArr(intK))
@@ -1267,7 +1267,7 @@ ErrorHandler:
     Public Sub LoadCombo(ByVal strSrcFileName As String, ByRef cbo As ComboBox, intChar As Integer, ByRef ErrMsg As String)
         Dim strFileType As String = ""
         Dim strText() As String = {""}
-        Dim intPartnerCompensationI As Integer
+        Dim intI As Integer
         Dim intMaxLen As Short
         Dim intWidth As Short
         intWidth = Val(cbo.Font.Size)
@@ -1275,10 +1275,10 @@ ErrorHandler:
         FTA(strSrcFileName, strText, strFileType, ErrMsg)
         If ErrMsg <> "" Then Exit Sub
 
-        For intPartnerCompensationI = LBound(strText) To UBound(strText)
-            strText(intPartnerCompensationI) = Replace(strText(intPartnerCompensationI), ";", " ")
-            If Trim(strText(intPartnerCompensationI)) <> "" Then cbo.Items.Add(RTrim(strText(intPartnerCompensationI)))
-            If Len(RTrim(strText(intPartnerCompensationI))) > intMaxLen Then intMaxLen = Len(RTrim(strText(intPartnerCompensationI)))
+        For intI = LBound(strText) To UBound(strText)
+            strText(intI) = Replace(strText(intI), ";", " ")
+            If Trim(strText(intI)) <> "" Then cbo.Items.Add(RTrim(strText(intI)))
+            If Len(RTrim(strText(intI))) > intMaxLen Then intMaxLen = Len(RTrim(strText(intI)))
         Next
 
         ' The width is the longest line times the font size, so 40 characters at 9 pt gives 360
@@ -1552,7 +1552,7 @@ L0:
         Dim intNumRows As Integer
         Dim strLines() As String
         Dim intMaxLen As Short
-        Dim strEOL As String = ""
+        Dim strErrMsg As String = ""
         Dim frmViewer As New frmEdit
         Dim intFontSize As Integer = Val(GetSetting(My.Application.Info.Title, "Settings", "Font Size", "10"))
         Dim intWidth As Integer
@@ -1567,9 +1567,8 @@ L0:
         GoTo L0
 ErrorHandler:
         FileClose()
-        ' strEOL carries the error text here, not a line ending.
-        MsgBox(strEOL & vbCrLf & Err.Description, Title:="View File")
-        SaveErrorInfo(Err.Description, strEOL, "modFU", "ViewFile")
+        MsgBox(strErrMsg & vbCrLf & Err.Description, Title:="View File")
+        SaveErrorInfo(Err.Description, strErrMsg, "modFU", "ViewFile")
         Exit Sub
 
 L0:
@@ -1584,8 +1583,8 @@ L0:
                 frmViewer.EditFileName = FName
                 frmViewer.Tag = FName
                 frmViewer.Text = strCaption
-                FTS(FName, strTempText, ErrMsg:=strEOL)
-                If strEOL = "" Then
+                FTS(FName, strTempText, ErrMsg:=strErrMsg)
+                If strErrMsg = "" Then
                     If InStr(strTempText, vbCrLf) > 0 Then
                         frmViewer.txtEdit.Text = Replace(strTempText, vbCrLf, vbLf)
                         ' blnUnix False means the source had CRLF.
@@ -1598,7 +1597,7 @@ L0:
                     GoTo ErrorHandler
                 End If
             Else
-                strEOL = "File not found!"
+                strErrMsg = "File not found!"
                 GoTo ErrorHandler
             End If
         Else

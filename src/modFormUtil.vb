@@ -57,10 +57,10 @@ Module modFormUtil
 
     Public Sub LoadFormLocationSize(ByRef oForm As System.Windows.Forms.Form)
         Dim intCurrentScreen As Integer
-        Dim intScreenFormIsOn As Integer
-        Dim intScreenBottom As Integer
+        Dim intFormBottom As Integer
+        Dim intPrimaryScreen As Integer
         Dim intCount As Integer
-        Dim arrFormBounds() As Integer
+        Dim arrScreenBoundsLeft() As Integer
         Dim arrScreenBoundsTop() As Integer
         Dim arrScreenBoundsWidth() As Integer
         Dim arrScreenBoundsHeight() As Integer
@@ -105,20 +105,20 @@ Module modFormUtil
             End If
         End If
 
-        ' arrFormBounds holds each screen's left edge. All four arrays are indexed like
+        ' arrScreenBoundsLeft holds each screen's left edge. All four arrays are indexed like
         ' Screen.AllScreens.
-        ReDim arrFormBounds(Screen.AllScreens.Length - 1)
+        ReDim arrScreenBoundsLeft(Screen.AllScreens.Length - 1)
         ReDim arrScreenBoundsTop(Screen.AllScreens.Length - 1)
         ReDim arrScreenBoundsWidth(Screen.AllScreens.Length - 1)
         ReDim arrScreenBoundsHeight(Screen.AllScreens.Length - 1)
 
         'This gets the bounds of the screens and which is the primary screen.
         For intCount = 0 To Screen.AllScreens.Length - 1
-            arrFormBounds(intCount) = Screen.AllScreens(intCount).Bounds.Left
+            arrScreenBoundsLeft(intCount) = Screen.AllScreens(intCount).Bounds.Left
             arrScreenBoundsTop(intCount) = Screen.AllScreens(intCount).Bounds.Top
             arrScreenBoundsWidth(intCount) = Screen.AllScreens(intCount).Bounds.Width
             arrScreenBoundsHeight(intCount) = Screen.AllScreens(intCount).Bounds.Height
-            If Screen.AllScreens(intCount).Primary Then intScreenBottom = intCount
+            If Screen.AllScreens(intCount).Primary Then intPrimaryScreen = intCount
         Next intCount
 
         intCurrentScreen = -1
@@ -130,7 +130,7 @@ Module modFormUtil
             ' the form's left edge is taken. With screen 0 at Left 0 and Width 1920, a form at
             ' Left 1914 gives 1919 and stays on screen 0. At Left 1916 it gives 1921, and the next
             ' screen is tried.
-            If oForm.Left + 5 < arrFormBounds(intCount) + arrScreenBoundsWidth(intCount) Then
+            If oForm.Left + 5 < arrScreenBoundsLeft(intCount) + arrScreenBoundsWidth(intCount) Then
                 intCurrentScreen = intCount
                 Exit For
             End If
@@ -155,10 +155,10 @@ Module modFormUtil
         ' This holds the form's bottom edge, which is compared with the screen's bottom edge. With a
         ' screen at Top 0 with Height 1080, a form at Top 700 with Height 500 has its bottom at 1200, so it
         ' is moved up to the screen's top.
-        intScreenFormIsOn = oForm.Top + oForm.Height
+        intFormBottom = oForm.Top + oForm.Height
         'This checks if form is on the current screen. If not the form
         'is moved to the monitor's top.
-        If intScreenFormIsOn > arrScreenBoundsTop(intCurrentScreen) + arrScreenBoundsHeight(intCurrentScreen) Then _
+        If intFormBottom > arrScreenBoundsTop(intCurrentScreen) + arrScreenBoundsHeight(intCurrentScreen) Then _
             oForm.Top = arrScreenBoundsTop(intCurrentScreen)
     End Sub
 

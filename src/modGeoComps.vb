@@ -403,14 +403,14 @@ Errhappened:
         gc = Math.Sqrt((Sa * Sa) + ((Gb - Aa * Sa) / (2 * Sa - Gd))) - Sa
         PhiRad = Math.Atan((dbla * (1 - gc * gc)) / (2 * Kz * gc))
         EHtM = (Sd - dbla * gc) * Math.Cos(PhiRad) + (Z - Kz) * Math.Sin(PhiRad)
-        Dim buh As Double
-        buh = Math.Atan2(Y, X)
-        If (buh < 0.0#) Then
-            buh = buh + (2 * Math.PI)
+        Dim EastLon As Double
+        EastLon = Math.Atan2(Y, X)
+        If (EastLon < 0.0#) Then
+            EastLon = EastLon + (2 * Math.PI)
         End If
-        ' Longitude comes back positive west in (0, 2π]. For example, X = 0, Y = 1 gives buh = π/2
+        ' Longitude comes back positive west in (0, 2π]. For example, X = 0, Y = 1 gives EastLon = π/2
         ' and LamRad = 3π/2, and a point on the positive X axis gives 2π, not 0.
-        LamRad = (2 * Math.PI) - buh
+        LamRad = (2 * Math.PI) - EastLon
     End Sub
 
     Public Sub GeoFwd2(ByRef glat1 As Double, ByRef glon1 As Double, ByRef glat2 As Double, ByRef glon2 As Double, ByRef faz As Double, ByRef baz As Double, ByRef S As Double)
@@ -598,7 +598,6 @@ Errhappened:
         'quad number conversion
         Dim latd As Integer, lats As Integer, Lond As Integer, Lons As Integer, qual As Integer
         Dim LatSec As Double, lons2 As Double, LatMtot As Double, LonMTot As Double
-        Dim q As String
         ' Fields are read at fixed positions, matching the FixLat and FixLon padding; Val turns
         ' anything non-numeric into 0.
         latd = Val(Left(strLatDMS, 2))
@@ -626,10 +625,9 @@ Errhappened:
                         qual = 4
                 End Select
         End Select
-        ' Lat "453015" and lon "0751000" give 30.25′ and 10′, so qual is 1 and q is 45·10000 +
+        ' Lat "453015" and lon "0751000" give 30.25′ and 10′, so qual is 1 and the result is 45·10000 +
         ' 75·10 + 1 = "450751".
-        q = latd * 10000 + Lond * 10 + qual
-        Return q
+        Return latd * 10000 + Lond * 10 + qual
     End Function
 
     Public Sub Centroid(ByRef arrPhiRad() As Double, ByRef arrLamrad() As Double, ByRef PhiRadMn As Double, ByRef LamRadMn As Double,

@@ -575,7 +575,7 @@ ReadDESErr:
 
     End Function
 
-    Public Sub GetTolDistLimit(ByRef Order As String, ByRef Class_Renamed As String)
+    Public Sub GetTolDistLimit(ByRef Order As String, ByRef VClass As String)
 
         ' Reads the maximum allowable collimation and reading error from
         ' Defaults.txt.  Also sets the setup and run imbalance limits, the
@@ -591,13 +591,13 @@ ReadDESErr:
         ' other class, 2 for second-order class 1, 3 for second-order other class, and 4 for any
         ' other order.
         If Order = "1" Then
-            If Class_Renamed = "1" Then
+            If VClass = "1" Then
                 LoopNdx = 0
             Else
                 LoopNdx = 1
             End If
         ElseIf Order = "2" Then
-            If Class_Renamed = "1" Then
+            If VClass = "1" Then
                 LoopNdx = 2
             Else
                 LoopNdx = 3
@@ -1141,10 +1141,10 @@ ReadDESErr:
 
         ' gets the connecting landscape from Abstract array and stores it in ConnLS array.
         Dim Ndx As Integer, ConnLSIdx As Short
-        Dim DualSSN As String, SecHarmonicSSN As String, FundShrtLvl As String
+        Dim StartSSN As String, EndSSN As String, FundShrtLvl As String
         Dim InLine As String, FundLngLvl As String
         Dim AvgVal As String
-        On Error GoTo gblsSortError
+        On Error GoTo ErrHandler
 
         ErrMsg = ""
         ReDim arrConnLS(0)
@@ -1155,32 +1155,32 @@ ReadDESErr:
             If Left(InLine, 1) = "@" Then Exit Sub
             If Mid(InLine, 23, 9) = "ELEVATION" Then Exit Sub
 
-            ' After a marker line, the next line gives DualSSN and the shorter length, and the one
-            ' after gives SecHarmonicSSN and the longer length. The smaller positive length is
+            ' After a marker line, the next line gives StartSSN and the shorter length, and the one
+            ' after gives EndSSN and the longer length. The smaller positive length is
             ' kept.
             If Left(InLine, 6) = "--  --" Or Left(InLine, 6) = "******" Then
                 'This is a path element record
 
-                DualSSN = Left(arrAbstract(Ndx + 1), 4)   'name of possible start node of connecting landscape
+                StartSSN = Left(arrAbstract(Ndx + 1), 4)   'name of possible start node of connecting landscape
                 FundShrtLvl = Mid(arrAbstract(Ndx + 1), 67, 6) 'length of loop, or fundemental shorter level (m)
                 FundLngLvl = Mid(arrAbstract(Ndx + 2), 67, 6)
                 AvgVal = Mid(arrAbstract(Ndx + 1), 97, 10) 'weighted average of fundemental shorter and longer level lines
-                SecHarmonicSSN = Left(arrAbstract(Ndx + 2), 4)   'name of possible end node of connecting landscape
+                EndSSN = Left(arrAbstract(Ndx + 2), 4)   'name of possible end node of connecting landscape
 
                 If (Val(FundLngLvl) > 0) And (Val(FundLngLvl) < Val(FundShrtLvl)) Then
                     FundShrtLvl = FundLngLvl
                 End If
 
-                If Val(DualSSN) > 0 And Val(SecHarmonicSSN) > 0 Then
+                If Val(StartSSN) > 0 And Val(EndSSN) > 0 Then
                     ConnLSIdx = ConnLSIdx + 1
                     ReDim Preserve arrConnLS(ConnLSIdx)
-                    arrConnLS(ConnLSIdx) = DualSSN & " " & SecHarmonicSSN & " " & FundShrtLvl & " " & AvgVal
+                    arrConnLS(ConnLSIdx) = StartSSN & " " & EndSSN & " " & FundShrtLvl & " " & AvgVal
                 End If
             End If
         Next Ndx
 
         Exit Sub
-gblsSortError:
+ErrHandler:
         ErrMsg = Err.Description
 
     End Sub
@@ -1207,7 +1207,7 @@ gblsSortError:
         Dim ShortLine() As Integer
         Dim SecLine As String = ""
         Dim blnMarkIsTied As Boolean
-        Dim ClosureBond(modWriteDesc.HighSSN) As Boolean
+        Dim blnListed(modWriteDesc.HighSSN) As Boolean
         Dim strCategory As String = ""
         Dim NewDif As Double
         Dim ElevArr(modWriteDesc.HighSSN) As Double
@@ -1290,11 +1290,11 @@ gblsSortError:
                     PubMark(SSN) = Trim(Mid(InLine, 62, 6))
                     If Trim(LatLon(SSN)) = "" Then LatLon(SSN) = Mid(InLine, 68)
 
-                    ' ClosureBond keeps each mark to one list entry. It is cleared and reused
+                    ' blnListed keeps each mark to one list entry. It is cleared and reused
                     ' below to collect published marks once each.
-                    If ClosureBond(SSN) = False Then
+                    If blnListed(SSN) = False Then
                         frmSelectPoints.lstPoints.Items.Add(Format(SSN, "0000") & " " & Des(SSN))
-                        ClosureBond(SSN) = True
+                        blnListed(SSN) = True
                     End If
             End Select
         Next
@@ -1416,16 +1416,16 @@ gblsSortError:
 
             'Collect the published bench marks that were tied
             ReDim ShortLine(0)
-            ReDim ClosureBond(modWriteDesc.HighSSN)
+            ReDim blnListed(modWriteDesc.HighSSN)
             ElevPtr = 0
             For i = LBound(arrLVarray) To UBound(arrLVarray)
                 If Val(Mid(arrLVarray(i), 8, 2)) = 30 Then
                     SSN = CShort(Val(Mid(arrLVarray(i), 11, 4)))
                     ' Only marks flagged blnEBM are collected, in *30* order and once each.
-                    If blnEBM(SSN) = True And ClosureBond(SSN) = False Then
+                    If blnEBM(SSN) = True And blnListed(SSN) = False Then
                         ReDim Preserve ShortLine(ElevPtr)
                         ShortLine(ElevPtr) = SSN
-                        ClosureBond(SSN) = True
+                        blnListed(SSN) = True
                         ElevPtr = ElevPtr + 1
                     End If
                 End If
@@ -1861,7 +1861,7 @@ SHBDErr:
         '   RodCalCorr is returned correction
 
         Dim Fn1 As Short, InLine As String = "", Ndx As Short
-        Dim RdNum As String = ""
+        Dim LstFile As String = ""
         Static Rod1() As Double, Rod2() As Double, Rod3() As Double, Rod4() As Double
         Static RndNumOne As String = ""
         Static RND2 As String = ""
@@ -1871,19 +1871,19 @@ SHBDErr:
         ErrMsg = ""
 
         'determine rod serial number detailed file based on which rod is read
-        RdNum = "XXXXXXXX.LST"
+        LstFile = "XXXXXXXX.LST"
 
         ' Builds the file name by padding the serial to 8 characters with X. For example, "12345"
         ' becomes "12345XXX.LST". A copy in the working folder takes precedence over the support
         ' folder.
-        RdNum = Trim(RodSerial) & Mid(RdNum, Len(Trim(RodSerial)) + 1)
+        LstFile = Trim(RodSerial) & Mid(LstFile, Len(Trim(RodSerial)) + 1)
 
-        If System.IO.File.Exists(RdNum) = False Then
-            RdNum = SupportFilePath & RdNum
+        If System.IO.File.Exists(LstFile) = False Then
+            LstFile = SupportFilePath & LstFile
         End If
 
         ' The file must exist even when the tables for this serial are already cached.
-        If System.IO.File.Exists(RdNum) = False Then
+        If System.IO.File.Exists(LstFile) = False Then
             ErrMsg = "Detailed rod calibration (.LST) file not found!"
             Exit Sub
         End If
@@ -1892,7 +1892,7 @@ SHBDErr:
         ' are reloaded only when the serial for that slot changes.
         If RodNum = 1 And RndNumOne <> RodSerial Then
             Fn1 = FreeFile()
-            FileOpen(Fn1, RdNum, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
+            FileOpen(Fn1, LstFile, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
 
             If EOF(Fn1) = False Then
                 InLine = LineInput(Fn1)
@@ -1947,7 +1947,7 @@ SHBDErr:
         ElseIf RodNum = 2 And RND2 <> RodSerial Then
 
             Fn1 = FreeFile()
-            FileOpen(Fn1, RdNum, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
+            FileOpen(Fn1, LstFile, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
 
             If EOF(Fn1) = False Then
                 InLine = LineInput(Fn1)
@@ -2103,7 +2103,7 @@ Restore_Err:
         ' levelling took place, and write the run dates into the *10* record.
 
         Dim i As Integer
-        Dim z As String = "", z2 As String = "", brr() As String, BegDt As Date, EndDt As Date
+        Dim z As String = "", z2 As String = "", brr() As String, LatestDt As Date, EarliestDt As Date
 
         On Error GoTo UpdtRunErr
 
@@ -2113,25 +2113,25 @@ Restore_Err:
 
         If ErrMsg <> "" Then Exit Sub
 
-        EndDt = Today
+        EarliestDt = Today
 
         For i = LBound(brr) To UBound(brr)
             If Mid(brr(i), 8, 2) = "40" Then
                 'Levelling record
                 z = Mid(brr(i), 13, 2) & "/" & Mid(brr(i), 15, 2) & "/" & Mid(brr(i), 11, 2)
                 If IsDate(z) = True Then
-                    ' BegDt tracks the latest date and EndDt the earliest. With no valid dates
+                    ' LatestDt tracks the latest date and EarliestDt the earliest. With no valid dates
                     ' they stay at 0001-01-01 and today.
-                    If CDate(z) > BegDt Then BegDt = CDate(z)
-                    If CDate(z) < EndDt Then EndDt = CDate(z)
+                    If CDate(z) > LatestDt Then LatestDt = CDate(z)
+                    If CDate(z) < EarliestDt Then EarliestDt = CDate(z)
                 End If
             End If
 
             If Mid(brr(i), 8, 2) = "91" Then
                 z = Mid(brr(i), 67, 2) & "/" & Mid(brr(i), 69, 2) & "/" & Mid(brr(i), 65, 2)
                 If IsDate(z) = True Then
-                    If CDate(z) > BegDt Then BegDt = CDate(z)
-                    If CDate(z) < EndDt Then EndDt = CDate(z)
+                    If CDate(z) > LatestDt Then LatestDt = CDate(z)
+                    If CDate(z) < EarliestDt Then EarliestDt = CDate(z)
                 End If
             End If
         Next i
@@ -2141,8 +2141,8 @@ Restore_Err:
                 ' Columns 24-31 get the earliest date and 32-39 the latest, which leaves the
                 ' century in columns 24-25 where other readers expect it. The Mid statement never
                 ' lengthens a record, so a short *10* is written only partially.
-                Mid(brr(i), 24, 8) = Format(EndDt, "yyyyMMdd")
-                Mid(brr(i), 32, 8) = Format(BegDt, "yyyyMMdd")
+                Mid(brr(i), 24, 8) = Format(EarliestDt, "yyyyMMdd")
+                Mid(brr(i), 32, 8) = Format(LatestDt, "yyyyMMdd")
                 Exit For
             End If
         Next i
@@ -2196,7 +2196,7 @@ UpdtRunErr:
         'apart in the .dsc description file and starts return the values of their
         'SSNs in SSNStart and SSNEnd
 
-        Dim ld As Double, az1 As Double, Dist_Renamed As Double
+        Dim ld As Double, az1 As Double, Dist As Double
         Dim SSN As Short, SSN2 As Short, DistMx As Double
 
         SSNStart = 0
@@ -2216,13 +2216,13 @@ UpdtRunErr:
 
                             If LaR(SSN2) > 0 Then
 
-                                GeoInv(LaR(SSN), LoR(SSN), LaR(SSN2), LoR(SSN2), ld, az1, Dist_Renamed)
+                                GeoInv(LaR(SSN), LoR(SSN), LaR(SSN2), LoR(SSN2), ld, az1, Dist)
 
 
-                                If Dist_Renamed > DistMx Then
+                                If Dist > DistMx Then
                                     SSNStart = SSN
                                     SSNEnd = SSN2
-                                    DistMx = Dist_Renamed
+                                    DistMx = Dist
                                 End If
 
                             End If

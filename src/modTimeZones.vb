@@ -61,10 +61,10 @@ Module modTimeZones
 		Static pastCountry As String = ""
 		Static pastState As String = ""
 		Static pastCounty As String = ""
-		Static TZ1_Renamed As String = ""
-		Static TZ2_Renamed As String = ""
-		Static StartDST As String = ""
-		Static EndDST As String = ""
+		Static TZ1Std As String = ""
+		Static TZ2Dst As String = ""
+		Static TZ1Dst As String = ""
+		Static TZ2Std As String = ""
 		Static region As String = ""
 		
 		strText = ""
@@ -80,10 +80,10 @@ Module modTimeZones
             pastCountry = ""
             pastState = ""
             pastCounty = ""
-            TZ1_Renamed = ""
-            StartDST = ""
-            EndDST = ""
-            TZ2_Renamed = ""
+            TZ1Std = ""
+            TZ1Dst = ""
+            TZ2Std = ""
+            TZ2Dst = ""
             region = ""
 
             filenumber = FreeFile()
@@ -98,10 +98,10 @@ Module modTimeZones
                 If Left(strText, 2) = "RA" And Mid(strText, 5, 2) = strCountry Then 'Find the Country level data
                     pastCountry = strCountry
                     If Trim(Mid(strText, 70, 1)) <> "" Then 'If standard time is given at the country level, then use it.
-                        TZ1_Renamed = Mid(strText, 70, 1)
-                        StartDST = Mid(strText, 72, 1)
-                        EndDST = Mid(strText, 74, 1)
-                        TZ2_Renamed = Mid(strText, 76, 1)
+                        TZ1Std = Mid(strText, 70, 1)
+                        TZ1Dst = Mid(strText, 72, 1)
+                        TZ2Std = Mid(strText, 74, 1)
+                        TZ2Dst = Mid(strText, 76, 1)
                         region = Mid(strText, 80, 2)
                         Exit Do
                     End If
@@ -109,10 +109,10 @@ Module modTimeZones
                     If Left(strText, 2) = "RB" And Mid(strText, 5, 2) = strState Then
                         pastState = strState
                         If Trim(Mid(strText, 70, 1)) <> "" Then 'Is standard time assigned at the state level?
-                            TZ1_Renamed = Mid(strText, 70, 1)
-                            StartDST = Mid(strText, 72, 1)
-                            EndDST = Mid(strText, 74, 1)
-                            TZ2_Renamed = Mid(strText, 76, 1)
+                            TZ1Std = Mid(strText, 70, 1)
+                            TZ1Dst = Mid(strText, 72, 1)
+                            TZ2Std = Mid(strText, 74, 1)
+                            TZ2Dst = Mid(strText, 76, 1)
                             If (Trim(Mid(strText, 80, 2)) <> "") Then
                                 region = Mid(strText, 80, 2)
                             End If
@@ -126,10 +126,10 @@ Module modTimeZones
                             pastCounty = strCounty
                             'Is standard time assigned at the county level?
                             'states now go immediately to county level, so assign standard time here
-                            TZ1_Renamed = Mid(strText, 70, 1)
-                            StartDST = Mid(strText, 72, 1)
-                            EndDST = Mid(strText, 74, 1)
-                            TZ2_Renamed = Mid(strText, 76, 1)
+                            TZ1Std = Mid(strText, 70, 1)
+                            TZ1Dst = Mid(strText, 72, 1)
+                            TZ2Std = Mid(strText, 74, 1)
+                            TZ2Dst = Mid(strText, 76, 1)
                             If (Trim(Mid(strText, 80, 2)) <> "") Then
                                 region = Mid(strText, 80, 2)
                             End If
@@ -296,12 +296,12 @@ Module modTimeZones
         ' counts as standard time. For example, 10/31/1976 00:00 is daylight and 10/31/1976 08:00
         ' is standard.
         If dtObs >= Date.ParseExact(TimeStart, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) And dtObs <= Date.ParseExact(TimeEnd, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) Then 'Is DST, so use the DST time zone abbreviations
-            TZ1 = StartDST
-            TZ2 = TZ2_Renamed
+            TZ1 = TZ1Dst
+            TZ2 = TZ2Dst
             blnDST = True
         Else 'Not DST, so use the standard time zone abbreviations
-            TZ1 = TZ1_Renamed
-            TZ2 = EndDST
+            TZ1 = TZ1Std
+            TZ2 = TZ2Std
             blnDST = False
         End If
         ' Before 2006 these Indiana counties override the file. Clark, Dearborn, Floyd, Harrison
@@ -343,7 +343,7 @@ Module modTimeZones
 
         ' A row whose daylight letter equals its standard letter never reports daylight time,
         ' whatever the date, and TZ1 and TZ2 stay as already chosen.
-        If StartDST = TZ1_Renamed Then 'Force these to be no DST, as is the case for MEXICO
+        If TZ1Dst = TZ1Std Then 'Force these to be no DST, as is the case for MEXICO
             blnDST = False
         End If
 
@@ -378,7 +378,7 @@ Module modTimeZones
     Public Function DaysToDate(ByVal DaysSince1900 As Double) As Date
 
         Dim Date1900 As Date
-        Dim intReturn As Short
+        Dim intUtcOffset As Short
         Dim mz As TimeZone
         Dim DateRet As Date
         Dim Secs As Double
@@ -389,7 +389,7 @@ Module modTimeZones
 
         mz = TimeZone.CurrentTimeZone
         ' Here the offset is not negated, so UTC-5 gives -5, which is added as hours at the end.
-        intReturn = Val(mz.GetUtcOffset(Now).ToString)
+        intUtcOffset = Val(mz.GetUtcOffset(Now).ToString)
 
 
         ' Day 0 is 12/30/1899, so 1 is 12/31/1899 and 2 is 1/1/1900.
@@ -401,7 +401,7 @@ Module modTimeZones
         ' Secs. One extra second is added, then the current local offset.
         DateRet = DateAdd(DateInterval.Day, DaysSince1900, Date1900)
         DateRet = DateAdd(DateInterval.Second, Secs + 1, DateRet)
-        DateRet = DateAdd(DateInterval.Hour, intReturn, DateRet)
+        DateRet = DateAdd(DateInterval.Hour, intUtcOffset, DateRet)
         DaysToDate = DateRet
 
     End Function

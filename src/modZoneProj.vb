@@ -439,70 +439,70 @@ Err_Handler: 'Process error for x_combined_factor.
         ' UtmZn must be two digits "01"–"60", or no Case matches and no 100-km letters are added.
         ' UtmPrec 1, 10, 100 or 1000 gives 5, 4, 3 or 2 digits per coordinate, and any other value
         ' gives none. ErrMsg is cleared only on success.
-        Dim UtmZ As Short : Dim Row_text, Col_text As String
+        Dim BandIdx As Short : Dim ColLetter, RowLetter As String
         'Determine the Latitude Band Letter from the latitude & hemisphere
-        Row_text = "" : Col_text = ""
-        Dim LBand, EIdx As Double
-        Dim NIdx, Norm As Short
-        LBand = PhiRad * 180.0 / Math.PI
+        ColLetter = "" : RowLetter = ""
+        Dim LatDeg, NorthMod As Double
+        Dim EastIdx, NorthIdx As Short
+        LatDeg = PhiRad * 180.0 / Math.PI
         ' Fix truncates toward zero, giving 8° bands: 35° gives 4.
-        UtmZ = Fix(LBand / 8.0)
+        BandIdx = Fix(LatDeg / 8.0)
         If Hemisphere = "S" Then        'Set letter for Latitude Band
             ' Southern letters count down from M and come out right only for a positive latitude;
             ' steps above 3 skip I, so 35 gives 4 → 5 → "H".
-            If UtmZ > 3 Then UtmZ = UtmZ + 1
-            USNG = Fmt(UtmZn, "#0") & Chr(77 - UtmZ)
+            If BandIdx > 3 Then BandIdx = BandIdx + 1
+            USNG = Fmt(UtmZn, "#0") & Chr(77 - BandIdx)
         Else
             ' Northern letters count up from N, skipping O: 35° gives 4 → 5 → "S".
-            If UtmZ > 0 Then UtmZ = UtmZ + 1
-            USNG = Fmt(UtmZn, "#0") & Chr(UtmZ + 78)
+            If BandIdx > 0 Then BandIdx = BandIdx + 1
+            USNG = Fmt(UtmZn, "#0") & Chr(BandIdx + 78)
         End If
         'Determine the 100km Grid Column Letter from Easting:
-        NIdx = Int(UtmX / 100000.0)
-        EIdx = UtmY Mod 2000000
-        Norm = Int(EIdx / 100000.0) + 1.0#
-        If NIdx < 0 Then
+        EastIdx = Int(UtmX / 100000.0)
+        NorthMod = UtmY Mod 2000000
+        NorthIdx = Int(NorthMod / 100000.0) + 1.0#
+        If EastIdx < 0 Then
             ErrMsg = "Invalid UTM X coordinate"
-        ElseIf Norm < 0 Then
+        ElseIf NorthIdx < 0 Then
             ErrMsg = "Invalid UTM Y coordinate"
         Else
             Select Case UtmZn
                 Case "01", "07", "13", "19", "25", "31", "37", "43", "49", "55"
-                    If Norm > 8 Then Norm = Norm + 1
-                    If Norm > 14 Then Norm = Norm + 1
-                    Row_text = Chr(NIdx + 64)
-                    Col_text = Chr(Norm + 64)
+                    If NorthIdx > 8 Then NorthIdx = NorthIdx + 1
+                    If NorthIdx > 14 Then NorthIdx = NorthIdx + 1
+                    ColLetter = Chr(EastIdx + 64)
+                    RowLetter = Chr(NorthIdx + 64)
                 Case "02", "08", "14", "20", "26", "32", "38", "44", "50", "56"
-                    If NIdx > 5 Then NIdx = NIdx + 1
-                    If Norm > 3 Then Norm = Norm + 1
-                    If Norm > 9 Then Norm = Norm + 1
-                    Row_text = Chr(NIdx + 73)
-                    Col_text = Chr(Norm + 69)
+                    If EastIdx > 5 Then EastIdx = EastIdx + 1
+                    If NorthIdx > 3 Then NorthIdx = NorthIdx + 1
+                    If NorthIdx > 9 Then NorthIdx = NorthIdx + 1
+                    ColLetter = Chr(EastIdx + 73)
+                    RowLetter = Chr(NorthIdx + 69)
                 Case "03", "09", "15", "21", "27", "33", "39", "45", "51", "57"
-                    If Norm > 8 Then Norm = Norm + 1
-                    If Norm > 14 Then Norm = Norm + 1
-                    Row_text = Chr(NIdx + 82)
-                    Col_text = Chr(Norm + 64)
+                    If NorthIdx > 8 Then NorthIdx = NorthIdx + 1
+                    If NorthIdx > 14 Then NorthIdx = NorthIdx + 1
+                    ColLetter = Chr(EastIdx + 82)
+                    RowLetter = Chr(NorthIdx + 64)
                 Case "04", "10", "16", "22", "28", "34", "40", "46", "52", "58"
-                    If Norm > 3 Then Norm = Norm + 1
-                    If Norm > 9 Then Norm = Norm + 1
-                    Row_text = Chr(NIdx + 64)
-                    Col_text = Chr(Norm + 69)
+                    If NorthIdx > 3 Then NorthIdx = NorthIdx + 1
+                    If NorthIdx > 9 Then NorthIdx = NorthIdx + 1
+                    ColLetter = Chr(EastIdx + 64)
+                    RowLetter = Chr(NorthIdx + 69)
                 Case "05", "11", "17", "23", "29", "35", "41", "47", "53", "59"
-                    If NIdx > 5 Then NIdx = NIdx + 1
-                    If Norm > 8 Then Norm = Norm + 1
-                    If Norm > 14 Then Norm = Norm + 1
-                    Row_text = Chr(NIdx + 73)
-                    Col_text = Chr(Norm + 64)
+                    If EastIdx > 5 Then EastIdx = EastIdx + 1
+                    If NorthIdx > 8 Then NorthIdx = NorthIdx + 1
+                    If NorthIdx > 14 Then NorthIdx = NorthIdx + 1
+                    ColLetter = Chr(EastIdx + 73)
+                    RowLetter = Chr(NorthIdx + 64)
                 Case "06", "12", "18", "24", "30", "36", "42", "48", "54", "60"
-                    If Norm > 3 Then Norm = Norm + 1
-                    If Norm > 9 Then Norm = Norm + 1
-                    If Norm > 17 Then Norm = Norm - 22
-                    Row_text = Chr(NIdx + 82)
-                    Col_text = Chr(Norm + 69)
+                    If NorthIdx > 3 Then NorthIdx = NorthIdx + 1
+                    If NorthIdx > 9 Then NorthIdx = NorthIdx + 1
+                    If NorthIdx > 17 Then NorthIdx = NorthIdx - 22
+                    ColLetter = Chr(EastIdx + 82)
+                    RowLetter = Chr(NorthIdx + 69)
             End Select
             'Append Row & Column Letters to the (1 to 10-km) grid reference
-            USNG = USNG + Row_text + Col_text
+            USNG = USNG + ColLetter + RowLetter
             'Format easting & northing
             Dim Strng_X, Strng_Y As String : Strng_X = UtmX.ToString("0000000.0") : Strng_Y = UtmY.ToString("0000000.0")
             ' Seven integer digits rounded to 0.1 m; characters 3–7 are metres within the square,
@@ -518,6 +518,6 @@ Err_Handler: 'Process error for x_combined_factor.
                     USNG = USNG & Mid(Strng_X, 3, 2) : USNG = USNG & Mid(Strng_Y, 3, 2)
             End Select
             ErrMsg = ""
-        End If 'nidx<0 or  norm<0
+        End If 'EastIdx<0 or  NorthIdx<0
     End Sub
 End Module
