@@ -41,7 +41,7 @@ Public Enum ValidationType As Short
 End Enum
 
 ''' <summary>
-''' Kind of page fetched in modIntData.8; GetIntData takes the value as its retry count.
+''' Kind of page fetched in modIntData.WebServiceLookups.vb; GetIntData takes the value as its retry count.
 ''' </summary>
 Public Enum PageType
     ''' <summary>An HTML page: three retries, as most service requests use.</summary>

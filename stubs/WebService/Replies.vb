@@ -1,6 +1,7 @@
 ' Stand-in for the web service behind Melvolio's "Base URL" setting: the replies.
 ' Each function builds one kind of page from the request's parameters and the data tables, in the
-' exact shape the program's parser reads (modIntData*.vb, frmMain.8/19/27/28.vb, modDsdata.13.vb).
+' exact shape the program's parser reads (modIntData*.vb, frmMain.AddPosElevConstraints, OpenFileAndRst,
+' SAdjustPlotUpdates and UpdateProgramImport.vb, modDsdata.DownloadPlotNeighbors.vb).
 
 Imports System.Drawing
 Imports System.Drawing.Imaging
