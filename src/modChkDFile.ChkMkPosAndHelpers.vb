@@ -6,7 +6,7 @@ Partial Module modChkDFile
         Dim strBuffer As String = ""
         Dim j As Short
         Dim strCounty As String = ""
-        Dim strState As String = ""
+        Dim strFileType As String = ""
         Dim strLat As String
         Dim dblLat As Double
         Dim strLatHem As String = ""
@@ -29,7 +29,7 @@ Partial Module modChkDFile
         If blnLoadDatumData = False Then
 
             strLoadFile = SupportFilePath & "Horizontal_Datum.dat"
-            FTA(strLoadFile, Datum, strState, strBuffer, False)
+            FTA(strLoadFile, Datum, strFileType, strBuffer, False)
             blnLoadDatumData = True
 
         End If

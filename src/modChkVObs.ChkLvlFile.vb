@@ -9,7 +9,7 @@ Partial Module modChkVObs
 		' Checks every line in one pass and writes each problem as LINE, COL and message. Section
 		' state lives in the locals below: start point, setup count, and distance, height and
 		' temperature totals. S and O records build it up, E checks it, and E or X clears it.
-		Dim col36Y As Boolean
+		Dim blnSectionOpen As Boolean
 		Dim SumDistBk, BackEnd As Double
 		Dim BackSideFirst, Warn As Boolean
 		Dim CollTemp As Single
@@ -41,7 +41,7 @@ Partial Module modChkVObs
 		Dim LastInst As String = ""
 		Dim FD(0) As Integer
 		Dim Temp(0) As Single
-		Dim InLine As String = ""
+		Dim strFileType As String = ""
 		Dim SS1 As String = ""
 		Dim SS2 As String = ""
 		Dim TempScale As String = ""
@@ -58,7 +58,7 @@ Partial Module modChkVObs
 		NumErr = 0
 
 		' On failure no error file is created and the lines are not handed back.
-		Call FTA(LvlFileName, ObsFields, InLine, ErrMsg, False)
+		Call FTA(LvlFileName, ObsFields, strFileType, ErrMsg, False)
 		If ErrMsg <> "" Then
 			Exit Sub
 		End If
@@ -122,9 +122,9 @@ Partial Module modChkVObs
 					Warn = True
 					lastComment = ObsFields(i)
 
-					' col36Y is True while a section opened by a B, R or S record has not yet been
+					' blnSectionOpen is True while a section opened by a B, R or S record has not yet been
 					' closed by an E or X record.
-					If col36Y Then
+					If blnSectionOpen Then
 						'previous section has no ending record
 						Print(FreeNum, Fmt(i + 1, "####0") & Space(7))
 						PrintLine(FreeNum, "Error-No ending record found")
@@ -464,7 +464,7 @@ Partial Module modChkVObs
 					Else
 						warning = True
 					End If
-					col36Y = True
+					blnSectionOpen = True
 					Warn = True
 
 				Case "C"    'collimation record
@@ -1003,7 +1003,7 @@ Partial Module modChkVObs
 					LoProbeTemp = 0
 					MeanUpPrRdg = 0
 					MeanMiddlePrRdg = 0
-					col36Y = False
+					blnSectionOpen = False
 
 				Case "I"    'instrument record
 					InstRdg = ObsFields(i)
@@ -1249,7 +1249,7 @@ Partial Module modChkVObs
 				Case "O"    'offset record
 
 					' An offset must fall inside an open section.
-					If Not col36Y Then
+					If Not blnSectionOpen Then
 						Print(FreeNum, Fmt(i + 1, "####0") & Space(7))
 						PrintLine(FreeNum, "Error-No B record found or offset record out of order")
 						ObsFields(i) = Left(ObsFields(i), 104) & Fmt(i + 1, "####0")
@@ -1462,7 +1462,7 @@ Partial Module modChkVObs
 
 				Case "R"    'near and far BM record
 					' An R record opens a section, as a B record does.
-					col36Y = True
+					blnSectionOpen = True
 					BackSideFirst = True
 					If Trim(Mid(ObsFields(i), 3, 3)) = "" Then
 						Print(FreeNum, Fmt(i + 1, "####0") & " 03-05 ")
@@ -1524,12 +1524,12 @@ Partial Module modChkVObs
 				Case "S"    'setup record
 					' A setup with no open section is reported once and then treated as opening
 					' one, so the following setups are not each flagged.
-					If Not col36Y Then
+					If Not blnSectionOpen Then
 						Print(FreeNum, Fmt(i + 1, "####0") & "       ")
 						PrintLine(FreeNum, "Error-Beginning record not found")
 						ObsFields(i) = Left(ObsFields(i), 104) & Fmt(i + 1, "####0")
 						NumErr = NumErr + 1
-						col36Y = True
+						blnSectionOpen = True
 					End If
 
 					If Val(Mid(ObsFields(i), 2, 3)) = 0 Then
@@ -1921,7 +1921,7 @@ Partial Module modChkVObs
 					LoProbeTemp = 0
 					MeanUpPrRdg = 0
 					MeanMiddlePrRdg = 0
-					col36Y = False
+					blnSectionOpen = False
 
 				Case "Z"    'target reading record
 					SS1 = Trim(Mid(ObsFields(i), 3, 1))    'side indicator
@@ -2009,7 +2009,7 @@ Partial Module modChkVObs
 
 		' After Next, i is one past the last index, so the line reported is one past the file's
 		' last line and nothing is marked.
-		If col36Y Then
+		If blnSectionOpen Then
 			Print(FreeNum, Fmt(i + 1, "####0") & Space(7))
 			PrintLine(FreeNum, "Error-No ending record found")
 			NumErr = NumErr + 1

@@ -23,7 +23,7 @@ Partial Module modChkVObs
     Dim AllInRunning2(HighSSN) As Boolean
     Dim AllInRunning(HighSSN) As Boolean
     Dim AllLeveled(HighSSN) As Boolean
-    Dim TC2402 As String = ""
+    Dim strCollValue As String = ""
     Dim strCollCorr As String = ""
     Dim OtherRunDist As Double
     Dim DSA As String = ""
@@ -71,7 +71,7 @@ Partial Module modChkVObs
     Dim strDate As String = ""
     Dim strBeginingTime As String = ""
     Dim strOrgName As String = ""
-    Dim FileAccess As String = ""
+    Dim strFileType As String = ""
     Dim LastChx As String = ""
     Dim strJobCode As String = ""
     Dim tTemp As Single
@@ -1145,14 +1145,14 @@ Partial Module modChkVObs
               errtxt = "Non-blank"
               Call PrntErr(errFN, strTemp, 63, 2, RecNum, errtxt, NumErrs)
             End If
-            TC2402 = Trim(Mid(strTemp, 65, 5))
+            strCollValue = Trim(Mid(strTemp, 65, 5))
             ' Third-order work skips the collimation, time zone and collimation time checks. This
             ' includes a blank order defaulted to 3 when a *91* record exists.
             If OrderSurv <> "3" Then
-              If TC2402 = "" Then
+              If strCollValue = "" Then
                 errtxt = "Collimation value blank"
                 Call PrntWarn(errFN, strTemp, 65, 5, RecNum, errtxt, NumWarn)
-              ElseIf Math.Abs(Val(TC2402)) > 0.05 Then
+              ElseIf Math.Abs(Val(strCollValue)) > 0.05 Then
                 errtxt = "Collimation value exceeds allowable"
                 Call PrntWarn(errFN, strTemp, 65, 5, RecNum, errtxt, NumWarn)
               End If
@@ -1517,7 +1517,7 @@ Partial Module modChkVObs
               ElseIf Mid(strTemp, 48, 1) = "H" Then
                 RunDist = SMStadiaIntercept * 2 * StadiaFactor(0) / RodFactor / 1000
               End If
-              If blnCorrApp = True And Val(TC2402) <> 0 Then
+              If blnCorrApp = True And Val(strCollValue) <> 0 Then
                 errtxt = "CollimatiOn Error must be removed in *40* record if" & vbCrLf & Space(16) & "collimation was stored in instrument and stadia values used"
                 Call PrntWarn(errFN, strTemp, 49, 10, RecNum, errtxt, NumWarn)
               End If
@@ -2302,9 +2302,9 @@ Partial Module modChkVObs
     FileClose(errFN)
 
     If Trim(BbkObsFile) <> "" Then
-      FTA(BbkObsFile, bbk, FileAccess, errtxt, False)
+      FTA(BbkObsFile, bbk, strFileType, errtxt, False)
     Else
-      FTA(RstObsFile, bbk, FileAccess, errtxt, False)
+      FTA(RstObsFile, bbk, strFileType, errtxt, False)
     End If
 
     ' Stamping pass. An existing checked-by record after a *15* is rewritten in place from column
@@ -2326,8 +2326,8 @@ Partial Module modChkVObs
         ElseIf Mid(bbk(PtNum + 1), 7, 4) = "*30*" Then
           ' The new record number is this record's number plus 5, e.g. 000120 gives 000125.
           NumRecs = CInt(Val(Left(bbk(PtNum), 6)) + 5)
-          ' A FileAccess value of "DOS" gets CR LF; any other value gets LF.
-          If FileAccess = "DOS" Then
+          ' A strFileType value of "DOS" gets CR LF; any other value gets LF.
+          If strFileType = "DOS" Then
             bbk(PtNum) = bbk(PtNum) & vbCrLf
           Else
             bbk(PtNum) = bbk(PtNum) & vbLf
@@ -2343,7 +2343,7 @@ Partial Module modChkVObs
       End If
     Next PtNum
     If BbkObsFile <> "" Then
-      ATF(BbkObsFile, bbk, FileAccess, errtxt, 0)
+      ATF(BbkObsFile, bbk, strFileType, errtxt, 0)
     ElseIf RstObsFile <> "" Then
       ' Files named by RstObsFile are always written with UNIX line endings.
       ATF(RstObsFile, bbk, "UNIX", errtxt, 0)

@@ -4,7 +4,7 @@ Partial Module modChkVObs
 
         Dim LineData As String = "", BTowerName As String = ""
         Dim ETowerName As String = "", BTime As String = "", ETime As String = ""
-        Dim BStaNum As String = "", EStaNum As String = "", Distance As String = ""
+        Dim BStaNum As String = "", EStaNum As String = "", strFileType As String = ""
         Dim BCode As String = ""
         Dim MaxArrDim As Short, Arr1() As String, Arr2() As String
         Dim FileNum As Short, SortCol As Short
@@ -12,7 +12,7 @@ Partial Module modChkVObs
 
         ReDim Arr1(0)
         ReDim Arr2(0)
-        FTA(InFileSpec, Arr1, Distance, ErrMsg, False)
+        FTA(InFileSpec, Arr1, strFileType, ErrMsg, False)
         ' Exit before the report file is opened.
         If ErrMsg <> "" Then Exit Sub
 

@@ -53,7 +53,7 @@ Module modTSInterface
 
         Dim asRec() As String       'Array to hold FTA output; (rows)
         Dim intCtr As Integer       'File line counter
-        Dim strEqData As String = ""
+        Dim strFileType As String = ""
         Dim strEqPath As String = ""
 
         strEqPath = SupportFilePath & "Inst.par"
@@ -67,7 +67,7 @@ Module modTSInterface
         Erase asRec
         ReDim asRec(0)
 
-        FTA(strEqPath, asRec, strEqData, ErrMsg, False)
+        FTA(strEqPath, asRec, strFileType, ErrMsg, False)
         If ErrMsg <> "" Then Exit Sub
 
         'asRec now contains all records in Inst.par

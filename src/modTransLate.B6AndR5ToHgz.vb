@@ -7,7 +7,7 @@ Partial Module modTransLate
 	
 	Public Sub B6ToHgz(ByRef inFile As String, ByRef OutFile As String, ByRef blnUnix As Boolean, ByRef ErrMsg As String)
 		
-		Dim str As String
+		Dim strFileType As String
 		Dim strF() As String
 		Dim strHGZ() As String
 		Dim intCnt As Integer
@@ -17,8 +17,8 @@ Partial Module modTransLate
 		
 		ErrMsg = ""
 		
-		str = ""
-		FTA(inFile, strF, str, ErrMsg, False)
+		strFileType = ""
+		FTA(inFile, strF, strFileType, ErrMsg, False)
 		' After a read error the method returns before writing any output.
 		If ErrMsg <> "" Then Exit Sub
 		
@@ -127,7 +127,7 @@ Partial Module modTransLate
 	
 	Public Sub R5toHgz(ByRef inFile As String, ByRef OutFile As String, ByRef blnUnix As Boolean, ByRef ErrMsg As String)
 		
-		Dim str As String
+		Dim strFileType As String
 		Dim strF() As String
 		Dim strHgz() As String
 		Dim intCnt As Short
@@ -137,8 +137,8 @@ Partial Module modTransLate
 		
 		ErrMsg = ""
 		
-		str = ""
-		FTA(inFile, strF, str, ErrMsg, False)
+		strFileType = ""
+		FTA(inFile, strF, strFileType, ErrMsg, False)
 		If ErrMsg <> "" Then Exit Sub
 		For intCnt = LBound(strF) To UBound(strF)
 			If Trim(Len(strF(intCnt))) > 0 And Len(strF(intCnt)) < 91 Then

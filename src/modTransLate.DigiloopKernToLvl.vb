@@ -65,7 +65,7 @@ Partial Module modTransLate
         Else
             FileOpen(fInFile, SupportFilePath & "Observers.txt", OpenMode.Input)
         End If
-        ' Each line holds the index in columns 1-3, which must be 0-999, then the name code in
+        ' Each line holds the index in columns 1-3, which must be 0-999, then the height in
         ' 5-8 and the name from column 10.
         Do Until EOF(fInFile)
             TextEdit = LineInput(fInFile)

@@ -7,52 +7,52 @@ Partial Module modTransLate
     ''' lookups. Any runtime error goes to GotError, which closes every open file.
     ''' </summary>
     Public Sub DigiloopToLvl(ByRef RawFile As String, ByRef LvlFile As String, ByRef ErrFile As String, ByRef blnTemp As Boolean, ByRef ErrMsg As String)
-        Dim ECULlist(999) As String
-        Dim ECULwithht(999) As String
+        Dim arrInitials(999) As String
+        Dim arrObsHt(999) As String
 
         Dim CDate2 As Date = Today
 
         Dim FileNum As Short
         Dim IDate As String = ""
-        Dim TBSNO As String = ""
+        Dim ObsInit As String = ""
         Dim RecNo As Short
         Dim TotRec As Short
         Dim errorflg As Boolean
         Dim ROD1 As String = ""
         Dim Order As String = ""
-        Dim OHts As String
-        Dim ASRs As Short
-        Dim SumBSDs As Double
-        Dim SumInts As Single
-        Dim SumDiffs As Single
-        Dim ASRoHt As Single
-        Dim EndASR As Single
+        Dim StartTime As String
+        Dim StaSSN As Short
+        Dim SumElDif As Double
+        Dim SumDist As Single
+        Dim SumImb As Single
+        Dim StartTemp As Single
+        Dim EndTemp As Single
         Dim ASR As Double
         Dim IntCode As String = ""
-        Dim ObsZen As String = ""
-        Dim ObsZ As Double
-        Dim ObsZHr As Short
-        Dim ObsHt As Single
-        Dim Shot As Single
-        Dim RodShot As Double
-        Dim RodCrtn As Single
-        Dim TempObsZhr As Short
-        Dim TempObsHt As Single
-        Dim RodTemp As Single
-        Dim RodTempend1 As Single
+        Dim CollTime As String = ""
+        Dim BSRead As Double
+        Dim BSNum As Short
+        Dim BSErr As Single
+        Dim BSDist As Single
+        Dim FSRead As Double
+        Dim FSDist As Single
+        Dim FSNum As Short
+        Dim FSErr As Single
+        Dim LowTemp As Single
+        Dim UpTemp As Single
         Dim InRecNo As Short
         Dim RodNum12 As Short
-        Dim EculRecNo As Short
-        Dim TempSumBSDs As Double
-        Dim TempAvgInts As Double
-        Dim TempSumInts As Double
-        Dim TempELev As Double
-        Dim TempIntNums As Short
-        Dim TempMsBSDs As Short
-        Dim UProbeHt As Short
-        Dim LProbeHt As Short
+        Dim Ndx As Short
+        Dim MeanLowTemp As Double
+        Dim MeanUpTemp As Double
+        Dim SumUpTemp As Double
+        Dim SumLowTemp As Double
+        Dim UpTempCount As Short
+        Dim LowTempCount As Short
+        Dim Sun As Short
+        Dim Wind As Short
         Dim CodeInfo As String = ""
-        Dim ECUL As String = ""
+        Dim EndTime As String = ""
         Dim RawContents As String = ""
         Dim RawArray(0) As String
         Dim RefArray(0) As String
@@ -78,9 +78,9 @@ Partial Module modTransLate
             ' Observer lines hold the number in characters 1-3, the height in 5-8 and the name
             ' from 10. A repeated number overwrites the earlier entry, and a number over 999
             ' raises an error.
-            EculRecNo = CShort(Val(Left(CodeInfo, 3)))
-            ECULwithht(EculRecNo) = Mid(CodeInfo, 5, 4)
-            ECULlist(EculRecNo) = GetFirstLetters(Mid(CodeInfo, 10))
+            Ndx = CShort(Val(Left(CodeInfo, 3)))
+            arrObsHt(Ndx) = Mid(CodeInfo, 5, 4)
+            arrInitials(Ndx) = GetFirstLetters(Mid(CodeInfo, 10))
         End While
         FileClose(FileNum)
         If RawFile = "" Then
@@ -123,11 +123,11 @@ Partial Module modTransLate
             ' A five-digit date gets a leading zero, e.g. "10523" becomes "010523".
             If Len(IDate) = 5 Then IDate = "0" & IDate
             CDate2 = CnvDt2(IDate)
-            OHts = RawArray(5)
-            If Len(OHts) = 3 Then OHts = "0" & OHts
+            StartTime = RawArray(5)
+            If Len(StartTime) = 3 Then StartTime = "0" & StartTime
 
-            ASRoHt = CSng(Val(RawArray(6)))
-            ASRs = CShort(Val(RawArray(8)))
+            StartTemp = CSng(Val(RawArray(6)))
+            StaSSN = CShort(Val(RawArray(8)))
             ''// get the Rod Codes and Calibration Dates
             RodOneSerial(0) = RawArray(9)
             GetRodData(RodOneSerial(0), 0, ROD1, ErrMsg)
@@ -159,26 +159,26 @@ Partial Module modTransLate
             End If
 
 
-            TBSNO = RawArray(UBound(RawArray))
-            For EculRecNo = 1 To UBound(ECULlist)
-                If TBSNO = ECULlist(EculRecNo) Then
-                    InRecNo = EculRecNo
+            ObsInit = RawArray(UBound(RawArray))
+            For Ndx = 1 To UBound(arrInitials)
+                If ObsInit = arrInitials(Ndx) Then
+                    InRecNo = Ndx
                     Exit For
                 End If
-            Next EculRecNo
+            Next Ndx
 
 
             ' The typed number picks the observer height. Non-numeric input gives 0.
             InRecNo = CShort(Val(InputBox("Enter observers number:", "Translate Digiloop File", "001")))
 
             ' A stored height of "0.00" is replaced for this run by the typed value.
-            If ECULwithht(InRecNo) = "0.00" Then
+            If arrObsHt(InRecNo) = "0.00" Then
 
-                ECULwithht(InRecNo) = InputBox("Enter observer height:", "Translate Digiloop File", "0.00")
+                arrObsHt(InRecNo) = InputBox("Enter observer height:", "Translate Digiloop File", "0.00")
 
             End If
 
-            Dim blnTempScale As String = GetSetting(My.Application.Info.Title, "Defaults", "TempScale", "C")
+            Dim strTempScale As String = GetSetting(My.Application.Info.Title, "Defaults", "TempScale", "C")
             ' A decimal point in field 29 means the shots carry rod temperatures. blnTemp is
             ' ByRef, so the caller sees it.
             If InStr(1, RawArray(29), ".") > 0 Then
@@ -187,121 +187,121 @@ Partial Module modTransLate
                 blnTemp = True
 
             End If
-            PrintIRec(FileNum, ECULwithht(InRecNo), blnTempScale)
+            PrintIRec(FileNum, arrObsHt(InRecNo), strTempScale)
 
             '//'get coniditions
             IDate = RawArray(13)
             If Len(IDate) = 5 Then IDate = "0" & IDate
-            ObsZen = RawArray(14)
-            If Len(ObsZen) = 3 Then ObsZen = "0" & ObsZen
+            CollTime = RawArray(14)
+            If Len(CollTime) = 3 Then CollTime = "0" & CollTime
             ASR = CDbl(Val(RawArray(15)))
             ' Arc seconds become degrees, then radians, then tan × 1000, e.g. 206.265" gives about
             ' 1.000.
             ASR = Deg2Rad(ASR / 3600)
             ASR = Math.Tan(ASR) * 1000
             ' The dialog's scale replaces the saved setting for the condition record.
-            blnTempScale = Dlglvldefaults.cboTempScale.Text
+            strTempScale = Dlglvldefaults.cboTempScale.Text
 
-            PrintCRec(FileNum, ObsZen, IDate, ASR, ASRoHt, blnTempScale)
+            PrintCRec(FileNum, CollTime, IDate, ASR, StartTemp, strTempScale)
 
-            ' The option decides which of the last two probe fields is the upper height.
+            ' The option decides which of the last two fields is the sun code.
             If Dlglvldefaults.OptSunWind.Checked Then
-                UProbeHt = CShort(Val(RawArray(UBound(RawArray) - 2)))
-                LProbeHt = CShort(Val(RawArray(UBound(RawArray) - 1)))
+                Sun = CShort(Val(RawArray(UBound(RawArray) - 2)))
+                Wind = CShort(Val(RawArray(UBound(RawArray) - 1)))
             Else
-                LProbeHt = CShort(Val(RawArray(UBound(RawArray) - 2)))
-                UProbeHt = CShort(Val(RawArray(UBound(RawArray) - 1)))
+                Wind = CShort(Val(RawArray(UBound(RawArray) - 2)))
+                Sun = CShort(Val(RawArray(UBound(RawArray) - 1)))
 
 
             End If
 
             RodNum12 = 1
-            PrintBRec(FileNum, TBSNO, TBSNO, ASRs, ASRoHt, LProbeHt, UProbeHt, OHts, IDate, RodNum12, ECULwithht(InRecNo), blnTemp)
+            PrintBRec(FileNum, ObsInit, ObsInit, StaSSN, StartTemp, Wind, Sun, StartTime, IDate, RodNum12, arrObsHt(InRecNo), blnTemp)
             If InStr(1, RawArray(29), ".") > 0 Then
                 blnTemp = True
             End If
 
             ' Shots start at field 24. Each takes 5 fields, or 8 with temperatures. The extra 4
             ' (+3) steps plus the loop step move to the next shot.
-            For EculRecNo = 24 To UBound(RawArray) '// read all the rest of data line
+            For Ndx = 24 To UBound(RawArray) '// read all the rest of data line
 
                 ' These guards keep every index read below within the array.
-                If blnTemp And (EculRecNo + 7 > UBound(RawArray)) Then Exit For
+                If blnTemp And (Ndx + 7 > UBound(RawArray)) Then Exit For
                 '// need at least this many. 
-                If EculRecNo + 4 > UBound(RawArray) Then Exit For
+                If Ndx + 4 > UBound(RawArray) Then Exit For
 
 
                 ''//get observation data
-                RecNo = CShort(Val(RawArray(EculRecNo)))
+                RecNo = CShort(Val(RawArray(Ndx)))
                 TotRec += 1
-                ObsZ = Val(RawArray(EculRecNo + 1))
-                Shot = CSng(Val(RawArray(EculRecNo + 2)))
-                RodShot = Val(RawArray(EculRecNo + 3))
-                RodCrtn = CSng(Val(RawArray(EculRecNo + 4)))
+                BSRead = Val(RawArray(Ndx + 1))
+                BSDist = CSng(Val(RawArray(Ndx + 2)))
+                FSRead = Val(RawArray(Ndx + 3))
+                FSDist = CSng(Val(RawArray(Ndx + 4)))
                 If blnTemp Then
-                    RodTempend1 = CSng(Val(RawArray(EculRecNo + 5)))
-                    RodTemp = CSng(Val(RawArray(EculRecNo + 7)))
-                    TempELev += RodTemp
-                    TempSumInts += RodTempend1
-                    TempMsBSDs += 1
+                    UpTemp = CSng(Val(RawArray(Ndx + 5)))
+                    LowTemp = CSng(Val(RawArray(Ndx + 7)))
+                    SumLowTemp += LowTemp
+                    SumUpTemp += UpTemp
+                    LowTempCount += 1
 
-                    TempIntNums += 1
-                    EculRecNo += 3
+                    UpTempCount += 1
+                    Ndx += 3
                 Else
-                    RodTemp = -99.0
-                    RodTempend1 = -99.0
+                    LowTemp = -99.0
+                    UpTemp = -99.0
 
                 End If
-                ObsHt = 10
-                TempObsHt = 10
-                ObsZHr = 3
+                BSErr = 10
+                FSErr = 10
+                BSNum = 3
 
-                TempObsZhr = 3
-                ' For example, Shot 1.5 and RodCrtn 1.2 add 2.7 to SumInts and 0.3 to SumDiffs.
-                SumBSDs = SumBSDs + ObsZ - RodShot
-                SumInts = SumInts + Shot + RodCrtn
-                SumDiffs = SumDiffs + Shot - RodCrtn
+                FSNum = 3
+                ' For example, BSDist 1.5 and FSDist 1.2 add 2.7 to SumDist and 0.3 to SumImb.
+                SumElDif = SumElDif + BSRead - FSRead
+                SumDist = SumDist + BSDist + FSDist
+                SumImb = SumImb + BSDist - FSDist
 
-                PrintSRec(FileNum, RecNo, ObsZ, ObsZHr, ObsHt, Shot, RodShot, TempObsZhr, TempObsHt, RodCrtn, RodTemp, RodTempend1, 0, 0, "", "")
+                PrintSRec(FileNum, RecNo, BSRead, BSNum, BSErr, BSDist, FSRead, FSNum, FSErr, FSDist, LowTemp, UpTemp, 0, 0, "", "")
 
 
                 If gblVOrder = "1" Then
-                    If ObsHt > 0.15 Or TempObsHt > 0.15 Then errorflg = True
+                    If BSErr > 0.15 Or FSErr > 0.15 Then errorflg = True
                 End If
                 ''# get Stations
-                EculRecNo = EculRecNo + 4
-                ' "E_" after a shot ends the shots. Exit For leaves EculRecNo on the shot's last
+                Ndx = Ndx + 4
+                ' "E_" after a shot ends the shots. Exit For leaves Ndx on the shot's last
                 ' field.
-                If RawArray(EculRecNo + 1) = "E_" Then Exit For
+                If RawArray(Ndx + 1) = "E_" Then Exit For
 
 
-            Next EculRecNo
+            Next Ndx
 
 
-            ' EculRecNo now points at "E_". The end fields sit at +2 and +4 to +7 from it.
-            EculRecNo = EculRecNo + 1
+            ' Ndx now points at "E_". The end fields sit at +2 and +4 to +7 from it.
+            Ndx = Ndx + 1
             ' The end record is written only when all its fields exist.
-            If Not (EculRecNo + 7 > UBound(RawArray)) Then
-                ECUL = RawArray(EculRecNo + 2)
-                If Len(ECUL) < 4 Then ECUL = "0" & ECUL
-                ASRs = CShort(Val(RawArray(EculRecNo + 4)))
-                EndASR = CSng(Val(RawArray(EculRecNo + 5)))
+            If Not (Ndx + 7 > UBound(RawArray)) Then
+                EndTime = RawArray(Ndx + 2)
+                If Len(EndTime) < 4 Then EndTime = "0" & EndTime
+                StaSSN = CShort(Val(RawArray(Ndx + 4)))
+                EndTemp = CSng(Val(RawArray(Ndx + 5)))
 
                 If Dlglvldefaults.OptSunWind.Checked Then
-                    UProbeHt = CShort(Val(RawArray(EculRecNo + 6)))
-                    LProbeHt = CShort(Val(RawArray(EculRecNo + 7)))
+                    Sun = CShort(Val(RawArray(Ndx + 6)))
+                    Wind = CShort(Val(RawArray(Ndx + 7)))
                 Else
-                    LProbeHt = CShort(Val(RawArray(EculRecNo + 6)))
-                    UProbeHt = CShort(Val(RawArray(EculRecNo + 7)))
+                    Wind = CShort(Val(RawArray(Ndx + 6)))
+                    Sun = CShort(Val(RawArray(Ndx + 7)))
                 End If
                 'Temp averages
 
-                If TempMsBSDs = 0 Then TempMsBSDs = 1
-                If TempIntNums = 0 Then TempIntNums = 1
-                TempSumBSDs = TempELev / TempMsBSDs
-                TempAvgInts = TempSumInts / TempMsBSDs
+                If LowTempCount = 0 Then LowTempCount = 1
+                If UpTempCount = 0 Then UpTempCount = 1
+                MeanLowTemp = SumLowTemp / LowTempCount
+                MeanUpTemp = SumUpTemp / LowTempCount
 
-                PrintERec(FileNum, ASRs, EndASR, LProbeHt, UProbeHt, ECUL, TotRec, SumDiffs, SumInts, SumBSDs, blnTemp, TempSumBSDs, TempAvgInts, RodNum12, errorflg)
+                PrintERec(FileNum, StaSSN, EndTemp, Wind, Sun, EndTime, TotRec, SumImb, SumDist, SumElDif, blnTemp, MeanLowTemp, MeanUpTemp, RodNum12, errorflg)
             End If
         End If
         FileClose(FileNum, ErrFileNum)

@@ -80,7 +80,7 @@ Partial Module modTransLate
         Dim NewRodDisp As String = ""
         Dim TargetSNs(1000) As Single
         Dim TargNumbrs(1000) As String
-        Dim TempStr As String = ""
+        Dim strFileType As String = ""
         Dim BSFlag(1000) As Short
         Dim TempScale As String = ""
         Dim NewTotal As Single
@@ -116,7 +116,7 @@ Partial Module modTransLate
         HasSunWind = False
         ' ErrMsg is cleared first, so any text left by this call or the next one means the
         ' conversion stops.
-        FTA(RawFile, InFileA, TempStr, ErrMsg, False)
+        FTA(RawFile, InFileA, strFileType, ErrMsg, False)
 
         If ErrMsg <> "" Then
             Exit Sub

@@ -44,7 +44,7 @@ Partial Module modTransLate
 		Dim tPlCurrent, tPlEC09 As Single
 		Dim tTempS As String = ""
 		Dim HgzCode As String = ""
-		Dim FileText As String = ""
+		Dim strFileType As String = ""
 		Dim TotalLines() As String
 		
 		ReDim TotalLines(0)
@@ -58,7 +58,7 @@ Partial Module modTransLate
 		tPrevHt = -99
 		tStadiaMult = 3
 		tChainLen = 3
-		FTA(RawFile, TotalLines, FileText, ErrMsg, False) ' Save code line by line.
+		FTA(RawFile, TotalLines, strFileType, ErrMsg, False) ' Save code line by line.
 		If ErrMsg <> "" Then Exit Sub
 		FN = FreeFile()
 		FileOpen((FN), LvlFile, OpenMode.Output)

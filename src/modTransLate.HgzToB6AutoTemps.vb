@@ -55,14 +55,14 @@ Partial Module modTransLate
 		Dim NumDim1, Cnt1, NumDim2 As Integer
 		Dim StaNum As Short
 		Dim StaID, SpFront, sTmp As String
-		Dim MiscID As String
+		Dim strFileType As String
 
 
 		ReDim TTxt(0), BTxt(0)
 		ErrMsg = ""
 		SpFront = "0"
 
-		Call FTA(inFile, TTxt, MiscID, ErrMsg, False)
+		Call FTA(inFile, TTxt, strFileType, ErrMsg, False)
 
 		If ErrMsg <> "" Then Exit Sub
 

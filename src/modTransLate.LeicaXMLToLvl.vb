@@ -21,7 +21,7 @@ Partial Module modTransLate
 		'
 		Dim InpStr() As String
 		Dim InpStr1() As String
-		Dim FrObs() As String
+		Dim FrObsHt() As String
 		Dim FrInit() As String
 		Dim FrCode() As String
 		Dim FrTemp() As String
@@ -33,15 +33,15 @@ Partial Module modTransLate
 		Dim TempFile As Short
 		Dim LvlFileNumber As Short
 		Dim ErrFileNumber As Short
-		Dim Dte As String = ""
-		Dim Srcd As Double
-		Dim Frcd As Double
+		Dim Observer As String = ""
+		Dim BRead As Double
+		Dim FRead As Double
 		Dim PtID As Short
 		Dim Direction As Short
 		Dim Direction1 As Short
-		Dim job As String = ""
+		Dim ObsTime As String = ""
 		Dim Instrument As String = ""
-		Dim ObsInit As String = ""
+		Dim ObsHt As String = ""
 		Dim BC As Single
 		Dim CT As Single
 		Dim tempA As Single
@@ -52,21 +52,21 @@ Partial Module modTransLate
 		Dim FD As Single
 		Dim SumDist As Single
 		Dim DistDiff As Single
-		Dim Space1 As Double
-		Dim Space3 As Double
-		Dim Space4 As Double
+		Dim ElevDiff As Double
+		Dim SumCT As Double
+		Dim SumBC As Double
 		Dim AvgCT As Double
 		Dim AvgBC As Double
 		Dim CountCT As Short
 		Dim CountBC As Short
 		Dim rodser As String = ""
-		Dim rodcode As String = ""
+		Dim rodser2 As String = ""
 		Dim SDate As Date = Today
 		Dim ObsFlag As Short
 		Dim Version As Boolean
 		Dim TempScale As String = ""
-		Dim STa As String = ""
-		Dim PtSeq As String = ""
+		Dim strFileType As String = ""
+		Dim ObsDate As String = ""
 		Dim obs As String = ""
 		Dim BTime As String = ""
 		Dim FTime As String = ""
@@ -79,14 +79,14 @@ Partial Module modTransLate
 		Dim Pointid As Short
 		Dim PointidF As Short
 		Dim CollErr As Double
-		Dim Set1 As Short
-		Dim Set2 As Short
+		Dim Wind As Short
+		Dim Sun As Short
 		Dim FSeq As Short
 		Dim TimeCheck As Boolean
 		'
 		'-----------------------------------------------------------------------------------------
 		'
-		ReDim FrObs(0)
+		ReDim FrObsHt(0)
 		ReDim FrInit(0)
 		ReDim InpStr1(0)
 		ReDim thermstr(0)
@@ -111,30 +111,30 @@ Partial Module modTransLate
 		'
 		Do While Not EOF(TempFile)
 			obs = LineInput(TempFile)
-			' Each line holds the observer number in columns 1-3, a code in columns 5-8 and
+			' Each line holds the observer number in columns 1-3, the height in columns 5-8 and
 			' the name from column 10; both arrays are indexed by that number.
 			rn = Val(Left(obs, 3))
-			If rn > UBound(FrObs) Then
-				ReDim Preserve FrObs(rn)
+			If rn > UBound(FrObsHt) Then
+				ReDim Preserve FrObsHt(rn)
 				ReDim Preserve FrInit(rn)
 			End If
-			FrObs(rn) = Mid(obs, 5, 4)
+			FrObsHt(rn) = Mid(obs, 5, 4)
 			FrInit(rn) = GetFirstLetters(Mid(obs, 10))
 		Loop
 		FileClose(TempFile)
 		'  Open the file with the observations and store in the InpStr1 array
 		ErrMsg = ""
 		TempScale = dlglvldefaults.cboTempScale.Text
-		Set1 = -99
-		Set2 = -99
-		FTA(RawFile, InpStr1, STa, ErrMsg, False)
+		Wind = -99
+		Sun = -99
+		FTA(RawFile, InpStr1, strFileType, ErrMsg, False)
 		If Not ErrMsg = "" Then Exit Sub
 		'
 		' read the thermistor file if it exists
 		'
 		If Not ThermFile = "" Then
 			If File.Exists(ThermFile) Then
-				FTA(ThermFile, thermstr, STa, ErrMsg, False)
+				FTA(ThermFile, thermstr, strFileType, ErrMsg, False)
 				If Not ErrMsg = "" Then Exit Sub
 				'
 				' Read the temperatures from the file and store in the RefTime array
@@ -171,32 +171,32 @@ Partial Module modTransLate
 			' indented XML.
 			obs = Trim(Replace(InpStr1(rn), Chr(9), ""))
 			InpStr = Split(obs, SplitStr)
-			If Left(obs, 12) = "OperatorName" Then Dte = GetEData(obs)
+			If Left(obs, 12) = "OperatorName" Then Observer = GetEData(obs)
 			If Left(obs, 4) = "Date" Then
 				DTFrom = GetEData(obs)
 				' "2021-03-04" gives "210304" (two-digit year, month, day).
-				PtSeq = Mid(DTFrom, 3, 2) & Mid(DTFrom, 6, 2) & Mid(DTFrom, 9, 2)
+				ObsDate = Mid(DTFrom, 3, 2) & Mid(DTFrom, 6, 2) & Mid(DTFrom, 9, 2)
 			End If
 			If Left(obs, 4) = "Time" Then
-				job = GetEData(obs)
+				ObsTime = GetEData(obs)
 				' "09:45:10" gives "0945".
-				job = Left(job, 2) & Mid(job, 4, 2)
+				ObsTime = Left(ObsTime, 2) & Mid(ObsTime, 4, 2)
 			End If
 			If Left(obs, 19) = "<landxml:Start name" Then
 				If UBound(InpStr) > 3 Then
 					For Counter = LBound(FrInit) To UBound(FrInit)
 						If FrInit(Counter) = dlglvldefaults.txtObserver.Text Then
-							Dte = FrInit(Counter)
-							ObsInit = FrObs(Counter)
+							Observer = FrInit(Counter)
+							ObsHt = FrObsHt(Counter)
 							Exit For
 						End If
 					Next Counter
 					PtID = Val(InpStr(1))
 					' make a date here from the timestamp in the 4th item
 					SDate = TimeStampToDate(Left(InpStr(4), 19))
-					PtSeq = Format(SDate, "yyMMdd")
-					job = Format(SDate, "HHmm")
-					PrintBRec(LvlFileNumber, Dte, Dte, PtID, BC, Set1, Set2, job, PtSeq, 1, ObsInit, True)
+					ObsDate = Format(SDate, "yyMMdd")
+					ObsTime = Format(SDate, "HHmm")
+					PrintBRec(LvlFileNumber, Observer, Observer, PtID, BC, Wind, Sun, ObsTime, ObsDate, 1, ObsHt, True)
 				End If
 			End If
 			If Left(obs, 12) = "InstrumentSN" Then
@@ -212,7 +212,7 @@ Partial Module modTransLate
 			ElseIf Left(obs, 18) = "<InstrumentDetails" And InStr(obs, "serialNumber=") > 0 Then
 				If UBound(InpStr) > 3 Then
 					dlglvldefaults.txtInstSerial.Text = Replace(InpStr(4), Chr(34) & ">", "")
-					PrintIRec(LvlFileNumber, ObsInit, TempScale)
+					PrintIRec(LvlFileNumber, ObsHt, TempScale)
 				End If
 			End If
 			If Left(obs, 6) = "Staff1" Then
@@ -228,22 +228,22 @@ Partial Module modTransLate
 				End If
 			End If
 			If Left(obs, 6) = "Staff2" Then
-				rodcode = GetEData(obs)
-				If Not Trim(rodcode) = "" Then
-					GetRodData(rodcode, 2, DTFrom, ErrMsg)
+				rodser2 = GetEData(obs)
+				If Not Trim(rodser2) = "" Then
+					GetRodData(rodser2, 2, DTFrom, ErrMsg)
 					If Not ErrMsg = "" Then
 						FileClose(LvlFileNumber, ErrFileNumber)
 						Exit Sub
 					End If
-					dlglvldefaults.txtRod2Serial.Text = rodcode
+					dlglvldefaults.txtRod2Serial.Text = rodser2
 					dlglvldefaults.txtRod2Code.Text = Mid(DTFrom, 11, 3)
 				End If
 			End If
 			If Version = True And Left(obs, 16) = "CollimationError" Then
 				' The collimation error is stored scaled by 10000.
 				CollErr = Val(GetEData(obs)) * 10000
-				PrintIRec(LvlFileNumber, ObsInit, TempScale)
-				PrintCRec(LvlFileNumber, job, PtSeq, CollErr, InitTemp, TempScale)
+				PrintIRec(LvlFileNumber, ObsHt, TempScale)
+				PrintCRec(LvlFileNumber, ObsTime, ObsDate, CollErr, InitTemp, TempScale)
 				SumDist = 0
 			End If
 			If Left(obs, 16) = "<ApplicationName" Then
@@ -266,23 +266,23 @@ Partial Module modTransLate
 			End If
 			If Left(obs, 19) = "<MeasurementPointId" And Version = True Then
 				' LineLevelling blocks use fixed line offsets from the MeasurementPointId
-				' line: +2 reading type, +3 staff reading, +4 height, +7 distance, +9
+				' line: +2 reading type, +3 staff reading, +4 distance, +7 standard deviation, +9
 				' direction, +13 date, +14 time.
 				If GetEData(InpStr1(rn + 2)) = "B1" Then
 					PtID = Val(GetEData(obs))
-					Srcd = Val(GetEData(InpStr1(rn + 3)))
+					BRead = Val(GetEData(InpStr1(rn + 3)))
 					BH = Val(GetEData(InpStr1(rn + 4)))
 					BD = Val(GetEData(InpStr1(rn + 7))) * 1000
 					Direction = Val(GetEData(InpStr1(rn + 9)))
 					BTime = GetEData(InpStr1(rn + 14))
 					If SumDist = 0 Then
 						PointidF = PtID
-						PrintBRec(LvlFileNumber, Dte, Dte, PtID, InitTemp, Set1, Set2, job, PtSeq, ObsFlag, ObsInit, True)
+						PrintBRec(LvlFileNumber, Observer, Observer, PtID, InitTemp, Wind, Sun, ObsTime, ObsDate, ObsFlag, ObsHt, True)
 						FSeq = 0
 					End If
 				ElseIf GetEData(InpStr1(rn + 2)) = "F1" Then
 					Pointid = Val(GetEData(obs))
-					Frcd = Val(GetEData(InpStr1(rn + 3)))
+					FRead = Val(GetEData(InpStr1(rn + 3)))
 					FH = Val(GetEData(InpStr1(rn + 4)))
 					FD = Val(GetEData(InpStr1(rn + 7))) * 1000
 					Direction1 = Val(GetEData(InpStr1(rn + 9)))
@@ -290,7 +290,7 @@ Partial Module modTransLate
 					DTFrom = GetEData(InpStr1(rn + 13))
 					FSeq = FSeq + 1
 					SDate = DateSerial(Val(Left(DTFrom, 4)), Val(Mid(DTFrom, 6, 2)), Val(Mid(DTFrom, 9, 2))).Add(TimeValue(FTime).TimeOfDay)
-					job = Left(FTime, 2) & Mid(FTime, 4, 2)
+					ObsTime = Left(FTime, 2) & Mid(FTime, 4, 2)
 					StartIdx = LastIdx
 					' The search resumes at the last match, so the log must be in time order.
 					' It takes the first reading later than the observation. If none is later,
@@ -305,14 +305,14 @@ Partial Module modTransLate
 							Exit For
 						End If
 					Next Counter
-					Space3 += CT
-					Space4 += BC
+					SumCT += CT
+					SumBC += BC
 					CountCT += 1
 					CountBC += 1
-					Space1 = Space1 + Srcd - Frcd
+					ElevDiff = ElevDiff + BRead - FRead
 					SumDist = SumDist + BH + FH
 					DistDiff = DistDiff + BH - FH
-					PrintSRec(LvlFileNumber, FSeq, Srcd, Direction, BD, BH, Frcd, Direction1, FD, FH, CT, BC, 0, 0, BTime, FTime)
+					PrintSRec(LvlFileNumber, FSeq, BRead, Direction, BD, BH, FRead, Direction1, FD, FH, CT, BC, 0, 0, BTime, FTime)
 					If gblVOrder = "1" Then
 						' Once set, TimeCheck is never cleared for the rest of the file.
 						If BD > 0.15 Or FD > 0.15 Then TimeCheck = True
@@ -322,19 +322,19 @@ Partial Module modTransLate
 				If Left(InpStr(1), 9) = "backsight" And UBound(InpStr) > 9 Then
 					SDate = TimeStampToDate(Left(InpStr(2), 19))
 					BTime = Format(SDate, "HHmmss")
-					Srcd = Val(Left(InpStr(5), 7))
+					BRead = Val(Left(InpStr(5), 7))
 					BH = Val(Left(InpStr(6), 6))
 					BD = Val(Left(InpStr(8), 8)) * 1000
 					Direction = Val(Left(InpStr(10), 2))
 				ElseIf Left(InpStr(1), 9) = "foresight" And UBound(InpStr) > 9 Then
 					SDate = TimeStampToDate(Left(InpStr(2), 19))
 					FTime = Format(SDate, "HHmmss")
-					Frcd = Val(Left(InpStr(5), 7))
+					FRead = Val(Left(InpStr(5), 7))
 					FH = Val(Left(InpStr(6), 6))
 					FD = Val(Left(InpStr(8), 8)) * 1000
 					Direction1 = Val(Left(InpStr(10), 2))
 				End If
-				' A setup is written only after both a backsight and a foresight height are
+				' A setup is written only after both a backsight and a foresight distance are
 				' held; both are zeroed afterwards, so the next setup needs a new pair.
 				If BH > 0 And FH > 0 Then
 					FSeq = FSeq + 1
@@ -348,28 +348,28 @@ Partial Module modTransLate
 							Exit For
 						End If
 					Next Counter
-					Space3 += CT
-					Space4 += BC
+					SumCT += CT
+					SumBC += BC
 					CountCT += 1
 					CountBC += 1
-					Space1 = Space1 + Srcd - Frcd
+					ElevDiff = ElevDiff + BRead - FRead
 					SumDist = SumDist + BH + FH
 					DistDiff = DistDiff + BH - FH
-					PrintSRec(LvlFileNumber, FSeq, Srcd, Direction, BD, BH, Frcd, Direction1, FD, FH, CT, BC, 0, 0, BTime, FTime)
+					PrintSRec(LvlFileNumber, FSeq, BRead, Direction, BD, BH, FRead, Direction1, FD, FH, CT, BC, 0, 0, BTime, FTime)
 					BH = 0
 					FH = 0
 				End If
 			ElseIf Left(obs, 18) = "<landxml:End name=" And UBound(InpStr) > 3 Then
 				PtID = Val(Left(InpStr(1), 4))
 				SDate = TimeStampToDate(Left(InpStr(4), 19))
-				job = Format(SDate, "HHmm")
+				ObsTime = Format(SDate, "HHmm")
 				' An even setup count sets ObsFlag to 1; an odd count leaves it unchanged.
 				If FSeq Mod 2 = 0 Then ObsFlag = 1
-				AvgCT = Space3 / CountCT
-				AvgBC = Space4 / CountBC
-				PrintERec(LvlFileNumber, PtID, tempA, Set1, Set2, job, FSeq, DistDiff, SumDist, Space1, True, AvgCT, AvgBC, ObsFlag, TimeCheck)
-				Space3 = 0
-				Space4 = 0
+				AvgCT = SumCT / CountCT
+				AvgBC = SumBC / CountBC
+				PrintERec(LvlFileNumber, PtID, tempA, Wind, Sun, ObsTime, FSeq, DistDiff, SumDist, ElevDiff, True, AvgCT, AvgBC, ObsFlag, TimeCheck)
+				SumCT = 0
+				SumBC = 0
 				CountCT = 0
 				CountBC = 0
 				SumDist = 0
@@ -382,7 +382,7 @@ Partial Module modTransLate
 						If DTFrom = "1" Then
 							TempScale = "F"
 						End If
-						Dte = GetEData(InpStr1(rn + 5))
+						Observer = GetEData(InpStr1(rn + 5))
 					Case "11"
 						DTFrom = Trim(Replace(InpStr1(rn + 5), Chr(9), ""))
 						ObsFlag = Val(GetEData(DTFrom))
@@ -391,28 +391,28 @@ Partial Module modTransLate
 						InitTemp = Val(GetEData(DTFrom)) / 10
 						DTFrom = Trim(Replace(GetEData(InpStr1(rn + 9)), Chr(9), ""))
 						If Not DTFrom = "" Then
-							' The first and last characters give the two set numbers, e.g.
+							' The first and last characters give the wind and sun codes, e.g.
 							' "12" gives 1 and 2.
-							Set1 = Val(Left(DTFrom, 1))
-							Set2 = Val(Right(DTFrom, 1))
+							Wind = Val(Left(DTFrom, 1))
+							Sun = Val(Right(DTFrom, 1))
 						End If
 						' A numeric observer within the list is used directly as the index into
 						' the observer arrays; otherwise the initials are matched.
-						If IsNumeric(Dte) AndAlso Val(Dte) <= UBound(FrObs) Then
-							ObsInit = FrObs(Val(Dte))
-							Dte = FrInit(Val(Dte))
-						ElseIf Not Trim(Dte) = "" Then
+						If IsNumeric(Observer) AndAlso Val(Observer) <= UBound(FrObsHt) Then
+							ObsHt = FrObsHt(Val(Observer))
+							Observer = FrInit(Val(Observer))
+						ElseIf Not Trim(Observer) = "" Then
 							For Counter = LBound(FrInit) To UBound(FrInit)
-								If FrInit(Counter) = Dte Then
-									ObsInit = FrObs(Counter)
+								If FrInit(Counter) = Observer Then
+									ObsHt = FrObsHt(Counter)
 									Exit For
 								End If
 							Next Counter
 						ElseIf Not dlglvldefaults.txtObserver.Text = "" Then
-							Dte = dlglvldefaults.txtObserver.Text
+							Observer = dlglvldefaults.txtObserver.Text
 							For Counter = LBound(FrInit) To UBound(FrInit)
-								If FrInit(Counter) = Dte Then
-									ObsInit = FrObs(Counter)
+								If FrInit(Counter) = Observer Then
+									ObsHt = FrObsHt(Counter)
 									Exit For
 								End If
 							Next Counter
@@ -420,16 +420,16 @@ Partial Module modTransLate
 							PrintLine(ErrFileNumber, "Observers initials not found.")
 						End If
 					Case "99"
-						Set1 = Val(Left(GetEData(InpStr1(rn + 9)), 1))
-						Set2 = Val(Right(GetEData(InpStr1(rn + 9)), 1))
+						Wind = Val(Left(GetEData(InpStr1(rn + 9)), 1))
+						Sun = Val(Right(GetEData(InpStr1(rn + 9)), 1))
 						' If no setups were counted since the last reset, both sums and counts
 						' are 0 and the averages become NaN, because Double division does not
 						' throw.
-						AvgCT = Space3 / CountCT
-						AvgBC = Space4 / CountBC
-						PrintERec(LvlFileNumber, PtID, tempA, Set1, Set2, job, FSeq, DistDiff, SumDist, Space1, True, AvgCT, AvgBC, ObsFlag, TimeCheck)
-						Space3 = 0
-						Space4 = 0
+						AvgCT = SumCT / CountCT
+						AvgBC = SumBC / CountBC
+						PrintERec(LvlFileNumber, PtID, tempA, Wind, Sun, ObsTime, FSeq, DistDiff, SumDist, ElevDiff, True, AvgCT, AvgBC, ObsFlag, TimeCheck)
+						SumCT = 0
+						SumBC = 0
 						CountCT = 0
 						CountBC = 0
 						SumDist = 0

@@ -18,12 +18,12 @@ Partial Module modTransLate
         Dim OutCmnt As String = ""
         Dim OutLines As String = ""
         Dim OutLine As String = ""
-        Dim P1 As String = ""
+        Dim DistUnits As String = ""
         Dim Dir As String = ""
         Dim CurInst As String = ""
         Dim CurRod As String = ""
-        Dim Sfc As String = ""
-        Dim Datum As String = ""
+        Dim CurRod2 As String = ""
+        Dim strFileType As String = ""
         Dim InstDat As String = ""
         Dim RodDat As String = ""
         Dim Lambda As String = ""
@@ -46,7 +46,7 @@ Partial Module modTransLate
         Dim HighLong As Double = 0
         Dim MidLonRad As Double
         Dim MidLon As Double
-        Dim xx As String
+        Dim strField As String
         Dim VDate As Date
         Dim ElevAdj As Double
         Dim LonDeg As Double
@@ -65,7 +65,7 @@ Partial Module modTransLate
         SSN = 0
         ReDim DesEl(0), Des(0), PID(0), LatLon(0)
         If intMode = 2 Then ErrMsg = "GPS ID mode not supported!" : Exit Sub
-        FTA(inFile, inp_file, Datum, ErrMsg, False)
+        FTA(inFile, inp_file, strFileType, ErrMsg, False)
         If ErrMsg <> "" Then Exit Sub
         ' These start values let the first station record set both the lowest and highest station
         ' numbers.
@@ -100,18 +100,18 @@ Partial Module modTransLate
                     PID(SSN) = Mid$(inp_file(i), 4, 6)
                     Des(SSN) = Mid$(inp_file(i), 30, 50)
                     LatLon(SSN) = Mid$(inp_file(i), 15, 6) & Mid$(inp_file(i), 22, 7)
-                    xx = Mid$(inp_file(i), 15, 6)
-                    LatDeg = DMSToDeg(xx)
-                    xx = Mid$(inp_file(i), 22, 7)
-                    LonDeg = DMSToDeg(xx)
+                    strField = Mid$(inp_file(i), 15, 6)
+                    LatDeg = DMSToDeg(strField)
+                    strField = Mid$(inp_file(i), 22, 7)
+                    LonDeg = DMSToDeg(strField)
                     If LatDeg < LowLat Then LowLat = LatDeg
                     If LatDeg > HighLat Then HighLat = LatDeg
                     If LonDeg < LowLong Then LowLong = LonDeg
                     If LonDeg > HighLong Then HighLong = LonDeg
                 Case "31*"
                 Case "40*"
-                    xx = Mid$(inp_file(i), 4, 8)
-                    VDate = CnvDt2(xx)
+                    strField = Mid$(inp_file(i), 4, 8)
+                    VDate = CnvDt2(strField)
                     ' The instrument is looked up only when the identifier in the record changes.
                     If CurInst <> Trim$(Mid$(inp_file(i), 15, 8)) Then
                         CurInst = Mid$(inp_file(i), 15, 8)
@@ -126,8 +126,8 @@ Partial Module modTransLate
                         If ErrMsg <> "" Then Exit Sub
                         Lambda = Mid$(RodDat, 70, 2)
                     End If
-                    If Sfc <> Trim$(Mid$(inp_file(i), 38, 8)) Then
-                        Sfc = Trim$(Mid$(inp_file(i), 38, 8))
+                    If CurRod2 <> Trim$(Mid$(inp_file(i), 38, 8)) Then
+                        CurRod2 = Trim$(Mid$(inp_file(i), 38, 8))
                         GetRodData(CurRod, 1, RodDat, ErrMsg)
                         If ErrMsg <> "" Then Exit Sub
                     End If
@@ -135,17 +135,17 @@ Partial Module modTransLate
                 Case "41*"
                     FromSSN = Val(Mid$(inp_file(i), 12, 4))
                     ToSSN = Val(Mid$(inp_file(i), 16, 4))
-                    P1 = Mid$(inp_file(i), 57, 2)
+                    DistUnits = Mid$(inp_file(i), 57, 2)
                     Len1 = Val(Mid$(inp_file(i), 59, 5))
-                    Len1 = ConvToMt(Len1, P1)
+                    Len1 = ConvToMt(Len1, DistUnits)
                     Dir = Mid$(inp_file(i), 64, 2)
                     ElevDiff = Val(Mid$(inp_file(i), 66, 10))
                 Case "42*"
                     FromSSN = Val(Mid$(inp_file(i), 12, 4))
                     ToSSN = Val(Mid$(inp_file(i), 16, 4))
-                    P1 = Mid$(inp_file(i), 57, 2)
+                    DistUnits = Mid$(inp_file(i), 57, 2)
                     Len1 = Val(Mid$(inp_file(i), 59, 5))
-                    Len1 = ConvToMt(Len1, P1)
+                    Len1 = ConvToMt(Len1, DistUnits)
                     Dir = Mid$(inp_file(i), 64, 2)
                     ElevDiff = Val(Mid$(inp_file(i), 66, 10))
                 Case "43*"
@@ -223,10 +223,10 @@ Partial Module modTransLate
             If LatLon(SSN) <> "" Then
                 ' The first six characters come from columns 15-20 of the station record and the
                 ' rest from columns 22-28.
-                xx = Left$(LatLon(SSN), 6)
-                LatRad = DMSToRad(xx)
-                xx = Mid$(LatLon(SSN), 7)
-                LonRad = DMSToRad(xx)
+                strField = Left$(LatLon(SSN), 6)
+                LatRad = DMSToRad(strField)
+                strField = Mid$(LatLon(SSN), 7)
+                LonRad = DMSToRad(strField)
                 GPPCTM(ZonStr, LatRad, LonRad, Northing, Easting, Grh, hK)
                 If intMode = 0 Then
                     OutLL = OutLL & "C " & SSN.ToString & " " & Fmt(Northing, "########") & " " & Fmt(Easting, "########") & vbCrLf

@@ -36,7 +36,7 @@ Partial Module modTransLate
         Dim intLevFile As Integer
         Dim intFreeFile As Integer
         Dim strPrevLine As String = ""
-        Dim strErrMessage As String = ""
+        Dim strFileType As String = ""
         Dim strLevFilePath As String = ""
         Dim i As Integer
         Dim intN As Integer
@@ -141,7 +141,7 @@ Partial Module modTransLate
 
             ' ------------------------- Go through the files line by line --------------------------
 
-            FTA(strLevFilePath, arrLevFile, strErrMessage, ErrMsg, True)
+            FTA(strLevFilePath, arrLevFile, strFileType, ErrMsg, True)
 
             If InStr(1, strLevFilePath, "a.lvl", CompareMethod.Text) > 0 Then
                 intFileNo = Val(Mid(strLevFilePath, InStr(1, strLevFilePath, "a.lvl", CompareMethod.Text) - 1, 1))

@@ -58,7 +58,7 @@ Partial Module modTransLate
         Dim rec As String = ""
         Dim rodData As String = ""
         Dim startTemps() As Single
-        Dim rawText As String = ""
+        Dim strFileType As String = ""
         Dim sunCode As Short, windCode As Short
         Dim tempScale As String = ""
         Dim endTempText As String = ""
@@ -94,7 +94,7 @@ Partial Module modTransLate
         tempScale = GetSetting(My.Application.Info.Title, "Defaults", "TempScale", "C")
         ' FTA loads the records; on failure the method returns before any output file is
         ' opened.
-        FTA(RawFile, rawRecs, rawText, ErrMsg, False)
+        FTA(RawFile, rawRecs, strFileType, ErrMsg, False)
         If ErrMsg <> "" Then Exit Sub
         ' -1 and -99 are the "not known" markers tested before each prompt. They must not be
         ' valid codes or temperatures.

@@ -37,7 +37,7 @@ Partial Module modTransLate
         Dim TempLen As String = ""
         Dim Units As String = ""
         Dim ToPoint As String = ""
-        Dim dt As String = ""
+        Dim strFileType As String = ""
         Dim ptType As String = ""
         Dim Back As Boolean = False
         Dim Angle As Boolean = False
@@ -63,7 +63,7 @@ Partial Module modTransLate
         Loop
         FileClose(RawLine)
 
-        FTA(RawFile, Temp, dt, ErrMsg, False)
+        FTA(RawFile, Temp, strFileType, ErrMsg, False)
         If Not ErrMsg = "" Then Exit Sub
         RemBlanksInArray(Temp, DescAry, ErrMsg)
         If Not ErrMsg = "" Then Exit Sub

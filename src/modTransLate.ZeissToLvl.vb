@@ -9,8 +9,8 @@ Partial Module modTransLate
     ''' keeps whatever records were already written.
     ''' </summary>
     Public Sub ZeissToLvl(ByRef RawFile As String, ByRef LvlFile As String, ByRef ErrFile As String, ByRef blnTemp As Boolean, ByRef ErrMsg As String)
-        'Arrays to match observer numbers from Observers.txt to observer initials and names.
-        '   kdInit contains observers' initials.
+        'Arrays to match observer numbers from Observers.txt to observer heights and initials.
+        '   arrObsHt contains observers' heights.
         '   initials contains the first letters of observers' names.
 
         Dim blnObsWritten As Short
@@ -25,7 +25,7 @@ Partial Module modTransLate
         Dim flagWriteColl As Short
         Dim tanColErr As Double
         Dim elevDiff As Double
-        Dim instHeight As Single
+        Dim endTemp As Single
         Dim fsDist1 As Single
         Dim fsSDev1 As Single
         Dim fsCount1 As Short
@@ -35,23 +35,23 @@ Partial Module modTransLate
         Dim instElev As Double
         Dim flagWriteInst As Short
         Dim flagMultStadBS As Short
-        Dim countBSHt As Short
-        Dim countFSHt As Short
+        Dim countLowerTemp As Short
+        Dim countUpperTemp As Short
         Dim intFSCode As Short
         Dim intRodNum As Short
         Dim flagWriteINote As Short
         Dim intTRNumNow As Short
-        Dim sumBSHt As Double
-        Dim sumFSHt As Double
+        Dim sumLowerTemp As Double
+        Dim sumUpperTemp As Double
         Dim bsDistSum As Single
         Dim fsDistSum As Single
-        Dim fsInHght As Single
-        Dim bsInHght As Single
+        Dim upperTemp As Single
+        Dim lowerTemp As Single
         Dim b As Double
         Dim arrFile() As String
         Dim arrKD() As String
         Dim initials(999) As String
-        Dim kdInit(999) As String
+        Dim arrObsHt(999) As String
         Dim bsSDev2 As Single
         Dim bsCount2 As Short
         Dim strRbTime As String = ""
@@ -73,7 +73,7 @@ Partial Module modTransLate
         Dim strDate0 As String = ""
         Dim strLOrder As String = ""
         Dim strObsInit As String = ""
-        Dim strInitials As String = ""
+        Dim strObsHt As String = ""
         Dim strRunDate As String = ""
         Dim strMethod As String = ""
         Dim strLineTime As String = ""
@@ -84,7 +84,7 @@ Partial Module modTransLate
         Dim flagMultBS As Short
         Dim sglColl(1000) As Single
         Dim strFaces(1000) As String
-        Dim strTabCharSp As String = ""
+        Dim strFileType As String = ""
         Dim intBSCodeNum As Short
         Dim strTempScale As String = ""
         Dim strSkip As String = ""
@@ -112,11 +112,11 @@ Partial Module modTransLate
 
         Do Until EOF(intObsFile)
             strRawLine = LineInput(intObsFile)
-            ' Columns 1 to 3 hold the observer number, 5 to 8 the initials and from 10 the
+            ' Columns 1 to 3 hold the observer number, 5 to 8 the height and from 10 the
             ' name. A three-digit number indexes the 0 to 999 slots. A non-numeric number
             ' gives 0, so that line lands in slot 0.
             intObs = CInt(Val(Left(strRawLine, 3)))
-            kdInit(intObs) = Mid(strRawLine, 5, 4)
+            arrObsHt(intObs) = Mid(strRawLine, 5, 4)
             initials(intObs) = GetFirstLetters(Mid(strRawLine, 10))
         Loop
 
@@ -124,7 +124,7 @@ Partial Module modTransLate
 
         ' An ErrMsg from either call returns before LvlFile and ErrFile are opened, so neither
         ' file is created or truncated.
-        FTA(RawFile, arrFile, strTabCharSp, ErrMsg, False)
+        FTA(RawFile, arrFile, strFileType, ErrMsg, False)
         If ErrMsg <> "" Then Exit Sub
 
         RemBlanksInArray(arrFile, arrKD, ErrMsg)
@@ -685,9 +685,9 @@ Partial Module modTransLate
 
                                     End If
 
-                                    'Move to the instrument height line of the measurement.
+                                    'Move to the temperature line of the measurement.
                                     If Mid(arrKD(iPoints), 22, 3) = "33." Then
-                                        'Already on the instrument height line.
+                                        'Already on the temperature line.
                                     ElseIf Mid(arrKD(iPoints + 1), 22, 3) = "33." Then
                                         iPoints = iPoints + 1
                                     ElseIf Mid(arrKD(iPoints + 2), 22, 3) = "33." Then
@@ -698,7 +698,7 @@ Partial Module modTransLate
                                         iPoints = iPoints + 4
                                     End If
 
-                                    'Get backsight and foresight instrument heights.
+                                    'Get lower and upper temperatures.
                                     If Mid(arrKD(iPoints), 22, 3) = "33." Then
                                         ' Up to three leading dots are removed for the same
                                         ' reason as in the first pass. For example "..1234"
@@ -713,7 +713,7 @@ Partial Module modTransLate
                                         If Left(strSkipBS, 1) = "." Then
                                             strSkipBS = Mid(strSkipBS, 2)
                                         End If
-                                        bsInHght = Val(strSkipBS)
+                                        lowerTemp = Val(strSkipBS)
 
                                         strSkip = Mid(arrKD(iPoints), 31, 6)
                                         If Left(strSkip, 1) = "." Then
@@ -725,17 +725,17 @@ Partial Module modTransLate
                                         If Left(strSkip, 1) = "." Then
                                             strSkip = Mid(strSkip, 2)
                                         End If
-                                        fsInHght = Val(strSkip)
-                                        ' instHeight keeps the foresight height of the last
+                                        upperTemp = Val(strSkip)
+                                        ' endTemp keeps the upper temperature of the last
                                         ' setup. The E record uses it unless the End-Line
                                         ' block supplies a value.
-                                        instHeight = fsInHght
-                                        ' These sums and counts feed the average heights in
+                                        endTemp = upperTemp
+                                        ' These sums and counts feed the average temperatures in
                                         ' the E record.
-                                        sumBSHt = sumBSHt + bsInHght
-                                        sumFSHt = sumFSHt + fsInHght
-                                        countBSHt = countBSHt + 1
-                                        countFSHt = countFSHt + 1
+                                        sumLowerTemp = sumLowerTemp + lowerTemp
+                                        sumUpperTemp = sumUpperTemp + upperTemp
+                                        countLowerTemp = countLowerTemp + 1
+                                        countUpperTemp = countUpperTemp + 1
                                     End If
 
                                     'Print instrument header record.
@@ -750,7 +750,7 @@ Partial Module modTransLate
                                         ' default when no header supplied one.
                                         If flagWriteInst = 0 Then
                                             If strTempScale = "" Then strTempScale = dlglvldefaults.cboTempScale.Text
-                                            PrintIRec(tRecNumb, strInitials, strTempScale)
+                                            PrintIRec(tRecNumb, strObsHt, strTempScale)
                                             flagWriteInst = 1
                                         End If
                                         If flagWriteColl = 0 Then
@@ -800,7 +800,7 @@ Partial Module modTransLate
                                         ' its first backsight. blnObsWritten is cleared again
                                         ' by the E record or the next Start-Line.
                                         PrintBRec(tRecNumb, strObsInit, strObsInit, intTRNumNow, sglColl(intRodNum), _
-                                                  intFSCodeNum, intBSCodeNum, strLineTime, strRunDate, 1, strInitials, blnTemp)
+                                                  intFSCodeNum, intBSCodeNum, strLineTime, strRunDate, 1, strObsHt, blnTemp)
 
                                         blnObsWritten = 1
                                     End If
@@ -819,10 +819,10 @@ Partial Module modTransLate
                                         strLineTime = Replace(strLineTime, ":", "")
                                     End If
 
-                                    ' bsInHght and fsInHght are not reset per setup. When no
+                                    ' lowerTemp and upperTemp are not reset per setup. When no
                                     ' 33. line was found, they still hold the previous setup's
-                                    ' heights.
-                                    PrintSRec(tRecNumb, intRodIntv, bsRead1, bsCount1, bsSDev1, bsDist1, fsRead1, fsCount1, fsSDev1, fsDist1, bsInHght, fsInHght, bsRead2, fsRead2, strBSTime, strFSTime)
+                                    ' temperatures.
+                                    PrintSRec(tRecNumb, intRodIntv, bsRead1, bsCount1, bsSDev1, bsDist1, fsRead1, fsCount1, fsSDev1, fsDist1, lowerTemp, upperTemp, bsRead2, fsRead2, strBSTime, strFSTime)
 
                                     'Flag large standard deviations for first order levels.
                                     If gblVOrder = "1" Then
@@ -910,17 +910,17 @@ Partial Module modTransLate
                                 intIPointCntr = intIPointCntr + 1
                                 strObsInit = Trim(Mid(strRawLine, 22, 3))
                                 ' A numeric code indexes the Observers.txt arrays directly. An
-                                ' abbreviation with no match leaves strInitials unchanged from
+                                ' abbreviation with no match leaves strObsHt unchanged from
                                 ' the previous header.
                                 If IsNumeric(strObsInit) Then
-                                    strInitials = kdInit(Val(strObsInit))
+                                    strObsHt = arrObsHt(Val(strObsInit))
                                     strObsInit = initials(Val(strObsInit))
                                 Else
                                     'Match the abbreviation to the first letters of observers' names.
                                     If Trim(strObsInit) <> "" Then
                                         For intObs = LBound(initials) To UBound(initials)
                                             If initials(intObs) = strObsInit Then
-                                                strInitials = kdInit(intObs)
+                                                strObsHt = arrObsHt(intObs)
                                                 Exit For
                                             End If
                                         Next
@@ -1039,7 +1039,7 @@ Partial Module modTransLate
                                 End If
 
                                 If flagWriteInst = 0 Then
-                                    PrintIRec(tRecNumb, strInitials, strTempScale)
+                                    PrintIRec(tRecNumb, strObsHt, strTempScale)
                                     flagWriteInst = 1
                                 End If
 
@@ -1092,25 +1092,25 @@ Partial Module modTransLate
                             'Print end record of the previous line.
                             If intRodIntv > 1 Then
 
-                                ' Forcing a zero count to 1 makes the average heights 0
+                                ' Forcing a zero count to 1 makes the average temperatures 0
                                 ' instead of a division by zero.
-                                If countBSHt = 0 Then countBSHt = 1
-                                If countFSHt = 0 Then countFSHt = 1
+                                If countLowerTemp = 0 Then countLowerTemp = 1
+                                If countUpperTemp = 0 Then countUpperTemp = 1
 
                                 ' A Start-Line that finds setups still pending writes the end
                                 ' record the previous line never got, then clears the per-line
                                 ' totals.
-                                PrintERec(tRecNumb, intTRNumNow, instHeight, intFSCodeNum, intBSCodeNum, _
+                                PrintERec(tRecNumb, intTRNumNow, endTemp, intFSCodeNum, intBSCodeNum, _
                                           strLineTime, intRodIntv - 1, bsDistSum - fsDistSum, bsDistSum + fsDistSum, _
-                                          elevDiff, blnTemp, sumBSHt / countBSHt, sumFSHt / countFSHt, intFSCode, blnEndClErr)
+                                          elevDiff, blnTemp, sumLowerTemp / countLowerTemp, sumUpperTemp / countUpperTemp, intFSCode, blnEndClErr)
 
                                 flagWriteINote = 0
                                 flagMultBS = 1
                                 blnObsWritten = 0
-                                countBSHt = 0
-                                countFSHt = 0
-                                sumBSHt = 0
-                                sumFSHt = 0
+                                countLowerTemp = 0
+                                countUpperTemp = 0
+                                sumLowerTemp = 0
+                                sumUpperTemp = 0
                                 bsDistSum = 0
                                 fsDistSum = 0
                                 intRodIntv = 1
@@ -1217,40 +1217,40 @@ Partial Module modTransLate
                                             ' The value from the fourth line is used only when
                                             ' IsValidTemp accepts it for the current scale.
                                             If IsValidTemp(Val(Mid(arrKD(iPoints + 4), 22, 5)), strTempScale) = True Then
-                                                instHeight = Val(Mid(arrKD(iPoints + 4), 22, 5))
+                                                endTemp = Val(Mid(arrKD(iPoints + 4), 22, 5))
                                             End If
                                         End If
                                     End If
 
-                                    ' This avoids a division by zero in the average heights.
-                                    If countBSHt = 0 Then countBSHt = 1
-                                    If countFSHt = 0 Then countFSHt = 1
+                                    ' This avoids a division by zero in the average temperatures.
+                                    If countLowerTemp = 0 Then countLowerTemp = 1
+                                    If countUpperTemp = 0 Then countUpperTemp = 1
 
-                                    PrintERec(tRecNumb, intTRNumNow, instHeight, intFSCodeNum, intBSCodeNum, _
+                                    PrintERec(tRecNumb, intTRNumNow, endTemp, intFSCodeNum, intBSCodeNum, _
                                               strLineTime, intRodIntv - 1, bsDistSum - fsDistSum, bsDistSum + fsDistSum, _
-                                              elevDiff, blnTemp, sumBSHt / countBSHt, sumFSHt / countFSHt, intFSCode, blnEndClErr)
+                                              elevDiff, blnTemp, sumLowerTemp / countLowerTemp, sumUpperTemp / countUpperTemp, intFSCode, blnEndClErr)
 
                                     flagWriteINote = 0
                                     flagMultBS = 1
                                     blnObsWritten = 0
                                     bsDistSum = 0
                                     fsDistSum = 0
-                                    countBSHt = 0
-                                    countFSHt = 0
-                                    sumBSHt = 0
-                                    sumFSHt = 0
+                                    countLowerTemp = 0
+                                    countUpperTemp = 0
+                                    sumLowerTemp = 0
+                                    sumUpperTemp = 0
                                     intRodIntv = 1
                                 End If
                             Else
 
-                                If countBSHt = 0 Then countBSHt = 1
-                                If countFSHt = 0 Then countFSHt = 1
+                                If countLowerTemp = 0 Then countLowerTemp = 1
+                                If countUpperTemp = 0 Then countUpperTemp = 1
 
                                 ' This branch runs for an End-Line with at most one line after
                                 ' it.
-                                PrintERec(tRecNumb, intTRNumNow, instHeight, intFSCodeNum, intBSCodeNum, _
+                                PrintERec(tRecNumb, intTRNumNow, endTemp, intFSCodeNum, intBSCodeNum, _
                                           strLineTime, intRodIntv, bsDistSum - fsDistSum, bsDistSum + fsDistSum, _
-                                          elevDiff, blnTemp, sumBSHt / countBSHt, sumFSHt / countFSHt, intFSCode, blnEndClErr)
+                                          elevDiff, blnTemp, sumLowerTemp / countLowerTemp, sumUpperTemp / countUpperTemp, intFSCode, blnEndClErr)
                             End If
 
                         ElseIf Mid(strRawLine, 24, 1) = ":" And Mid(strRawLine, 27, 1) = ":" Then
@@ -1308,14 +1308,14 @@ checkIfEndLine:
 
                     ' Numeric codes and abbreviations are matched as in the "For M5" header.
                     If IsNumeric(strObsInit) Then
-                        strInitials = kdInit(Val(strObsInit))
+                        strObsHt = arrObsHt(Val(strObsInit))
                         strObsInit = initials(Val(strObsInit))
                     Else
                         'Match the abbreviation to the first letters of observers' names.
                         If Trim(strObsInit) <> "" Then
                             For intObs = LBound(initials) To UBound(initials)
                                 If initials(intObs) = strObsInit Then
-                                    strInitials = kdInit(intObs)
+                                    strObsHt = arrObsHt(intObs)
                                     Exit For
                                 End If
                             Next
@@ -1398,7 +1398,7 @@ checkIfEndLine:
                     PrintLine(tRecNumb, "P " & Fmt3(strLOrder, 8) & " " & frmDataSet.txtProjTitle.Text)
 
                     If flagWriteInst = 0 Then
-                        PrintIRec(tRecNumb, strInitials, strTempScale)
+                        PrintIRec(tRecNumb, strObsHt, strTempScale)
                         flagWriteInst = 1
                     End If
 
@@ -1504,26 +1504,26 @@ checkIfEndLine:
                     strRawLine = arrKD(iPoints)
                     intFSCode = Val(Mid(strRawLine, 9, 1))
 
-                    ' The fourth line is read as the instrument height only when it is not the
-                    ' next header or Start-Line. A blank or 0 keeps the last setup's height.
+                    ' The fourth line is read as the end temperature only when it is not the
+                    ' next header or Start-Line. A blank or 0 keeps the last setup's temperature.
                     If Mid(arrKD(iPoints + 1), 9, 4) <> "9999" _
                     And Mid(arrKD(iPoints + 1), 9, 10) <> "Start-Line" Then
                         iPoints = iPoints + 1
                         strRawLine = arrKD(iPoints)
                         If Trim(Mid(strRawLine, 9, 5)) <> "" _
                         And Trim(Mid(strRawLine, 9, 5)) <> "0" Then
-                            instHeight = Val(Mid(strRawLine, 9, 5))
+                            endTemp = Val(Mid(strRawLine, 9, 5))
                         End If
                     End If
 
                     'Print end record of the line.
-                    If countBSHt = 0 Then countBSHt = 1
-                    If countFSHt = 0 Then countFSHt = 1
+                    If countLowerTemp = 0 Then countLowerTemp = 1
+                    If countUpperTemp = 0 Then countUpperTemp = 1
 
                     ' Here intRodIntv equals the number of S records written for the line.
-                    PrintERec(tRecNumb, intTRNumNow, instHeight, intFSCodeNum, intBSCodeNum, _
+                    PrintERec(tRecNumb, intTRNumNow, endTemp, intFSCodeNum, intBSCodeNum, _
                               strLineTime, intRodIntv, bsDistSum - fsDistSum, bsDistSum + fsDistSum, _
-                              elevDiff, blnTemp, sumBSHt / countBSHt, sumFSHt / countFSHt, intFSCode, blnEndClErr)
+                              elevDiff, blnTemp, sumLowerTemp / countLowerTemp, sumUpperTemp / countUpperTemp, intFSCode, blnEndClErr)
 
                     ' intRodIntv and blnObsWritten are left as they are; the next Start-Line
                     ' resets the counter.
@@ -1531,10 +1531,10 @@ checkIfEndLine:
                     flagMultBS = 1
                     bsDistSum = 0
                     fsDistSum = 0
-                    countBSHt = 0
-                    countFSHt = 0
-                    sumBSHt = 0
-                    sumFSHt = 0
+                    countLowerTemp = 0
+                    countUpperTemp = 0
+                    sumLowerTemp = 0
+                    sumUpperTemp = 0
                 End If
 
             ElseIf Mid(strRawLine, 37, 2) = "Rb" Then
@@ -1596,7 +1596,7 @@ checkIfEndLine:
 
                         If flagWriteInst = 0 Then
                             If strTempScale = "" Then strTempScale = dlglvldefaults.cboTempScale.Text
-                            PrintIRec(tRecNumb, strInitials, strTempScale)
+                            PrintIRec(tRecNumb, strObsHt, strTempScale)
                             flagWriteInst = 1
                         End If
 
@@ -1625,7 +1625,7 @@ checkIfEndLine:
 
                         ' After the B record, flagWriteINote is cleared, so later backsights
                         ' of the line skip this block.
-                        PrintBRec(tRecNumb, strObsInit, strObsInit, intTRNumNow, sglColl(intRodNum), intFSCodeNum, intBSCodeNum, strLineTime, strRunDate, 1, strInitials, blnTemp)
+                        PrintBRec(tRecNumb, strObsInit, strObsInit, intTRNumNow, sglColl(intRodNum), intFSCodeNum, intBSCodeNum, strLineTime, strRunDate, 1, strObsHt, blnTemp)
                         flagWriteINote = 0
                         intRodIntv = 0
                     End If
@@ -1641,11 +1641,11 @@ checkIfEndLine:
                     iPoints = iPoints + 1
                     strNextLine = ""
                 Else
-                    ' The instrument heights on the line after the foresight are at columns 12
-                    ' to 17 (backsight) and 18 to 23 (foresight).
+                    ' The temperatures on the line after the foresight are at columns 12
+                    ' to 17 (lower) and 18 to 23 (upper).
                     If Mid(strNextLine, 9, 3) = "33." Then
 
-                        'Extract instrument heights.
+                        'Extract temperatures.
                         strSkipBS = Mid(strNextLine, 12, 6)
                         If Left(strSkipBS, 1) = "." Then
                             strSkipBS = Mid(strSkipBS, 2)
@@ -1656,7 +1656,7 @@ checkIfEndLine:
                         If Left(strSkipBS, 1) = "." Then
                             strSkipBS = Mid(strSkipBS, 2)
                         End If
-                        bsInHght = Val(strSkipBS)
+                        lowerTemp = Val(strSkipBS)
 
                         strSkip = Mid(strNextLine, 18, 6)
                         If Left(strSkip, 1) = "." Then
@@ -1668,15 +1668,15 @@ checkIfEndLine:
                         If Left(strSkip, 1) = "." Then
                             strSkip = Mid(strSkip, 2)
                         End If
-                        fsInHght = Val(strSkip)
+                        upperTemp = Val(strSkip)
                         ' This is kept for the E record, as on the "For M5" path.
-                        instHeight = fsInHght
+                        endTemp = upperTemp
 
-                        sumBSHt = sumBSHt + bsInHght
-                        sumFSHt = sumFSHt + fsInHght
+                        sumLowerTemp = sumLowerTemp + lowerTemp
+                        sumUpperTemp = sumUpperTemp + upperTemp
 
-                        countBSHt = countBSHt + 1
-                        countFSHt = countFSHt + 1
+                        countLowerTemp = countLowerTemp + 1
+                        countUpperTemp = countUpperTemp + 1
                         strNextLine = ""
 
                     End If
@@ -1709,7 +1709,7 @@ checkIfEndLine:
                     ' The S record is written at the foresight, pairing it with the last
                     ' backsight read.
                     intRodIntv = intRodIntv + 1
-                    PrintSRec(tRecNumb, intRodIntv, bsRead1, bsCount1, bsSDev1, bsDist1, fsRead1, fsCount1, fsSDev1, fsDist1, bsInHght, fsInHght, bsRead2, fsRead2, strRbTime, strRfTime)
+                    PrintSRec(tRecNumb, intRodIntv, bsRead1, bsCount1, bsSDev1, bsDist1, fsRead1, fsCount1, fsSDev1, fsDist1, lowerTemp, upperTemp, bsRead2, fsRead2, strRbTime, strRfTime)
 
                     If gblVOrder = "1" Then
                         If bsSDev1 > 0.15 Or fsSDev1 > 0.15 Then

@@ -53,7 +53,7 @@ Partial Module modTransLate
 		Dim BMHt As String = ""
 		Dim sLine As String = ""
 		Dim rodname As String = ""
-		Dim sUnits As String = ""
+		Dim strFileType As String = ""
 		Dim sTempScale As String = ""
 		Dim AllUnits As String = ""
 		Dim sErrorMsg As String = ""
@@ -107,7 +107,7 @@ Partial Module modTransLate
 
 		RawFileNo = FreeFile()
 
-		FTA(RawFile, RawLines, sUnits, ErrMsg, False)
+		FTA(RawFile, RawLines, strFileType, ErrMsg, False)
 
 		If ErrMsg <> "" Then
 			'There are errors.
