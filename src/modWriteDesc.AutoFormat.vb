@@ -26,12 +26,12 @@ Partial Module modWriteDesc
 
 		Dim strAbb As String
 		Dim strJunk As String
-		Dim strlastwordwitheend As String
+		Dim strAbbLine As String
 		Dim strLastWordB4Junk As String
 
 		Const StrAbbFilename As String = "Abbreviations.txt"
 		
-		strlastwordwitheend = ""
+		strAbbLine = ""
 		NewStateAbb = ""
 		strAbb = ""
 		strJunk = ""
@@ -44,15 +44,15 @@ Partial Module modWriteDesc
 			intFileNum = FreeFile
 			FileOpen(intFileNum, SupportFilePath & StrAbbFilename, OpenMode.Input)
 			Do Until EOF(intFileNum)
-				strlastwordwitheend = LineInput(intFileNum)
+				strAbbLine = LineInput(intFileNum)
 				' Lines starting with "*" are comments. Columns 1-19 hold the abbreviation and the
 				' text from column 21 on is its replacement. Index 0 of both arrays is never used.
-				If Left(strlastwordwitheend, 1) <> "*" Then
+				If Left(strAbbLine, 1) <> "*" Then
 					intcounter = intcounter + 1
 					ReDim Preserve AbbPhrase(intcounter)
 					ReDim Preserve NewAbb(intcounter)
-					AbbPhrase(intcounter) = Trim(Left(strlastwordwitheend, 19))
-					NewAbb(intcounter) = Trim(Mid(strlastwordwitheend, 21))
+					AbbPhrase(intcounter) = Trim(Left(strAbbLine, 19))
+					NewAbb(intcounter) = Trim(Mid(strAbbLine, 21))
 				End If
 			Loop 
 			FileClose(intFileNum)

@@ -14,7 +14,7 @@ Partial Module modWriteDesc
         Dim Marker As String
         Dim tempstr As String
         Dim badchars As String
-        Dim njk As Integer
+        Dim intStampLen As Integer
         Dim k As Integer
         Dim LogoAgcyCode As String
         Dim DsgnStr As String
@@ -576,8 +576,8 @@ Partial Module modWriteDesc
                 GoTo CheckHdr
             ElseIf tstamp <> "" Then
                 badchars = ""
-                njk = Len(tstamp)
-                For jj = 1 To njk
+                intStampLen = Len(tstamp)
+                For jj = 1 To intStampLen
                     ' Each stamping character is tested by its ASCII code. Anything outside the
                     ' allowed set, including lowercase letters, is collected in order. For
                     ' example, "BM-5a" gives badchars "a".

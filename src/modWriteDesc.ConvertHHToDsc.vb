@@ -52,7 +52,7 @@ Partial Module modWriteDesc
         Dim Lonmin As Double
         Dim Lonmax As Double
         Dim LonMaxTemp As Double
-        Dim TheMessage As String = ""
+        Dim strFileType As String = ""
         Dim IDBHHType As String = ""
         Dim PIDListFile As String = ""
         Dim PIDListData As String = "PID       IDB Latitude  IDB Longitude  HH Latitude    HH Longitude" & vbNewLine
@@ -66,7 +66,7 @@ Partial Module modWriteDesc
         ReDim GData(0)
 
         'Read the hand held file into Data
-        FTA(HHFile, Data, TheMessage, ErrMsg, False)
+        FTA(HHFile, Data, strFileType, ErrMsg, False)
         If ErrMsg <> "" Then
             Exit Sub
         End If
@@ -87,7 +87,7 @@ Partial Module modWriteDesc
         PIDListFile = Path.ChangeExtension(HHFile, ".dis")
 
         'Write the idbdata to the idb file for DSC
-        ATF(IDBFile, IDBData, TheMessage, ErrMsg, 0)
+        ATF(IDBFile, IDBData, strFileType, ErrMsg, 0)
         If ErrMsg <> "" Then Exit Sub
 
         If UBound(Data) > 1 Then

@@ -1,7 +1,7 @@
 Partial Module modWriteDesc
 
     Public Sub CreateDesFromHgz(strHgzFName As String, strDesFName As String, intTimeOut As Integer, ByRef ErrMsg As String)
-        Dim bTextHead As String = "", cTextHead As String = ""
+        Dim bTextHead As String = "", strFileType As String = ""
         Dim fnum As Integer
         Dim HGZRecords() As String, PIDS() As String
         Dim NAVD() As String, IDBData() As String, AllHist() As String
@@ -17,11 +17,11 @@ Partial Module modWriteDesc
         Dim x As Double
         Dim PID As String = ""
         Dim PidList As String = ""
-        Dim RcvrState As String = ""
-        Dim VertTechName As String = ""
+        Dim GrpCode As String = ""
+        Dim AgcyName As String = ""
         Dim AgencySymbol As String = ""
 
-        Dim k30 As String = ""
+        Dim ATextPart As String = ""
 
         Dim I As Integer, J As Integer
 
@@ -48,7 +48,7 @@ Partial Module modWriteDesc
 
 
         'load hgz file into array for processing
-        modFU.FTA(strHgzFName, HGZRecords, cTextHead, ErrMsg, False)
+        modFU.FTA(strHgzFName, HGZRecords, strFileType, ErrMsg, False)
         If ErrMsg <> "" Then Exit Sub
 
 
@@ -70,7 +70,7 @@ Partial Module modWriteDesc
             If Mid(HGZRecords(I), 11, 7) = "VERTOBS" Then
                 VerObsPos = I
                 AgencySymbol = Mid(HGZRecords(I), 19, 6)
-                GetAgcyGrpCode(AgencySymbol, RcvrState, VertTechName)
+                GetAgcyGrpCode(AgencySymbol, GrpCode, AgcyName)
             End If
 
             Select Case Mid(HGZRecords(I), 7, 4)
@@ -156,12 +156,12 @@ Partial Module modWriteDesc
                            Fmt3(Mid(HGZRecords(First30Pos), 12, 7), 8) & _
                            Fmt3(Mid(HGZRecords(VerObsPos), 19, 4), 4) & _
                            Fmt3(Mid(HGZRecords(VerObsPos), 8, 2), 2) & _
-                           Fmt3(RcvrState, 1) & _
+                           Fmt3(GrpCode, 1) & _
                            Fmt3(AgencySymbol, 6) & _
-                           Fmt3(VertTechName, 80)
+                           Fmt3(AgcyName, 80)
 
 
-            k30 = "A" & Fmt3(Mid(HGZRecords(Last30Pos), 11, 70), 70) & _
+            ATextPart = "A" & Fmt3(Mid(HGZRecords(Last30Pos), 11, 70), 70) & _
                         Fmt3(Mid(HGZRecords(ThirtyPos), 11, 70), 70) & _
                         Space(140)
 
@@ -200,7 +200,7 @@ Partial Module modWriteDesc
 
             '---------
 
-            Desc.DescriptiveText = bTextHead & k30 & LineHemi
+            Desc.DescriptiveText = bTextHead & ATextPart & LineHemi
             ' For example, version 4.7 gives "04.07".
             Desc.FileVersion = Fmt(My.Application.Info.Version.Major, "00") & "." & Fmt(My.Application.Info.Version.Minor, "00")
             Desc.EndOfRecMkr = "@"

@@ -261,7 +261,7 @@ errbox:
     End Sub
     Sub GetAgcyCOPYr(ByRef strText As String, ByRef strAgcy As String, ByRef strYr As String, ByRef strCOP As String)
         Dim strWord() As String, j As Short
-        Dim strNum As String = "", str As String = ""
+        Dim strAgcyName As String = "", strGrpCode As String = ""
         strAgcy = ""
         strYr = ""
         strCOP = ""
@@ -281,13 +281,13 @@ errbox:
                 strCOP = Mid(strWord(j), 2, 3)
                 strCOP = Replace(strCOP, ")", " ")
             Else
-                strNum = strNum & strWord(j) & " "
+                strAgcyName = strAgcyName & strWord(j) & " "
             End If
         Next j
-        strNum = RTrim(strNum)
+        strAgcyName = RTrim(strAgcyName)
         ' The short name is widened to the full name before the lookup.
-        If strNum = "COAST AND GEODETIC SURVEY" Then strNum = "US COAST AND GEODETIC SURVEY"
-        GetAgcyGrpCode(strAgcy, str, strNum)
+        If strAgcyName = "COAST AND GEODETIC SURVEY" Then strAgcyName = "US COAST AND GEODETIC SURVEY"
+        GetAgcyGrpCode(strAgcy, strGrpCode, strAgcyName)
     End Sub
     Function StateCode(ByRef StateName As String) As String
         If File.Exists(My.Application.Info.DirectoryPath & "\CountyBdy.mdb") = False Or Trim(StateName) = "" Then

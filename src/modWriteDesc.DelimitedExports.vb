@@ -186,7 +186,7 @@ ErrHandler:
         Dim ElevationFeet As Double
         Dim EllipHt As Double
         Dim K As Double
-        Dim kcomb As Double
+        Dim UtmConv As Double
         Dim Lat As Double
         Dim Lon As Double
         Dim LatDMS As String = ""
@@ -196,8 +196,8 @@ ErrHandler:
         Dim Scale As Double
         Dim X As Double
         Dim Y As Double
-        Dim x_ As Double
-        Dim y_ As Double
+        Dim UtmX As Double
+        Dim UtmY As Double
         Dim Z As Double
         Dim DDLat As Double
         Dim DDLon As Double
@@ -295,10 +295,10 @@ ErrHandler:
         If arrItem(26) = 1 Then Print(F2, Fmt3(Desc.Photo, 1) & "|")
         If arrItem(27) = 1 Or arrItem(44) = 1 Then
             UTMConst(ZRecUTM, Lon, Num)
-            GPPCTM(ZRecUTM, Lat, Lon, y_, x_, kcomb, Scale)
+            GPPCTM(ZRecUTM, Lat, Lon, UtmY, UtmX, UtmConv, Scale)
         End If
         If arrItem(27) = 1 Then
-            UTM2USNG(Desc.Hemi1, Lat, Mid(ZRecUTM, 9, 2), x_, y_, 1, OldUSNG, ErrMsg)
+            UTM2USNG(Desc.Hemi1, Lat, Mid(ZRecUTM, 9, 2), UtmX, UtmY, 1, OldUSNG, ErrMsg)
             If ErrMsg <> "" Then Exit Sub
             Print(F2, OldUSNG & "|")
         End If
@@ -345,7 +345,7 @@ ErrHandler:
             End If
         End If
         If arrItem(44) = 1 Then
-            Print(F2, y_.ToString("######0.000") & "|" & x_.ToString("#####0.000") & "|")
+            Print(F2, UtmY.ToString("######0.000") & "|" & UtmX.ToString("#####0.000") & "|")
             If arrItem(45) = 1 Then Print(F2, Scale.ToString("0.00000000") & "|")
             If arrItem(46) = 1 Then
                 E = Val(Desc.EHt)
@@ -354,7 +354,7 @@ ErrHandler:
                 Print(F2, CombFactor.ToString("0.00000000") & "|")
             End If
             If arrItem(47) = 1 Then
-                RadToDMS(kcomb, LatDMS, 2, 1, False, False)
+                RadToDMS(UtmConv, LatDMS, 2, 1, False, False)
                 Print(F2, LatDMS & "|")
             End If
         End If

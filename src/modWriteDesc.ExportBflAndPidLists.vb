@@ -321,11 +321,11 @@ Ex:
         Dim strMapArray() As String
         Dim strMatch As String = ""
         Dim RadVal As Double
-        Dim ContFile As String = ""
+        Dim strFileType As String = ""
 
         ReDim strMapArray(0)
 
-        Call FTA(SupportFilePath & "usgs_maps.txt", strMapArray, ContFile, ErrMsg)
+        Call FTA(SupportFilePath & "usgs_maps.txt", strMapArray, strFileType, ErrMsg)
         GetQuad = ""
         If ErrMsg <> "" Then 'GetIng File Array Failed 
             Exit Function
@@ -355,7 +355,7 @@ Ex:
 
                     End If
                 Next
-                Call ATF(SupportFilePath & "usgs_maps.txt", strMapArray, ContFile, ErrMsg)
+                Call ATF(SupportFilePath & "usgs_maps.txt", strMapArray, strFileType, ErrMsg)
                 If ErrMsg <> "" Then GoTo Ex
             End If
 

@@ -14,19 +14,19 @@ Partial Module modWriteDesc
         Dim Str02 As String
         Dim Str03 As String
         Dim RecTyp As String
-        Dim strCode As String
+        Dim strMonGrp As String
         Dim strCnty As String
         Dim i As Short 'General purpose counter
-        Dim ans As String
+        Dim strLogoAgcyName As String
         Dim ans1 As String
         Dim strLat As String
         Dim strLon As String
-        Dim RecItem As String
-        Dim HorOrder As String
-        Dim VerOrder As String
+        Dim strMonAgcyName As String
+        Dim strRcvrGrp As String
+        Dim strRcvrAgcyName As String
         Dim temp1 As String
         Dim temp2 As String
-        Dim ans2 As String
+        Dim strLogoGrp As String
         Dim strCOP As String
         Dim NumPids As Integer
 
@@ -34,7 +34,7 @@ Partial Module modWriteDesc
         Dim dblLat2 As Double
         Dim dblLon1 As Double
         Dim dblLon2 As Double
-        Dim dblLat3 As Double
+        Dim dblMaxEl As Double
         Dim strHemi As String
         Dim strHemi2 As String
 
@@ -43,8 +43,8 @@ Partial Module modWriteDesc
 
         Dim intRec As Integer
 
-        Dim byteLat() As Double
-        Dim byteLon() As Double
+        Dim arrLat() As Double
+        Dim arrLon() As Double
 
         Dim strTemp As String
         Dim strParts As String
@@ -52,8 +52,8 @@ Partial Module modWriteDesc
 
         Dim oResponse As Short
 
-        ReDim byteLat(9999)
-        ReDim byteLon(9999)
+        ReDim arrLat(9999)
+        ReDim arrLon(9999)
 
         If File.Exists(DSCFile) Then
             oResponse = MsgBox("File exists.  Overwrite?", MsgBoxStyle.YesNo, "EXPORT D-FILE")
@@ -132,7 +132,7 @@ Partial Module modWriteDesc
 
         'Fix for minutes exceeding 60 as a result of conversion to DMS
         'Get Lat. and Lon. limits
-        GetLatLonLimits(strDesFile, dblLat1, dblLon1, dblLat2, dblLon2, dblLat3, strHemi, strHemi2, byteLat, byteLon)
+        GetLatLonLimits(strDesFile, dblLat1, dblLon1, dblLat2, dblLon2, dblMaxEl, strHemi, strHemi2, arrLat, arrLon)
 
         'DMS of limits
         dblLat2 *= 3600
@@ -215,31 +215,31 @@ Partial Module modWriteDesc
 
             ' These are cleared on each pass so values from the previous station don't carry into
             ' this record.
-            RecItem = ""
-            ans = ""
-            VerOrder = ""
+            strMonAgcyName = ""
+            strLogoAgcyName = ""
+            strRcvrAgcyName = ""
             strCnty = ""
 
             'Get Monumented agency code, group code
-            GetAgcyGrpCode(Desc.MonAgcySymbol, strCode, RecItem)
+            GetAgcyGrpCode(Desc.MonAgcySymbol, strMonGrp, strMonAgcyName)
 
             'Get Logo Agency code, group code (Only for existing stations; not maintenance areas)
             If InStr(DesFile, "-ma.des") = 0 Then
                 Select Case Desc.Condition
                     Case "N", "X", "Y"
-                        ans2 = ""
-                        ans = ""
+                        strLogoGrp = ""
+                        strLogoAgcyName = ""
                     Case Else
-                        GetAgcyGrpCode(Desc.LogoAgcyCode, ans2, ans)
+                        GetAgcyGrpCode(Desc.LogoAgcyCode, strLogoGrp, strLogoAgcyName)
                 End Select
             End If
 
             'Get Receiver agency code, group code
             If Desc.Condition <> "S" Then
-                GetAgcyGrpCode(Desc.RcvrAgcySymbol, HorOrder, VerOrder)
+                GetAgcyGrpCode(Desc.RcvrAgcySymbol, strRcvrGrp, strRcvrAgcyName)
             Else
-                HorOrder = ""
-                VerOrder = ""
+                strRcvrGrp = ""
+                strRcvrAgcyName = ""
             End If
 
             'Get State, County code
@@ -299,7 +299,7 @@ Partial Module modWriteDesc
                 Desc.MonCOP = Space(3)
                 Desc.MonAgcySymbol = Space(6)
                 strCOP = Desc.RcvrCOP
-                RecItem = Space(80)
+                strMonAgcyName = Space(80)
             ElseIf Desc.Condition = "S" Or Desc.Condition = " " Then
                 'Move monumented COP to receiver COP if it's a Destroyed or Obliterated station
                 Desc.RcvrAgcySymbol = Space(6)
@@ -360,13 +360,13 @@ Partial Module modWriteDesc
             End If
 
             If InStr(DesFile, "-ma.des") > 0 Then
-                strCode = " "
+                strMonGrp = " "
                 Desc.MonAgcySymbol = Space(6)
-                RecItem = Space(80)
+                strMonAgcyName = Space(80)
                 Desc.MonDate = Space(8)
-                HorOrder = Space(1)
+                strRcvrGrp = Space(1)
                 Desc.RcvrAgcySymbol = Space(6)
-                VerOrder = Space(80)
+                strRcvrAgcyName = Space(80)
                 strCOP = Space(3)
                 Desc.RcvrDate = Space(8)
                 If Trim(Desc.AliasName) = Trim(Desc.Designation) Then
@@ -381,7 +381,7 @@ Partial Module modWriteDesc
             ' Every field has a fixed width, so the columns depend on each width here. temp1 (1
             ' char) and temp2 (4 chars) were padded earlier. The last field is intRec - 1, which
             ' counts stations after the header record; for example, record 2 gives "0001".
-            Str02 = ("@") & Fmt3(Desc.SSNum, 4) & Fmt3(Desc.Pid, 6) & Fmt3(Desc.Condition, 1) & Fmt3(Desc.Designation, 50) & Fmt3(Desc.AliasName, 50) & Fmt3(Desc.Stamping, 50) & Fmt3(Desc.Quad, 35) & Fmt3(Desc.Application, 5) & Fmt3(Desc.Satellite, 1) & Fmt3(Desc.Country, 2) & Fmt3(Desc.State, 2) & Fmt3(strCnty, 3) & Fmt3(Desc.County, 25) & Fmt3(Desc.SurfCat, 1) & Fmt3(Desc.SurfMkr, 2) & Fmt3(Desc.SurfSet, 2) & Fmt3(Desc.SurfSetPhrase, 32) & Fmt3(Desc.StabOver, 1) & Fmt3(Desc.SurfMag, 1) & Fmt3(Desc.RFP, 1) & Fmt3(Desc.RFPHeight, 4) & Fmt3(Desc.RFPUnits, 2) & Fmt3(Desc.RPDepth, 4) & Fmt5(Desc.RPUnits, 2) & Fmt3(Desc.SleeveDepth, 4) & Fmt3(Desc.SlDepthUnits, 2) & Fmt3(ans2, 1) & Fmt3(Desc.LogoAgcyCode, 6) & Fmt3(ans, 80) & Fmt3(strCode, 1) & Fmt3(Desc.MonAgcySymbol, 6) & Fmt3(RecItem, 80) & Fmt3(Desc.MonDate, 8) & Fmt3(HorOrder, 1) & Fmt3(Desc.RcvrAgcySymbol, 6) & Fmt3(VerOrder, 80) & Fmt3(strCOP, 3) & Fmt3(Desc.RcvrDate, 8) & temp1 & temp2 & RecTyp & Fmt3(ans1, 1) & ("N") & (intRec - 1).ToString("0000")
+            Str02 = ("@") & Fmt3(Desc.SSNum, 4) & Fmt3(Desc.Pid, 6) & Fmt3(Desc.Condition, 1) & Fmt3(Desc.Designation, 50) & Fmt3(Desc.AliasName, 50) & Fmt3(Desc.Stamping, 50) & Fmt3(Desc.Quad, 35) & Fmt3(Desc.Application, 5) & Fmt3(Desc.Satellite, 1) & Fmt3(Desc.Country, 2) & Fmt3(Desc.State, 2) & Fmt3(strCnty, 3) & Fmt3(Desc.County, 25) & Fmt3(Desc.SurfCat, 1) & Fmt3(Desc.SurfMkr, 2) & Fmt3(Desc.SurfSet, 2) & Fmt3(Desc.SurfSetPhrase, 32) & Fmt3(Desc.StabOver, 1) & Fmt3(Desc.SurfMag, 1) & Fmt3(Desc.RFP, 1) & Fmt3(Desc.RFPHeight, 4) & Fmt3(Desc.RFPUnits, 2) & Fmt3(Desc.RPDepth, 4) & Fmt5(Desc.RPUnits, 2) & Fmt3(Desc.SleeveDepth, 4) & Fmt3(Desc.SlDepthUnits, 2) & Fmt3(strLogoGrp, 1) & Fmt3(Desc.LogoAgcyCode, 6) & Fmt3(strLogoAgcyName, 80) & Fmt3(strMonGrp, 1) & Fmt3(Desc.MonAgcySymbol, 6) & Fmt3(strMonAgcyName, 80) & Fmt3(Desc.MonDate, 8) & Fmt3(strRcvrGrp, 1) & Fmt3(Desc.RcvrAgcySymbol, 6) & Fmt3(strRcvrAgcyName, 80) & Fmt3(strCOP, 3) & Fmt3(Desc.RcvrDate, 8) & temp1 & temp2 & RecTyp & Fmt3(ans1, 1) & ("N") & (intRec - 1).ToString("0000")
             FilePut(OutFile, Str02)
 
             If Trim(RemNull(Desc.UdgMkr)) <> "" Then

@@ -28,7 +28,7 @@ Partial Module modWriteDesc
         Dim strNewWord As String = ""
         Dim lngLen As Integer
         Dim strPrevChar As String = ""
-        Dim intJunk As Short
+        Dim intParenLen As Short
         Dim strTempW As String = ""    'V3.0.5
         Dim intTwfPos As Short
         Dim blnTempW As Boolean
@@ -411,15 +411,15 @@ Partial Module modWriteDesc
                 'V3.7.0A.3
                 If Left(strTempW, 1) = "(" Then
                     ' A next word that starts with "(" is read through the closing parenthesis.
-                    ' Example: space at p and " (0.3 KM)" gives ")" at p+8, intJunk = 8, and
+                    ' Example: space at p and " (0.3 KM)" gives ")" at p+8, intParenLen = 8, and
                     ' strTempW = "(0.3 KM)".
                     intTwfPos = InStr(lngNewPos + 2, strOrigText, ")")
                     If intTwfPos > 0 Then
-                        intJunk = intTwfPos - lngNewPos
-                        strTempW = Mid(strOrigText, lngNewPos + 1, intJunk)
+                        intParenLen = intTwfPos - lngNewPos
+                        strTempW = Mid(strOrigText, lngNewPos + 1, intParenLen)
                     End If
                 Else
-                    intJunk = 0
+                    intParenLen = 0
                 End If
 
                 If strLastWord = "ONE" Then strLastWord = "1"   'V3.3.7
@@ -448,7 +448,7 @@ Partial Module modWriteDesc
                         ' after ")". The Next that follows then skips that character, so a period
                         ' or comma there is copied by hand below.
                         If strTemp <> strNewWord Then
-                            lngNewPos = lngNewPos + intJunk + 1
+                            lngNewPos = lngNewPos + intParenLen + 1
                         End If
 
                         If Mid(strOrigText, lngNewPos, 1) = "." Then

@@ -6,7 +6,7 @@ Partial Module modWriteDesc
                        ByRef Tx As Boolean, ByRef ErrMsg As String)
         Dim SatRptDate As Date
         Dim Agcy As String = ""
-        Dim agcycop As String = ""
+        Dim AgcyGrp As String = ""
         Dim Found As Boolean
         Dim BoxScoreStr As String = ""
         Dim SpecSource As String = ""
@@ -535,7 +535,7 @@ Partial Module modWriteDesc
                                     Temp1 = Left$(TempString1, intPos)
                                     TempString2 = Mid$(Temp1, 29)
 
-                                    GetAgcyGrpCode(Agcy, agcycop, TempString2)
+                                    GetAgcyGrpCode(Agcy, AgcyGrp, TempString2)
                                     Desc.HAdjAgcy = Agcy
 
                                     ' The date follows " in ", with periods removed, so "June
@@ -569,7 +569,7 @@ Partial Module modWriteDesc
                                 intPos = InStr(1, NextRow, ".in ")
                                 Desc.VObsDt = "" 'set date to blank but don't null
                                 TempString2 = Mid$(TempString1, 25)
-                                GetAgcyGrpCode(Agcy, agcycop, TempString2)
+                                GetAgcyGrpCode(Agcy, AgcyGrp, TempString2)
                                 Desc.VAdjAgcy = Agcy
                                 If intPos > 0 Then
                                     Temp = Mid$(NextRow, intPos + 4)

@@ -9,22 +9,22 @@ Partial Module modWriteDesc
         ' the file is read again on the next call.
         Static strBuf As String = ""
         Dim strRec() As String
-        Dim sngTaf As Short
-        Dim strAlertTitle As String
-        strAlertTitle = ""
+        Dim intRec As Short
+        Dim ErrMsg As String
+        ErrMsg = ""
         IsValidSetting = False
         If strBuf = "" Then
-            modFU.FTS(SupportFilePath & "Smonuset.dat", strBuf, strAlertTitle)
+            modFU.FTS(SupportFilePath & "Smonuset.dat", strBuf, ErrMsg)
         End If
         strRec = Split(strBuf, vbNewLine)
-        For sngTaf = LBound(strRec) To UBound(strRec)
+        For intRec = LBound(strRec) To UBound(strRec)
             ' Columns 1-2 hold the marker code and columns 4-5 the two-digit setting code. The
             ' setting is padded, so "7" matches "07"; a non-numeric setting becomes "00".
-            If Trim(VB.Left(strRec(sngTaf), 2)) = Trim(MCode) And Trim(VB.Mid(strRec(sngTaf), 4, 2)) = Val(strSetCode).ToString("00") Then
+            If Trim(VB.Left(strRec(intRec), 2)) = Trim(MCode) And Trim(VB.Mid(strRec(intRec), 4, 2)) = Val(strSetCode).ToString("00") Then
                 IsValidSetting = True
                 Exit For
             End If
-        Next sngTaf
+        Next intRec
     End Function
 	
 	Public Sub LoadDescFromIDB(ByVal strMkAttrib As String, ByVal strMkElev As String, ByVal strMkText As String, ByVal Pos As Boolean, ByVal Elev As Boolean, ByVal Hdr As Boolean, ByVal Tx As Boolean, ByRef ErrMsg As String)
@@ -325,34 +325,34 @@ Partial Module modWriteDesc
     End Function
 
     Public Sub GetCountyArray(ByRef strState As String, ByRef arrCounty() As String, ByRef ErrMsg As String)
-		Dim strBuf As String
-		Dim MonArr() As String
+		Dim strFileType As String
+		Dim arrCountry() As String
 		Dim FoundStates As Boolean
 		Dim I As Short
 		Dim J As Integer
 		
 		
-		strBuf = ""
-		ReDim MonArr(0)
+		strFileType = ""
+		ReDim arrCountry(0)
 		ReDim arrCounty(0)
 		' Starts at -1 so that the first county overwrites arrCounty(0). If no county is found,
 		' one empty element is left.
 		I = - 1
 		
-		modFU.FTA(SupportFilePath & "Country.dat", MonArr, strBuf, ErrMsg, False)
+		modFU.FTA(SupportFilePath & "Country.dat", arrCountry, strFileType, ErrMsg, False)
 		If ErrMsg <> "" Then Exit Sub
 
-        For J = LBound(MonArr) To UBound(MonArr)
+        For J = LBound(arrCountry) To UBound(arrCountry)
             ' An "RB" record with the state in columns 5-6 opens that state's block. The "RC"
             ' records after it are its counties, with the name from column 9. The first record of
             ' any other kind ends the list.
-            If VB.Left(MonArr(J), 2) = "RB" And VB.Mid(MonArr(J), 5, 2) = strState Then
+            If VB.Left(arrCountry(J), 2) = "RB" And VB.Mid(arrCountry(J), 5, 2) = strState Then
                 FoundStates = True
             ElseIf FoundStates Then
-                If VB.Left(MonArr(J), 2) = "RC" Then
+                If VB.Left(arrCountry(J), 2) = "RC" Then
                     I = I + 1
                     ReDim Preserve arrCounty(I)
-                    arrCounty(I) = Trim(VB.Mid(MonArr(J), 9))
+                    arrCounty(I) = Trim(VB.Mid(arrCountry(J), 9))
                 Else
                     Exit For
                 End If

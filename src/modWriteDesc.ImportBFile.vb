@@ -10,7 +10,7 @@ Imports System.Windows.Forms
 Partial Module modWriteDesc
     Public Sub ImportBFile(BFileName As String, Mthd As String, ByRef intDesigChanged As Integer, ByRef intPosChanged As Integer, ByRef intOrthoHtsChanged As Integer, ByRef ErrMsg As String)
         Dim AFileData As String = ""
-        Dim AgcyGrpCode As String = ""
+        Dim AgcyName As String = ""
         Dim AryHdatms(0) As String
         Dim BFSentence As String = ""
         Dim blnWriteIt As Boolean
@@ -24,13 +24,13 @@ Partial Module modWriteDesc
         Dim recnum As Short
         Dim ScndLine As String = ""
         Dim TmpWork As String = ""
-        Dim tystr As String = ""
+        Dim GrpCode As String = ""
         Dim MonDate As String = ""
         Dim HDatmFileName As String = ""
         Dim tmpDsgntn As String = ""
         Dim tmpCOP As String = ""
         Dim tmpState As String = ""
-        Dim SearchStr As String = ""
+        Dim strFileType As String = ""
         Dim sf As Short
         Dim df As Integer
         Dim cf As Integer
@@ -49,7 +49,7 @@ Partial Module modWriteDesc
             Exit Sub
         End If
 
-        Call FTA(HDatmFileName, AryHdatms, SearchStr, ErrMsg, False)
+        Call FTA(HDatmFileName, AryHdatms, strFileType, ErrMsg, False)
         If ErrMsg <> "" Then Exit Sub
 
         ' This is the random-access record length; every record in DesFile is read and written at
@@ -95,11 +95,11 @@ Partial Module modWriteDesc
                     Exit Sub
                 End If
                 AFileData = Mid(BFSentence, 19, 6)
-                AgcyGrpCode = ""
-                Call GetAgcyGrpCode(AFileData, tystr, AgcyGrpCode)
+                AgcyName = ""
+                Call GetAgcyGrpCode(AFileData, GrpCode, AgcyName)
 
                 rechdr = "DN" & "02.01.02" & "WDESC   " & "06.00.18" & Mid(BFSentence, 73, 8) & Space(15) & Mid(BFSentence, 8, 2) & _
-                    Fmt3(tystr, 1) & Fmt3(AFileData, 6) & Fmt3(AgcyGrpCode, 80)
+                    Fmt3(GrpCode, 1) & Fmt3(AFileData, 6) & Fmt3(AgcyName, 80)
             End If
 
             Select Case Mid(BFSentence, 8, 2)
@@ -320,9 +320,9 @@ Partial Module modWriteDesc
         Dim blnWriteIt As Boolean
         Dim ctr1 As Integer
         Dim intReadErr As Integer
-        Dim SearchStr As String = ""
+        Dim strFileType As String = ""
         Dim recnum As Integer
-        Call FTA(BFileName, AryBFile, SearchStr, ErrMsg, False)
+        Call FTA(BFileName, AryBFile, strFileType, ErrMsg, False)
         If ErrMsg <> "" Then Exit Sub
 
         For ctr1 = LBound(AryBFile) To UBound(AryBFile)

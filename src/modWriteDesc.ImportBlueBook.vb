@@ -21,10 +21,10 @@ Partial Module modWriteDesc
         Dim i As Integer
 
         Dim HistorySW As Boolean
-        Dim CondSW As Boolean
+        Dim CoordSW As Boolean
         Dim TxtSW As Boolean
 
-        Dim TextStr As String = ""
+        Dim strFileType As String = ""
 
         Dim HistorRecStr As String = ""
 
@@ -37,7 +37,7 @@ Partial Module modWriteDesc
         Dim Agcy As String = ""
         Dim AccNum As String = ""
         Dim TempRecNum As Short
-        Dim ControlStr As String = ""
+        Dim LatStr As String = ""
         Dim LonStr As String = ""
         Dim MonCat As String = ""
         '************************************
@@ -46,7 +46,7 @@ Partial Module modWriteDesc
         'The file is read just like an ordinary CR, LF, CR, LF text file.
         '**************************************************************
         ReDim InFile(0)
-        Call FTA(BbkFile, InFile, TextStr, ErrMsg, False)
+        Call FTA(BbkFile, InFile, strFileType, ErrMsg, False)
         BbkFileNum = FreeFile
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
@@ -106,12 +106,12 @@ Partial Module modWriteDesc
                         'So, we are calling getlat long from text before writing the record.
                         '******************************************************************
 
-                        GetLatLonFromText(HistorRecStr, ControlStr, LonStr, CondSW, ErrMsg)
+                        GetLatLonFromText(HistorRecStr, LatStr, LonStr, CoordSW, ErrMsg)
                         ' Coordinates are overwritten only when both parts were found. The first
                         ' character is the hemisphere letter and the rest is the value.
-                        If ControlStr <> "" And LonStr <> "" Then
-                            Desc.Hemi1 = Microsoft.VisualBasic.Left(ControlStr, 1)
-                            Desc.Latitude = VB.Mid(ControlStr, 2)
+                        If LatStr <> "" And LonStr <> "" Then
+                            Desc.Hemi1 = Microsoft.VisualBasic.Left(LatStr, 1)
+                            Desc.Latitude = VB.Mid(LatStr, 2)
                             Desc.Hemi2 = Microsoft.VisualBasic.Left(LonStr, 1)
                             Desc.Longitude = VB.Mid(LonStr, 2)
 

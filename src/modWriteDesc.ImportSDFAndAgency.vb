@@ -158,15 +158,15 @@ Partial Module modWriteDesc
     End Sub
 
     Sub GetAgcyGrpCode(ByRef Agency As String, ByRef GrpCode As String, ByRef AgcyName As String)
-        Dim strLine As String = ""
+        Dim ErrMsg As String = ""
         Dim x As Short
-        Dim ErrMsg As String
+        Dim strFileType As String
 
+        strFileType = ""
         ErrMsg = ""
-        strLine = ""
         ' The flag is set even if the read reports an error, so the file is read at most once.
         If ContribLoaded = False Then
-            FTA(SupportFilePath & "Contrib.dat", ContribLines, ErrMsg, strLine, False)
+            FTA(SupportFilePath & "Contrib.dat", ContribLines, strFileType, ErrMsg, False)
             ContribLoaded = True
         End If
 

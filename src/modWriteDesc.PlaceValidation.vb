@@ -342,7 +342,7 @@ Partial Module modWriteDesc
         Dim ttmp As String = ""
         Dim strSQL As String = ""
         Dim err_msg As String
-        Dim phiE, phiW, lamN, lamS As Double
+        Dim phiMin, phiMax, lamMin, lamMax As Double
         Dim H1 As String = ""
         Dim H2 As String = ""
         Dim tmpTitle As String
@@ -395,10 +395,10 @@ Partial Module modWriteDesc
                 ' Only column 5 is tested for null. When it is null, all bounds stay 0 and the
                 ' check below returns True.
                 If Not System.DBNull.Value.Equals(myreader(5)) Then
-                    phiE = DMSToRad(myreader(5))
-                    phiW = DMSToRad(myreader(7))
-                    lamN = DMSToRad(myreader(9))
-                    lamS = DMSToRad(myreader(11))
+                    phiMin = DMSToRad(myreader(5))
+                    phiMax = DMSToRad(myreader(7))
+                    lamMin = DMSToRad(myreader(9))
+                    lamMax = DMSToRad(myreader(11))
 
                 End If
                 myreader.Close()
@@ -414,18 +414,18 @@ Partial Module modWriteDesc
         End Using
 
         ' A bound of exactly 0 is treated as missing data, and the point is accepted.
-        If phiE = 0.0# Or phiW = 0.0# Or lamN = 0.0# Or lamS = 0.0# Then
+        If phiMin = 0.0# Or phiMax = 0.0# Or lamMin = 0.0# Or lamMax = 0.0# Then
             ' if no data in the database then return true
             Return True
         End If
 
-        ' Both ranges are inclusive, with phiE as the lower latitude bound and lamN as the lower
+        ' Both ranges are inclusive, with phiMin as the lower latitude bound and lamMin as the lower
         ' longitude bound.
-        If PhiRad < phiE Or PhiRad > phiW Then
+        If PhiRad < phiMin Or PhiRad > phiMax Then
             Return False
         End If
 
-        If LamRad < lamN Or LamRad > lamS Then
+        If LamRad < lamMin Or LamRad > lamMax Then
             Return False
         End If
 

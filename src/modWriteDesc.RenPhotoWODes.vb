@@ -24,7 +24,7 @@ Partial Module modWriteDesc
         Dim ext As String = ""
         Dim msg As Short
         Dim renfl1 As String = ""
-        Dim TSplitz() As String
+        Dim arrPids() As String
         Dim g() As String
         Dim k() As String
         Dim TSplt() As String
@@ -47,7 +47,7 @@ Partial Module modWriteDesc
         ReDim TSplt(0)
         ReDim k(0)
         ReDim d(0)
-        ReDim TSplitz(0)
+        ReDim arrPids(0)
         ReDim TpathFL(0)
         ' The trailing "\" is added before the empty check, so an empty path arrives here as "\".
         If Microsoft.VisualBasic.Right(gblPhotoDir, 1) <> "\" Then
@@ -70,13 +70,13 @@ Partial Module modWriteDesc
         Cursor.Current = Cursors.WaitCursor
         renfl1 = "Photo_Ren_WO_des.txt" 'report file name
         'Get all PIDs from Photo names
-        Call GetPIDsFromPhotoNames(gblPhotoDir, TSplitz, ErrMsg)
+        Call GetPIDsFromPhotoNames(gblPhotoDir, arrPids, ErrMsg)
         If ErrMsg <> "" Then
             GoTo EndSub
         End If
 
         'Get obs data for all IDs
-        Call GetIDBDataForAllJson(TSplitz,
+        Call GetIDBDataForAllJson(arrPids,
                     g,
                             gblTimeOut,
                             ErrMsg,
