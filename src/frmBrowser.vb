@@ -417,20 +417,20 @@ ErrorHandler:
     End Sub
 
     Private Sub btnPhoto_Click(sender As Object, e As EventArgs) Handles btnPhoto.Click
-        Dim HdrLine As String = ""
+        Dim ErrMsg As String = ""
         On Error GoTo ErrorHandler
         ' Only the first 6 characters are used; anything after them is ignored.
         Dim Pid As String = Microsoft.VisualBasic.Left(txtPids.Text, 6)
         If isValidPID(Pid) Then
-            frmMain.ViewWPhoto(Pid, HdrLine)
+            frmMain.ViewWPhoto(Pid, ErrMsg)
         End If
-        ' A non-empty HdrLine falls through into the handler, which shows and logs it.
-        If HdrLine = "" Then Exit Sub
+        ' A non-empty ErrMsg falls through into the handler, which shows and logs it.
+        If ErrMsg = "" Then Exit Sub
 
 ErrorHandler:
         FileClose()
-        MsgBox(Err.Description & vbCrLf & HdrLine)
-        SaveErrorInfo(Err.Description, HdrLine, Name, "btnPhoto.click")
+        MsgBox(Err.Description & vbCrLf & ErrMsg)
+        SaveErrorInfo(Err.Description, ErrMsg, Name, "btnPhoto.click")
 
         Exit Sub
 
@@ -482,15 +482,15 @@ ErrorHandler:
 
     Private Sub btnNeighbor_Click(sender As Object, e As EventArgs) Handles btnNeighbor.Click
         Dim ErrMsg As String = ""
-        Dim j, pid As Integer
+        Dim j, i As Integer
         Dim strNeighbors As String = ""
         Dim P() As String
         Dim idbArr() As String
         Dim nbrArr() As String
         Dim NbrLines() As String
         Dim MarkNames() As String
-        Dim IDBPosList() As String
-        Dim NbrPosList() As String
+        Dim LatList() As String
+        Dim LonList() As String
         Dim NbrArrStr() As String
 
         On Error GoTo ErrorHandler
@@ -530,34 +530,34 @@ ErrorHandler:
         frmMain.PB.Value = frmMain.PB.Maximum * 0.2
         ReDim MarkNames(UBound(idbArr))
         ReDim P(UBound(idbArr))
-        ReDim IDBPosList(UBound(idbArr))
-        ReDim NbrPosList(UBound(idbArr))
-        For pid = 0 To UBound(idbArr)
+        ReDim LatList(UBound(idbArr))
+        ReDim LonList(UBound(idbArr))
+        For i = 0 To UBound(idbArr)
             'get pid, name, pos for the single source point
-            nbrArr = Split(idbArr(pid), "|")
+            nbrArr = Split(idbArr(i), "|")
             ' Field 32 must exist. Shorter records get blanks of the same widths (30/6/13/14) so
             ' the columns still line up.
             If UBound(nbrArr) > 31 Then
-                MarkNames(pid) = Fmt3(nbrArr(2), 30) 'name
-                P(pid) = nbrArr(4) 'pid
+                MarkNames(i) = Fmt3(nbrArr(2), 30) 'name
+                P(i) = nbrArr(4) 'pid
                 ' The first character of the position is dropped here; cmdGoogleView passes it as
                 ' a separate argument.
-                IDBPosList(pid) = Mid(nbrArr(31), 2)
-                NbrPosList(pid) = Mid(nbrArr(32), 2)
+                LatList(i) = Mid(nbrArr(31), 2)
+                LonList(i) = Mid(nbrArr(32), 2)
             Else
-                MarkNames(pid) = Space(30)
-                P(pid) = Space(6)
-                IDBPosList(pid) = Space(13)
-                NbrPosList(pid) = Space(14)
+                MarkNames(i) = Space(30)
+                P(i) = Space(6)
+                LatList(i) = Space(13)
+                LonList(i) = Space(14)
             End If
         Next
 
-        GetNeighborsForAllJSON(IDBPosList, NbrPosList, NbrArrStr, ErrMsg, True)
+        GetNeighborsForAllJSON(LatList, LonList, NbrArrStr, ErrMsg, True)
         If ErrMsg <> "" Then GoTo ErrorHandler
 
-        For pid = 0 To UBound(NbrArrStr)
-            If NbrArrStr(pid) <> "" Then
-                NbrLines = Split(NbrArrStr(pid), vbCrLf)
+        For i = 0 To UBound(NbrArrStr)
+            If NbrArrStr(i) <> "" Then
+                NbrLines = Split(NbrArrStr(i), vbCrLf)
                 For j = 0 To UBound(NbrLines)
                     If Trim(NbrLines(j)) <> "" Then
                         nbrArr = Split(NbrLines(j), "|")
@@ -589,11 +589,11 @@ ErrorHandler:
         Dim arrTmp() As String
         Dim arrInput() As String
         Dim msg As String = ""
-        Dim fn, FileNo As Integer
+        Dim i, FileNo As Integer
         Dim googleKmlName As String = gblAppDataFolder & "Dsdata.kml"
         Dim RadLat, RadLon, DecLat, DecLon As Double
-        Dim SourcePosition As String = ""
-        Dim TargetPosition As String = ""
+        Dim strLat As String = ""
+        Dim strLon As String = ""
 
         ReDim arrInput(0)
         ReDim arrAllPointsInfo(0)
@@ -612,9 +612,9 @@ ErrorHandler:
             Case 6 'just PID, so also get neighbors
                 arrInput(0) = txtPids.Text
                 GetIDBData(arrInput(0), arrAllPointsInfo, gblTimeOut, msg)
-                SourcePosition = Mid(arrAllPointsInfo(31), 2)
-                TargetPosition = Mid(arrAllPointsInfo(32), 2)
-                GetNeighborJSON(SourcePosition, TargetPosition, arrInput, gblTimeOut, msg, False, False, False, False)
+                strLat = Mid(arrAllPointsInfo(31), 2)
+                strLon = Mid(arrAllPointsInfo(32), 2)
+                GetNeighborJSON(strLat, strLon, arrInput, gblTimeOut, msg, False, False, False, False)
             Case Else 'more than one
                 If InStr(txtPids.Text, ",") > 0 Then
                     arrInput = Split(txtPids.Text, ",")
@@ -636,10 +636,10 @@ ErrorHandler:
         'target in the center
         arrTmp = Split(arrAllPointsInfo(0), "|")
 
-        SourcePosition = Mid(arrTmp(31), 2)
-        TargetPosition = Mid(arrTmp(32), 2)
-        RadLat = DMSToRad(SourcePosition)
-        RadLon = DMSToRad(TargetPosition)
+        strLat = Mid(arrTmp(31), 2)
+        strLon = Mid(arrTmp(32), 2)
+        RadLat = DMSToRad(strLat)
+        RadLon = DMSToRad(strLon)
         DecLat = RadToDeg(RadLat)
         DecLon = RadToDeg(RadLon)
 
@@ -648,8 +648,8 @@ ErrorHandler:
 
         ' The bound comes from arrInput but arrAllPointsInfo is indexed, so it needs at least as
         ' many entries as arrInput.
-        For fn = 0 To UBound(arrInput)
-            arrTmp = Split(arrAllPointsInfo(fn), "|")
+        For i = 0 To UBound(arrInput)
+            arrTmp = Split(arrAllPointsInfo(i), "|")
             GooglePlacePt(FileNo, arrTmp(2), arrTmp(4), arrTmp(2), Microsoft.VisualBasic.Left(arrTmp(31), 1), Mid(arrTmp(31), 2), Microsoft.VisualBasic.Left(arrTmp(32), 1), Mid(arrTmp(32), 2), "", arrTmp(34), "", "", "Web", "", arrDMS, arrTmp(15), arrTmp(18), arrTmp(21), arrTmp(17), arrTmp(13), "", "", arrTmp(3), msg)
             If msg <> "" Then GoTo ErrorHandler
         Next

@@ -9,7 +9,7 @@ Partial Class frmDataSet
         Dim kk(9999) As Double
         Dim NSHemi As String = ""
         Dim EWHemi As String = ""
-        Dim Maxlate As Double
+        Dim TempRad As Double
         Dim Templat As String = ""
         Dim Templon As String = ""
 
@@ -27,8 +27,8 @@ Partial Class frmDataSet
         MaxLat = Int(MaxLat)
         MaxLat = MaxLat + 1
         MaxLat = MaxLat / 3600
-        Maxlate = DegToRad(MaxLat)
-        RadToDMS(Maxlate, Templat, 4, 0, False, False)
+        TempRad = DegToRad(MaxLat)
+        RadToDMS(TempRad, Templat, 4, 0, False, False)
         txtMaxLat.Text = Templat
 
         ' Min latitude truncates to whole arc-sec
@@ -38,8 +38,8 @@ Partial Class frmDataSet
         MinLat = Int(MinLat)
         MinLat = MinLat / 3600
 
-        Maxlate = DegToRad(MinLat)
-        RadToDMS(Maxlate, Templat, 4, 0, False, False)
+        TempRad = DegToRad(MinLat)
+        RadToDMS(TempRad, Templat, 4, 0, False, False)
         txtMinLat.Text = Templat
 
         ' Max longitude rounds up to next largest arc-sec
@@ -47,8 +47,8 @@ Partial Class frmDataSet
         MaxLon = Int(MaxLon)
         MaxLon = MaxLon + 1
         MaxLon = MaxLon / 3600
-        Maxlate = DegToRad(MaxLon)
-        RadToDMS(Maxlate, Templon, 4, 0, False, True)
+        TempRad = DegToRad(MaxLon)
+        RadToDMS(TempRad, Templon, 4, 0, False, True)
         txtMaxLon.Text = Templon
         ' A six-character result gets a leading zero, so longitude is seven characters before any
         ' decimal part. txtMaxLon_Leave pads typed values the same way.
@@ -58,8 +58,8 @@ Partial Class frmDataSet
         MinLon = MinLon * 3600
         MinLon = Int(MinLon)
         MinLon = MinLon / 3600
-        Maxlate = DegToRad(MinLon)
-        RadToDMS(Maxlate, Templon, 4, 0, False, True)
+        TempRad = DegToRad(MinLon)
+        RadToDMS(TempRad, Templon, 4, 0, False, True)
         txtMinLon.Text = Templon
         If Len(txtMinLon.Text) = 6 Then txtMinLon.Text = "0" & txtMinLon.Text
 
@@ -85,10 +85,10 @@ SaveResultsError:
         Dim Index As Short
         Dim DatayrList As Boolean = False
         Dim InfMsg As String = ""
-        Dim MinHemLon, MaxHemLat, MaxHemLon As String
+        Dim COPName, MaxHemLat, MaxHemLon As String
         Dim Line As String
-        Dim ModLine As String
-        Dim SubEmail As String
+        Dim TitleLine As String
+        Dim CommentLine As String
         Dim Temp As String
 
         On Error GoTo SaveResultsError
@@ -117,8 +117,8 @@ SaveResultsError:
             Fmt3(txtLine.Text, 4) & Fmt3(txtJobCode.Text, 2) & Fmt3(cboAgcyGrp.Text, 1) & _
             Fmt3(cboAgency.Text, 6) & Fmt3(txtAgcyName.Text, 80)
         ' The "A" part holds the title in 280 characters and the "B" part the comment in 770.
-        ModLine = "A" & Fmt3(txtProjTitle.Text, 280)
-        SubEmail = "B" & Fmt3(txtComment.Text, 770)
+        TitleLine = "A" & Fmt3(txtProjTitle.Text, 280)
+        CommentLine = "B" & Fmt3(txtComment.Text, 770)
 
         ClearDescVariable()
         Desc.SSNum = "0000"
@@ -140,14 +140,14 @@ SaveResultsError:
         ' Expanded Max Hemi lat, expanded Max Hemi lon
         MaxHemLat = Fmt3(cboMaxHemi1.Text, 1) & Fmt3(txtMaxLat.Text, 12)
         MaxHemLon = Fmt3(cboMaxHemi2.Text, 1) & Fmt3(txtMaxLon.Text, 13)
-        MinHemLon = Fmt3(txtCOPName.Text, 18)
+        COPName = Fmt3(txtCOPName.Text, 18)
         gblLatShift = Fmt(txtShiftLat.Text, "#0.00")
         gblLonShift = Fmt(txtShiftLon.Text, "#0.00")
 
         ' The offset of each later part depends on the widths given to Fmt3 for the parts before
         ' it: 138 for Line, 281 for the "A" part, 771 for the "B" part, 13, 14 and 18 after that.
         ' The two shift values at the end get no fixed width here.
-        Desc.DescriptiveText = Line & ModLine & SubEmail & MaxHemLat & MaxHemLon & MinHemLon & gblLatShift & gblLonShift
+        Desc.DescriptiveText = Line & TitleLine & CommentLine & MaxHemLat & MaxHemLon & COPName & gblLatShift & gblLonShift
 
         Desc.RcvrCOP = Fmt3(txtCOPInit.Text, 3)
         Desc.VDatum = Fmt3(cboVDatum.Text, 2)

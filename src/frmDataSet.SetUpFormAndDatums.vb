@@ -63,7 +63,7 @@ Partial Friend Class frmDataSet
     ''' </summary>
     Sub SetUpForm(ByRef Ext As String)
         'Sets displays when form loads
-        Dim RecNbr As Short, fn As Short, inline As String
+        Dim intError As Short, fn As Short, inline As String
 
         On Error GoTo ErrorHandler
 
@@ -71,11 +71,11 @@ Partial Friend Class frmDataSet
 
             Case ".des", "des"
                 ClearDescVariable()
-                ' A RecNbr of zero after the read means the record fields are used. Any other
+                ' An intError of zero after the read means the record fields are used. Any other
                 ' value blanks the fields and falls back to the session globals.
                 RecordNumber(0) = 1
-                ReadRecord(DesFile, RecNbr, 0)
-                If RecNbr = 0 Then
+                ReadRecord(DesFile, intError, 0)
+                If intError = 0 Then
                     cboAccType.Text = Trim(Mid(Desc.DescriptiveText, 35, 3))
                     txtAccession.Text = Trim(Mid(Desc.DescriptiveText, 38, 8))
                     ' Line and the two shift fields are not trimmed, so their padding is kept.

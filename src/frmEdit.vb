@@ -1583,12 +1583,11 @@ L1:
     End Sub
     Private Sub mnuNeighbor_Click(sender As Object, e As EventArgs) Handles mnuNeigbor.Click
 
-        Dim bd(0) As String
+        Dim arrPids(0) As String
         ' A radius of 0 is passed as is, and NeighborList decides what it means.
         Dim Radius As Double = 0.0R
-        ' This local string hides the form's status strip field sb within this method. It carries
-        ' the error text back from NeighborList.
-        Dim sb As String = ""
+        ' ErrMsg carries the error text back from NeighborList.
+        Dim ErrMsg As String = ""
         Dim strid As String = ""
 
         On Error GoTo L1
@@ -1596,15 +1595,15 @@ L1:
         strid = txtEdit.SelectedText
 
         If isValidPID(strid) Then
-            bd(0) = strid
-            NeighborList(bd, Radius, sb)
-            If sb <> "" Then GoTo L1
+            arrPids(0) = strid
+            NeighborList(arrPids, Radius, ErrMsg)
+            If ErrMsg <> "" Then GoTo L1
         Else
             MsgBox("Please highlight the PID first!")
         End If
         Exit Sub
 L1:
-        MsgBox(Err.Description & vbCrLf & sb)
+        MsgBox(Err.Description & vbCrLf & ErrMsg)
 
     End Sub
 
@@ -1615,33 +1614,33 @@ L1:
         Dim Title As String = ""
         ' The local sb is a string here and hides the status strip field of the same name.
         Dim sb As String = ""
-        Dim bd0() As String
-        Dim D0() As String
+        Dim arrHistText() As String
+        Dim arrPids() As String
         Dim i As Integer
         Dim retString As String = vbNewLine & vbNewLine
 
-        ReDim bd0(0)
-        ReDim D0(0)
+        ReDim arrHistText(0)
+        ReDim arrPids(0)
 
         On Error GoTo L1
 
         sPid = txtEdit.SelectedText
         If isValidPID(sPid) Then
 
-            D0(0) = sPid
-            GetParent(D0(i), tmpParent, Title, gblTimeOut, sMsg)
+            arrPids(0) = sPid
+            GetParent(arrPids(i), tmpParent, Title, gblTimeOut, sMsg)
             If tmpParent = "" Then
                 sMsg = "Parent PID(s) not found!"
                 GoTo L1
             End If
             ' i is still 0, so the PID slot is overwritten with the parent PID. The historical
             ' text fetched is the parent's.
-            D0(i) = tmpParent
-            GetIntHistTextForAll(D0, bd0, gblTimeOut, sMsg, False)
+            arrPids(i) = tmpParent
+            GetIntHistTextForAll(arrPids, arrHistText, gblTimeOut, sMsg, False)
 
             If sMsg <> "" Then GoTo L1
 
-            sb = Join(bd0, retString)
+            sb = Join(arrHistText, retString)
             ViewFile(sb, False, 0, "Historical Text", "L", True, False, False)
 
         Else

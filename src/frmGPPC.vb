@@ -25,7 +25,7 @@ Partial Friend Class frmGPPC
     ''' recomputes the grid values.
     ''' </summary>
     Private Sub cboSource_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboSource.Leave
-        Dim ssnum, tempzn As String
+        Dim szone, tempzn As String
         Dim tempoht, tempelips, thgt As Double
         Dim Ssnum2 As Short
         Dim intError As Short
@@ -34,10 +34,10 @@ Partial Friend Class frmGPPC
         LatitudeDD = ""
         LongitudeDDD = ""
 
-        ssnum = ""
+        szone = ""
         tempzn = ""
-        Dim tempunits As String
-        tempunits = ""
+        Dim tempzrec As String
+        tempzrec = ""
 
         On Error GoTo ErrHandler
         cboSource.Text = Microsoft.VisualBasic.Left(cboSource.Text, 4)
@@ -90,17 +90,17 @@ Partial Friend Class frmGPPC
                 If Trim$(cboSPCZone.Text) = "" Then
                     cboSPCZone.Text = gblZone1
                 End If
-                ssnum = Trim$(cboSPCZone.Text)
-                If ssnum = "" Then
+                szone = Trim$(cboSPCZone.Text)
+                If szone = "" Then
                     'Nothing!!
                 Else
 
-                    ssnum = Fmt3(ssnum, 5)
+                    szone = Fmt3(szone, 5)
 
-                    GetZonePar(ssnum, tempzn, tempunits)
+                    GetZonePar(szone, tempzn, tempzrec)
                     ' The combo is set to the first 10 characters of the third GetZonePar
                     ' argument.
-                    cboSPCZone.Text = Microsoft.VisualBasic.Left(tempunits, 10)
+                    cboSPCZone.Text = Microsoft.VisualBasic.Left(tempzrec, 10)
                 End If
 
                 ' ComputeGPPC reads everything from the form, so it runs only after all fields and
@@ -150,7 +150,7 @@ ErrHandler:
         Dim intError As Short
         Dim exists As Boolean
         Dim sdes, tempz, temphgt, tempehgt, slat, tlng As String
-        Dim tempIns, szone As String
+        Dim ErrMsg, szone As String
         Dim ssnum2 As Short
         sdes = ""
         tempz = ""
@@ -158,7 +158,7 @@ ErrHandler:
         tempehgt = ""
         slat = ""
         tlng = ""
-        tempIns = ""
+        ErrMsg = ""
         szone = ""
 
         On Error GoTo ErrHandler
@@ -236,12 +236,12 @@ ErrHandler:
             ' If DesFile does not exist, nothing is written and no message shows, but the zone is
             ' still saved and the form cleared below.
             If File.Exists(DesFile) Then
-                WriteRecord(DesFile, ssnum2, exists, tempIns)
-                ' An empty tempIns means the step succeeded. Otherwise it holds the message the
+                WriteRecord(DesFile, ssnum2, exists, ErrMsg)
+                ' An empty ErrMsg means the step succeeded. Otherwise it holds the message the
                 ' handler shows in place of Err.Description.
-                If tempIns = "" Then
-                    ReIndex(DesFile, tempIns)
-                    If tempIns = "" Then
+                If ErrMsg = "" Then
+                    ReIndex(DesFile, ErrMsg)
+                    If ErrMsg = "" Then
                         MsgBox("Position saved to file!")
                     Else
                         GoTo ErrHandler
@@ -258,12 +258,12 @@ ErrHandler:
         If gblUnits = "FEET" Then optSPCFt.Checked = True
         Exit Sub
 ErrHandler:
-        If tempIns = "" Then
+        If ErrMsg = "" Then
             MsgBox(Err.Description)
         Else
-            MsgBox(tempIns)
+            MsgBox(ErrMsg)
         End If
-        SaveErrorInfo(Err.Description, tempIns, Me.Name, "cmdSave.Click")
+        SaveErrorInfo(Err.Description, ErrMsg, Me.Name, "cmdSave.Click")
 
     End Sub
     Private Sub frmGPPC_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
@@ -448,14 +448,14 @@ ErrHandler:
     Private Sub ComputeGPPC()
         Dim phi, glam, scale, elip_hgt, geoid_hgt, ortho_hgt As Double
         Dim ProjType, sunits As String
-        Dim deltaD, nsfd, ewfd, cc, Xdu, e_west, northing, easting, Units As Double
+        Dim ecefZ, ecefX, ecefY, cc, Xdu, elev_factor, northing, easting, comb_factor As Double
         Dim zonpar As String
         Dim zonename As String
 
         Dim config As Short
 
-        Dim TempLatDms, TempLog, ccDms As String
-        TempLog = ""
+        Dim TempLatDms, TempZone, ccDms As String
+        TempZone = ""
         ccDms = ""
         sunits = ""
         zonpar = ""
@@ -489,8 +489,8 @@ ErrHandler:
             lblUTMZone.Visible = False
             ' The zone code is the last four characters of the combo text, e.g. "MD   1900" gives
             ' "1900".
-            TempLog = Microsoft.VisualBasic.Right(cboSPCZone.Text, 4)
-            GetZonePar(zonename, TempLog, zonpar)
+            TempZone = Microsoft.VisualBasic.Right(cboSPCZone.Text, 4)
+            GetZonePar(zonename, TempZone, zonpar)
             ' Characters 225-226 of the zone parameter string hold the projection type, and
             ' 221-223 hold the units. An unmatched type calls no projection, so northing, easting,
             ' convergence and scale stay at zero.
@@ -565,17 +565,17 @@ ErrHandler:
             If elip_hgt = 0 Then
                 elip_hgt = ortho_hgt + geoid_hgt
             End If
-            x_combined_factor(phi, elip_hgt, e_west, scale, Units)
-            txtGrid.Text = Units.ToString("0.00000000")
+            x_combined_factor(phi, elip_hgt, elev_factor, scale, comb_factor)
+            txtGrid.Text = comb_factor.ToString("0.00000000")
         End If
 
         If Trim$(txtLatitude.Text) = "" Then GoTo SkipConversion
         If Trim$(txtLongitude.Text) = "" Then GoTo SkipConversion
         If Trim$(txtEllipHt.Text) = "" Then GoTo SkipConversion
-        GeoToXYZ(phi, glam, elip_hgt, nsfd, ewfd, deltaD)
-        txtX.Text = nsfd.ToString("#######0.000")
-        txtY.Text = ewfd.ToString("#######0.000")
-        txtZ.Text = deltaD.ToString("#######0.000")
+        GeoToXYZ(phi, glam, elip_hgt, ecefX, ecefY, ecefZ)
+        txtX.Text = ecefX.ToString("#######0.000")
+        txtY.Text = ecefY.ToString("#######0.000")
+        txtZ.Text = ecefZ.ToString("#######0.000")
 SkipConversion:
         Exit Sub
 ErrHandler:
@@ -597,10 +597,10 @@ ErrHandler:
         Dim phi, glam, scale, elip_hgt As Double
         Dim ProjType, sunits, latDms, longDms, ccDms, nstr, astr, tempv As String
         Dim northing, easting, Xdu, cc As Double
-        Dim Ssnum As Short
-        Dim nsfd As Double
-        Dim ewfd As Double
-        Dim deltaD As Double
+        Dim UTMZone As Short
+        Dim ecefX As Double
+        Dim ecefY As Double
+        Dim ecefZ As Double
         Dim zonpar, zonname As String
         Dim iu, id As Short
         Dim uflag, rflag As Boolean
@@ -625,8 +625,8 @@ ErrHandler:
         ' The inverse runs only when both values are positive.
         If northing > 0 And easting > 0 Then
             If OptUTM.Checked Then
-                Ssnum = Val(lblUTMZone.Text)
-                UTMConst(zonpar, glam, Ssnum)
+                UTMZone = Val(lblUTMZone.Text)
+                UTMConst(zonpar, glam, UTMZone)
                 txtUnits.Text = "Meters"
             Else
                 If optSPCFt.Checked Then
@@ -694,10 +694,10 @@ ErrHandler:
         If Trim$(txtX.Text) = "" Then GoTo SkipConversion
         If Trim$(txtY.Text) = "" Then GoTo SkipConversion
         If Trim$(txtZ.Text) = "" Then GoTo SkipConversion
-        nsfd = Val(txtX.Text)
-        ewfd = Val(txtY.Text)
-        deltaD = Val(txtZ.Text)
-        XYZToGeo(nsfd, ewfd, deltaD, elip_hgt, phi, glam)
+        ecefX = Val(txtX.Text)
+        ecefY = Val(txtY.Text)
+        ecefZ = Val(txtZ.Text)
+        XYZToGeo(ecefX, ecefY, ecefZ, elip_hgt, phi, glam)
         id = 3
         iu = 5
         rflag = False

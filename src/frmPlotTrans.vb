@@ -327,34 +327,34 @@ ErrorHandler:
                 Else
                     NewRectangle.Width = NewRectangle.Height / newRatio
                 End If
-                Dim lngWidth, lngHeight As Double
+                Dim dblWidth, dblHeight As Double
                 Dim Ceiling, Leading As Double
                 ' Width, height and the new top-left corner must use the old m_Res and m_URect, so
                 ' these lines must come before m_Res changes. For example, a 200-pixel drag at
                 ' m_Res 10 spans 2000 units, and on a 700-pixel client the new m_Res is about
                 ' 2.86.
-                lngHeight = NewRectangle.Height * m_Res
-                lngWidth = NewRectangle.Width * m_Res
+                dblHeight = NewRectangle.Height * m_Res
+                dblWidth = NewRectangle.Width * m_Res
                 Call ScrXYToUTM(DragX1, DragY1, Ceiling, Leading)
-                m_Res = lngWidth / CurrentRect.Width
-                m_URect = New RectangleF(CSng(Leading), CSng(Ceiling), CSng(lngWidth), CSng(lngHeight))
+                m_Res = dblWidth / CurrentRect.Width
+                m_URect = New RectangleF(CSng(Leading), CSng(Ceiling), CSng(dblWidth), CSng(dblHeight))
                 ' Each band is half the one above: 80, 160 and so on up to 327680 units, which is
                 ' 80 times 2^12. A width exactly equal to a band limit matches no line and leaves
                 ' m_ZF as it was. For example, 3000 units gives m_ZF 8.
-                If lngWidth > 327680 Then m_ZF = 1
-                If (lngWidth < 327680 And lngWidth > 163840) Then m_ZF = 2
-                If (lngWidth < 163840 And lngWidth > 81920) Then m_ZF = 3
-                If (lngWidth < 81920 And lngWidth > 40960) Then m_ZF = 4
-                If (lngWidth < 40960 And lngWidth > 20480) Then m_ZF = 5
-                If (lngWidth < 20480 And lngWidth > 10240) Then m_ZF = 6
-                If (lngWidth < 10240 And lngWidth > 5120) Then m_ZF = 7
-                If (lngWidth < 5120 And lngWidth > 2560) Then m_ZF = 8
-                If (lngWidth < 2560 And lngWidth > 1280) Then m_ZF = 9
-                If (lngWidth < 1280 And lngWidth > 640) Then m_ZF = 10
-                If (lngWidth < 640 And lngWidth > 320) Then m_ZF = 11
-                If (lngWidth < 320 And lngWidth > 160) Then m_ZF = 12
-                If (lngWidth < 160 And lngWidth > 80) Then m_ZF = 13
-                If (lngWidth < 80) Then m_ZF = 14
+                If dblWidth > 327680 Then m_ZF = 1
+                If (dblWidth < 327680 And dblWidth > 163840) Then m_ZF = 2
+                If (dblWidth < 163840 And dblWidth > 81920) Then m_ZF = 3
+                If (dblWidth < 81920 And dblWidth > 40960) Then m_ZF = 4
+                If (dblWidth < 40960 And dblWidth > 20480) Then m_ZF = 5
+                If (dblWidth < 20480 And dblWidth > 10240) Then m_ZF = 6
+                If (dblWidth < 10240 And dblWidth > 5120) Then m_ZF = 7
+                If (dblWidth < 5120 And dblWidth > 2560) Then m_ZF = 8
+                If (dblWidth < 2560 And dblWidth > 1280) Then m_ZF = 9
+                If (dblWidth < 1280 And dblWidth > 640) Then m_ZF = 10
+                If (dblWidth < 640 And dblWidth > 320) Then m_ZF = 11
+                If (dblWidth < 320 And dblWidth > 160) Then m_ZF = 12
+                If (dblWidth < 160 And dblWidth > 80) Then m_ZF = 13
+                If (dblWidth < 80) Then m_ZF = 14
                 Me.Refresh()
             End If
         End If
@@ -515,8 +515,8 @@ ErrorHandler:
     Public Sub mnuPrintProj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPrintProj.Click
         Dim oPrinterSettings As New Printing.PrinterSettings()
         Try
-            Dim lngHeight As Integer
-            Dim lngWidth As Integer
+            Dim intHeight As Integer
+            Dim intWidth As Integer
             oPrinterSettings.DefaultPageSettings.Landscape = True
             oPrinterSettings.DefaultPageSettings.Margins.Left = 50
             oPrinterSettings.DefaultPageSettings.Margins.Top = 50
@@ -524,17 +524,17 @@ ErrorHandler:
             oPrinterSettings.DefaultPageSettings.Margins.Right = 50
             frmMain.PD1.PrinterSettings = oPrinterSettings
             If frmMain.PD1.ShowDialog() <> DialogResult.OK Then Exit Sub
-            lngWidth = oPrinterSettings.DefaultPageSettings.PaperSize.Width
-            lngHeight = oPrinterSettings.DefaultPageSettings.PaperSize.Height
+            intWidth = oPrinterSettings.DefaultPageSettings.PaperSize.Width
+            intHeight = oPrinterSettings.DefaultPageSettings.PaperSize.Height
             Me.WindowState = FormWindowState.Normal
             If oPrinterSettings.DefaultPageSettings.Landscape Then
                 ' Paper size is in hundredths of an inch. 100 is taken off for the two 50 margins,
                 ' and landscape swaps width and height.
-                Me.Width = lngHeight - 100
-                Me.Height = lngWidth - 100
+                Me.Width = intHeight - 100
+                Me.Height = intWidth - 100
             Else
-                Me.Width = lngWidth - 100
-                Me.Height = lngHeight - 100
+                Me.Width = intWidth - 100
+                Me.Height = intHeight - 100
             End If
             ' Forces a full reload and fit at the new form size before printing.
             m_blnInitial = True
@@ -556,17 +556,17 @@ ErrorHandler:
         Const standardX As Integer = 950
         Const standardY As Integer = 750
         Dim oPrinterSettings As New Printing.PrinterSettings()
-        Dim m_lngRes As Double
-        Dim m_lngZoomX As Double
-        Dim m_lngZoomY As Double
+        Dim SavedRes As Double
+        Dim SavedZoomX As Double
+        Dim SavedZoomY As Double
         Dim ZoomFactor As Single
         ' Resizing raises Resize, which sets m_blnInitial and refits. The saved zoom values are
         ' put back after the resize.
-        m_lngRes = m_Res
-        m_lngZoomX = m_ZoomX
-        m_lngZoomY = m_ZoomY
+        SavedRes = m_Res
+        SavedZoomX = m_ZoomX
+        SavedZoomY = m_ZoomY
         ZoomFactor = m_ZF
-        Dim m_lngRect As RectangleF = m_URect
+        Dim SavedRect As RectangleF = m_URect
 
         oPrinterSettings.DefaultPageSettings.Landscape = True
         oPrinterSettings.DefaultPageSettings.Margins.Left = 50
@@ -579,11 +579,11 @@ ErrorHandler:
         If Me.Width <> standardX And Me.Height <> standardY Then
             Me.Width = standardX
             Me.Height = standardY
-            m_ZoomX = m_lngZoomX
-            m_ZoomY = m_lngZoomY
-            m_Res = m_lngRes
+            m_ZoomX = SavedZoomX
+            m_ZoomY = SavedZoomY
+            m_Res = SavedRes
             m_ZF = ZoomFactor
-            m_URect = m_lngRect
+            m_URect = SavedRect
             m_blnInitial = False
             Me.Refresh()
         End If
@@ -690,47 +690,47 @@ ErrorHandler:
     End Sub
 
     Public Sub PlotLatLonTicks(ByVal HighNorth As Double, ByVal LowEast As Double, ByVal e As PaintEventArgs)
-        Dim CityN(9999) As Double
-        Dim CityE(9999) As Double
+        Dim arrLat(9999) As Double
+        Dim arrLon(9999) As Double
         Dim DegreeLen As Short
-        Dim East1 As Double
-        Dim East2 As Double
+        Dim MaxEl As Double
+        Dim MaxLat As Double
         Dim i As Short
-        Dim Irem As Integer
-        Dim Jrem As Integer
+        Dim MinLatSec As Integer
+        Dim MaxLatSec As Integer
         Dim m As Integer
         Dim m_name As String = ""
         Dim m_Pen As Pen = New Pen(Color.Black, 1)
         Dim m_Font As Font = New Font("Courier New", CSng("10"))
-        Dim North1 As Double
-        Dim North2 As Double
+        Dim MaxLon As Double
+        Dim MinLon As Double
         Dim TickE(4) As Double
         Dim TickN(4) As Double
         Dim NewRectangle As Rectangle
         Dim sFormat As StringFormat
-        Dim SdPlaces As String = ""
-        Dim SmPlaces As String = ""
+        Dim Hemi1 As String = ""
+        Dim Hemi2 As String = ""
         Dim size As SizeF
-        Dim WestBoundary As Double
+        Dim MinLat As Double
         Dim CentralMeridian As Double
         Dim Zone As Short
         Dim X As Single
         Dim Y As Single
         Dim ZoneType As String = ""
         Dim ScaleFactor As Double
-        Call GetLatLonLimits(DesFile, WestBoundary, North2, East2, North1, East1, SdPlaces, SmPlaces, CityN, CityE)
-        Dim InRadians As Double = DegToRad(CityE(0))
+        Call GetLatLonLimits(DesFile, MinLat, MinLon, MaxLat, MaxLon, MaxEl, Hemi1, Hemi2, arrLat, arrLon)
+        Dim InRadians As Double = DegToRad(arrLon(0))
         Call UTMConst(ZoneType, InRadians, Zone)
         ' Bounds are worked in whole arc-seconds.
-        Irem = CInt(WestBoundary * 3600)
-        Jrem = CInt(East2 * 3600)
-        Dim M2 As Integer = CInt(North2 * 3600)
-        Dim K1 As Integer = CInt(North1 * 3600)
+        MinLatSec = CInt(MinLat * 3600)
+        MaxLatSec = CInt(MaxLat * 3600)
+        Dim MinLonSec As Integer = CInt(MinLon * 3600)
+        Dim MaxLonSec As Integer = CInt(MaxLon * 3600)
         ' m is the smaller of the east-west and north-south spans, in seconds.
-        If Jrem - Irem < K1 - M2 Then
-            m = Jrem - Irem
+        If MaxLatSec - MinLatSec < MaxLonSec - MinLonSec Then
+            m = MaxLatSec - MinLatSec
         Else
-            m = K1 - M2
+            m = MaxLonSec - MinLonSec
         End If
         ' DegreeLen is the tick spacing in seconds. A span of exactly 15 matches the 5 To 15 case
         ' first.
@@ -750,31 +750,31 @@ ErrorHandler:
         End Select
         If DegreeLen > 1 Then
             'adjust bounds to desired increment
-            Irem += DegreeLen
-            Irem -= Irem Mod DegreeLen
-            M2 += DegreeLen
-            M2 -= M2 Mod DegreeLen
-            Jrem -= Jrem Mod DegreeLen
-            K1 -= K1 Mod DegreeLen
+            MinLatSec += DegreeLen
+            MinLatSec -= MinLatSec Mod DegreeLen
+            MinLonSec += DegreeLen
+            MinLonSec -= MinLonSec Mod DegreeLen
+            MaxLatSec -= MaxLatSec Mod DegreeLen
+            MaxLonSec -= MaxLonSec Mod DegreeLen
         End If
-        WestBoundary = Irem / 3600
-        North2 = M2 / 3600
-        East2 = Jrem / 3600
-        North1 = K1 / 3600
-        InRadians = DegToRad(East2)
-        Dim TemNorth1 As Double = DegToRad(North1)
-        ' The second argument to GPPCTM is the longitude and the third the latitude. Corners: 1 is
-        ' east/North1, 2 is east/North2, 3 is west/North1, 4 is west/North2.
-        Call GPPCTM(ZoneType, InRadians, TemNorth1, TickN(1), TickE(1), CentralMeridian, ScaleFactor)
-        TemNorth1 = DegToRad(East2)
-        InRadians = DegToRad(North2)
-        Call GPPCTM(ZoneType, TemNorth1, InRadians, TickN(2), TickE(2), CentralMeridian, ScaleFactor)
-        InRadians = DegToRad(WestBoundary)
-        TemNorth1 = DegToRad(North1)
-        Call GPPCTM(ZoneType, InRadians, TemNorth1, TickN(3), TickE(3), CentralMeridian, ScaleFactor)
-        TemNorth1 = DegToRad(WestBoundary)
-        InRadians = DegToRad(North2)
-        Call GPPCTM(ZoneType, TemNorth1, InRadians, TickN(4), TickE(4), CentralMeridian, ScaleFactor)
+        MinLat = MinLatSec / 3600
+        MinLon = MinLonSec / 3600
+        MaxLat = MaxLatSec / 3600
+        MaxLon = MaxLonSec / 3600
+        InRadians = DegToRad(MaxLat)
+        Dim TempRad As Double = DegToRad(MaxLon)
+        ' The second argument to GPPCTM is the latitude and the third the longitude. Corners: 1 is
+        ' MaxLat/MaxLon, 2 is MaxLat/MinLon, 3 is MinLat/MaxLon, 4 is MinLat/MinLon.
+        Call GPPCTM(ZoneType, InRadians, TempRad, TickN(1), TickE(1), CentralMeridian, ScaleFactor)
+        TempRad = DegToRad(MaxLat)
+        InRadians = DegToRad(MinLon)
+        Call GPPCTM(ZoneType, TempRad, InRadians, TickN(2), TickE(2), CentralMeridian, ScaleFactor)
+        InRadians = DegToRad(MinLat)
+        TempRad = DegToRad(MaxLon)
+        Call GPPCTM(ZoneType, InRadians, TempRad, TickN(3), TickE(3), CentralMeridian, ScaleFactor)
+        TempRad = DegToRad(MinLat)
+        InRadians = DegToRad(MinLon)
+        Call GPPCTM(ZoneType, TempRad, InRadians, TickN(4), TickE(4), CentralMeridian, ScaleFactor)
         For i = 1 To 4
             ' Ticks with a non-positive projected north or east are skipped. The m_Res test keeps
             ' the divisions below from dividing by zero.
@@ -789,12 +789,12 @@ ErrorHandler:
             If TickN(i) > 0 And TickE(i) > 0 And m_Res > 0 Then
                 X = ((TickE(i) - LowEast) / m_Res)
                 Y = ((HighNorth - TickN(i)) / m_Res) + 24
-                ' Ticks 1 and 2 are on the east bound and 3 and 4 on the west. The longitude label
-                ' goes above the tick and the latitude label below.
+                ' Ticks 1 and 2 are on MaxLat and 3 and 4 on MinLat. The latitude label goes
+                ' above the tick and the longitude label below.
                 If i < 3 Then
-                    RadToDMS(DegToRad(East2), m_name, 5, 0, True, False)
+                    RadToDMS(DegToRad(MaxLat), m_name, 5, 0, True, False)
                 Else
-                    RadToDMS(DegToRad(WestBoundary), m_name, 5, 0, True, False)
+                    RadToDMS(DegToRad(MinLat), m_name, 5, 0, True, False)
                 End If
                 size = e.Graphics.MeasureString(m_name, m_Font)
                 NewRectangle = New Rectangle(X + 4, Y - 15, size.Width, size.Height)
@@ -802,9 +802,9 @@ ErrorHandler:
                 sFormat.Alignment = StringAlignment.Near
                 e.Graphics.DrawString(m_name, m_Font, Brushes.Black, NewRectangle, sFormat)
                 If i = 1 Or i = 3 Then
-                    RadToDMS(DegToRad(North1), m_name, 5, 0, True, True)
+                    RadToDMS(DegToRad(MaxLon), m_name, 5, 0, True, True)
                 Else
-                    RadToDMS(DegToRad(North2), m_name, 5, 0, True, True)
+                    RadToDMS(DegToRad(MinLon), m_name, 5, 0, True, True)
                 End If
                 size = e.Graphics.MeasureString(m_name, m_Font)
                 NewRectangle = New Rectangle(X + 4, Y, size.Width, size.Height)
@@ -871,14 +871,14 @@ ErrorHandler:
         Dim m_Mlf As Font = New Font("Courier New", CSng("10"))
         Dim m_Blf As Font = New Font("Courier New", CSng("12"))
         Dim m_Format As StringFormat = New StringFormat
-        Dim NorthLimit As Double
+        Dim DrawingWidth As Double
         Dim ErrString As String = ""
         Dim pt1 As Short
-        Dim LowEast As Double
+        Dim HighEast As Double
         Dim HighNorth As Double
         Dim Ord2 As Short
         Dim SdPlaces As String = ""
-        Dim WestLim, LowNorth, EastLimit As Double
+        Dim WestLim, LowNorth, DrawingHeight As Double
         Dim Item As Short
         Dim DrawableRectangle As Rectangle
         Dim SmPlaces As String = ""
@@ -890,7 +890,7 @@ ErrorHandler:
         Dim Pt2 As Short
         Dim XX As Single
         Dim PX As Single
-        Dim PText As Single
+        Dim PY As Single
         Dim YY As Single
         Dim PlotX(HighSSN) As Single
         Dim PlotY(HighSSN) As Single
@@ -937,53 +937,53 @@ ErrorHandler:
             LowNorth = 10000000
             WestLim = 10000000
             HighNorth = 0
-            LowEast = 0
+            HighEast = 0
             For Item = LowPt To HighPt
                 ' Point numbers missing from the file have North 0 and are left out of the
                 ' extents.
                 If North(Item) <> 0 Then
                     If North(Item) > HighNorth Then HighNorth = North(Item)
                     If North(Item) < LowNorth Then LowNorth = North(Item)
-                    ' LowEast collects the largest east value and WestLim the smallest.
-                    If East(Item) > LowEast Then LowEast = East(Item)
+                    ' HighEast collects the largest east value and WestLim the smallest.
+                    If East(Item) > HighEast Then HighEast = East(Item)
                     If East(Item) < WestLim Then WestLim = East(Item)
                 End If
             Next Item
-            m_ZoomX = (WestLim + LowEast) / 2
+            m_ZoomX = (WestLim + HighEast) / 2
             m_ZoomY = (LowNorth + HighNorth) / 2
-            ' EastLimit holds the north-south span and NorthLimit the east-west span.
-            EastLimit = HighNorth - LowNorth
-            NorthLimit = LowEast - WestLim
+            ' DrawingHeight holds the north-south span and DrawingWidth the east-west span.
+            DrawingHeight = HighNorth - LowNorth
+            DrawingWidth = HighEast - WestLim
             ' The shorter span is widened so the view matches the client shape. With a ratio of
             ' 0.746, an east-west span of 1000 and a north-south span of 900, the east-west span
             ' becomes about 1207.
-            If NorthLimit * ScrnRatio < EastLimit Then
-                NorthLimit = EastLimit / ScrnRatio
+            If DrawingWidth * ScrnRatio < DrawingHeight Then
+                DrawingWidth = DrawingHeight / ScrnRatio
             Else
-                EastLimit = NorthLimit * ScrnRatio
+                DrawingHeight = DrawingWidth * ScrnRatio
             End If
             ' A 10% margin is added to m_Res and 5% to the view rectangle. A single point or a
             ' zero-width client leaves m_Res as it was.
-            If NorthLimit > 0 And NewRectangle.Width > 0 Then m_Res = NorthLimit / (NewRectangle.Width) * 1.1
-            NorthLimit *= 1.05
-            EastLimit *= 1.05
-            WestLim = m_ZoomX - NorthLimit / 2
-            LowNorth = m_ZoomY + EastLimit / 2
-            m_URect = New RectangleF(WestLim, LowNorth, NorthLimit, EastLimit)
-            If NorthLimit > 327680 Then m_MaxZoom = 1
-            If (NorthLimit < 327680 And NorthLimit > 163840) Then m_MaxZoom = 2
-            If (NorthLimit < 163840 And NorthLimit > 81920) Then m_MaxZoom = 3
-            If (NorthLimit < 81920 And NorthLimit > 40960) Then m_MaxZoom = 4
-            If (NorthLimit < 40960 And NorthLimit > 20480) Then m_MaxZoom = 5
-            If (NorthLimit < 20480 And NorthLimit > 10240) Then m_MaxZoom = 6
-            If (NorthLimit < 10240 And NorthLimit > 5120) Then m_MaxZoom = 7
-            If (NorthLimit < 5120 And NorthLimit > 2560) Then m_MaxZoom = 8
-            If (NorthLimit < 2560 And NorthLimit > 1280) Then m_MaxZoom = 9
-            If (NorthLimit < 1280 And NorthLimit > 640) Then m_MaxZoom = 10
-            If (NorthLimit < 640 And NorthLimit > 320) Then m_MaxZoom = 11
-            If (NorthLimit < 320 And NorthLimit > 160) Then m_MaxZoom = 12
-            If (NorthLimit < 160 And NorthLimit > 80) Then m_MaxZoom = 13
-            If (NorthLimit < 80) Then m_MaxZoom = 14
+            If DrawingWidth > 0 And NewRectangle.Width > 0 Then m_Res = DrawingWidth / (NewRectangle.Width) * 1.1
+            DrawingWidth *= 1.05
+            DrawingHeight *= 1.05
+            WestLim = m_ZoomX - DrawingWidth / 2
+            LowNorth = m_ZoomY + DrawingHeight / 2
+            m_URect = New RectangleF(WestLim, LowNorth, DrawingWidth, DrawingHeight)
+            If DrawingWidth > 327680 Then m_MaxZoom = 1
+            If (DrawingWidth < 327680 And DrawingWidth > 163840) Then m_MaxZoom = 2
+            If (DrawingWidth < 163840 And DrawingWidth > 81920) Then m_MaxZoom = 3
+            If (DrawingWidth < 81920 And DrawingWidth > 40960) Then m_MaxZoom = 4
+            If (DrawingWidth < 40960 And DrawingWidth > 20480) Then m_MaxZoom = 5
+            If (DrawingWidth < 20480 And DrawingWidth > 10240) Then m_MaxZoom = 6
+            If (DrawingWidth < 10240 And DrawingWidth > 5120) Then m_MaxZoom = 7
+            If (DrawingWidth < 5120 And DrawingWidth > 2560) Then m_MaxZoom = 8
+            If (DrawingWidth < 2560 And DrawingWidth > 1280) Then m_MaxZoom = 9
+            If (DrawingWidth < 1280 And DrawingWidth > 640) Then m_MaxZoom = 10
+            If (DrawingWidth < 640 And DrawingWidth > 320) Then m_MaxZoom = 11
+            If (DrawingWidth < 320 And DrawingWidth > 160) Then m_MaxZoom = 12
+            If (DrawingWidth < 160 And DrawingWidth > 80) Then m_MaxZoom = 13
+            If (DrawingWidth < 80) Then m_MaxZoom = 14
             ' Assigning to a Short rounds to the nearest integer. For example, m_Res 2.09 gives
             ' log2(256) = 8.
             m_ZF = Math.Log(535 / m_Res) / Math.Log(2)
@@ -994,10 +994,10 @@ ErrorHandler:
         End If
         If mnuPltTitle.Checked = True Then
             PX = NewRectangle.Width \ 2
-            PText = NewRectangle.Height
+            PY = NewRectangle.Height
             Size = New SizeF
             Size = e.Graphics.MeasureString(gblProjTitle, m_Blf)
-            DrawableRectangle = New Rectangle(PX - CLng(Size.Width) \ 2, PText, Size.Width + 1, Size.Height)
+            DrawableRectangle = New Rectangle(PX - CLng(Size.Width) \ 2, PY, Size.Width + 1, Size.Height)
             sFormat = New StringFormat
             sFormat.Alignment = StringAlignment.Center
             e.Graphics.DrawString(Trim(Strings.Left(gblProjTitle, 70)), m_Blf, Brushes.Black, DrawableRectangle, sFormat)
@@ -1011,28 +1011,28 @@ ErrorHandler:
                 PX = ((East(Obj_id) - WestLim) / m_Res)
                 ' Screen x has no offset. Screen y is shifted 24 pixels so points fall below the
                 ' menu strip.
-                PText = ((LowNorth - North(Obj_id)) / m_Res) + 24
-                DrawableRectangle = New Rectangle(PX - 5, PText - 5, 10, 10)
+                PY = ((LowNorth - North(Obj_id)) / m_Res) + 24
+                DrawableRectangle = New Rectangle(PX - 5, PY - 5, 10, 10)
                 'horizontal control
                 If H(Obj_id) <> "" And H(Obj_id) <> "X" And H(Obj_id) <> "W" And Not blnLndMk(Obj_id) Then
                     Select Case H(Obj_id)
                         Case "A", "0", "N"
                             'Unknown vertical/no horizontal
-                            e.Graphics.DrawLine(m_Pink, PX - 5, PText + 3, PX, PText - 5)
-                            e.Graphics.DrawLine(m_Pink, PX, PText - 5, PX + 5, PText + 3)
-                            e.Graphics.DrawLine(m_Pink, PX + 5, PText + 3, PX - 5, PText + 3)
+                            e.Graphics.DrawLine(m_Pink, PX - 5, PY + 3, PX, PY - 5)
+                            e.Graphics.DrawLine(m_Pink, PX, PY - 5, PX + 5, PY + 3)
+                            e.Graphics.DrawLine(m_Pink, PX + 5, PY + 3, PX - 5, PY + 3)
                         Case "1"
-                            e.Graphics.DrawLine(m_Blue, PX - 5, PText + 3, PX, PText - 5)
-                            e.Graphics.DrawLine(m_Blue, PX, PText - 5, PX + 5, PText + 3)
-                            e.Graphics.DrawLine(m_Blue, PX + 5, PText + 3, PX - 5, PText + 3)
+                            e.Graphics.DrawLine(m_Blue, PX - 5, PY + 3, PX, PY - 5)
+                            e.Graphics.DrawLine(m_Blue, PX, PY - 5, PX + 5, PY + 3)
+                            e.Graphics.DrawLine(m_Blue, PX + 5, PY + 3, PX - 5, PY + 3)
                         Case "2"
-                            e.Graphics.DrawLine(m_Red, PX - 5, PText + 3, PX, PText - 5)
-                            e.Graphics.DrawLine(m_Red, PX, PText - 5, PX + 5, PText + 3)
-                            e.Graphics.DrawLine(m_Red, PX + 5, PText + 3, PX - 5, PText + 3)
+                            e.Graphics.DrawLine(m_Red, PX - 5, PY + 3, PX, PY - 5)
+                            e.Graphics.DrawLine(m_Red, PX, PY - 5, PX + 5, PY + 3)
+                            e.Graphics.DrawLine(m_Red, PX + 5, PY + 3, PX - 5, PY + 3)
                         Case "3"
-                            e.Graphics.DrawLine(m_Black, PX - 5, PText + 3, PX, PText - 5)
-                            e.Graphics.DrawLine(m_Black, PX, PText - 5, PX + 5, PText + 3)
-                            e.Graphics.DrawLine(m_Black, PX + 5, PText + 3, PX - 5, PText + 3)
+                            e.Graphics.DrawLine(m_Black, PX - 5, PY + 3, PX, PY - 5)
+                            e.Graphics.DrawLine(m_Black, PX, PY - 5, PX + 5, PY + 3)
+                            e.Graphics.DrawLine(m_Black, PX + 5, PY + 3, PX - 5, PY + 3)
                     End Select
                 End If
                 'vertical control
@@ -1065,15 +1065,15 @@ ErrorHandler:
                         ' An X cross marks points with no vertical class and no drawn horizontal
                         ' class.
                         If H(Obj_id) = "" Or H(Obj_id) = "W" Or H(Obj_id) = "X" Or H(Obj_id) = "4" Then
-                            e.Graphics.DrawLine(m_Black, PX - 5, PText - 5, PX + 5, PText + 5)
-                            e.Graphics.DrawLine(m_Black, PX - 5, PText + 5, PX + 5, PText - 5)
+                            e.Graphics.DrawLine(m_Black, PX - 5, PY - 5, PX + 5, PY + 5)
+                            e.Graphics.DrawLine(m_Black, PX - 5, PY + 5, PX + 5, PY - 5)
                         End If
                     End If
                 End If
                 If blnShowNum = True Then
                     Size = New SizeF
                     Size = e.Graphics.MeasureString(Obj_id.ToString, m_Slf)
-                    DrawableRectangle = New Rectangle(PX + 4, PText - 20, Size.Width + 1, Size.Height)
+                    DrawableRectangle = New Rectangle(PX + 4, PY - 20, Size.Width + 1, Size.Height)
                     sFormat = New StringFormat
                     sFormat.Alignment = StringAlignment.Near
                     e.Graphics.DrawString(Obj_id.ToString, m_Slf, Brushes.Black, DrawableRectangle, sFormat)
@@ -1081,7 +1081,7 @@ ErrorHandler:
                 If blnShowID = True Then
                     Size = New SizeF
                     Size = e.Graphics.MeasureString(Pid(Obj_id).ToString, m_Slf)
-                    DrawableRectangle = New Rectangle(PX + 4, PText - 20, Size.Width + 1, Size.Height)
+                    DrawableRectangle = New Rectangle(PX + 4, PY - 20, Size.Width + 1, Size.Height)
                     sFormat = New StringFormat
                     sFormat.Alignment = StringAlignment.Near
                     e.Graphics.DrawString(Pid(Obj_id).ToString, m_Slf, Brushes.Black, DrawableRectangle, sFormat)
@@ -1091,7 +1091,7 @@ ErrorHandler:
                     Size = e.Graphics.MeasureString(Des(Obj_id).ToString, m_Slf)
                     ' Designations go below the symbol, so they can show together with a number or
                     ' PID.
-                    DrawableRectangle = New Rectangle(PX + 4, PText + 4, Size.Width + 1, Size.Height)
+                    DrawableRectangle = New Rectangle(PX + 4, PY + 4, Size.Width + 1, Size.Height)
                     sFormat = New StringFormat
                     sFormat.Alignment = StringAlignment.Near
                     e.Graphics.DrawString(Des(Obj_id).ToString, m_Slf, Brushes.Black, DrawableRectangle, sFormat)
@@ -1147,10 +1147,10 @@ ErrorHandler:
                 ' Both point numbers are tested against the array bounds.
                 If UBound(East) >= pt1 And UBound(East) >= Pt2 Then
                     PX = ((East(pt1) - WestLim) / m_Res)
-                    PText = ((LowNorth - North(pt1)) / m_Res) + 24
+                    PY = ((LowNorth - North(pt1)) / m_Res) + 24
                     XX = ((East(Pt2) - WestLim) / m_Res)
                     YY = ((LowNorth - North(Pt2)) / m_Res) + 24
-                    If pt1 > 0 And Pt2 > 0 Then e.Graphics.DrawLine(m_Black, PX, PText, XX, YY)
+                    If pt1 > 0 And Pt2 > 0 Then e.Graphics.DrawLine(m_Black, PX, PY, XX, YY)
                     PrevPnt = arrHistory(Pt)
                 End If
             End If
@@ -1297,7 +1297,7 @@ ErrorHandler:
         Dim j, k As Integer
         Dim m_SectionDist As Double
         Dim m_SectionDiff As Double
-        Dim FromWhichRad, ToWhichRad As Integer
+        Dim FromPt, ToPt As Integer
         Dim SecondaryErrMsg As String = ""
         Dim MsgModifier As String = ""
         On Error GoTo ErrorHandler
@@ -1315,21 +1315,21 @@ ErrorHandler:
         End If
         Call GetConLandScape(arrLines, arrDatum, ErrMsg)
         If ErrMsg <> "" Then Exit Sub
-        FromWhichRad = arrLoopPt(1)
-        Dim RecSum As Double
+        FromPt = arrLoopPt(1)
+        Dim DiffSum As Double
         Dim DistSum As Double
         For k = 2 To UBound(arrLoopPt)
-            ToWhichRad = arrLoopPt(k)
-            If ToWhichRad = 0 Then Exit For
+            ToPt = arrLoopPt(k)
+            If ToPt = 0 Then Exit For
             m_SectionDist = 0
             m_SectionDiff = 0
             For j = LBound(arrDatum) To UBound(arrDatum)
                 'look for section recorded
-                If Val(Strings.Left(arrDatum(j), 4)) = FromWhichRad And Val(Mid(arrDatum(j), 6, 4)) = ToWhichRad Then
+                If Val(Strings.Left(arrDatum(j), 4)) = FromPt And Val(Mid(arrDatum(j), 6, 4)) = ToPt Then
                     m_SectionDist = Val(Mid(arrDatum(j), 11, 8))
                     m_SectionDiff = Val(Mid(arrDatum(j), 18, 10))
                     Exit For
-                ElseIf Val(Strings.Left(arrDatum(j), 4)) = ToWhichRad And Val(Mid(arrDatum(j), 6, 4)) = FromWhichRad Then
+                ElseIf Val(Strings.Left(arrDatum(j), 4)) = ToPt And Val(Mid(arrDatum(j), 6, 4)) = FromPt Then
                     m_SectionDist = Val(Mid(arrDatum(j), 11, 8))
                     m_SectionDiff = Val(Mid(arrDatum(j), 18, 10)) * -1
                     Exit For
@@ -1338,21 +1338,21 @@ ErrorHandler:
             ' A zero distance counts as a missing section and discards the whole loop.
             If m_SectionDist = 0 Then
                 ' The loop is reset so picking can start again.
-                MsgBox("Section not found from " & FromWhichRad.ToString & " to " & ToWhichRad.ToString)
+                MsgBox("Section not found from " & FromPt.ToString & " to " & ToPt.ToString)
                 ReDim arrLoopPt(0)
                 LoopIndex = 0
                 Me.Refresh()
                 Exit Sub
             Else
                 DistSum += m_SectionDist
-                RecSum += m_SectionDiff
-                FromWhichRad = ToWhichRad
+                DiffSum += m_SectionDiff
+                FromPt = ToPt
             End If
         Next
         ' The sum of differences is the closure, shown times 1000 as MM. Sections of +1.234,
         ' -0.500 and -0.730 give 4.00 MM.
         MsgBox("Total distance: " & Fmt(DistSum, "#0.000") & " KM" & vbCrLf &
-               "Closure: " & Fmt(RecSum * 1000, "######0.00") & " MM", vbOKOnly, "Loop Closure")
+               "Closure: " & Fmt(DiffSum * 1000, "######0.00") & " MM", vbOKOnly, "Loop Closure")
         ' The loop is cleared after each result, so the next Shift+click starts a new loop.
         blnLoopCheck = False
         ReDim arrLoopPt(0)

@@ -5,7 +5,7 @@ Public Class frmRiver
     Private Sub btnStart_Click(sender As Object, e As EventArgs) Handles btnStart.Click
         Dim l As DateTime = Now
         Dim hFC As Integer, TS As String = "", L1 As String = "", L3 As String = "", L4 As String = "", eq As String = "", em As String = "", es As String = ""
-        Dim jd As String = VB.Format(Now, "yyMMdd")
+        Dim strDate As String = VB.Format(Now, "yyMMdd")
         On Error GoTo ErrHandler
         TS = "R"
         Call frmlvlEditor.SetUpForm(TS, 1)
@@ -36,7 +36,7 @@ ErrHandler:
     Private Sub mnuNewLvl_Click(sender As Object, e As EventArgs) Handles mnuNewLvl.Click
         Dim ec As String = ""
         Dim bbkDir As String = GetSetting(My.Application.Info.Title, "Settings", "BbkDirectory", "c:\")
-        Dim jd As String = VB.Format(Today, "yyMMdd")
+        Dim strDate As String = VB.Format(Today, "yyMMdd")
         Dim rn As String = ""
         On Error GoTo ErrHandler
         If My.Computer.FileSystem.DirectoryExists(bbkDir) Then SFD1.InitialDirectory = bbkDir Else SFD1.InitialDirectory = "c:\"
@@ -53,16 +53,16 @@ L1:
         End Select
         ' The name is built as yyMMdd-, then the running, then the side, then .lvl. An existing
         ' file is only replaced after the user agrees, and the old one goes to the recycle bin.
-        If System.IO.File.Exists(jd & "-" & rn & strNearSide & ".lvl") Then
+        If System.IO.File.Exists(strDate & "-" & rn & strNearSide & ".lvl") Then
             If MsgBox("File exists." & vbNewLine & "Overwrite?", vbYesNo + vbDefaultButton2, "Create New River Crossing File") = vbYes Then
-                FileIO.FileSystem.DeleteFile(jd & "-" & rn & strNearSide & ".lvl", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+                FileIO.FileSystem.DeleteFile(strDate & "-" & rn & strNearSide & ".lvl", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
             Else
                 Exit Sub
             End If
         End If
         With SFD1
             .Filter = "(*.lvl)|*.lvl"
-            .FileName = jd & "-" & rn & strNearSide & ".lvl"
+            .FileName = strDate & "-" & rn & strNearSide & ".lvl"
             .Title = "Create .lvl File"
             .DefaultExt = "lvl"
             If .ShowDialog = DialogResult.Cancel Then Exit Sub
@@ -213,12 +213,12 @@ ErrHandler:
         Dim iFN As Integer, contents() As String, strEqRec As String = ""
         Dim iCount As Integer
         Dim bbkDir As String = GetSetting(My.Application.Info.Title, "Settings", "BbkDirectory", "c:\")
-        Dim jd As String = VB.Format(Today, "yyMMdd")
+        Dim strDate As String = VB.Format(Today, "yyMMdd")
         Dim ec As String = ""
         If My.Computer.FileSystem.DirectoryExists(bbkDir) Then OFD1.InitialDirectory = bbkDir Else OFD1.InitialDirectory = "c:\"
         With OFD1
             .Filter = "(*.lvl)|*.lvl"
-            .FileName = jd & ".lvl"
+            .FileName = strDate & ".lvl"
             .Title = "Open .lvl File"
             .DefaultExt = "lvl"
             If .ShowDialog = DialogResult.Cancel Then Exit Sub

@@ -20,10 +20,10 @@ Friend Class frmSunPos
         Dim dblYear As Double
         Dim dblMonth As Double, dblDay As Double
         Dim MyDateTime As Date
-        Dim JD As Double, RtASC As Double, Decl As Double, SunDist As Double, Sunaz As Double
-        Dim LMST As Double, MoonAz As Double, GMTOffset As Double, TimeStr As String = ""
+        Dim JD As Double, LineAz As Double, AstroCorrMM As Double, LineDistKM As Double, Sunaz As Double
+        Dim ObsElev As Double, MoonAz As Double, GMTOffset As Double, TimeStr As String = ""
         Dim rad2 As Double, T As Double, Latit As Double, PhiF As Double
-        Dim SunZen As Double, MoonZen As Double, Azimuth As String = ""
+        Dim SunZen As Double, MoonZen As Double, AngleDMS As String = ""
         ' Input fields must be valid.
         ' All values represent the date of the observation.
 
@@ -66,21 +66,21 @@ Friend Class frmSunPos
                 ' Convert from date format to Julian Date.
                 GetJulian(MyDateTime, JD, T)
                 ' Invoke the Astro5 function in module modAstroComps.
-                modAstroComps.Astro5(MyDateTime, T, Latit, PhiF, LMST, RtASC, SunDist, Sunaz, SunZen, MoonAz, MoonZen, Decl)
-                modCalcs.RadToDMS(Sunaz, Azimuth, 3, 0, False, False)
-                lblSunAz.Text = Azimuth
+                modAstroComps.Astro5(MyDateTime, T, Latit, PhiF, ObsElev, LineAz, LineDistKM, Sunaz, SunZen, MoonAz, MoonZen, AstroCorrMM)
+                modCalcs.RadToDMS(Sunaz, AngleDMS, 3, 0, False, False)
+                lblSunAz.Text = AngleDMS
 
                 ' Compute Altitude
-                modCalcs.RadToDMS(Math.PI / 2 - SunZen, Azimuth, 3, 0, False, False)
-                lblSunAlt.Text = Azimuth
+                modCalcs.RadToDMS(Math.PI / 2 - SunZen, AngleDMS, 3, 0, False, False)
+                lblSunAlt.Text = AngleDMS
 
                 ' Compute Moon position.
-                modCalcs.RadToDMS(MoonAz, Azimuth, 3, 0, False, False)
-                lblMoonAz.Text = Azimuth
+                modCalcs.RadToDMS(MoonAz, AngleDMS, 3, 0, False, False)
+                lblMoonAz.Text = AngleDMS
 
                 ' Compute Altitude
-                modCalcs.RadToDMS(Math.PI / 2 - MoonZen, Azimuth, 3, 0, False, False)
-                lblMoonAlt.Text = Azimuth
+                modCalcs.RadToDMS(Math.PI / 2 - MoonZen, AngleDMS, 3, 0, False, False)
+                lblMoonAlt.Text = AngleDMS
                 ' Settings are saved only after a successful compute. An invalid date or time
                 ' saves nothing.
                 SaveSetting(My.Application.Info.Title, Me.Name, "GMTOffset", Me.txtGMTOffset.Text)

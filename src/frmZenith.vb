@@ -6,7 +6,7 @@ Public Class frmZenith
 
     Private Sub btnShoot_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShoot.Click
         Dim strCommand(1) As String, strResult(1) As String, strDesc As String, shtTimeOut As Short
-        Dim x As String, y As String, z As String, e1 As String, n As String, strMsg As String, intPtr As Integer
+        Dim strHor As String, strZen As String, strDist As String, strUnits As String, strRxd As String, strMsg As String, intPtr As Integer
         On Error GoTo MyErrorHandler
 
         strComPort = cboComPort.Text
@@ -30,23 +30,23 @@ Public Class frmZenith
         ' shows the form is waiting.
         Me.BackColor = Color.Gray
         shtTimeOut = Val(txtTimeOut.Text)
-        GetHVD(shtTimeOut, 0, x, y, z, e1, n, strMsg, True)
+        GetHVD(shtTimeOut, 0, strHor, strZen, strDist, strUnits, strRxd, strMsg, True)
         Me.BackColor = Color.White
         If strMsg <> "" Then GoTo MyErrorHandler
         ' arrZenDMS and arrHorDMS use slots 1 to 4: 1 is upper BS, 2 is lower BS, 3 is upper FS
         ' and 4 is lower FS. Slot 0 is never written.
         Select Case intHadFocus
             Case 6
-                txtUpD.Text = y
+                txtUpD.Text = strZen
                 If cboBSFS.Text = "BS" Then
                     intPtr = 1
                 Else
                     intPtr = 3
                 End If
-                arrZenDMS(intPtr) = y
-                arrHorDMS(intPtr) = x
+                arrZenDMS(intPtr) = strZen
+                arrHorDMS(intPtr) = strHor
             Case 7
-                txtUpR.Text = y
+                txtUpR.Text = strZen
                 If cboBSFS.Text = "BS" Then
                     intPtr = 1
                 Else
@@ -54,26 +54,26 @@ Public Class frmZenith
                 End If
                 ' Reverse readings pass through Explement and Supplement before they are stored.
                 ' Direct readings are stored as read.
-                arrZenDMS(intPtr) = Explement(y)
-                arrHorDMS(intPtr) = Supplement(x)
+                arrZenDMS(intPtr) = Explement(strZen)
+                arrHorDMS(intPtr) = Supplement(strHor)
             Case 8
-                txtLowR.Text = y
+                txtLowR.Text = strZen
                 If cboBSFS.Text = "BS" Then
                     intPtr = 2
                 Else
                     intPtr = 4
                 End If
-                arrZenDMS(intPtr) = Explement(y)
-                arrHorDMS(intPtr) = Supplement(x)
+                arrZenDMS(intPtr) = Explement(strZen)
+                arrHorDMS(intPtr) = Supplement(strHor)
             Case 9
-                txtLowD.Text = y
+                txtLowD.Text = strZen
                 If cboBSFS.Text = "BS" Then
                     intPtr = 2
                 Else
                     intPtr = 4
                 End If
-                arrZenDMS(intPtr) = y
-                arrHorDMS(intPtr) = x
+                arrZenDMS(intPtr) = strZen
+                arrHorDMS(intPtr) = strHor
 
         End Select
         ' Once all four readings are present, COMP takes over. The focus moves below are skipped.
@@ -108,14 +108,14 @@ Public Class frmZenith
                     End If
                     If strInstModel = "TDM5005" Then
                         If Trim(arrZenDMS(intPtr)) <> "" Then
-                            x = Replace(Supplement(arrHorDMS(intPtr)), ".", "")
+                            strHor = Replace(Supplement(arrHorDMS(intPtr)), ".", "")
                             ' This drops characters 4 and 7 of the dot-stripped string. For
                             ' example, "123 45 305" becomes "123.45305". It assumes separators at
                             ' those two positions.
-                            x = Microsoft.VisualBasic.Left(x, 3) & "." & Mid$(x, 5, 2) & Mid$(x, 8)
-                            y = Replace(Explement(arrZenDMS(intPtr)), ".", "")
-                            y = Microsoft.VisualBasic.Left(y, 3) & "." & Mid$(y, 5, 2) & Mid$(y, 8)
-                            strCommand(0) = "POSIT/A/" & x & "/" & y & vbCrLf
+                            strHor = Microsoft.VisualBasic.Left(strHor, 3) & "." & Mid$(strHor, 5, 2) & Mid$(strHor, 8)
+                            strZen = Replace(Explement(arrZenDMS(intPtr)), ".", "")
+                            strZen = Microsoft.VisualBasic.Left(strZen, 3) & "." & Mid$(strZen, 5, 2) & Mid$(strZen, 8)
+                            strCommand(0) = "POSIT/A/" & strHor & "/" & strZen & vbCrLf
                             strCommand(1) = ""
                             WildTS(strComPort, "9600,E,7,1", shtTimeOut, strCommand, strResult, strMsg)
                             If strMsg <> "" Then
@@ -162,13 +162,13 @@ Public Class frmZenith
                                 intPtr = 3
                             End If
                             If Trim(arrZenDMS(intPtr)) <> "" Then
-                                x = Supplement(arrHorDMS(intPtr))
-                                y = Explement(arrZenDMS(intPtr))
-                                x = Replace(x, ".", "")
-                                x = Microsoft.VisualBasic.Left(x, 3) & "." & Mid$(x, 5, 2) & Mid$(x, 8)
-                                y = Replace(y, ".", "")
-                                y = Microsoft.VisualBasic.Left(y, 3) & "." & Mid$(y, 5, 2) & Mid$(y, 8)
-                                strCommand(0) = "POSIT/A/" & x & "/" & y & vbCrLf
+                                strHor = Supplement(arrHorDMS(intPtr))
+                                strZen = Explement(arrZenDMS(intPtr))
+                                strHor = Replace(strHor, ".", "")
+                                strHor = Microsoft.VisualBasic.Left(strHor, 3) & "." & Mid$(strHor, 5, 2) & Mid$(strHor, 8)
+                                strZen = Replace(strZen, ".", "")
+                                strZen = Microsoft.VisualBasic.Left(strZen, 3) & "." & Mid$(strZen, 5, 2) & Mid$(strZen, 8)
+                                strCommand(0) = "POSIT/A/" & strHor & "/" & strZen & vbCrLf
                                 strCommand(1) = ""
                                 WildTS(strComPort, "9600,E,7,1", shtTimeOut, strCommand, strResult, strMsg)
                                 If strMsg <> "" Then
@@ -230,7 +230,7 @@ MyErrorHandler:
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Dim strCommand(1) As String, strResult(1) As String, strMsg As String, FN As Integer, x As Integer
-        Dim y As String, z As String, strOutStr As String
+        Dim strHor As String, strZen As String, strOutStr As String
         On Error GoTo MyErrorHandler
 
         FN = FreeFile()
@@ -270,11 +270,11 @@ MyErrorHandler:
                     ' Slot 1 is the stored upper BS direct position, because the next set is a BS
                     ' set.
                     x = 1
-                    y = Replace(arrHorDMS(x), ".", "")
-                    y = Microsoft.VisualBasic.Left(y, 3) & "." & Mid$(y, 5, 2) & Mid$(y, 8)
-                    z = Replace(arrZenDMS(x), ".", "")
-                    z = Microsoft.VisualBasic.Left(z, 3) & "." & Mid$(z, 5, 2) & Mid$(z, 8)
-                    strCommand(0) = "POSIT/A/" & y & "/" & z & vbCrLf
+                    strHor = Replace(arrHorDMS(x), ".", "")
+                    strHor = Microsoft.VisualBasic.Left(strHor, 3) & "." & Mid$(strHor, 5, 2) & Mid$(strHor, 8)
+                    strZen = Replace(arrZenDMS(x), ".", "")
+                    strZen = Microsoft.VisualBasic.Left(strZen, 3) & "." & Mid$(strZen, 5, 2) & Mid$(strZen, 8)
+                    strCommand(0) = "POSIT/A/" & strHor & "/" & strZen & vbCrLf
                     strCommand(1) = ""
                     WildTS(cboComPort.Text, "9600,E,7,1", Val(txtTimeOut.Text), strCommand, strResult, strMsg)
                     If strMsg <> "" Then
@@ -294,11 +294,11 @@ MyErrorHandler:
                 Else
                     x = 3
                 End If
-                y = Replace(arrHorDMS(x), ".", "")
-                y = Microsoft.VisualBasic.Left(y, 3) & "." & Mid$(y, 5, 2) & Mid$(y, 8)
-                z = Replace(arrZenDMS(x), ".", "")
-                z = Microsoft.VisualBasic.Left(z, 3) & "." & Mid$(z, 5, 2) & Mid$(z, 8)
-                strCommand(0) = "POSIT/A/" & y & "/" & z & vbCrLf
+                strHor = Replace(arrHorDMS(x), ".", "")
+                strHor = Microsoft.VisualBasic.Left(strHor, 3) & "." & Mid$(strHor, 5, 2) & Mid$(strHor, 8)
+                strZen = Replace(arrZenDMS(x), ".", "")
+                strZen = Microsoft.VisualBasic.Left(strZen, 3) & "." & Mid$(strZen, 5, 2) & Mid$(strZen, 8)
+                strCommand(0) = "POSIT/A/" & strHor & "/" & strZen & vbCrLf
                 strCommand(1) = ""
                 WildTS(cboComPort.Text, "9600,E,7,1", Val(txtTimeOut.Text), strCommand, strResult, strMsg)
                 If strMsg <> "" Then
