@@ -11,9 +11,9 @@ Partial Module modDsdata
         Dim i As Integer
         Dim LastDir = GetSetting(My.Application.Info.Title, "Settings", "LastDatDirectory", "c:\")
         Dim t As String = ""
-        Dim strLeft As String = ""
-        Dim sname As String = ""
-        Dim pid As String = ""
+        Dim strPID As String = ""
+        Dim strDBVersion As String = ""
+        Dim strDesig As String = ""
         Dim strOut As String = ""
         Dim arrToutput() As String
 
@@ -54,7 +54,7 @@ Partial Module modDsdata
             Exit Sub
         End If
 
-        GetIntDsdata1(arrpids, t, sname, 240, ErrMsg)
+        GetIntDsdata1(arrpids, t, strDBVersion, 240, ErrMsg)
         ' Drops the progress banner so it does not end up in the saved text.
         t = Replace(t, "Starting Datasheet Retrieval..." + vbCrLf, "")
         ' The combined file is written in both modes, to the last chosen directory. A write error
@@ -72,29 +72,29 @@ Partial Module modDsdata
                     ' The first "1" line has nothing before it to write, so it only starts the
                     ' buffer.
                     If t = "" Then
-                        t = sname + arrToutput(i) + vbCrLf
+                        t = strDBVersion + arrToutput(i) + vbCrLf
                     Else
                         ' Example: designation "AB CD" and PID "XY1234" give "AB_CD-XY1234.dat".
-                        strOut = frmMain.FBD1.SelectedPath + "\" + Replace(pid, " ", "_") + "-" + strLeft + ".dat"
+                        strOut = frmMain.FBD1.SelectedPath + "\" + Replace(strDesig, " ", "_") + "-" + strPID + ".dat"
                         STF(strOut, t, ErrMsg)
                         If ErrMsg <> "" Then Exit Sub
-                        t = sname + arrToutput(i) + vbCrLf
+                        t = strDBVersion + arrToutput(i) + vbCrLf
                     End If
                 Else
                     t = t + arrToutput(i) + vbCrLf
                     ' Mid is 1-based. "DESIGNATION" sits in columns 10-20, and the value runs from
                     ' column 25 to the end of the line.
                     If Mid(arrToutput(i), 10, 11) = "DESIGNATION" Then
-                        pid = String.Join("_", Trim(Mid(arrToutput(i), 25)).Split(IO.Path.GetInvalidFileNameChars()))
+                        strDesig = String.Join("_", Trim(Mid(arrToutput(i), 25)).Split(IO.Path.GetInvalidFileNameChars()))
                     ElseIf Mid(arrToutput(i), 8, 5) = "  PID" Then
-                        strLeft = Mid(arrToutput(i), 25, 6)
+                        strPID = Mid(arrToutput(i), 25, 6)
                     End If
                 End If
             Next
 
             ' The last sheet has no following "1" line, so it is written after the loop. With no
             ' "1" line at all, everything goes to one file named from whatever was captured.
-            strOut = frmMain.FBD1.SelectedPath + "\" + Replace(pid, " ", "_") + "-" + strLeft + ".dat"
+            strOut = frmMain.FBD1.SelectedPath + "\" + Replace(strDesig, " ", "_") + "-" + strPID + ".dat"
             STF(strOut, t, ErrMsg)
             If ErrMsg <> "" Then Exit Sub
             Cursor.Current = Cursors.Default
@@ -102,8 +102,8 @@ Partial Module modDsdata
             frmMain.sbStatusBar.Items.Item(0).Text = ""
             MsgBox("Files created.", MsgBoxStyle.OkOnly)
         Else
-            ' In the combined view, sname appears once at the top.
-            t = sname + t
+            ' In the combined view, strDBVersion appears once at the top.
+            t = strDBVersion + t
             Cursor.Current = Cursors.Default
             frmMain.PB.Visible = False
             frmMain.sbStatusBar.Items.Item(0).Text = ""
@@ -298,7 +298,7 @@ Partial Module modDsdata
         Dim dblAz As Double
         Dim DublDist As Double
         Dim dblBkAz As Double
-        Dim bDiv As Boolean
+        Dim blnRemoved As Boolean
         Dim i As Integer
         Dim j As Integer
         Dim TmpLat As String = ""
@@ -316,7 +316,7 @@ Partial Module modDsdata
         Dim arrLat(0) As String
         Dim arrLon(0) As String
         Dim arrNeighb(0) As String
-        Dim avAzimuth() As String
+        Dim arrNbrRows() As String
         Dim avDist(0) As String
 
         ' An empty first PID means nothing was selected.
@@ -354,10 +354,10 @@ Partial Module modDsdata
             dblLon1 = DMSToRad(arrLon(i))
             sOut += "PID   | KM  |DIRECTION|" + Fmt3("DESIGNATION", 30) + "|SET BY|DATE SET|M |S |C|REC_BY|DATE REC|ST|CNT|           STAMPING           |  LATITUDE   |   LONGITUDE  " + vbCrLf +
                 New String("-"c, 160) + vbCrLf
-            avAzimuth = Split(arrNeighb(i), vbCrLf)
+            arrNbrRows = Split(arrNeighb(i), vbCrLf)
 
-            For j = LBound(avAzimuth) To UBound(avAzimuth)
-                sdAry = Split(avAzimuth(j), "|")
+            For j = LBound(arrNbrRows) To UBound(arrNbrRows)
+                sdAry = Split(arrNbrRows(j), "|")
                 ' Only rows with exactly 17 fields are neighbor records. Any other line is
                 ' skipped.
                 If UBound(sdAry) <> 16 Then Continue For
@@ -378,7 +378,7 @@ Partial Module modDsdata
                 If DublDist < 1 Then s = "000-00-00"
                 ' The radius is inclusive.
                 If dblMaxDist >= DublDist Then
-                    avAzimuth(j) = Fmt3(sdAry(1), 6) + "|" + (DublDist / 1000).ToString("0.000") + "|" + Fmt3(s, 9) + "|" +
+                    arrNbrRows(j) = Fmt3(sdAry(1), 6) + "|" + (DublDist / 1000).ToString("0.000") + "|" + Fmt3(s, 9) + "|" +
                         Fmt3(sdAry(4), 30) + "|" + Fmt3(sdAry(5), 6) + "|" + Fmt3(sdAry(6), 8) + "|" + Fmt3(sdAry(7), 2) + "|" +
                         Fmt3(sdAry(8), 2) + "|" + Fmt3(sdAry(9), 1) + "|" + Fmt3(sdAry(10), 6) + "|" + Fmt3(sdAry(11), 8) + "|" +
                         Fmt3(sdAry(12), 2) + "|" + Fmt3(sdAry(13), 3) + "|" +
@@ -386,15 +386,15 @@ Partial Module modDsdata
                 Else
                     ' Rows outside the radius are blanked here and then removed with the
                     ' duplicates.
-                    avAzimuth(j) = ""
+                    arrNbrRows(j) = ""
                 End If
             Next
-            bDiv = RemDupsAndBlanksInArray(avAzimuth, True, False)
-            SortStringList(avAzimuth, 8)
-            For j = LBound(avAzimuth) To UBound(avAzimuth)
-                If avAzimuth(j) <> "" Then
-                    sOut += avAzimuth(j) + vbCrLf
-                    sdAry = Split(avAzimuth(j), "|")
+            blnRemoved = RemDupsAndBlanksInArray(arrNbrRows, True, False)
+            SortStringList(arrNbrRows, 8)
+            For j = LBound(arrNbrRows) To UBound(arrNbrRows)
+                If arrNbrRows(j) <> "" Then
+                    sOut += arrNbrRows(j) + vbCrLf
+                    sdAry = Split(arrNbrRows(j), "|")
                 End If
             Next
             ' A separator ends each station's block.

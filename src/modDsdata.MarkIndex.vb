@@ -296,20 +296,20 @@ ErrHandler:
     Dim DsDataPos As Integer, Length As Integer, Position As Integer
     Dim DsDataLines() As String
     Dim lngFile As Int16
-    Dim screen As String = ""
+    Dim strIndex As String = ""
     Dim VEC As Boolean
 
     ReDim DsDataLines(0)
     strDesc = ""
     ErrMsg = ""
     If strPID = "" Then Exit Sub
-    screen = Join(arrDsDataIndex)
+    strIndex = Join(arrDsDataIndex)
     ' The match is taken as the start of the record, and the two offsets are read relative to
     ' it.
-    Position = InStr(1, "| " & screen, "| " & strPID, CompareMethod.Binary)
+    Position = InStr(1, "| " & strIndex, "| " & strPID, CompareMethod.Binary)
     If Position > 0 Then
-      DsDataPos = Val(Mid(screen, Position + 134, 9))
-      Length = Val(Mid(screen, Position + 322, 9))
+      DsDataPos = Val(Mid(strIndex, Position + 134, 9))
+      Length = Val(Mid(strIndex, Position + 322, 9))
       ' Example: offsets 1000 and 5800 give a 4800-byte description.
       Length = Length - DsDataPos
     Else
@@ -378,10 +378,10 @@ NextC:
 
     Dim FileNum As Int16 = FreeFile()
     FileOpen(FileNum, NdxFile, OpenMode.Input)
-    Dim screen As String = InputString(1, LOF(FileNum))
+    Dim strIndex As String = InputString(1, LOF(FileNum))
     FileClose(FileNum)
     ' The line break after the last record leaves an empty final element.
-    arrDsDataIndex = Split(screen, vbNewLine)
+    arrDsDataIndex = Split(strIndex, vbNewLine)
 
   End Sub
 

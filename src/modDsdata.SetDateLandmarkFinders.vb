@@ -87,7 +87,7 @@ Partial Module modDsdata
     Public Sub FindLandMarkNR(ByVal strDatFileName As String, ByVal strNoMkPidFName As String, ByRef intNumPids As Integer, ByRef ErrMsg As String)
         '=======================================================================================
         'Finds points with designations that resemble SET landmarks (Tank, Tower, Mast, etc.),
-        '   that have nmoments NR attached.
+        '   that have an NR (MARK NOT FOUND) history attached.
         '   Writes Pids to arrPids().
         Dim arrPids(0) As String     'Variable length array of pids
         Dim blnHasTheWord As Boolean 'Designation includes Tank, Mast, etc. (also set by a marker type)

@@ -189,7 +189,7 @@ Partial Module modDsdata
         Dim N, NumOfRecords As Short
         Dim x As Short
 
-        Dim strUTMSkip As String = ""
+        Dim ErrMsg As String = ""
 
         NeedHeader = True
 
@@ -199,9 +199,9 @@ Partial Module modDsdata
 
         Dim strAzMkDesig As String
 
-        Dim dsorsz As Integer
-        dsorsz = Len(Desc)
-        NumOfRecords = FileLen(DesFile) / dsorsz
+        Dim intRecLen As Integer
+        intRecLen = Len(Desc)
+        NumOfRecords = FileLen(DesFile) / intRecLen
 
         ' Nothing is printed unless the file holds more than two records. Scanning starts at
         ' record 2.
@@ -209,7 +209,7 @@ Partial Module modDsdata
             'Open Des file for random reads
             If F1 = 0 Then
                 DFileNum = FreeFile()
-                FileOpen(DFileNum, DesFile, OpenMode.Random, , OpenShare.Shared, dsorsz)
+                FileOpen(DFileNum, DesFile, OpenMode.Random, , OpenShare.Shared, intRecLen)
                 FileGet(DFileNum, Desc, RecordNumber(SSNum1))
             Else
                 FileGet(F1, Desc, RecordNumber(SSNum1))
@@ -242,9 +242,9 @@ Partial Module modDsdata
                     ' The candidate's Hemi2 sets the sign of both positions. Anything other than
                     ' "E" negates both longitudes.
                     If Desc.Hemi2 = "E" Then
-                        GeoInv2(Slat, Slon, slaz, sloz, HA, BackAz, s, strUTMSkip)
+                        GeoInv2(Slat, Slon, slaz, sloz, HA, BackAz, s, ErrMsg)
                     Else
-                        GeoInv2(Slat, -Slon, slaz, -sloz, HA, BackAz, s, strUTMSkip)
+                        GeoInv2(Slat, -Slon, slaz, -sloz, HA, BackAz, s, ErrMsg)
                     End If
 
                     ' Only other stations whose GeoInv2 distance is strictly between 100 and 1000
@@ -310,7 +310,7 @@ Partial Module modDsdata
         Dim arr() As String
 
         Dim x, y As Short
-        Dim hh1Northing, hh1Easting As Double
+        Dim dblBkAz, hh1Easting As Double
         Dim pid As String = ""
         Dim h2 As String = ""
         Dim h2Desig As String = ""
@@ -322,10 +322,10 @@ Partial Module modDsdata
         Dim az As Double
         Dim strLat As String = ""
         Dim strLon As String = ""
-        Dim h2HAngle As Double
-        Dim strH2Dist As String = ""
-        Dim strVAngle As String = ""
-        Dim strVAngleSec As String = ""
+        Dim dblDist As Double
+        Dim strAzSec As String = ""
+        Dim strAzMin As String = ""
+        Dim strAzDeg As String = ""
         Dim strH2Cn As String = ""
         Dim arrDsData As String = ""
 
@@ -374,23 +374,23 @@ Partial Module modDsdata
                         If Mid(arr(y), 61, 6) = "METERS" And Mid(arr(y), 73, 2) = "  " Then
                             strH2Cn = Mid(arr(y), 10, 6)
                             h2Desig = Trim(Mid(arr(y), 17, 30))
-                            h2HAngle = Val(Mid(arr(y), 52, 8))
-                            strVAngleSec = Mid(arr(y), 68, 3)
-                            strVAngle = Mid(arr(y), 71, 2)
-                            strH2Dist = Mid(arr(y), 73, 2)
+                            dblDist = Val(Mid(arr(y), 52, 8))
+                            strAzDeg = Mid(arr(y), 68, 3)
+                            strAzMin = Mid(arr(y), 71, 2)
+                            strAzSec = Mid(arr(y), 73, 2)
 
                             ' The test above already requires columns 73-74 to be blank, so this
                             ' field always becomes "00" here.
-                            If strH2Dist = "  " Then
-                                strH2Dist = "00"
+                            If strAzSec = "  " Then
+                                strAzSec = "00"
                             End If
 
                             ' Columns 68-70 and 71-72 are joined with "00" as the last field, e.g.
                             ' "123", "45" gives "123 45 00".
-                            az = DMSToRad(strVAngleSec & " " & strVAngle & " " & strH2Dist)
+                            az = DMSToRad(strAzDeg & " " & strAzMin & " " & strAzSec)
 
-                            'get northing and easting
-                            GeoFwd2(lat, -lon, geoLat, geoLon, az, hh1Northing, h2HAngle)
+                            'get the position of the mark
+                            GeoFwd2(lat, -lon, geoLat, geoLon, az, dblBkAz, dblDist)
 
                             geoLon = -geoLon
 

@@ -14,8 +14,8 @@ Module modGPX
 		Dim CurGPXSecondary As String
 		Dim OutFile As String
 		Dim i As Integer
-		Dim ch As Double
-		Dim cv As Double
+		Dim dblLatRad As Double
+		Dim dblLonRad As Double
 		Dim s3 As Short
 		Dim ln As String
 		Dim intAnswer As Short
@@ -130,26 +130,26 @@ Module modGPX
 				
 				' Output is written when <cmt> is reached, using the last <wpt> position and name
 				' seen. Each <cmt> must follow its own <wpt> line.
-				ch = DegToRad(Val(strLat))
+				dblLatRad = DegToRad(Val(strLat))
 				' The sign becomes a hemisphere letter and only the magnitude is converted, e.g.
 				' -33.5 gives S and 33.5.
-				If ch < 0 Then 
-					ch = - ch
+				If dblLatRad < 0 Then 
+					dblLatRad = - dblLatRad
 					sLat = "S"
 				Else
 					sLat = "N"
 				End If
 				
-				cv = DegToRad(Val(strLon))
-				If cv < 0 Then 
-					cv = - cv
+				dblLonRad = DegToRad(Val(strLon))
+				If dblLonRad < 0 Then 
+					dblLonRad = - dblLonRad
 					sLon = "W"
 				Else
 					sLon = "E"
 				End If
 
-				Call RadToDMS(ch, strLatDMS, 4, 1, False, False)
-				Call RadToDMS(cv, strLonDMS, 1, 4, False, True)
+				Call RadToDMS(dblLatRad, strLatDMS, 4, 1, False, False)
+				Call RadToDMS(dblLonRad, strLonDMS, 1, 4, False, True)
 				
 				' Record layout: name|desc|latHemi, then lat|lonHemi+lon|, then HH2|agency.
 				PrintLine(F, strName & "|" & strDesc & "|" & sLat)
@@ -187,20 +187,20 @@ EH:
 	End Sub
 	
 	Sub GPXWaypoint(ByRef F As Short, ByRef strHemi1 As String, ByRef strLat As String, ByRef strHemi2 As String, ByRef strLon As String, ByRef strElev As String, ByRef strName As String, ByRef strDesc As String, ByRef strComment As String, ByRef strHOrder As String, ByRef strVOrder As String)
-		Dim ch As Double
-		Dim cv As Double
+		Dim dblLat As Double
+		Dim dblLon As Double
 		Dim strSym As String
 		
 		' A waypoint is written only when both coordinates are present.
 		If strLat = "" Or strLon = "" Then Exit Sub
 		
-		ch = DMSToRad(strLat)
-		ch = RadToDeg(ch)
+		dblLat = DMSToRad(strLat)
+		dblLat = RadToDeg(dblLat)
 		' Hemisphere letters become signs, giving signed decimal degrees.
-		If strHemi1 = "S" Then ch = - ch
-		cv = DMSToRad(strLon)
-		cv = RadToDeg(cv)
-		If strHemi2 = "W" Then cv = - cv
+		If strHemi1 = "S" Then dblLat = - dblLat
+		dblLon = DMSToRad(strLon)
+		dblLon = RadToDeg(dblLon)
+		If strHemi2 = "W" Then dblLon = - dblLon
 		
 		Dim sngElev As Single = Val(strElev)
 		
@@ -222,8 +222,8 @@ EH:
 		If strSym = "" Then strSym = "Flag, Blue"
 		
 		' Seven decimals are written, e.g. 38.8977 becomes "38.8977000".
-		Print(F, "  <wpt lat=" & Chr(34) & Format(ch, "##0.0000000") & Chr(34))
-		Print(F, " lon=" & Chr(34) & Format(cv, "###0.0000000") & Chr(34) & ">" & vbLf)
+		Print(F, "  <wpt lat=" & Chr(34) & Format(dblLat, "##0.0000000") & Chr(34))
+		Print(F, " lon=" & Chr(34) & Format(dblLon, "###0.0000000") & Chr(34) & ">" & vbLf)
 		Print(F, "    <ele>" & Format(sngElev, "###0.000") & "</ele>" & vbLf)
 		Print(F, "    <name>" & strName & "</name>" & vbLf)
 		Print(F, "    <cmt>" & strComment & "</cmt>" & vbLf)

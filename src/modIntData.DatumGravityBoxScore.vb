@@ -340,17 +340,17 @@ Partial Module modIntData
         Dim strLatN As String = "", strLonW As String = "", dirlt As String = "", dirlon As String = ""
         Dim z As Integer
         Dim strGETMSG As String = ""
-        Dim strSrv As String = "", strDist As String = ""
+        Dim strSrv As String = "", strBoxScore As String = ""
         Dim strPath As String = ""
         Dim g As Integer, c As Integer
         Dim gplat, gplong As Double
-        Dim sps As Double, lti As Double, lni As Double
-        Dim len23 As Double
+        Dim dblBkAz As Double, lti As Double, lni As Double
+        Dim dblDist As Double
         Dim arrPid() As String
         Dim lines() As String
         Dim ulat, ulon As Double
         Dim dt As String, coord As String, azMin As String, azSec As String
-        Dim desc As String = "", slat As String = "", slon As String = "", bmark As String = ""
+        Dim desc As String = "", strPosLine As String = "", slon As String = "", bmark As String = ""
         ReDim arrPid(0)
 
         Dim UrlNgs As String = ""
@@ -378,8 +378,8 @@ Partial Module modIntData
         If z > c Then
             ' Only the text from the first to the last "|" is kept, prefixed by the PID. The loop
             ' below starts at the fourth line.
-            strDist = " " & strPID & Mid(strGETMSG, c, z - c + 1)
-            lines = Split(strDist, vbCrLf)
+            strBoxScore = " " & strPID & Mid(strGETMSG, c, z - c + 1)
+            lines = Split(strBoxScore, vbCrLf)
         Else
             'no box score for pid
             ErrMsg = "No box score found for this Pid!"
@@ -393,17 +393,17 @@ Partial Module modIntData
         If c > g Then
             ' Fixed columns: latitude 26-39 with its direction at 41, and longitude 44-58 with its
             ' direction at 60.
-            slat = Mid(strGETMSG, g, c - g)
+            strPosLine = Mid(strGETMSG, g, c - g)
             'get LAT
-            lt = Mid(slat, 26, 14)
+            lt = Mid(strPosLine, 26, 14)
             'lat dir
-            dirlt = Mid(slat, 41, 1)
+            dirlt = Mid(strPosLine, 41, 1)
             'change to radian for calcs
             gplat = DMSToRad(lt)
             'get LON
-            lon = Mid(slat, 44, 15)
+            lon = Mid(strPosLine, 44, 15)
             'long dir
-            dirlon = Mid(slat, 60, 1)
+            dirlon = Mid(strPosLine, 60, 1)
             'get rad long
             gplong = DMSToRad(lon)
         Else
@@ -417,7 +417,7 @@ Partial Module modIntData
                 desc = Mid(lines(c), 10, 6)
                 bmark = Trim(Mid((lines(c)), 17, 30))
                 'get distance
-                len23 = Val(Mid(lines(c), 52, 8))
+                dblDist = Val(Mid(lines(c), 52, 8))
                 'get AZI DMS
                 n = Mid(lines(c), 68, 3)
                 azMin = Mid(lines(c), 71, 2)
@@ -428,7 +428,7 @@ Partial Module modIntData
                 ' Longitude is negated going into GeoFwd2 and negated back, so the result keeps
                 ' the box score's sign. gplat and gplong never change, so every mark is computed
                 ' from the parent, while lt and lon are reused for output.
-                GeoFwd2(gplat, -gplong, ulat, ulon, sngHorAz, sps, len23)
+                GeoFwd2(gplat, -gplong, ulat, ulon, sngHorAz, dblBkAz, dblDist)
                 ulon = -ulon
                 RadToDMS(ulat, lt, 4, 2, False, False)
                 RadToDMS(ulon, lon, 4, 2, False, True)

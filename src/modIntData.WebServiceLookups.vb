@@ -669,7 +669,7 @@ NextZ:
         ' Purpose: Delete photo on photo uploader given server address
         ' p = PID, n = photoname.ext, c = access code, un = username, v = version - system used
 
-        Dim strComp As String
+        Dim strURL As String
         Dim strUserName As String
 
         strUserName = GetUserName()
@@ -677,8 +677,8 @@ NextZ:
         If IsValidPhotoLoader() Then
             ' Only the file name is sent, and any folder part of the path is dropped.
             strPhotoName = Path.GetFileName(strPhotoName)
-            strComp = "https://ngsweb.ngs.noaa.gov/ImageTools/DeleteImage?p=" & strPID & "&n=" & strPhotoName & "&c=PHOTO_DELETE_CODE&un=" & strUserName & "&v=3.4"
-            GetIntData(strComp, strResult, gblTimeOut, 0, ErrMsg)
+            strURL = "https://ngsweb.ngs.noaa.gov/ImageTools/DeleteImage?p=" & strPID & "&n=" & strPhotoName & "&c=PHOTO_DELETE_CODE&un=" & strUserName & "&v=3.4"
+            GetIntData(strURL, strResult, gblTimeOut, 0, ErrMsg)
             strResult = Replace(strResult, vbLf, "")
             ' Both spellings of the success reply count as success. A missing image passes the
             ' server text back in ErrMsg, separate from the generic failure message.

@@ -687,18 +687,18 @@ errorhandler:
         '-----------------------------------------------------------------------------------------------------------------
 
         Dim arrPidNames(0) As String
-        Dim arrPhotoNamez(0) As String
+        Dim arrPhotoData(0) As String
         Dim arrItems() As String
         Dim i As Integer
         Dim blnChangPB As Boolean = True
 
         ReDim arrPhotoNames(0)
         arrPidNames(0) = strPid
-        GetIntPhotoListForAll(arrPidNames, arrPhotoNamez, intTimeOut, ErrMsg, blnChangPB, False)
-        For i = LBound(arrPhotoNamez) To UBound(arrPhotoNamez)
+        GetIntPhotoListForAll(arrPidNames, arrPhotoData, intTimeOut, ErrMsg, blnChangPB, False)
+        For i = LBound(arrPhotoData) To UBound(arrPhotoData)
             ' Each entry is pipe-delimited and the photo name is the fifth field, so every entry
             ' must have at least five fields.
-            arrItems = Split(arrPhotoNamez(i), "|")
+            arrItems = Split(arrPhotoData(i), "|")
             ReDim Preserve arrPhotoNames(i)
             arrPhotoNames(i) = arrItems(4)
         Next i

@@ -21,9 +21,9 @@ Module modSPath
     Private Const INFINITY As Short = 32767
     Private ReadOnly arrNodes(9999) As Short
     Public Sub LoadNetwork(ByRef ErrMsg As String)
-        Dim Digit As String = ""
+        Dim strElevDiff As String = ""
         Dim Node As New clsPathSNode
-        Dim ot As Single
+        Dim sngDist As Single
         Dim sngPreMile As Single
         Dim sngPostMile As Single
         Dim fh As Short
@@ -39,12 +39,12 @@ Module modSPath
         Dim Nd As clsPathSNode
         Dim i As Short
         Dim WhichLink As String = ""
-        Dim LinkType As String = ""
+        Dim strObsRec As String = ""
         Dim m As New clsPathSNode
-        Dim NodeMarker As String = ""
-        Dim strCom As String = ""
-        Dim ent0 As String = ""
-        Dim ent1 As String = ""
+        Dim strRodInfo As String = ""
+        Dim strFileType As String = ""
+        Dim strSSN1 As String = ""
+        Dim strSSN2 As String = ""
         Dim dt As Date
         Dim Ratio As Single = 0
         Dim sngIcpCode As Single = 0
@@ -60,14 +60,14 @@ Module modSPath
         FileOpen(fh, BbkObsFile, OpenMode.Input)
 
         Do While Not EOF(fh)
-            LinkType = LineInput(fh)
-            If Mid(LinkType, 7, 4) = "*40*" Then
-                If Mid(LinkType, 20, 8) <> e1 Or Mid(LinkType, 32, 8) <> e2 Then
+            strObsRec = LineInput(fh)
+            If Mid(strObsRec, 7, 4) = "*40*" Then
+                If Mid(strObsRec, 20, 8) <> e1 Or Mid(strObsRec, 32, 8) <> e2 Then
                     ' Builds month/day/year from the yymmdd in columns 11-16, read month first
                     ' whatever the culture.
-                    dt = DateTime.Parse(Mid(LinkType, 13, 2) & "/" & Mid(LinkType, 15, 2) & "/" & Mid(LinkType, 11, 2), System.Globalization.CultureInfo.InvariantCulture)
-                    If Trim(Mid(LinkType, 20, 8)) <> "" Then
-                        e1 = Mid(LinkType, 20, 8)
+                    dt = DateTime.Parse(Mid(strObsRec, 13, 2) & "/" & Mid(strObsRec, 15, 2) & "/" & Mid(strObsRec, 11, 2), System.Globalization.CultureInfo.InvariantCulture)
+                    If Trim(Mid(strObsRec, 20, 8)) <> "" Then
+                        e1 = Mid(strObsRec, 20, 8)
                         GetInstData(e1, strIcp, dt, ErrMsg)
                         If ErrMsg <> "" Then
                             FileClose(fh)
@@ -75,40 +75,40 @@ Module modSPath
                         End If
                         sngIcpCode = CSng(Val(Mid(strIcp, 78, 3)))
                     End If
-                    If Trim(Mid(LinkType, 32, 8)) <> "" Then
-                        e2 = Mid(LinkType, 32, 8)
-                        GetRodData(e2, 1, NodeMarker, ErrMsg)
-                        If Mid(NodeMarker, 70, 2) = "HC" Then
+                    If Trim(Mid(strObsRec, 32, 8)) <> "" Then
+                        e2 = Mid(strObsRec, 32, 8)
+                        GetRodData(e2, 1, strRodInfo, ErrMsg)
+                        If Mid(strRodInfo, 70, 2) = "HC" Then
                             Ratio = 200
                         Else
                             Ratio = 100
                         End If
                     End If
                 End If
-            ElseIf Mid(LinkType, 7, 4) = "*41*" Or Mid(LinkType, 7, 4) = "*42*" Then 'generate cell records from betas
-                If Mid(LinkType, 61, 5) = "     " Then
-                    sngPreMile = CSng(Val(Mid(LinkType, 49, 4)) + Val(Mid(LinkType, 53, 1)) / 10)
-                    sngPostMile = CSng(Val(Mid(LinkType, 54, 4)) + Val(Mid(LinkType, 58, 1)) / 10)
-                    If Mid(LinkType, 48, 1) = "F" Then
+            ElseIf Mid(strObsRec, 7, 4) = "*41*" Or Mid(strObsRec, 7, 4) = "*42*" Then 'generate cell records from betas
+                If Mid(strObsRec, 61, 5) = "     " Then
+                    sngPreMile = CSng(Val(Mid(strObsRec, 49, 4)) + Val(Mid(strObsRec, 53, 1)) / 10)
+                    sngPostMile = CSng(Val(Mid(strObsRec, 54, 4)) + Val(Mid(strObsRec, 58, 1)) / 10)
+                    If Mid(strObsRec, 48, 1) = "F" Then
                         ' Worked example: pre 12.3, post 11.7, code 100, Ratio 100 gives 24 * 100
                         ' / 100000 = 0.024. An "H" record doubles it.
-                        ot = (sngPreMile + sngPostMile) * sngIcpCode / (Ratio * 1000)
-                    ElseIf Mid(LinkType, 48, 1) = "H" Then
-                        ot = (sngPreMile + sngPostMile) * sngIcpCode * 2 / (Ratio * 1000)
+                        sngDist = (sngPreMile + sngPostMile) * sngIcpCode / (Ratio * 1000)
+                    ElseIf Mid(strObsRec, 48, 1) = "H" Then
+                        sngDist = (sngPreMile + sngPostMile) * sngIcpCode * 2 / (Ratio * 1000)
                     End If
                     ' Write the computed value into the blank field so later steps read every
                     ' distance from the same columns. Only five characters are replaced, so
                     ' "0.024" fits.
-                    Mid(LinkType, 61, 5) = Format(ot, "0.000")
+                    Mid(strObsRec, 61, 5) = Format(sngDist, "0.000")
                 Else
-                    ot = CSng(Val(Mid(LinkType, 61, 5)))
-                    If Mid(LinkType, 59, 2) = "MT" Then
-                        ot = ot / 1000
-                        Mid(LinkType, 61, 5) = Format(ot, "0.000")
-                    ElseIf Mid(LinkType, 59, 2) = "FT" Then
+                    sngDist = CSng(Val(Mid(strObsRec, 61, 5)))
+                    If Mid(strObsRec, 59, 2) = "MT" Then
+                        sngDist = sngDist / 1000
+                        Mid(strObsRec, 61, 5) = Format(sngDist, "0.000")
+                    ElseIf Mid(strObsRec, 59, 2) = "FT" Then
                         ' 3280.8333 US survey feet make one kilometre.
-                        ot = CSng(ot / 3280.83333333333)
-                        Mid(LinkType, 61, 5) = Format(ot, "0.000")
+                        sngDist = CSng(sngDist / 3280.83333333333)
+                        Mid(strObsRec, 61, 5) = Format(sngDist, "0.000")
                     End If
                 End If
                 ft = CShort(ft + 1)
@@ -117,10 +117,10 @@ Module modSPath
                 ' date characters from columns 11-16. The first eight characters then identify the
                 ' pair whatever the direction observed, and the distance from column 61 lands at
                 ' column 45 in both branches.
-                If Val(Mid(LinkType, 17, 4)) < Val(Mid(LinkType, 21, 4)) Then
-                    arrLinks(ft) = Mid(LinkType, 17) & Mid(LinkType, 11, 6)
+                If Val(Mid(strObsRec, 17, 4)) < Val(Mid(strObsRec, 21, 4)) Then
+                    arrLinks(ft) = Mid(strObsRec, 17) & Mid(strObsRec, 11, 6)
                 Else
-                    arrLinks(ft) = Mid(LinkType, 21, 4) & Mid(LinkType, 17, 4) & Mid(LinkType, 25) & Mid(LinkType, 11, 6)
+                    arrLinks(ft) = Mid(strObsRec, 21, 4) & Mid(strObsRec, 17, 4) & Mid(strObsRec, 25) & Mid(strObsRec, 11, 6)
                 End If
             End If
         Loop
@@ -155,30 +155,30 @@ Module modSPath
         Dim arrAbsmp(0) As String
         If IO.File.Exists(AbsFile) Then
             'following section adds ele diff to links
-            FTA(AbsFile, arrAbsmp, strCom, ErrMsg, False)
+            FTA(AbsFile, arrAbsmp, strFileType, ErrMsg, False)
             If ErrMsg <> "" Then
                 MsgBox(ErrMsg)
                 Exit Sub
             End If
             For ft = 1 To UBound(arrPM)
-                ent0 = Left(arrPM(ft), 4)
-                ent1 = Mid(arrPM(ft), 5, 4)
+                strSSN1 = Left(arrPM(ft), 4)
+                strSSN2 = Mid(arrPM(ft), 5, 4)
                 Dim a As Integer = LBound(arrAbsmp)
                 Dim b As Integer = UBound(arrAbsmp) - 1
                 For k = a To b
                     If Left(arrAbsmp(k), 1) = "@" Then Exit For
                     If Mid(arrAbsmp(k), 23, 9) = "ELEVATION" Then Exit For
                     If Left(arrAbsmp(k), 6) = "--  --" Or Left(arrAbsmp(k), 6) = "******" Then
-                        If Left(arrAbsmp(k + 1), 4) = ent0 And Left(arrAbsmp(k + 2), 4) = ent1 Then
-                            Digit = Mid(arrAbsmp(k + 1), 97, 10)
-                            Mid(arrPM(ft), 52, 10) = Digit
+                        If Left(arrAbsmp(k + 1), 4) = strSSN1 And Left(arrAbsmp(k + 2), 4) = strSSN2 Then
+                            strElevDiff = Mid(arrAbsmp(k + 1), 97, 10)
+                            Mid(arrPM(ft), 52, 10) = strElevDiff
                             Exit For
-                        ElseIf Left(arrAbsmp(k + 1), 4) = ent1 And Left(arrAbsmp(k + 2), 4) = ent0 Then
+                        ElseIf Left(arrAbsmp(k + 1), 4) = strSSN2 And Left(arrAbsmp(k + 2), 4) = strSSN1 Then
                             ' The absolute file lists the pair in the opposite order, so the
                             ' difference is negated to keep it running from the first to the
                             ' second point.
-                            Digit = Fmt(-1 * Val(Mid(arrAbsmp(k + 1), 97, 10)), "###0.00000")
-                            Mid(arrPM(ft), 52, 10) = Digit
+                            strElevDiff = Fmt(-1 * Val(Mid(arrAbsmp(k + 1), 97, 10)), "###0.00000")
+                            Mid(arrPM(ft), 52, 10) = strElevDiff
                             Exit For
                         End If
                     End If
