@@ -26,15 +26,15 @@ Partial Public Class frmMain
         Dim llRec As String = ""
         Dim i, n, x1, y1, PidsDesAdded, PartNum As Short
         Dim inPart, EndRecord, DummyCount As Short
-        Dim dir(10) As Double
-        Dim AzElement As String = ""
-        Dim od As Short
-        Dim astaEl, nn, nbr, k As Short
+        Dim dblLat(10) As Double
+        Dim strTemp As String = ""
+        Dim intPosCount As Short
+        Dim intIdx, nn, nbr, k As Short
         Dim dbmatrix(10000, 10) As Short
-        Dim wdir(10) As Double
+        Dim dblLon(10) As Double
         Dim CurrentSSN() As String
         Dim Pid As String = ""
-        Dim Pid_od As String = ""
+        Dim strObsLine As String = ""
         Dim ErrMsg As String = ""
 
         ' These start with one element before being passed on, which drops the 9999-element sizes
@@ -87,54 +87,54 @@ Partial Public Class frmMain
         FileOpen(x1, BbkObsFile, OpenMode.Input)
 
         Do Until EOF(x1) = True
-            Pid_od = LineInput(x1)
+            strObsLine = LineInput(x1)
             ' Columns 8-9 hold the record type. A "10" record decides whether the records after it
             ' belong to the chosen part.
-            Select Case Mid(Pid_od, 8, 2)
+            Select Case Mid(strObsLine, 8, 2)
                 Case "10"
-                    If (Val(Mid(Pid_od, 19, 4)) = PartNum) Or (PartNum = 0) Then
+                    If (Val(Mid(strObsLine, 19, 4)) = PartNum) Or (PartNum = 0) Then
                         inPart = 1
                     Else
                         inPart = 0
                     End If
 
-                    Pid = Mid(Pid_od, 24, 8)
-                    strFinSta = Mid(Pid_od, 57, 6)
+                    Pid = Mid(strObsLine, 24, 8)
+                    strFinSta = Mid(strObsLine, 57, 6)
 
                 Case "30"
                     If inPart = 1 Then
                         ' The serial number in columns 11-14 indexes Des, LatLon and FirstOrder. A
                         ' value outside 0-9999 raises an error and jumps to err_handler.
-                        nn = CShort(Val(Mid(Pid_od, 11, 4)))
+                        nn = CShort(Val(Mid(strObsLine, 11, 4)))
                         FirstOrder(nn) = True
-                        Des(nn) = Trim(Mid(Pid_od, 15, 25))
+                        Des(nn) = Trim(Mid(strObsLine, 15, 25))
 
                         ' A blank position is stored as "" so the averaging below skips this point
                         ' as a source.
-                        If Trim(Mid(Pid_od, 68, 13)) = "" Then
+                        If Trim(Mid(strObsLine, 68, 13)) = "" Then
                             LatLon(nn) = ""
                         Else
-                            LatLon(nn) = Mid(Pid_od, 68, 13)
+                            LatLon(nn) = Mid(strObsLine, 68, 13)
                         End If
 
                     End If
 
                 Case "41"
                     If inPart = 1 Then
-                        FirstOrder(Val(Mid(Pid_od, 17, 4))) = True
-                        FirstOrder(Val(Mid(Pid_od, 21, 4))) = True
+                        FirstOrder(Val(Mid(strObsLine, 17, 4))) = True
+                        FirstOrder(Val(Mid(strObsLine, 21, 4))) = True
                     End If
 
                 Case "42"
                     If inPart = 1 Then
-                        FirstOrder(Val(Mid(Pid_od, 17, 4))) = True
-                        FirstOrder(Val(Mid(Pid_od, 21, 4))) = True
+                        FirstOrder(Val(Mid(strObsLine, 17, 4))) = True
+                        FirstOrder(Val(Mid(strObsLine, 21, 4))) = True
                     End If
 
                 Case "43"
                     If inPart = 1 Then
-                        FirstOrder(Val(Mid(Pid_od, 17, 4))) = True
-                        FirstOrder(Val(Mid(Pid_od, 21, 4))) = True
+                        FirstOrder(Val(Mid(strObsLine, 17, 4))) = True
+                        FirstOrder(Val(Mid(strObsLine, 21, 4))) = True
                     End If
             End Select
         Loop
@@ -150,12 +150,12 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        For astaEl = k To EndRecord
+        For intIdx = k To EndRecord
 
             ' arr is filled from index 1 because DummyCount starts at 0.
-            If FirstOrder(astaEl) And Not (blnDescFd(astaEl)) Then
+            If FirstOrder(intIdx) And Not (blnDescFd(intIdx)) Then
                 DummyCount = DummyCount + 1
-                arr(DummyCount) = astaEl
+                arr(DummyCount) = intIdx
             End If
 
         Next
@@ -172,65 +172,65 @@ Partial Public Class frmMain
         ' The file handle is reused to append the new blocks to the chosen description file.
         FileOpen(x1, bbkfile, OpenMode.Append)
 
-        For astaEl = 1 To DummyCount
+        For intIdx = 1 To DummyCount
 
-            If Des(arr(astaEl)) = "" Then
-                Des(arr(astaEl)) = "DUMMY POINT " & arr(astaEl).ToString
+            If Des(arr(intIdx)) = "" Then
+                Des(arr(intIdx)) = "DUMMY POINT " & arr(intIdx).ToString
             End If
 
-            od = 0
-            Array.Clear(dir, 0, dir.Length)
-            Array.Clear(wdir, 0, wdir.Length)
+            intPosCount = 0
+            Array.Clear(dblLat, 0, dblLat.Length)
+            Array.Clear(dblLon, 0, dblLon.Length)
 
             ' Column 10 of dbmatrix holds the neighbour count, and columns 1 onward hold neighbour
-            ' indexes. Slot 10 of dir and wdir accumulates the sums.
-            For nbr = 1 To dbmatrix(arr(astaEl), 10)
-                AzElement = LatLon(dbmatrix(arr(astaEl), nbr))
+            ' indexes. Slot 10 of dblLat and dblLon accumulates the sums.
+            For nbr = 1 To dbmatrix(arr(intIdx), 10)
+                strTemp = LatLon(dbmatrix(arr(intIdx), nbr))
 
-                If AzElement <> "" Then
-                    od = od + 1
+                If strTemp <> "" Then
+                    intPosCount = intPosCount + 1
                     ' Latitude "451230" becomes "45.1230" and longitude "0751530" (from column 7)
                     ' becomes "075.1530" before conversion to radians.
-                    dir(od) = ModCalcs.DMSToRad(VB.Left(AzElement, 2) & "." & Mid(AzElement, 3, 4))
-                    dir(10) = dir(10) + dir(od)
-                    wdir(od) = DMSToRad(Mid(AzElement, 7, 3) & "." & Mid(AzElement, 10, 4))
-                    wdir(10) = wdir(10) + wdir(od)
+                    dblLat(intPosCount) = ModCalcs.DMSToRad(VB.Left(strTemp, 2) & "." & Mid(strTemp, 3, 4))
+                    dblLat(10) = dblLat(10) + dblLat(intPosCount)
+                    dblLon(intPosCount) = DMSToRad(Mid(strTemp, 7, 3) & "." & Mid(strTemp, 10, 4))
+                    dblLon(10) = dblLon(10) + dblLon(intPosCount)
                 End If
 
                 ' Country keeps the value of the last neighbour that has one.
-                AzElement = Trim(Country(dbmatrix(arr(astaEl), nbr)))
+                strTemp = Trim(Country(dbmatrix(arr(intIdx), nbr)))
 
-                If AzElement <> "" Then
-                    Country(arr(astaEl)) = AzElement
+                If strTemp <> "" Then
+                    Country(arr(intIdx)) = strTemp
                 End If
 
-                AzElement = Trim(State(dbmatrix(arr(astaEl), nbr)))
+                strTemp = Trim(State(dbmatrix(arr(intIdx), nbr)))
 
-                State(arr(astaEl)) = Space(2)
+                State(arr(intIdx)) = Space(2)
 
-                AzElement = Trim(County(dbmatrix(arr(astaEl), nbr)))
+                strTemp = Trim(County(dbmatrix(arr(intIdx), nbr)))
 
-                County(arr(astaEl)) = Space(25)
+                County(arr(intIdx)) = Space(25)
 
                 ' Each neighbour overwrites the datum, so only the last neighbour decides it. If
                 ' that neighbour is blank, the datum becomes "83".
-                AzElement = Trim(HDat(dbmatrix(arr(astaEl), nbr)))
+                strTemp = Trim(HDat(dbmatrix(arr(intIdx), nbr)))
 
-                If AzElement <> "" Then
-                    HDat(arr(astaEl)) = AzElement
+                If strTemp <> "" Then
+                    HDat(arr(intIdx)) = strTemp
                 Else
-                    HDat(arr(astaEl)) = "83"
+                    HDat(arr(intIdx)) = "83"
                 End If
 
             Next
 
             ' Averaging runs only if at least one neighbour had a position and the point has none.
             ' For example, neighbours at 45°10' and 45°20' give 45°15'.
-            If od > 0 And LatLon(arr(astaEl)) = "" Then
-                RadToDMS(dir(10) / od, AzElement, 4, 0, False, False)
-                LatLon(arr(astaEl)) = AzElement
-                RadToDMS(wdir(10) / od, AzElement, 4, 0, False, True)
-                LatLon(arr(astaEl)) = LatLon(arr(astaEl)) & AzElement
+            If intPosCount > 0 And LatLon(arr(intIdx)) = "" Then
+                RadToDMS(dblLat(10) / intPosCount, strTemp, 4, 0, False, False)
+                LatLon(arr(intIdx)) = strTemp
+                RadToDMS(dblLon(10) / intPosCount, strTemp, 4, 0, False, True)
+                LatLon(arr(intIdx)) = LatLon(arr(intIdx)) & strTemp
 
             End If
 
@@ -238,14 +238,14 @@ Partial Public Class frmMain
             ' line.
             KeyInOrder = KeyInOrder + 1
             ' The serial number is zero-padded, so 7 is written as "@0007".
-            Print(x1, "@" & Format(arr(astaEl), "0000") & Space(6) & "S")
+            Print(x1, "@" & Format(arr(intIdx), "0000") & Space(6) & "S")
             '2345678901234567890123456789012345678901234567890123456789012345678901234567890
-            Print(x1, Fmt3(Des(arr(astaEl)), 50) & Space(50) & Space(50) & Space(35))
+            Print(x1, Fmt3(Des(arr(intIdx)), 50) & Space(50) & Space(50) & Space(35))
             '2345678901234567890123456789012345678901234567890123456789012345678901234567890
 
-            Print(x1, Space(5) & "N" & Country(arr(astaEl)) & State(arr(astaEl)))
+            Print(x1, Space(5) & "N" & Country(arr(intIdx)) & State(arr(intIdx)))
             '2345678901234567890123456789012345678901234567890123456789012345678901234567890
-            Print(x1, Space(3) & Fmt3(County(arr(astaEl)), 25))
+            Print(x1, Space(3) & Fmt3(County(arr(intIdx)), 25))
             '2345678901234567890123456789012345678901234567890123456789012345678901234567890
             Print(x1, "OZ 00" & Space(32) & "DN" & Space(19))
             '2345678901234567890123456789012345678901234567890123456789012345678901234567890
@@ -254,9 +254,9 @@ Partial Public Class frmMain
             Print(x1, Pid & Space(103) & "NCN" & Format(KeyInOrder, "0000"))
             ' Latitude takes the first 6 characters and longitude the next 7, matching the
             ' 13-character position field.
-            Print(x1, "L" & Hemi1 & VB.Left(LatLon(arr(astaEl)), 6) & Space(6))
-            Print(x1, Hemi2 & Mid(LatLon(arr(astaEl)), 7, 7) & Space(6) & "S")
-            Print(x1, Fmt3(HDat(arr(astaEl)), 2) & Space(14) & Chr(0))
+            Print(x1, "L" & Hemi1 & VB.Left(LatLon(arr(intIdx)), 6) & Space(6))
+            Print(x1, Hemi2 & Mid(LatLon(arr(intIdx)), 7, 7) & Space(6) & "S")
+            Print(x1, Fmt3(HDat(arr(intIdx)), 2) & Space(14) & Chr(0))
             Print(x1, "TNO DESCRIPTION SUBMITTED FOR THIS POINT.")
             Print(x1, "  TEXT CREATED BY MELVOLIO PROGRAM." & Chr(0))
             PrintLine(x1, Chr(0))

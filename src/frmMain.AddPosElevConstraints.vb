@@ -259,7 +259,7 @@ CancelPressed:
         Dim NewLine As String = "", Mess As String = ""
         Dim Dir As String = ""
         Dim strGpsSd As String = "", strGpsV As String = "", Designation As String = "", strCompDat As String = ""
-        Dim strSd As String = "", strV As String = "", strRmsV As String = "", strSsn As String = "", strDate As String = ""
+        Dim strSd As String = "", strV As String = "", strRmsV As String = "", strSsn As String = "", strFileType As String = ""
         Dim strPosFix As String = "", strLastRecvr As String = "", strRemark As String = "", strKmlFile As String = ""
         Dim KmlDesc As String = "", strName As String = ""
         Dim Ltr As String = "", strRemarks As String = "", Url As String = ""
@@ -300,7 +300,7 @@ CancelPressed:
         strCon = OFD1.FileName
 
         'Load Constraint file in the LatLon() array
-        FTA(strComp, LatLon, strDate, Mess, False)
+        FTA(strComp, LatLon, strFileType, Mess, False)
         If Mess <> "" Then GoTo CancelPressed
 
         'Load comparison file into a string

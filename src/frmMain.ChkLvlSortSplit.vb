@@ -152,7 +152,7 @@ SortHgzError:
         Dim FileNum, i As Short
         Dim tmpS() As String
         Dim Prev As String = ""      'B line
-        Dim PrevS As String = ""
+        Dim strFileType As String = ""
         Dim Err1 As String = ""   'error messages
         Dim ILine As String = ""    'I line
         Dim CLine As String = ""    'C line
@@ -187,7 +187,7 @@ SortHgzError:
         End With
         InFile = OFD1.FileName
         OutDir = System.IO.Path.GetDirectoryName(InFile) + "\"       'save last bkd directory
-        FTA(InFile, tmpS, PrevS, Err1, False)
+        FTA(InFile, tmpS, strFileType, Err1, False)
         ' InFile now holds each output path, starting empty so it cannot match DateStr before the
         ' first B or C line.
         InFile = ""

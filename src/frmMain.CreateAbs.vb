@@ -49,7 +49,7 @@ Partial Public Class frmMain
         Dim PtLevel() As Short
         Dim SegLevel(250) As Short
         Dim Pt As Integer
-        Dim FtaText As String = ""
+        Dim strFileType As String = ""
         Dim LatStr As String = ""
         Dim LonStr As String = ""
         Dim EndPtMsg As String = ""
@@ -1058,7 +1058,7 @@ Partial Public Class frmMain
         n = 0
         FNum = FreeFile()
         ' If this file was never produced, the handler reports the error as unconnected segments.
-        FTA(gblAppDataFolder & "43Records.tmp", Recs43, FtaText, ErrMsg, False)
+        FTA(gblAppDataFolder & "43Records.tmp", Recs43, strFileType, ErrMsg, False)
         If ErrMsg <> "" Then GoTo outahere
         FileOpen(FNum, gblAppDataFolder & "BBk.tmp", OpenMode.Input)
         FNum2 = FreeFile()

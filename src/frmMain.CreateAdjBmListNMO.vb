@@ -349,7 +349,7 @@ PadErr:
         Dim Msg As String = ""
         Dim Answer As Short
         Dim UseHistoricalData As Boolean
-        Dim A As String = ""
+        Dim strFileType As String = ""
         Dim nLines1(0) As String
         Dim nLines2(0) As String
 
@@ -365,7 +365,7 @@ PadErr:
             Exit Sub
         End If
 
-        Call FTA(AbsFile, nLines1, A, Msg, False)
+        Call FTA(AbsFile, nLines1, strFileType, Msg, False)
         ' A nonempty Msg from either call is reported through the error handler.
         If Msg <> "" Then GoTo PadErr
 

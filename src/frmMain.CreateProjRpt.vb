@@ -20,7 +20,7 @@ Partial Public Class frmMain
         Dim str As String = ""
         Dim strng As String = ""
         Dim ans As Short
-        Dim sp As String = ""
+        Dim strFileType As String = ""
         Dim c As Short
         Dim ind As Short
         Dim Dt As Date = Today
@@ -412,7 +412,7 @@ Partial Public Class frmMain
             CloseForm("frmViewIt", NmoFile)
         End If
         If My.Computer.FileSystem.FileExists(NmoFile) Then
-            FTA(NmoFile, sf, sp, ErrMod, False)
+            FTA(NmoFile, sf, strFileType, ErrMod, False)
             ' A non-empty ErrMod from FTA is treated as a failure and handled by the error
             ' handler.
             If ErrMod <> "" Then GoTo ErrHand

@@ -155,30 +155,30 @@ ErrHandler:
     Private Sub mnuDel2N_Click(sender As System.Object, _
                                e As System.EventArgs) Handles mnuDel2N.Click
         Dim strFileOut() As String
-        Dim strHdg As String = ""
+        Dim ErrMsg As String = ""
         Dim strObsFile As String = "", strMessage As String = ""
         Dim DateToday As Date
-        Dim strDateToday As String
+        Dim strFirstLine As String
         ReDim strFileOut(0)
         On Error GoTo ErrHandler
         DateToday = Today
-        FTA(BbkObsFile, strFileOut, strMessage, strHdg, False)   'File to array
-        If strHdg <> "" Then Exit Sub
+        FTA(BbkObsFile, strFileOut, strMessage, ErrMsg, False)   'File to array
+        If ErrMsg <> "" Then Exit Sub
 
         ' The file goes to the Recycle Bin, so its earlier contents can still be restored. Only
         ' error dialogs are shown.
         FileIO.FileSystem.DeleteFile(BbkObsFile, _
                                           UIOption.OnlyErrorDialogs, _
                                           RecycleOption.SendToRecycleBin)
-        strDateToday = LSet(strFileOut(0), 72)
+        strFirstLine = LSet(strFileOut(0), 72)
         ' Keeps the first 72 characters and appends the date as eight digits in yyyyMMdd form. A
         ' first line of 72 or more characters becomes 80 characters with the date in columns 73 to
         ' 80.
-        strDateToday = Strings.Left(strDateToday, 72) & Format(DateToday, "yyyyMMdd")
+        strFirstLine = Strings.Left(strFirstLine, 72) & Format(DateToday, "yyyyMMdd")
 
         ' Writes the one stamped line back to BbkObsFile; the other lines read from it are not
         ' written.
-        STF(BbkObsFile, strDateToday, strMessage)
+        STF(BbkObsFile, strFirstLine, strMessage)
         If strMessage <> "" Then Exit Sub
         MsgBox("Second through last lines deleted!", , "Delete Second Through Last Lines of HGZ File")
         Exit Sub

@@ -217,7 +217,7 @@ ErrHandler:
         Dim UBd As Integer
         Dim ObFile() As String
         Dim DiffSign As String = ""
-        Dim txt As String = ""
+        Dim strFileType As String = ""
 
         ' Val reads only a leading number, so blank or non-numeric text gives an elevation
         ' difference of 0.
@@ -247,7 +247,7 @@ ErrHandler:
         ' record is at index 5, the next one is numbered 000070.
         If My.Computer.FileSystem.FileExists(RstObsFile) Then
             '          Check for duplicate existing PID data:
-            FTA(RstObsFile, ObFile, txt, ErrMsg, False)
+            FTA(RstObsFile, ObFile, strFileType, ErrMsg, False)
             If ErrMsg <> "" Then Exit Sub
             UBd = UBound(ObFile)
             ' Drops a trailing empty element so UBd points at the last real record.

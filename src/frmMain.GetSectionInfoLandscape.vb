@@ -28,7 +28,7 @@ Partial Public Class frmMain
         Dim Inter() As String
         Dim j As Short
         Dim r As Short
-        Dim n9 As Short
+        Dim StartCount As Short
         Dim intRecType As Short
         Dim LBC As Boolean
         Dim LBR As Boolean
@@ -38,7 +38,7 @@ Partial Public Class frmMain
         Dim strLatLon As String
         Dim strInfo As String = ""
 
-        Dim strRefractionCorr As String = ""
+        Dim strRefFlag As String = ""
         Dim Temp1 As Double
         Dim Temp2 As Double
         Dim sngRodTemp As Single
@@ -64,8 +64,8 @@ Partial Public Class frmMain
         Dim dblEndLat As Double
         Dim dblEndLon As Double
 
-        Dim File3 As Short
-        Dim File4 As Short
+        Dim AbsFileNum As Short
+        Dim Rec43FileNum As Short
         Dim ErrFileNum As Short
         Dim strRefCorr As String = ""
         Dim strMBSfromBKrec As String = ""
@@ -103,11 +103,11 @@ Partial Public Class frmMain
 
         ' FreeFile returns the lowest unused number without reserving it, so each FreeFile must
         ' come after the previous FileOpen or two handles would get the same number.
-        File3 = FreeFile()
-        FileOpen(File3, AbsFile, OpenMode.Append, OpenAccess.Write, OpenShare.Shared)
+        AbsFileNum = FreeFile()
+        FileOpen(AbsFileNum, AbsFile, OpenMode.Append, OpenAccess.Write, OpenShare.Shared)
 
-        File4 = FreeFile()
-        FileOpen(File4, gblAppDataFolder & "43Records.tmp", OpenMode.Append, OpenAccess.Write, OpenShare.Shared)
+        Rec43FileNum = FreeFile()
+        FileOpen(Rec43FileNum, gblAppDataFolder & "43Records.tmp", OpenMode.Append, OpenAccess.Write, OpenShare.Shared)
         ErrFileNum = FreeFile()
         FileOpen(ErrFileNum, ErrFile, OpenMode.Append, OpenAccess.Write, OpenShare.Shared)
 
@@ -116,7 +116,7 @@ Partial Public Class frmMain
         ' No index entry exists past the array end, so records cannot start at FromPt.
         If FromPt > UBound(arrBbkNdx) Then
             ErrMsg = "Unable to connect network - possible missing sections." & vbCrLf & "Run 'Create Running List (.rlst) File' to list connections."
-            FileClose(File3, File4, ErrFileNum)
+            FileClose(AbsFileNum, Rec43FileNum, ErrFileNum)
             Exit Sub
         End If
 
@@ -124,11 +124,11 @@ Partial Public Class frmMain
         Inter = Split(arrBbkNdx(FromPt), " ")
 
         'how many records start at FromPt
-        n9 = UBound(Inter)
+        StartCount = UBound(Inter)
         j = 1
 
         ' Element 0 of Inter is never used as a record number.
-        Do Until j > n9
+        Do Until j > StartCount
             r = CShort(Val(Inter(j)))
 
             ' This walks forward from each start record until the next 40 record or the end of the
@@ -336,10 +336,10 @@ Partial Public Class frmMain
                             If Trim(strRefCorr) <> "" Then
                                 strRefCorr = Fmt(refcor * 1000, "##0.000")
                                 strRefCorr = Fmt3(strRefCorr, 7)
-                                strRefractionCorr = " "
+                                strRefFlag = " "
                             Else
                                 strRefCorr = Space(7)
-                                strRefractionCorr = "@"
+                                strRefFlag = "@"
                                 booRefCor = False
                             End If
 
@@ -365,11 +365,11 @@ Partial Public Class frmMain
                             End If
 
                             If intRecType = 41 Then
-                                PrintLine(File4, tt(21))
+                                PrintLine(Rec43FileNum, tt(21))
                             Else
                                 ' A 42 record has no temperature data, so only the first 28
                                 ' columns are written.
-                                PrintLine(File4, Strings.Left(tt(21), 28))
+                                PrintLine(Rec43FileNum, Strings.Left(tt(21), 28))
                             End If
 
                             ' The rod correction is in units of 1/1000 from the record. Refraction
@@ -413,7 +413,7 @@ Partial Public Class frmMain
                                 tt(RecordCount) = tt(RecordCount) & "  *"
                             End If
 
-                            tt(RecordCount) = tt(RecordCount) & strRefractionCorr & " "
+                            tt(RecordCount) = tt(RecordCount) & strRefFlag & " "
                             tt(RecordCount) = tt(RecordCount) & Space(30) & Fmt(BIR, "#0") & " " & SpurCode(Segment)
 
                             If SpurCode(Segment) = "S" Then
@@ -496,10 +496,10 @@ Partial Public Class frmMain
                             If Trim(strRefCorr) <> "" Then
                                 strRefCorr = Format(refcor * 1000, "##0.000")
                                 strRefCorr = Fmt3(strRefCorr, 7)
-                                strRefractionCorr = " "
+                                strRefFlag = " "
                             Else
                                 strRefCorr = Space(7)
-                                strRefractionCorr = "@"
+                                strRefFlag = "@"
                                 booRefCor = False
                             End If
 
@@ -517,9 +517,9 @@ Partial Public Class frmMain
                             End If
 
                             If intRecType = 41 Then
-                                PrintLine(File4, tt(21))
+                                PrintLine(Rec43FileNum, tt(21))
                             Else
-                                PrintLine(File4, Strings.Left(tt(21), 28))
+                                PrintLine(Rec43FileNum, Strings.Left(tt(21), 28))
                             End If
 
                             If RodOneCode(BIR) = "316" Then
@@ -557,7 +557,7 @@ Partial Public Class frmMain
                                 tt(RecordCount) = tt(RecordCount) & "  *"
                             End If
 
-                            tt(RecordCount) = tt(RecordCount) & strRefractionCorr & " "
+                            tt(RecordCount) = tt(RecordCount) & strRefFlag & " "
                             tt(RecordCount) = tt(RecordCount) & Space(30) & Fmt(BIR, "#0") & " " & SpurCode(Segment)
                             If SpurCode(Segment) = "S" Then
                                 tt(RecordCount) = tt(RecordCount) & " " & Format(SpurLevel(Segment), "0")
@@ -598,37 +598,37 @@ Partial Public Class frmMain
             ' than 14 days before it.
             If BI = 2 And SectNum > 1 And CDate(arrLRunDt(InSectNum(FromPt))) <> CDate("01/01/1800") Then
                 If arrERunDt(SectNum) > DateAdd(DateInterval.Day, 14, arrLRunDt(InSectNum(FromPt))) Then
-                    Print(File3, New String("*"c, 34) & " WARNING - POSSIBLE LEVELING DATE DISCONTINUITY (")
-                    Print(File3, Format(DateDiff(DateInterval.Day, arrLRunDt(InSectNum(FromPt)), arrERunDt(SectNum)), ""))
-                    PrintLine(File3, " Days) " & New String("*"c, 34))
+                    Print(AbsFileNum, New String("*"c, 34) & " WARNING - POSSIBLE LEVELING DATE DISCONTINUITY (")
+                    Print(AbsFileNum, Format(DateDiff(DateInterval.Day, arrLRunDt(InSectNum(FromPt)), arrERunDt(SectNum)), ""))
+                    PrintLine(AbsFileNum, " Days) " & New String("*"c, 34))
                 ElseIf DateAdd(DateInterval.Day, 14, arrLRunDt(SectNum)) < arrERunDt(InSectNum(FromPt)) Then
-                    Print(File3, New String("*"c, 34) & " WARNING - POSSIBLE LEVELING DATE DISCONTINUITY (")
-                    Print(File3, Format(DateDiff(DateInterval.Day, arrLRunDt(SectNum), arrERunDt(InSectNum(FromPt))), ""))
-                    PrintLine(File3, " Days) " & New String("*"c, 34))
+                    Print(AbsFileNum, New String("*"c, 34) & " WARNING - POSSIBLE LEVELING DATE DISCONTINUITY (")
+                    Print(AbsFileNum, Format(DateDiff(DateInterval.Day, arrLRunDt(SectNum), arrERunDt(InSectNum(FromPt))), ""))
+                    PrintLine(AbsFileNum, " Days) " & New String("*"c, 34))
                 End If
             End If
             ' Printing stops at the first blank line.
             If Trim(tt(BI)) = "" Then Exit Do
-            PrintLine(File3, tt(BI))
+            PrintLine(AbsFileNum, tt(BI))
 
             BI = BI + 1
         Loop
 
-        Print(File3, TAB(67), Fmt(AccDist(ToPt), "#0.000"))
+        Print(AbsFileNum, TAB(67), Fmt(AccDist(ToPt), "#0.000"))
         ' The accumulated limit is sqrt(AccDist) * tol + 0.4 * AccDist. For example, AccDist 4 and
         ' tol 4 give 8 + 1.6 = 9.6.
         If Math.Abs(AccFB(ToPt)) > Math.Sqrt(AccDist(ToPt)) * Val(tol) + AccDist(ToPt) * 0.4 Then
-            Print(File3, TAB(85), "!!")
+            Print(AbsFileNum, TAB(85), "!!")
             blnAccSecMis = True
         End If
-        Print(File3, TAB(90), Fmt(AccFB(ToPt), "##0.00"))
-        Print(File3, TAB(97), Fmt(Elev(ToPt), "###0.00000"))
+        Print(AbsFileNum, TAB(90), Fmt(AccFB(ToPt), "##0.00"))
+        Print(AbsFileNum, TAB(97), Fmt(Elev(ToPt), "###0.00000"))
 
-        If blnEBM(ToPt) = True Then Print(File3, TAB(108), Fmt(DesEl(ToPt), "###0.0000"))
-        PrintLine(File3, "")
+        If blnEBM(ToPt) = True Then Print(AbsFileNum, TAB(108), Fmt(DesEl(ToPt), "###0.0000"))
+        PrintLine(AbsFileNum, "")
 
         'Close these files so the next turning point can open them.
-        FileClose(File3, File4, ErrFileNum)
+        FileClose(AbsFileNum, Rec43FileNum, ErrFileNum)
         ' ObsDist is the last running's distance. It is floored at 0.1, so the limit is at least
         ' sqrt(0.1) * tol. A distance of 0.25 with tol 4 gives 2.0.
         If ObsDist < 0.1 Then ObsDist = 0.1
@@ -702,7 +702,7 @@ Partial Public Class frmMain
         End If
 
 ErrorHandler:
-        FileClose(ErrFile1, File3, File4, ErrFileNum)
+        FileClose(ErrFile1, AbsFileNum, Rec43FileNum, ErrFileNum)
         MsgBox(ErrMsg & vbNewLine & Err.Description, MsgBoxStyle.Critical, "Get Section Info-Landscape")
         SaveErrorInfo(Err.Description, ErrMsg, Me.Name, "GetSectionLinfoLandscape")
     End Sub

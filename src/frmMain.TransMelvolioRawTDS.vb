@@ -7,7 +7,7 @@ Partial Public Class frmMain
         Dim ChkAll As Boolean
         Dim nErr, nWarn As Short
         Dim sRawFile, sLvlFile As String
-        Dim sErrFile As String = ""
+        Dim sErrMsg As String = ""
         Dim sFileType As String = ""
         Dim x, y, z As Short
         Dim sBBKDir As String = ""
@@ -80,20 +80,20 @@ Partial Public Class frmMain
 
         Cursor.Current = Cursors.WaitCursor
 
-        TopconToLvl(TMPFILE, sLvlFile, ErrFile, ChkAll, sErrFile)
+        TopconToLvl(TMPFILE, sLvlFile, ErrFile, ChkAll, sErrMsg)
 
         Cursor.Current = Cursors.Default
 
-        ' The translators report failure only through a non-empty sErrFile. Err.Description may
+        ' The translators report failure only through a non-empty sErrMsg. Err.Description may
         ' then be empty in the handler.
-        If sErrFile <> "" Then GoTo MelvoLioError
+        If sErrMsg <> "" Then GoTo MelvoLioError
 
         ChkAll = False
         If Not ChkAll Then
             nMsgBoxResult = MsgBox(".lvl file created." & vbCrLf & "Would you like to predict temperatures?", MsgBoxStyle.YesNo)
             If nMsgBoxResult = vbYes Then
-                PredictTemps(sLvlFile, nErr, sErrFile)
-                If sErrFile <> "" Then GoTo MelvoLioError
+                PredictTemps(sLvlFile, nErr, sErrMsg)
+                If sErrMsg <> "" Then GoTo MelvoLioError
             Else
                 nMsgBoxResult = MsgBox("Get temperatures from a temperature file?", MsgBoxStyle.DefaultButton2 + MsgBoxStyle.YesNo, "")
                 If nMsgBoxResult = vbYes Then
@@ -107,12 +107,12 @@ Partial Public Class frmMain
                         End If
                     End With
                     sTempFile = OFD1.FileName
-                    FTA(sTempFile, rawn, End_Line, sErrFile, False)
-                    If sErrFile <> "" Then GoTo MelvoLioError
+                    FTA(sTempFile, rawn, End_Line, sErrMsg, False)
+                    If sErrMsg <> "" Then GoTo MelvoLioError
                     ' The lvl file is read only after the probe file loaded without error, so a
                     ' failed probe read leaves the new lvl file untouched.
-                    FTA(sLvlFile, lvln, End_Line, sErrFile, False)
-                    If sErrFile <> "" Then GoTo MelvoLioError
+                    FTA(sLvlFile, lvln, End_Line, sErrMsg, False)
+                    If sErrMsg <> "" Then GoTo MelvoLioError
                     'the loop between each B and N or each B and B.....
 
                     z = 0
@@ -193,8 +193,8 @@ NextLvlLine:
 
                     ' The whole updated array is written back over the lvl file. Lines that were
                     ' not matched are written out as they were read.
-                    ATF(sLvlFile, lvln, "DOS", sErrFile, 0)
-                    If sErrFile <> "" Then GoTo MelvoLioError
+                    ATF(sLvlFile, lvln, "DOS", sErrMsg, 0)
+                    If sErrMsg <> "" Then GoTo MelvoLioError
 
                 End If
             End If
@@ -203,8 +203,8 @@ NextLvlLine:
         nMsgBoxResult = MsgBox(".lvl file created." & vbCrLf & "Would you like to check it now?", MsgBoxStyle.YesNo)
         If nMsgBoxResult = vbYes Then
 
-            ChkLvlFile(sLvlFile, gblVOrder, gblVClass, nErr, nWarn, sErrFile)
-            If sErrFile <> "" Then GoTo MelvoLioError
+            ChkLvlFile(sLvlFile, gblVOrder, gblVClass, nErr, nWarn, sErrMsg)
+            If sErrMsg <> "" Then GoTo MelvoLioError
 
             If nErr > 0 Or nWarn > 0 Then
                 MsgBox(Str(nErr) & " Errors found." & vbCrLf & Str(nWarn) & " Warnings found.", vbOKOnly, "Check lvl File")
@@ -225,16 +225,16 @@ MelvoLioError:
         ' are not left locked.
         FileClose()
         Cursor.Current = Cursors.Default
-        MsgBox(Err.Description & vbCrLf & sErrFile, MsgBoxStyle.Exclamation, "Translate .lvl File")
+        MsgBox(Err.Description & vbCrLf & sErrMsg, MsgBoxStyle.Exclamation, "Translate .lvl File")
         ' The failure is saved together with the handler name, so it can be traced to this menu
         ' item.
-        SaveErrorInfo(Err.Description, sErrFile, Me.Name, "mnuMelvoLio.Click")
+        SaveErrorInfo(Err.Description, sErrMsg, Me.Name, "mnuMelvoLio.Click")
     End Sub
 
     Private Sub mnuTransRaw_Click(sender As System.Object, e As System.EventArgs) Handles mnuTransRaw.Click
         Dim ChkAll As Boolean
         Dim nErr, nWarn As Short
-        Dim sErrFile As String = ""
+        Dim sErrMsg As String = ""
         Dim sRawFile, sLvlFile As String
         Dim nFile As Short
         Dim sFileType As String = ""
@@ -311,24 +311,24 @@ MelvoLioError:
         ' which is first converted to a GSI-8 file next to the input, named base & "GSI8.gsi".
         If VB.Left(sIn, 1) = "*" Then
             'don't save the GSI-8 file as anything other than the input filename, but add "Gsi8"
-            GSI16ToLvl(sRawFile, TmpFile, sErrFile)  'module modTransLate
+            GSI16ToLvl(sRawFile, TmpFile, sErrMsg)  'module modTransLate
 
-            If sErrFile <> "" Then GoTo TransBBKErr
+            If sErrMsg <> "" Then GoTo TransBBKErr
             ' From here on the converted GSI-8 file stands in as the raw input.
             sRawFile = TmpFile
 
         End If
 
-        GSI8ToLvl(sRawFile, sLvlFile, ErrFile, ChkAll, sErrFile)  'module modTransLate
-        If sErrFile <> "" Then GoTo TransBBKErr
+        GSI8ToLvl(sRawFile, sLvlFile, ErrFile, ChkAll, sErrMsg)  'module modTransLate
+        If sErrMsg <> "" Then GoTo TransBBKErr
 
         ' The dialog defaults are stored only after a translation that succeeded.
         dlglvldefaults.SaveDefaults()
 
         Cursor.Current = Cursors.Default
 
-        If sErrFile <> "" Then
-            MsgBox(sErrFile, MsgBoxStyle.OkOnly, "Translate Raw Wild File")
+        If sErrMsg <> "" Then
+            MsgBox(sErrMsg, MsgBoxStyle.OkOnly, "Translate Raw Wild File")
             Exit Sub
         End If
 
@@ -337,17 +337,17 @@ MelvoLioError:
             If nMsgBoxResult = vbYes Then
                 ' y is reused here. ChkLvlFile below overwrites it with the error count, and z
                 ' with the warning count.
-                PredictTemps(sLvlFile, y, sErrFile)
-                If sErrFile <> "" Then MsgBox(sErrFile)
+                PredictTemps(sLvlFile, y, sErrMsg)
+                If sErrMsg <> "" Then MsgBox(sErrMsg)
             End If
         End If
 
         nMsgBoxResult = MsgBox("Would you like to check it now?", MsgBoxStyle.YesNo)
         If nMsgBoxResult = vbYes Then
 
-            ChkLvlFile(sLvlFile, gblVOrder, gblVClass, y, z, sErrFile)
-            If sErrFile <> "" Then
-                MsgBox(sErrFile, MsgBoxStyle.OkOnly, "Check Lvl File")
+            ChkLvlFile(sLvlFile, gblVOrder, gblVClass, y, z, sErrMsg)
+            If sErrMsg <> "" Then
+                MsgBox(sErrMsg, MsgBoxStyle.OkOnly, "Check Lvl File")
                 ' FileClose with no argument closes every file opened through FileOpen, so a
                 ' failed check leaves no handle on the lvl file.
                 FileClose()
@@ -371,15 +371,15 @@ MelvoLioError:
 TransBBKErr:
         FileClose()
         Cursor.Current = Cursors.Default
-        MsgBox(Err.Description & vbCrLf & sErrFile, MsgBoxStyle.Exclamation, "Translate Leica File")
-        SaveErrorInfo(Err.Description, sErrFile, Me.Name, "mnuTransRaw.Click")
+        MsgBox(Err.Description & vbCrLf & sErrMsg, MsgBoxStyle.Exclamation, "Translate Leica File")
+        SaveErrorInfo(Err.Description, sErrMsg, Me.Name, "mnuTransRaw.Click")
 
     End Sub
 
     Private Sub mnuTransTDS_Click(sender As System.Object, e As System.EventArgs) Handles mnuTransTDS.Click
         Dim ChkAll As Boolean
         Dim nErr, nWarn As Short
-        Dim sErrFile As String = ""
+        Dim sErrMsg As String = ""
         Dim sRawFile, sLvlFile As String
         Dim nFile As Short
         Dim sFileType As String = ""
@@ -439,14 +439,14 @@ TransBBKErr:
 
         Cursor.Current = Cursors.WaitCursor
 
-        TDSToLvl(sRawFile, sLvlFile, ErrFile, ChkAll, sErrFile)
+        TDSToLvl(sRawFile, sLvlFile, ErrFile, ChkAll, sErrMsg)
 
         Cursor.Current = Cursors.Default
 
         ' A failed TDS translation is shown and the handler ends without going to the error
         ' handler, so nothing is saved by SaveErrorInfo.
-        If sErrFile <> "" Then
-            MsgBox(sErrFile, MsgBoxStyle.OkOnly, "Translate Raw TDS File")
+        If sErrMsg <> "" Then
+            MsgBox(sErrMsg, MsgBoxStyle.OkOnly, "Translate Raw TDS File")
             Exit Sub
         End If
 
@@ -454,8 +454,8 @@ TransBBKErr:
             nMsgBoxResult = MsgBox(".lvl file created." & vbCrLf & "Would you like to predict temperatures?", MsgBoxStyle.YesNo)
             If nMsgBoxResult = vbYes Then
                 ' x is only scratch output here. It is overwritten by the check below.
-                PredictTemps(sLvlFile, x, sErrFile)
-                If sErrFile <> "" Then MsgBox(sErrFile)
+                PredictTemps(sLvlFile, x, sErrMsg)
+                If sErrMsg <> "" Then MsgBox(sErrMsg)
             End If
         End If
 
@@ -464,9 +464,9 @@ TransBBKErr:
 
             ' x and y return the error and warning counts. A non-zero count opens the error file
             ' written by the translation and the check.
-            ChkLvlFile(sLvlFile, gblVOrder, gblVClass, x, y, sErrFile)
-            If sErrFile <> "" Then
-                MsgBox(sErrFile, MsgBoxStyle.OkOnly, "Check Lvl File")
+            ChkLvlFile(sLvlFile, gblVOrder, gblVClass, x, y, sErrMsg)
+            If sErrMsg <> "" Then
+                MsgBox(sErrMsg, MsgBoxStyle.OkOnly, "Check Lvl File")
                 FileClose()
                 Exit Sub
             End If
@@ -489,8 +489,8 @@ TransBBKErr:
 TransTDSError:
         FileClose()
         Cursor.Current = Cursors.Default
-        MsgBox(sErrFile & vbCrLf & Err.Description, VB.MsgBoxStyle.Exclamation, "Translate TDS File")
-        SaveErrorInfo(Err.Description, sErrFile, Name, "mnuTransTDS.Click")
+        MsgBox(sErrMsg & vbCrLf & Err.Description, VB.MsgBoxStyle.Exclamation, "Translate TDS File")
+        SaveErrorInfo(Err.Description, sErrMsg, Name, "mnuTransTDS.Click")
 
     End Sub
 

@@ -17,7 +17,7 @@ Partial Public Class frmMain
         Dim Msg As String = ""
         Dim GEFile As Integer
         Dim DsdataFile As Integer
-        Dim TxtLine As String = ""
+        Dim strFileType As String = ""
         Dim Lat As Double
         Dim Lng As Double
         Dim HighLat As Double = 90
@@ -173,7 +173,7 @@ Partial Public Class frmMain
             End If
         End If
         If File.Exists(gblAppDataFolder & "Connection.tmp") Then
-            Call FTA(gblAppDataFolder & "Connection.tmp", ArrCon, TxtLine, Msg, False)
+            Call FTA(gblAppDataFolder & "Connection.tmp", ArrCon, strFileType, Msg, False)
             If Msg <> "" Then GoTo ErrorHandler
             For LL = LBound(ArrCon) To UBound(ArrCon)
                 ' Each entry holds two four-digit point numbers in columns 1-4 and 6-9; entries

@@ -53,7 +53,7 @@ Partial Public Class frmMain
 		Dim DTemp, DifTemp, SumMCH As Single
 		Dim DTotTemf, DisC, Fr As Single
 		Dim SumCorSer, SumCorForH, SumCorForR_ As Single
-		Dim BR_, BH, Daz, Cl, StaRec, ClErr As Single
+		Dim BR_, BH, RodTemp, Cl, StaRec, ClErr As Single
 		Dim Slope, blnFU, blnColPrev As Boolean
 
 		On Error GoTo Err_Handler
@@ -208,7 +208,7 @@ Partial Public Class frmMain
 
 						End If
 						' The mean of the start and end temperatures: 18.0 and 22.0 give 20.0.
-						Daz = (Val(strD) + Val(strC)) / 2
+						RodTemp = (Val(strD) + Val(strC)) / 2
 
 						'Get stadia factor for face on current bench mark
 						If Mid(strI, 19 + 1, 1) = "F" Then
@@ -234,7 +234,7 @@ Partial Public Class frmMain
 						End If
 
 						'Compute Temperature correction
-						ClErr = (Daz - (RodStanTemp(1) + RodStanTemp(2)) / 2) _
+						ClErr = (RodTemp - (RodStanTemp(1) + RodStanTemp(2)) / 2) _
 												 * DTotal * ((RodCOE(1) + RodCOE(2)) / 20000) * 1000
 
 						Ln = Ln + 10
