@@ -222,20 +222,20 @@ Module modAstroComps
 		'right ascension, and solar declination
 		
 		Dim SinLat As Double
-		Dim CosZen As Double
+		Dim TanAzi As Double
 		Dim CosLat As Double
 		Dim SinDec As Double
 		Dim CosDec As Double
 		Dim TanDec As Double
 		Dim Lrhour As Double
 		Dim Lrtime As Double
-		Dim Esrt As Double
+		Dim SinLmo As Double
 		Dim CosLmo As Double
-		Dim sigemo As Double
+		Dim CosZen As Double
 		
 		Dim tt1 As Double
-		Dim smalm As Double
-		Dim ves As Double
+		Dim SunMeanLon As Double
+		Dim SunMeanAnom As Double
 		Dim ST As Double
 		Dim ToD As Double
 
@@ -257,23 +257,23 @@ Module modAstroComps
 		'Direct http://aa.usno.navy.mil/publications/docs/c18.html
 		
 		tt1 = (JulianDay - 2451545) / 36525
-		smalm = 280.46646 + (36000.76983 * tt1) + (0.0003032 * tt1 ^ 2)
-		ves = 357.52911 + (35999.05029 * tt1) - (0.0001537 * tt1 ^ 2)
+		SunMeanLon = 280.46646 + (36000.76983 * tt1) + (0.0003032 * tt1 ^ 2)
+		SunMeanAnom = 357.52911 + (35999.05029 * tt1) - (0.0001537 * tt1 ^ 2)
 		Dim CeC As Double
-		CeC = (1.914602 - (0.004817 * tt1) - (0.000014 * tt1 ^ 2)) * Math.Sin(Deg2Rad((ves)))
+		CeC = (1.914602 - (0.004817 * tt1) - (0.000014 * tt1 ^ 2)) * Math.Sin(Deg2Rad((SunMeanAnom)))
 		Dim Cea As Double
 		Cea = 0.019993 - (0.000101 * tt1)
 		Dim Cev As Double
 		Cev = 0.000289
 		Dim VSC As Double
-		VSC = 2 * ves
+		VSC = 2 * SunMeanAnom
 		Dim CU As Double
 		CU = CeC + (Cea * Math.Sin(Deg2Rad((VSC))))
-		VSC = 3 * ves
+		VSC = 3 * SunMeanAnom
 		Dim CERM As Double
 		CERM = CU + (Cev * Math.Sin(Deg2Rad((VSC))))
 		Dim T9 As Double
-		T9 = smalm + CERM
+		T9 = SunMeanLon + CERM
 		Dim PhiSOp As Double
 		PhiSOp = 125.04 - (1934.136 * tt1)
 		Dim S5 As Double
@@ -314,24 +314,24 @@ Module modAstroComps
 		
 		' CosLmo is set in both branches because the zenith below uses it.
 		If Lrhour < Lon Then
-			Esrt = Math.Sin(Deg2Rad((Lon - Lrhour)))
+			SinLmo = Math.Sin(Deg2Rad((Lon - Lrhour)))
 			CosLmo = Math.Cos(Deg2Rad((Lon - Lrhour)))
-			CosZen = Esrt / (CosLat * TanDec - SinLat * CosLmo)
+			TanAzi = SinLmo / (CosLat * TanDec - SinLat * CosLmo)
 			' Atan returns -90..90, so a negative value is moved by 180, giving an azimuth of
 			' 0..180 in this branch.
-			SunAzi = Rad2Deg((Math.Atan((CosZen))))
+			SunAzi = Rad2Deg((Math.Atan((TanAzi))))
 			If SunAzi < 0.0# Then
 				SunAzi = SunAzi + 180#
 			End If
 		Else
-			Esrt = Math.Sin(Deg2Rad((Lrhour - Lon)))
+			SinLmo = Math.Sin(Deg2Rad((Lrhour - Lon)))
 			CosLmo = Math.Cos(Deg2Rad((Lrhour - Lon)))
-			SunAzi = Rad2Deg((Math.Atan2(Esrt, CosLat * TanDec - SinLat * CosLmo)))
+			SunAzi = Rad2Deg((Math.Atan2(SinLmo, CosLat * TanDec - SinLat * CosLmo)))
 			SunAzi = 360# - SunAzi
 		End If
 		
-		sigemo = SinLat * SinDec + (CosLat * CosDec * CosLmo)
-		SunZen = Rad2Deg((Math.Acos(sigemo)))
+		CosZen = SinLat * SinDec + (CosLat * CosDec * CosLmo)
+		SunZen = Rad2Deg((Math.Acos(CosZen)))
 		
 	End Sub
 	''' <summary>

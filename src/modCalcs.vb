@@ -30,7 +30,7 @@ Module modCalcs
         '-------------------------------------------------------------------------------
         ' Accepts degrees, minutes and seconds, returns the angle in degrees
 
-        Dim sngHold As Double
+        Dim dblHold As Double
         Dim blnMinus As Boolean
         Dim arrStrings() As String
         Dim intLen As Short
@@ -124,13 +124,13 @@ Module modCalcs
             Return 0
         Else
             '---Convert to degrees
-            sngHold = Val(strD) + Val(strM) / 60 + Val(strS) / 3600
+            dblHold = Val(strD) + Val(strM) / 60 + Val(strS) / 3600
 
             '---Add in the minus
-            If blnMinus = True Then sngHold = -sngHold
+            If blnMinus = True Then dblHold = -dblHold
 
             '---All done, return the decimal value
-            Return sngHold
+            Return dblHold
         End If
 
     End Function
@@ -1050,7 +1050,7 @@ FmtLatLonErrorMgs:
         '-------------------------------------------------------------------------------
         ' Accepts degrees, minutes and seconds, returns the angle in radians
 
-        Dim sngHold As Double
+        Dim dblHold As Double
         Dim blnMinus As Boolean
         Dim intLen As Short
         Dim strTemp As String
@@ -1144,13 +1144,13 @@ FmtLatLonErrorMgs:
             Return 0
         Else
             '---Convert to radians
-            sngHold = Val(strD) + Val(strM) / 60 + Val(strS) / 3600
+            dblHold = Val(strD) + Val(strM) / 60 + Val(strS) / 3600
 
             '---Add in the minus
-            If blnMinus Then sngHold = -sngHold
+            If blnMinus Then dblHold = -dblHold
 
             '---All done, return the decimal value
-            Return DegToRad(sngHold)
+            Return DegToRad(dblHold)
         End If
 
     End Function

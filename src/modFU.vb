@@ -1027,7 +1027,7 @@ L0:
     End Function
 
     Public Function FixPicName(ByRef strFileName As String) As String
-        Dim intExt, intFix As Short
+        Dim intExt, intSlash As Short
         Dim strExt As String = ""
         Dim strName As String = ""
         Dim strPath As String = ""
@@ -1035,13 +1035,13 @@ L0:
         ' Trim writes back to the caller's variable because the parameter is ByRef.
         strFileName = Trim(strFileName)
         If InStr(1, strFileName, "/") > 0 Then
-            intFix = InStrRev(strFileName, "/")
-            strPath = Left(strFileName, intFix)
-            strName = Mid(strFileName, intFix + 1)
+            intSlash = InStrRev(strFileName, "/")
+            strPath = Left(strFileName, intSlash)
+            strName = Mid(strFileName, intSlash + 1)
         ElseIf InStr(1, strFileName, "\") > 0 Then
-            intFix = InStrRev(strFileName, "\")
-            strPath = Left(strFileName, intFix)
-            strName = Mid(strFileName, intFix + 1)
+            intSlash = InStrRev(strFileName, "\")
+            strPath = Left(strFileName, intSlash)
+            strName = Mid(strFileName, intSlash + 1)
         Else
             strName = strFileName
             strPath = ""
@@ -1416,7 +1416,7 @@ ErrorHandler:
     ''' 14 and 40.
     ''' </summary>
     Public Sub AnalyzeFile(ByRef InFile As String, ByRef OutFile As String)
-        Dim strFindMe As String
+        Dim strCharName As String
         Dim lngIn As Integer
 
         Dim intFN1 As Short
@@ -1439,47 +1439,47 @@ ErrorHandler:
             If lngIn Mod 1000 = 0 Then frmMain.PB.Value = lngIn \ 1000
             Dim intAsciiVal As Short = Asc(s)
             Select Case intAsciiVal
-                Case 0 : strFindMe = "Null"
-                Case 1 : strFindMe = "SOH"
-                Case 2 : strFindMe = "SOT"
-                Case 3 : strFindMe = "EOT"
-                Case 6 : strFindMe = "ACK"
-                Case 7 : strFindMe = "Bell"
-                Case 8 : strFindMe = "Bsp"
-                Case 9 : strFindMe = "H Tab"
-                Case 10 : strFindMe = "LF"
-                Case 11 : strFindMe = "V Tab"
-                Case 12 : strFindMe = "FF"
-                Case 13 : strFindMe = "CR"
-                Case 14 : strFindMe = "Shift out"
-                Case 15 : strFindMe = "Shift in"
-                Case 16 : strFindMe = "Data link escape"
-                Case 17 : strFindMe = "Device control 1"
-                Case 18 : strFindMe = "Device control 2"
-                Case 19 : strFindMe = "Device control 3"
-                Case 20 : strFindMe = "Device control 4"
-                Case 21 : strFindMe = "NAC"
-                Case 22 : strFindMe = "Synchronous idic"
-                Case 23 : strFindMe = "End of transmission block"
-                Case 24 : strFindMe = "Cancel"
-                Case 25 : strFindMe = "End of medium"
-                Case 26 : strFindMe = "Substitute"
-                Case 27 : strFindMe = "Escape"
-                Case 28 : strFindMe = "File separator"
-                Case 29 : strFindMe = "Group separator"
-                Case 30 : strFindMe = "Record separator"
-                Case 31 : strFindMe = "Unit separator"
-                Case 32 To 125 : strFindMe = s
-                Case 127 : strFindMe = "Delete"
-                Case 128 To 175 : strFindMe = "Extended ASCII character"
-                Case 176 : strFindMe = "Degree symbol"
-                Case 177 To 255 : strFindMe = "Extended ASCII character"
-                Case Else : strFindMe = "Other"
+                Case 0 : strCharName = "Null"
+                Case 1 : strCharName = "SOH"
+                Case 2 : strCharName = "SOT"
+                Case 3 : strCharName = "EOT"
+                Case 6 : strCharName = "ACK"
+                Case 7 : strCharName = "Bell"
+                Case 8 : strCharName = "Bsp"
+                Case 9 : strCharName = "H Tab"
+                Case 10 : strCharName = "LF"
+                Case 11 : strCharName = "V Tab"
+                Case 12 : strCharName = "FF"
+                Case 13 : strCharName = "CR"
+                Case 14 : strCharName = "Shift out"
+                Case 15 : strCharName = "Shift in"
+                Case 16 : strCharName = "Data link escape"
+                Case 17 : strCharName = "Device control 1"
+                Case 18 : strCharName = "Device control 2"
+                Case 19 : strCharName = "Device control 3"
+                Case 20 : strCharName = "Device control 4"
+                Case 21 : strCharName = "NAC"
+                Case 22 : strCharName = "Synchronous idic"
+                Case 23 : strCharName = "End of transmission block"
+                Case 24 : strCharName = "Cancel"
+                Case 25 : strCharName = "End of medium"
+                Case 26 : strCharName = "Substitute"
+                Case 27 : strCharName = "Escape"
+                Case 28 : strCharName = "File separator"
+                Case 29 : strCharName = "Group separator"
+                Case 30 : strCharName = "Record separator"
+                Case 31 : strCharName = "Unit separator"
+                Case 32 To 125 : strCharName = s
+                Case 127 : strCharName = "Delete"
+                Case 128 To 175 : strCharName = "Extended ASCII character"
+                Case 176 : strCharName = "Degree symbol"
+                Case 177 To 255 : strCharName = "Extended ASCII character"
+                Case Else : strCharName = "Other"
             End Select
 
-            If strFindMe <> "" Then
+            If strCharName <> "" Then
                 Print(intFN2, lngIn)
-                Print(intFN2, TAB(14), strFindMe)
+                Print(intFN2, TAB(14), strCharName)
                 PrintLine(intFN2, TAB(40), intAsciiVal)
             End If
         End While

@@ -142,7 +142,7 @@ Module modMelvolio
         ' Bbk file.
 
         Dim FN As Short, Rec As Integer, LineLen As Integer, TotRecs As Integer
-        Dim InLine As String = "", z2 As String = "", z3 As String = ""
+        Dim strLat As String = "", strLon As String = "", strHeader As String = ""
         Dim SSN As Short
 
         On Error GoTo ReadDesErr
@@ -192,24 +192,24 @@ Module modMelvolio
         FileGet(FN, Desc, 1)
         ' Header fields sit at fixed columns: accession 38-45, part 46-49, job code 50-51,
         ' category 52, agency 53-58, agency name 59-138, title 140-419, comment 421-1190.
-        z3 = RemNull(Desc.DescriptiveText)
-        SaveSetting(My.Application.Info.Title, "Settings", "Accession", Trim(Mid(z3, 38, 8)))
-        SaveSetting(My.Application.Info.Title, "Settings", "PartNumber", Trim(Mid(z3, 46, 4)))
-        SaveSetting(My.Application.Info.Title, "Settings", "JobCode", Trim(Mid(z3, 50, 2)))
-        SaveSetting(My.Application.Info.Title, "Settings", "AgcyCat", Trim(Mid(z3, 52, 1)))
-        SaveSetting(My.Application.Info.Title, "Settings", "Agency", Trim(Mid(z3, 53, 6)))
-        SaveSetting(My.Application.Info.Title, "Settings", "AgencyFullName", Trim(Mid(z3, 59, 80)))
-        SaveSetting(My.Application.Info.Title, "Settings", "ProjComment", Trim(Mid(z3, 421, 770)))
+        strHeader = RemNull(Desc.DescriptiveText)
+        SaveSetting(My.Application.Info.Title, "Settings", "Accession", Trim(Mid(strHeader, 38, 8)))
+        SaveSetting(My.Application.Info.Title, "Settings", "PartNumber", Trim(Mid(strHeader, 46, 4)))
+        SaveSetting(My.Application.Info.Title, "Settings", "JobCode", Trim(Mid(strHeader, 50, 2)))
+        SaveSetting(My.Application.Info.Title, "Settings", "AgcyCat", Trim(Mid(strHeader, 52, 1)))
+        SaveSetting(My.Application.Info.Title, "Settings", "Agency", Trim(Mid(strHeader, 53, 6)))
+        SaveSetting(My.Application.Info.Title, "Settings", "AgencyFullName", Trim(Mid(strHeader, 59, 80)))
+        SaveSetting(My.Application.Info.Title, "Settings", "ProjComment", Trim(Mid(strHeader, 421, 770)))
         ' A project title already set is kept; the header supplies it only when empty.
-        If gblProjTitle = "" Then gblProjTitle = Trim(Mid(z3, 140, 280))
+        If gblProjTitle = "" Then gblProjTitle = Trim(Mid(strHeader, 140, 280))
 
         If gblState = "" Then gblState = Desc.State
 
         With frmDataSet
-            .txtAccession.Text = Trim(Mid(z3, 38, 8))
-            .txtAgcyName.Text = Trim(Mid(z3, 59, 80))
-            .txtJobCode.Text = Trim(Mid(z3, 50, 2))
-            .cboAgency.Text = Trim(Mid(z3, 53, 6))
+            .txtAccession.Text = Trim(Mid(strHeader, 38, 8))
+            .txtAgcyName.Text = Trim(Mid(strHeader, 59, 80))
+            .txtJobCode.Text = Trim(Mid(strHeader, 50, 2))
+            .cboAgency.Text = Trim(Mid(strHeader, 53, 6))
             .txtCOPInit.Text = Desc.RcvrCOP
             .cboVDatum.Text = Desc.VDatum
             .cboState.Text = Desc.State
@@ -239,16 +239,16 @@ Module modMelvolio
                 State(SSN) = Desc.State
                 County(SSN) = Trim(Desc.County)
                 LaR(SSN) = DMSToRad(Desc.Latitude)
-                RadToDMS(LaR(SSN), InLine, 4, 0, False, False)
+                RadToDMS(LaR(SSN), strLat, 4, 0, False, False)
                 ' The latitude is left-padded with zeros to six characters, because later readers
                 ' take degrees, minutes and seconds from columns 1-6 of LatLon. For example,
                 ' "91530" becomes "091530".
-                If Len(InLine) < 6 Then InLine = New String("0"c, 6 - Len(InLine)) & InLine
+                If Len(strLat) < 6 Then strLat = New String("0"c, 6 - Len(strLat)) & strLat
                 LoR(SSN) = DMSToRad(Desc.Longitude)
-                RadToDMS(LoR(SSN), z2, 4, 0, False, True)
+                RadToDMS(LoR(SSN), strLon, 4, 0, False, True)
                 ' LatLon is latitude DDMMSS followed by longitude. CreateUTMFile3 and
                 ' GetLatLonLimits3 read the longitude as DDDMMSS in columns 7-13.
-                LatLon(SSN) = InLine & z2
+                LatLon(SSN) = strLat & strLon
                 Pid(SSN) = RemNull(Desc.Pid)
                 DesEl(SSN) = Desc.OHt
                 If Val(Desc.ModGrav) < 10000 Then Desc.ModGrav = Fmt(Desc.ModGrav, "######.#")
@@ -302,12 +302,12 @@ ReadDesErr:
         Dim j As Integer
         Dim FileArr() As String
 
-        Dim z1 As String = ""
+        Dim strFileType As String = ""
         ReDim FileArr(0)
 
         On Error GoTo ReadDESErr
 
-        FTA(BbkDesFile, FileArr, z1, ErrMsg, False)
+        FTA(BbkDesFile, FileArr, strFileType, ErrMsg, False)
 
         If ErrMsg <> "" Then Exit Sub
 
@@ -380,22 +380,22 @@ ReadDESErr:
         '  geod. desc. compilation (GEODDESC.dat) file with routine ReadGEODDESC
 
         Dim SN As Short, FN As Integer, RecPos As Integer
-        Dim z1 As String = "", z2 As String, RT As String = ""
+        Dim strTag As String = "", strFiCon As String, RT As String = ""
         Dim Rec As Integer
         Dim MoN As String
         Dim DSArr() As String
 
-        z2 = ""
+        strFiCon = ""
 
         ' .BBK filename for *** TOGETHER WITH P BOOK *** entries
 
-        FTS(strDscFName, z2, ErrMsg)
+        FTS(strDscFName, strFiCon, ErrMsg)
 
         If ErrMsg <> "" Then Exit Sub
 
         ' The pre-scan takes each piece after an "@" as starting with its 4-digit SSN. Pieces not
         ' starting with digits give 0 and are skipped.
-        DSArr = Split(z2, "@")
+        DSArr = Split(strFiCon, "@")
 
         modWriteDesc.LowSSN = 9999
         modWriteDesc.HighSSN = 1
@@ -423,9 +423,9 @@ ReadDESErr:
         Do While Not EOF(FN)
             ' Each record starts with a one-byte tag that fixes how many bytes follow. Any other
             ' byte, line breaks included, is consumed alone and ignored.
-            GetFixedString(z1, 1, FN)
+            GetFixedString(strTag, 1, FN)
 
-            Select Case z1
+            Select Case strTag
 
                 Case "D"
 
@@ -503,7 +503,7 @@ ReadDESErr:
                     GetFixedString(RT, 45, FN)
                     ' L and M records use SN from the latest @ record, so they must follow it.
                     ' Hemi1 and Hemi2 hold only the last L record's values.
-                    RT = z1 & RT
+                    RT = strTag & RT
                     Hemi1 = Mid(RT, 2, 1) : Hemi2 = Mid(RT, 15, 1)
                     LatLon(SN) = Mid(RT, 3, 6) & Mid(RT, 16, 7)
                     HDat(SN) = Mid(RT, 30, 2)
@@ -583,7 +583,7 @@ ReadDESErr:
 
         Dim LineArr() As String
         Dim Ndx As Short, FN As Short, LoopNdx As Short
-        Dim InLine As String = "", z1 As String = ""
+        Dim InLine As String = "", strKey As String = ""
 
         ReDim LineArr(0)
 
@@ -617,11 +617,11 @@ ReadDESErr:
             InLine = LCase(InLine)
             Ndx = InStr(1, Mid(InLine, 1), "=")
             If Ndx > 1 Then
-                z1 = Left(InLine, Ndx - 1)
+                strKey = Left(InLine, Ndx - 1)
                 LineArr = Split(Mid(InLine, Ndx + 1), ",")
             End If
 
-            Select Case z1
+            Select Case strKey
                 Case "maxcoll"
 
                     MaxCol = CSng(Val(LineArr(LoopNdx)))
@@ -703,7 +703,7 @@ ReadDESErr:
         ' Rec      = rod record from rods.dat
         Static Rods() As String
         Static RodsLoaded As Boolean
-        Dim z2 As String = ""
+        Dim strFileType As String = ""
         Dim Ndx As Short
 
         Rec = ""
@@ -713,9 +713,9 @@ ReadDESErr:
         If RodsLoaded = False Or RodNum = 0 Then
             ErrMsg = ""
             If System.IO.File.Exists("Rods.dat") Then
-                FTA("Rods.dat", Rods, z2, ErrMsg, False)
+                FTA("Rods.dat", Rods, strFileType, ErrMsg, False)
             Else
-                FTA(SupportFilePath & "rods.dat", Rods, z2, ErrMsg, False)
+                FTA(SupportFilePath & "rods.dat", Rods, strFileType, ErrMsg, False)
             End If
             If ErrMsg <> "" Then Exit Sub
             RodsLoaded = True
@@ -760,7 +760,7 @@ ReadDESErr:
 
         Static Inst() As String
         Static blnLoaded As Boolean
-        Dim z1 As String = ""
+        Dim strFileType As String = ""
         Dim Ndx As Short
         Dim dtCalibrated As Date
 
@@ -779,9 +779,9 @@ ReadDESErr:
         ' The file is read once and cached. Passing "0" forces a reload and returns nothing else.
         If blnLoaded = False Or InstSrl = "0" Then
             If System.IO.File.Exists("inst.dat") Then
-                FTA("inst.dat", Inst, z1, ErrMsg, False)
+                FTA("inst.dat", Inst, strFileType, ErrMsg, False)
             Else
-                FTA(SupportFilePath & "inst.dat", Inst, z1, ErrMsg, False)
+                FTA(SupportFilePath & "inst.dat", Inst, strFileType, ErrMsg, False)
             End If
             If ErrMsg <> "" Then Exit Sub
             blnLoaded = True
@@ -862,7 +862,7 @@ ReadDESErr:
         ' Constructs the adjacency matrix for use by the shortest path algorithm,
         ' in modSpath.  It also returns an array containing each unique found in the PointRedcord array.
 
-        Dim RodRdg As Single, z1 As String = "", z As String = "", z6 As String = ""
+        Dim RodRdg As Single, InstInfo As String = "", z As String = "", strUnits As String = ""
         Dim z10 As String = "", z11 As String = ""
         Dim IntObs As Single, ErrMsg As String = ""
         Dim jj As Short, kk As Short, ll As Short
@@ -896,8 +896,8 @@ ReadDESErr:
                 End If
             ElseIf Mid(z10, 7, 4) = "*40*" Then
                 dtObs = CnvDt2(Mid(z10, 11, 6))
-                GetInstData(Mid(z10, 20, 8), z1, dtObs, ErrMsg) 'Update z1 with lvl information
-                RodFactor = Val(Mid(z1, 78, 3))
+                GetInstData(Mid(z10, 20, 8), InstInfo, dtObs, ErrMsg) 'Update InstInfo with lvl information
+                RodFactor = Val(Mid(InstInfo, 78, 3))
                 GetRodData(Mid(z10, 32, 8), 1, z, ErrMsg)
             ElseIf Mid(z10, 7, 4) = "*41*" Then
                 kk = kk + 1
@@ -905,7 +905,7 @@ ReadDESErr:
                 uc = Val(Mid(z10, 17, 4))
                 ll = Val(Mid(z10, 21, 4))
                 z11 = Mid(z10, 48, 1)
-                z6 = Mid(z10, 59, 2)
+                strUnits = Mid(z10, 59, 2)
                 If Mid(z10, 49, 10) <> Space(10) Then
                     'Rod1 and rod2 readings given
                     RodRdg = ((Val(Mid(z10, 49, 5)) + Val(Mid(z10, 54, 5))) / 10)
@@ -928,7 +928,7 @@ ReadDESErr:
                 Else
                     'Actual rod readings given (current practice)
                     IntObs = Val(Mid(z10, 61, 5))
-                    Select Case z6
+                    Select Case strUnits
                         Case "FT" 'feet
                             IntObs = IntObs / 3280.83333333333#
                         Case "KF"
@@ -1035,19 +1035,19 @@ ReadDESErr:
         ' Creates UTMCoords.dat from benchmarks used in least-squares adjustment
 
         Dim blnPtsExist As Boolean
-        Dim zZone As Short, i As Short, ci As Double, ck As Double, ZN As Double, cm As Double, ce As Double
-        Dim cx As Double, cy As Double, tla As Double, tlo As Double, CenLon As Double
-        Dim ux As Double, uy As Double
-        Dim Lon As Double
-        Dim Zone As String = ""
+        Dim zZone As Short, i As Short, LatDeg As Double, LonDeg As Double, ThetaRad As Double, PhiRad As Double, LamRad As Double
+        Dim MaxLat As Double, MaxLon As Double, MinLat As Double, MinLon As Double, CenLon As Double
+        Dim North As Double, East As Double
+        Dim Kp As Double
+        Dim ZRec As String = ""
         Dim FN As Short
 
-        GetLatLonLimits3(tla, tlo, cx, cy)
+        GetLatLonLimits3(MinLat, MinLon, MaxLat, MaxLon)
         ' One UTM zone, from the midpoint of the longitude range, is used for every mark. For
         ' example, 76.5 and 78.1 give 77.3.
-        CenLon = (tlo + cy) / 2
+        CenLon = (MinLon + MaxLon) / 2
         zZone = 0
-        UTMConst(Zone, DegToRad(CenLon), zZone)
+        UTMConst(ZRec, DegToRad(CenLon), zZone)
 
         FN = FreeFile()
         FileOpen(FN, gblAppDataFolder & "UTMCoords.dat", OpenMode.Output, OpenAccess.Default, OpenShare.Default, -1)
@@ -1056,22 +1056,22 @@ ReadDESErr:
             ' Write out coordinates for bench mark only if it is leveled
             If blnLeveledTo(i) = True Or blnAllPts = True Then
                 If LatLon(i) <> "" Then
-                    ci = (Val(Left(LatLon(i), 2)) + Val(Mid(LatLon(i), 3, 2)) / 60) + Val(Mid(LatLon(i), 5, 2)) / 3600
-                    ck = Val(Mid(LatLon(i), 7, 3)) + (Val(Mid(LatLon(i), 10, 2)) / 60) + Val(Mid(LatLon(i), 12, 2)) / 3600
+                    LatDeg = (Val(Left(LatLon(i), 2)) + Val(Mid(LatLon(i), 3, 2)) / 60) + Val(Mid(LatLon(i), 5, 2)) / 3600
+                    LonDeg = Val(Mid(LatLon(i), 7, 3)) + (Val(Mid(LatLon(i), 10, 2)) / 60) + Val(Mid(LatLon(i), 12, 2)) / 3600
                     ' The radian position is preferred. When latitude is not positive, degrees are
                     ' parsed from LatLon, for example "391230" as 39 + 12/60 + 30/3600 = 39.20833.
                     If LaR(i) > 0 Then
-                        cm = LaR(i)
-                        ce = LoR(i)
+                        PhiRad = LaR(i)
+                        LamRad = LoR(i)
                     Else
-                        cm = DegToRad(ci)
-                        ce = DegToRad(ck)
+                        PhiRad = DegToRad(LatDeg)
+                        LamRad = DegToRad(LonDeg)
                     End If
-                    GPPCTM(Zone, cm, ce, ux, uy, ZN, Lon)
+                    GPPCTM(ZRec, PhiRad, LamRad, North, East, ThetaRad, Kp)
                     ' Coordinates are rounded to whole metres in 8 digits, and the PID starts at
                     ' column 55.
-                    Print(FN, Format(i, "0000") & " " & Format(ux, "00000000") & " ")
-                    Print(FN, Format(uy, "00000000") & " " & Left(Des(i), 30))
+                    Print(FN, Format(i, "0000") & " " & Format(North, "00000000") & " ")
+                    Print(FN, Format(East, "00000000") & " " & Left(Des(i), 30))
                     PrintLine(FN, TAB(55), "  3 D " & Pid(i))
                     blnPtsExist = True
                 End If
@@ -1082,18 +1082,18 @@ ReadDESErr:
         If blnPtsExist = False Then
             For i = LowSSN To HighSSN
                 If LatLon(i) <> "" Then
-                    ci = (Val(Left(LatLon(i), 2)) + Val(Mid(LatLon(i), 3, 2)) / 60) + Val(Mid(LatLon(i), 5, 2)) / 3600
-                    ck = Val(Mid(LatLon(i), 7, 3)) + (Val(Mid(LatLon(i), 10, 2)) / 60) + Val(Mid(LatLon(i), 12, 2)) / 3600
+                    LatDeg = (Val(Left(LatLon(i), 2)) + Val(Mid(LatLon(i), 3, 2)) / 60) + Val(Mid(LatLon(i), 5, 2)) / 3600
+                    LonDeg = Val(Mid(LatLon(i), 7, 3)) + (Val(Mid(LatLon(i), 10, 2)) / 60) + Val(Mid(LatLon(i), 12, 2)) / 3600
                     If LaR(i) > 0 Then
-                        cm = LaR(i)
-                        ce = LoR(i)
+                        PhiRad = LaR(i)
+                        LamRad = LoR(i)
                     Else
-                        cm = DegToRad(ci)
-                        ce = DegToRad(ck)
+                        PhiRad = DegToRad(LatDeg)
+                        LamRad = DegToRad(LonDeg)
                     End If
-                    GPPCTM(Zone, cm, ce, ux, uy, ZN, Lon)
-                    Print(FN, Format(i, "0000") & " " & Format(ux, "00000000") & " ")
-                    Print(FN, Format(uy, "00000000") & " " & Left(Des(i), 30))
+                    GPPCTM(ZRec, PhiRad, LamRad, North, East, ThetaRad, Kp)
+                    Print(FN, Format(i, "0000") & " " & Format(North, "00000000") & " ")
+                    Print(FN, Format(East, "00000000") & " " & Left(Des(i), 30))
                     PrintLine(FN, TAB(55), "  3 D " & Pid(i))
                 End If
             Next
@@ -1141,8 +1141,8 @@ ReadDESErr:
 
         ' gets the connecting landscape from Abstract array and stores it in ConnLS array.
         Dim Ndx As Integer, ConnLSIdx As Short
-        Dim StartSSN As String, EndSSN As String, FundShrtLvl As String
-        Dim InLine As String, FundLngLvl As String
+        Dim StartSSN As String, EndSSN As String, SectDist As String
+        Dim InLine As String, SectDist2 As String
         Dim AvgVal As String
         On Error GoTo ErrHandler
 
@@ -1155,26 +1155,26 @@ ReadDESErr:
             If Left(InLine, 1) = "@" Then Exit Sub
             If Mid(InLine, 23, 9) = "ELEVATION" Then Exit Sub
 
-            ' After a marker line, the next line gives StartSSN and the shorter length, and the one
-            ' after gives EndSSN and the longer length. The smaller positive length is
+            ' After a marker line, the next line gives StartSSN and a length, and the one
+            ' after gives EndSSN and a second length. The smaller positive length is
             ' kept.
             If Left(InLine, 6) = "--  --" Or Left(InLine, 6) = "******" Then
                 'This is a path element record
 
                 StartSSN = Left(arrAbstract(Ndx + 1), 4)   'name of possible start node of connecting landscape
-                FundShrtLvl = Mid(arrAbstract(Ndx + 1), 67, 6) 'length of loop, or fundemental shorter level (m)
-                FundLngLvl = Mid(arrAbstract(Ndx + 2), 67, 6)
-                AvgVal = Mid(arrAbstract(Ndx + 1), 97, 10) 'weighted average of fundemental shorter and longer level lines
+                SectDist = Mid(arrAbstract(Ndx + 1), 67, 6) 'length of loop, or section distance (m)
+                SectDist2 = Mid(arrAbstract(Ndx + 2), 67, 6)
+                AvgVal = Mid(arrAbstract(Ndx + 1), 97, 10) 'weighted average elevation difference of the section
                 EndSSN = Left(arrAbstract(Ndx + 2), 4)   'name of possible end node of connecting landscape
 
-                If (Val(FundLngLvl) > 0) And (Val(FundLngLvl) < Val(FundShrtLvl)) Then
-                    FundShrtLvl = FundLngLvl
+                If (Val(SectDist2) > 0) And (Val(SectDist2) < Val(SectDist)) Then
+                    SectDist = SectDist2
                 End If
 
                 If Val(StartSSN) > 0 And Val(EndSSN) > 0 Then
                     ConnLSIdx = ConnLSIdx + 1
                     ReDim Preserve arrConnLS(ConnLSIdx)
-                    arrConnLS(ConnLSIdx) = StartSSN & " " & EndSSN & " " & FundShrtLvl & " " & AvgVal
+                    arrConnLS(ConnLSIdx) = StartSSN & " " & EndSSN & " " & SectDist & " " & AvgVal
                 End If
             End If
         Next Ndx
@@ -1673,7 +1673,7 @@ ErrHandler:
         '
 
         Dim kk As Short, uc As Short, ll As Short, i As Short
-        Dim MoN As String = "", ld As String = ""
+        Dim MoN As String = "", strFileType As String = ""
 
 
         On Error GoTo LABErr
@@ -1682,10 +1682,10 @@ ErrHandler:
         arrBbkRecs = Nothing
 
         If Trim(BbkObsFile) <> "" Then
-            FTA(BbkObsFile, arrBbkRecs, ld, ErrMsg, False)
+            FTA(BbkObsFile, arrBbkRecs, strFileType, ErrMsg, False)
             If ErrMsg <> "" Then Exit Sub
         Else
-            FTA(RstObsFile, arrBbkRecs, ld, ErrMsg, False)
+            FTA(RstObsFile, arrBbkRecs, strFileType, ErrMsg, False)
             If ErrMsg <> "" Then Exit Sub
         End If
 
@@ -1718,8 +1718,8 @@ LABErr:
     Public Sub SortHgzByDate(ByRef strInFile As String, ByRef strOutFile As String, ByRef ErrMsg As String)
 
         Dim AbsArrayPntr As Integer, FN As Short
-        Dim az As String = "", za As String, z2 As String, z4 As String = ""
-        Dim EqSg As Short, kka As Integer, kkb As Integer
+        Dim strFileType As String = "", strRecType As String, strCent As String, strLastRec As String = ""
+        Dim SetupRecs As Short, kka As Integer, kkb As Integer
         Dim Hdrst As Boolean
         Dim Num As Integer
         Dim Num2 As Integer  'Num2 is number of *4x* records for current bench mark
@@ -1730,15 +1730,15 @@ LABErr:
         On Error GoTo SHBDErr
 
 
-        FTA(strInFile, FileArray, az, ErrMsg, False)
+        FTA(strInFile, FileArray, strFileType, ErrMsg, False)
         If ErrMsg <> "" Then Exit Sub
         FN = FreeFile()
         FileOpen(FN, strOutFile, OpenMode.Output, OpenAccess.Default, OpenShare.Default, -1)
 
         ' index the setups by date
         For Num = LBound(FileArray) To UBound(FileArray)
-            za = Mid(FileArray(Num), 7, 4)
-            Select Case za
+            strRecType = Mid(FileArray(Num), 7, 4)
+            Select Case strRecType
                 Case "*10*"
                     If Hdrst = True Then
                         ErrMsg = "Multiple *10* records found in hgz. file - aborting"
@@ -1746,8 +1746,8 @@ LABErr:
                         Exit Sub
                     Else
                         Hdrst = True
-                        z2 = Mid(FileArray(Num), 24, 2)
-                        If z2 = "18" Or z2 = "19" Or z2 = "20" Then strCentury = Mid(FileArray(Num), 24, 2)
+                        strCent = Mid(FileArray(Num), 24, 2)
+                        If strCent = "18" Or strCent = "19" Or strCent = "20" Then strCentury = Mid(FileArray(Num), 24, 2)
 
                     End If
 
@@ -1770,11 +1770,11 @@ LABErr:
                     ReDim Preserve ElmArr(AbsArrayPntr)
                     ' The count includes the *40* itself. Each following *41*, *42* or *43* with
                     ' the same date adds one.
-                    EqSg = 1 'setup number
+                    SetupRecs = 1 'setup number
                     If Mid(FileArray(Num + 1), 7, 4) = "*41*" Then
-                        ElmArr(AbsArrayPntr) = Format(Num, "00000") & " " & strCentury & Mid(FileArray(Num), 11, 6) & Mid(FileArray(Num), 71, 4) & " " & Format(EqSg, "00")
+                        ElmArr(AbsArrayPntr) = Format(Num, "00000") & " " & strCentury & Mid(FileArray(Num), 11, 6) & Mid(FileArray(Num), 71, 4) & " " & Format(SetupRecs, "00")
                     ElseIf Mid(FileArray(Num + 1), 7, 4) = "*42*" Then
-                        ElmArr(AbsArrayPntr) = Format(Num, "00000") & " " & strCentury & Mid(FileArray(Num), 11, 6) & Mid(FileArray(Num + 1), 26, 4) & " " & Format(EqSg, "00")
+                        ElmArr(AbsArrayPntr) = Format(Num, "00000") & " " & strCentury & Mid(FileArray(Num), 11, 6) & Mid(FileArray(Num + 1), 26, 4) & " " & Format(SetupRecs, "00")
                     End If
 
                 Case "*41*", "*42*", "*43*"
@@ -1782,8 +1782,8 @@ LABErr:
                     ' Observation records must follow their *40* and carry the same YYMMDD in
                     ' columns 11-16, otherwise the whole sort is abandoned.
                     If Mid(FileArray(Num), 11, 6) = Mid(ElmArr(AbsArrayPntr), 9, 6) Then
-                        EqSg = EqSg + 1
-                        ElmArr(AbsArrayPntr) = Left(ElmArr(AbsArrayPntr), 18) & " " & Format(EqSg, "00")
+                        SetupRecs = SetupRecs + 1
+                        ElmArr(AbsArrayPntr) = Left(ElmArr(AbsArrayPntr), 18) & " " & Format(SetupRecs, "00")
                     Else
                         ErrMsg = "*40* record missing or out of order!"
                         FileClose(FN)
@@ -1799,7 +1799,7 @@ LABErr:
                         ' Flag bench marks (other records <> 10, a blank record separates each bench mark)
                         PrintLine(FN, FileArray(Num))
                     Else
-                        If Len(FileArray(Num)) = 10 Then z4 = FileArray(Num)
+                        If Len(FileArray(Num)) = 10 Then strLastRec = FileArray(Num)
                     End If
             End Select
 
@@ -1813,8 +1813,8 @@ LABErr:
             Num2 = Val(Mid(ElmArr(kka), 20, 2))
             ReDim Resort(Num2)
             For kkb = 1 To (UBound(Resort))
-                za = Mid(FileArray(AbsArrayPntr + kkb), 8, 2)
-                Select Case za
+                strRecType = Mid(FileArray(AbsArrayPntr + kkb), 8, 2)
+                Select Case strRecType
                     Case "40"
                         ' A *40* with no time in columns 71-74 borrows the time from the next
                         ' record's columns 26-29. *43* records keep theirs one column earlier, in
@@ -1839,7 +1839,7 @@ LABErr:
         Next kka
         ' Output the last 10-character record
 
-        PrintLine(FN, z4)
+        PrintLine(FN, strLastRec)
         FileClose(FN)
 
         Exit Sub
@@ -1863,8 +1863,8 @@ SHBDErr:
         Dim Fn1 As Short, InLine As String = "", Ndx As Short
         Dim LstFile As String = ""
         Static Rod1() As Double, Rod2() As Double, Rod3() As Double, Rod4() As Double
-        Static RndNumOne As String = ""
-        Static RND2 As String = ""
+        Static LoadedSerial1 As String = ""
+        Static LoadedSerial2 As String = ""
 
         On Error GoTo GRExit
 
@@ -1890,7 +1890,7 @@ SHBDErr:
 
         ' Tables are cached per rod slot: Rod1 and Rod2 for rod 1, Rod3 and Rod4 for rod 2. They
         ' are reloaded only when the serial for that slot changes.
-        If RodNum = 1 And RndNumOne <> RodSerial Then
+        If RodNum = 1 And LoadedSerial1 <> RodSerial Then
             Fn1 = FreeFile()
             FileOpen(Fn1, LstFile, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
 
@@ -1942,9 +1942,9 @@ SHBDErr:
             ReDim Preserve Rod1(2000)
             ReDim Preserve Rod2(2000)
 
-            RndNumOne = RodSerial
+            LoadedSerial1 = RodSerial
 
-        ElseIf RodNum = 2 And RND2 <> RodSerial Then
+        ElseIf RodNum = 2 And LoadedSerial2 <> RodSerial Then
 
             Fn1 = FreeFile()
             FileOpen(Fn1, LstFile, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
@@ -1989,11 +1989,11 @@ SHBDErr:
             ReDim Preserve Rod3(2000)
             ReDim Preserve Rod4(2000)
 
-            RND2 = RodSerial
+            LoadedSerial2 = RodSerial
 
         End If
 
-        If RodNum = 1 And RndNumOne <> "" Then
+        If RodNum = 1 And LoadedSerial1 <> "" Then
 
             If RdScl = "L" Then
                 ' For example, RodUnit 300 gives 300/200 = 1.5. A table value of 1.500012 then
@@ -2003,7 +2003,7 @@ SHBDErr:
                 RodCalCorr = Rod2(RodUnit) - RodUnit / 200 + RodConst
             End If
 
-        ElseIf RodNum = 2 And RND2 <> "" Then
+        ElseIf RodNum = 2 And LoadedSerial2 <> "" Then
 
             If RdScl = "L" Then
                 RodCalCorr = Rod3(RodUnit) - RodUnit / 200 + RodConst
@@ -2055,8 +2055,8 @@ GRExit:
         Dim i As Integer
         Dim MoN As String = ""
         Dim dtObs As Date
-        Dim i3 As String = ""
-        Dim z1 As String = ""
+        Dim strRec As String = ""
+        Dim strErrMsg As String = ""
         Dim Msgs As String = ""
 
         On Error GoTo Restore_Err
@@ -2072,16 +2072,16 @@ GRExit:
             ElseIf Mid(arrBbk(i), 8, 2) = "40" And Trim(Mid(arrBbk(i), 20, 8)) <> "" Then
                 MoN = strCentury & Mid(arrBbk(i), 11, 6)
                 dtObs = CnvDt2(MoN)
-                GetInstData(Mid(arrBbk(i), 20, 8), i3, dtObs, z1)
+                GetInstData(Mid(arrBbk(i), 20, 8), strRec, dtObs, strErrMsg)
                 ' Messages already collected are not repeated, and checking carries on through the
                 ' whole file.
-                If z1 <> "" And InStr(1, Msgs, z1) = 0 Then Msgs = Msgs & z1 & vbCrLf
+                If strErrMsg <> "" And InStr(1, Msgs, strErrMsg) = 0 Then Msgs = Msgs & strErrMsg & vbCrLf
 
-                GetRodData(Mid(arrBbk(i), 32, 8), 1, i3, z1)
-                If z1 <> "" And InStr(1, Msgs, z1) = 0 Then Msgs = Msgs & z1 & vbCrLf
+                GetRodData(Mid(arrBbk(i), 32, 8), 1, strRec, strErrMsg)
+                If strErrMsg <> "" And InStr(1, Msgs, strErrMsg) = 0 Then Msgs = Msgs & strErrMsg & vbCrLf
 
-                GetRodData(Mid(arrBbk(i), 43, 8), 2, i3, z1)
-                If z1 <> "" And InStr(1, Msgs, z1) = 0 Then Msgs = Msgs & z1 & vbCrLf
+                GetRodData(Mid(arrBbk(i), 43, 8), 2, strRec, strErrMsg)
+                If strErrMsg <> "" And InStr(1, Msgs, strErrMsg) = 0 Then Msgs = Msgs & strErrMsg & vbCrLf
 
             End If
         Next i
@@ -2103,13 +2103,13 @@ Restore_Err:
         ' levelling took place, and write the run dates into the *10* record.
 
         Dim i As Integer
-        Dim z As String = "", z2 As String = "", brr() As String, LatestDt As Date, EarliestDt As Date
+        Dim strDate As String = "", strFileType As String = "", brr() As String, LatestDt As Date, EarliestDt As Date
 
         On Error GoTo UpdtRunErr
 
         ReDim brr(0)
 
-        FTA(BbkObsFile, brr, z2, ErrMsg, False)
+        FTA(BbkObsFile, brr, strFileType, ErrMsg, False)
 
         If ErrMsg <> "" Then Exit Sub
 
@@ -2118,20 +2118,20 @@ Restore_Err:
         For i = LBound(brr) To UBound(brr)
             If Mid(brr(i), 8, 2) = "40" Then
                 'Levelling record
-                z = Mid(brr(i), 13, 2) & "/" & Mid(brr(i), 15, 2) & "/" & Mid(brr(i), 11, 2)
-                If IsDate(z) = True Then
+                strDate = Mid(brr(i), 13, 2) & "/" & Mid(brr(i), 15, 2) & "/" & Mid(brr(i), 11, 2)
+                If IsDate(strDate) = True Then
                     ' LatestDt tracks the latest date and EarliestDt the earliest. With no valid dates
                     ' they stay at 0001-01-01 and today.
-                    If CDate(z) > LatestDt Then LatestDt = CDate(z)
-                    If CDate(z) < EarliestDt Then EarliestDt = CDate(z)
+                    If CDate(strDate) > LatestDt Then LatestDt = CDate(strDate)
+                    If CDate(strDate) < EarliestDt Then EarliestDt = CDate(strDate)
                 End If
             End If
 
             If Mid(brr(i), 8, 2) = "91" Then
-                z = Mid(brr(i), 67, 2) & "/" & Mid(brr(i), 69, 2) & "/" & Mid(brr(i), 65, 2)
-                If IsDate(z) = True Then
-                    If CDate(z) > LatestDt Then LatestDt = CDate(z)
-                    If CDate(z) < EarliestDt Then EarliestDt = CDate(z)
+                strDate = Mid(brr(i), 67, 2) & "/" & Mid(brr(i), 69, 2) & "/" & Mid(brr(i), 65, 2)
+                If IsDate(strDate) = True Then
+                    If CDate(strDate) > LatestDt Then LatestDt = CDate(strDate)
+                    If CDate(strDate) < EarliestDt Then EarliestDt = CDate(strDate)
                 End If
             End If
         Next i
@@ -2147,7 +2147,7 @@ Restore_Err:
             End If
         Next i
 
-        ATF(BbkObsFile, brr, z2, ErrMsg, 0)
+        ATF(BbkObsFile, brr, strFileType, ErrMsg, 0)
 
         Exit Sub
 
@@ -2172,7 +2172,7 @@ UpdtRunErr:
         dh1 = Val(DesEl(FromBM))
         dh2 = Val(DesEl(ToBM))
 
-        ' if either bg or by is zero conventional dh is used
+        ' if either bg or eg is zero conventional dh is used
         ' if both are determined then modified dh is used
         ' modified dh = (g average + k*gradient of gravity)*dh
         ' k = 4.24e-8 mgal/m
@@ -2245,14 +2245,14 @@ UpdtRunErr:
         ' file to the *31* records of the .B6 file.
 
         Dim LineArr() As String
-        Dim z1 As String = ""
+        Dim strFileType As String = ""
 
         Dim RecIdx As Integer, Grav As Double, RecType As String, SSN As Short
         Dim RecStat As Short
 
         ReDim LineArr(0)
 
-        FTA(B6File, LineArr, z1, ErrMsg, False)
+        FTA(B6File, LineArr, strFileType, ErrMsg, False)
 
         If ErrMsg <> "" Then Exit Sub
 
@@ -2275,7 +2275,7 @@ UpdtRunErr:
 
         Next
 
-        ATF(B6File, LineArr, z1, ErrMsg, 0)
+        ATF(B6File, LineArr, strFileType, ErrMsg, 0)
 
     End Sub
 

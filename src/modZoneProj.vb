@@ -82,7 +82,7 @@ Err_Handler: 'Process error for x_combined_factor.
         Static ZoneKy As Short
         Static srlam, sFE, sFN, QPt, ReRad, RAkRad As Double
         Dim Phi1Rad, Phi2Rad, AkRad, TnRad As Double
-        Dim Q, QAk, Qn, W1, W2, QAk1, ReIRAkIRe As Double
+        Dim Q, Q2, QAk, W1, W2, QAk1, R0Rad As Double
         Dim RX, ey, ERF, EX, srrn As Double
         If ZoneKy <> Val(Mid(ZRec, 7, 4)) Then
             ZoneKy = Val(Mid(ZRec, 7, 4))
@@ -96,19 +96,19 @@ Err_Handler: 'Process error for x_combined_factor.
             ' leaving the outputs unchanged.
             If Phi1Rad = 0.0# Or Phi2Rad = 0.0# Or AkRad = 0.0# Then ZoneKy = 0 : Exit Sub
             Q = Qx(Math.Sin(Phi1Rad))
-            QAk = Qx(Math.Sin(Phi2Rad))
-            Qn = Qx(Math.Sin(AkRad))
+            Q2 = Qx(Math.Sin(Phi2Rad))
+            QAk = Qx(Math.Sin(AkRad))
             W1 = Math.Sqrt(1.0# - e2 * Math.Pow(Math.Sin(Phi1Rad), 2.0#))
             W2 = Math.Sqrt(1.0# - e2 * Math.Pow(Math.Sin(Phi2Rad), 2.0#))
             ' Cone constant n = ln(W2·cosφ1 / (W1·cosφ2)) / (Q2 − Q1).
-            QPt = Math.Log(W2 * Math.Cos(Phi1Rad) / (W1 * Math.Cos(Phi2Rad))) / (QAk - Q)
+            QPt = Math.Log(W2 * Math.Cos(Phi1Rad) / (W1 * Math.Cos(Phi2Rad))) / (Q2 - Q)
             ' Mapping radius at the equator, K = a·cosφ1·e^(n·Q1) / (W1·n).
             ReRad = dbla * Math.Cos(Phi1Rad) * Math.Exp(Q * QPt) / (W1 * QPt)
             ' Mapping radius at the column-57 latitude, which therefore sits at northing sFN on
             ' the central meridian.
-            RAkRad = ReRad / Math.Exp(Qn * QPt)
+            RAkRad = ReRad / Math.Exp(QAk * QPt)
             QAk1 = Qx(QPt)
-            ReIRAkIRe = ReRad / Math.Exp(QAk1 * QPt)
+            R0Rad = ReRad / Math.Exp(QAk1 * QPt)
             TnRad = Math.Asin(QPt)
         End If
         ey = Math.Sqrt(e2)        ' sqrt of e^2 for Conformal Lat computation.
