@@ -16,8 +16,8 @@ Partial Module modTransLate
         Dim NewFractBS As Short
         Dim NewFullBSft As Double
         Dim NewStrBS As Short
-        Dim Collim As Double
-        Dim StadiaBSMinusFS As Boolean
+        Dim BSRead2 As Double
+        Dim blnFieldRej As Boolean
         Dim CRecFlag As Short
         Dim CodePointNum As Short
         Dim NewBrecV As Double
@@ -26,35 +26,35 @@ Partial Module modTransLate
         Dim NewFracttmFS As Single
         Dim NewStrFS As Short
         Dim NewStrFS2 As Short
-        Dim CollimFS As Double
+        Dim FSRead2 As Double
         Dim NewFullFSft As Double
         Dim IRecFlag As Short
-        Dim NewSingleFS As Single
-        Dim NewTemp As Double
-        Dim NewInCol3 As Double
+        Dim LowTemp As Single
+        Dim SumLowTemp As Double
+        Dim SumUpTemp As Double
         Dim NewTally As Short
         Dim NewTally2 As Short
         Dim TempKnt As Integer
-        Dim NewTempScaleF As Short
+        Dim RodOnMk As Short
         Dim SetUpCount As Short
         Dim IntShotKnt As Short
         Dim FirstRecord As Short
         Dim PointNum As Short
         Dim BSum As Single
         Dim FSum As Single
-        Dim NewTemp2 As Single
+        Dim UpTemp As Single
         Dim InFileA(0) As String
         Dim InFileB(0) As String
-        Dim TargCode(999) As String
-        Dim TargetNumbrs(999) As String
+        Dim arrObsInit(999) As String
+        Dim arrObsHt(999) As String
         Dim HasSunWind As Boolean
         Dim CodePointName As String = ""
         Dim NewCollim As Double
         Dim ArcTanVal As Double
-        Dim NewMean As Single
+        Dim SumDist As Single
         Dim TransDate As Date = Today
         Dim IntTemp As Single
-        Dim IntInCol1 As String = ""
+        Dim EndTime As String = ""
         Dim intObsFile As Short
         Dim LvlFileNum As Short
         Dim ErrFileNum As Short
@@ -66,25 +66,25 @@ Partial Module modTransLate
         Dim NewDateRun As String = ""
         Dim strLineC As String = ""
         Dim strAccession As String = ""
-        Dim NewInCol1 As Double
-        Dim NewInCol2 As Double
+        Dim MeanLowTemp As Double
+        Dim MeanUpTemp As Double
         Dim NewInst1Collim As String = ""
         Dim ObserverInitials As String = ""
         Dim DateRun As String = ""
-        Dim ObserverNumber As String = ""
+        Dim ObserverHt As String = ""
         Dim CollimPrompt As String
         Dim strLine As String = ""
         Dim strLineA As String = ""
         Dim strLineB As String = ""
         Dim FromObsFile As String = ""
         Dim NewRodDisp As String = ""
-        Dim TargetSNs(1000) As Single
-        Dim TargNumbrs(1000) As String
+        Dim StartTemps(1000) As Single
+        Dim StartTimes(1000) As String
         Dim strFileType As String = ""
-        Dim BSFlag(1000) As Short
+        Dim SunCodes(1000) As Short
         Dim TempScale As String = ""
-        Dim NewTotal As Single
-        Dim FSFlag(1000) As Short
+        Dim SumImb As Single
+        Dim WindCodes(1000) As Short
 
         ' Each ErrMsg set below names the step under way. ErrHandler puts the error text before
         ' it.
@@ -103,12 +103,12 @@ Partial Module modTransLate
 
         Do While Not EOF(intObsFile)
             FromObsFile = LineInput(intObsFile)
-            ' Columns 1-3 give the slot, columns 5-8 the observer number and column 10 onward the
-            ' code. Non-numeric text gives slot 0, a repeated slot keeps the last line, and a slot
-            ' over 999 raises an error handled by ErrHandler.
+            ' Columns 1-3 give the slot, columns 5-8 the observer's height and column 10 onward the
+            ' name, kept as its initials. Non-numeric text gives slot 0, a repeated slot keeps the
+            ' last line, and a slot over 999 raises an error handled by ErrHandler.
             ObsIndex = Val(Microsoft.VisualBasic.Left(FromObsFile, 3))
-            TargetNumbrs(ObsIndex) = Microsoft.VisualBasic.Mid(FromObsFile, 5, 4)
-            TargCode(ObsIndex) = GetFirstLetters(Microsoft.VisualBasic.Mid(FromObsFile, 10))
+            arrObsHt(ObsIndex) = Microsoft.VisualBasic.Mid(FromObsFile, 5, 4)
+            arrObsInit(ObsIndex) = GetFirstLetters(Microsoft.VisualBasic.Mid(FromObsFile, 10))
         Loop
         FileClose(intObsFile)
 
@@ -150,7 +150,7 @@ Partial Module modTransLate
                 End If
             End If
         Next FirstFileReadJ
-        ' This pass fills the per-setup tables (target numbers, target values, BS and FS flags)
+        ' This pass fills the per-setup tables (start times, start temperatures, wind and sun codes)
         ' before anything is written. The C and B records for a setup are written at its first
         ' reading and need them. SetUpCount is rebuilt the same way in the main loop, so the
         ' indexes match.
@@ -168,57 +168,57 @@ Partial Module modTransLate
 
                     ' With sun/wind data the 11 record belongs to the next setup, so it is stored
                     ' one slot ahead. The C record at 741 reads from that slot too. OptSunWind
-                    ' decides whether column 46 or 47 holds the BS flag.
+                    ' decides whether column 46 or 47 holds the sun code.
                     If HasSunWind Then
-                        TargNumbrs(SetUpCount + 1) = Microsoft.VisualBasic.Mid(strLine, 28, 4)
+                        StartTimes(SetUpCount + 1) = Microsoft.VisualBasic.Mid(strLine, 28, 4)
                         If dlglvldefaults.OptSunWind.Checked Then
-                            BSFlag(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
-                            FSFlag(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
+                            SunCodes(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
+                            WindCodes(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
                         Else
-                            FSFlag(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
-                            BSFlag(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
+                            WindCodes(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
+                            SunCodes(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
                         End If
                     Else
                         If SetUpCount = 0 Then
                             SetUpCount = 1
                         End If
-                        TargNumbrs(SetUpCount) = Microsoft.VisualBasic.Mid(strLine, 28, 4)
+                        StartTimes(SetUpCount) = Microsoft.VisualBasic.Mid(strLine, 28, 4)
                         If Microsoft.VisualBasic.Mid(strLine, 55, 9) <> "+00000000" Then
                             ' "+00000000" means no value. Otherwise the value is divided by 10, so
                             ' "+00001234" gives 123.4. The tables hold 1000 setups; more raises an
                             ' error handled by ErrHandler.
-                            TargetSNs(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 55, 9)) / 10
+                            StartTemps(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 55, 9)) / 10
                         End If
                     End If
 
                 ElseIf Mid(InFileB(FirstFileReadK), 14, 2) = "33" And IntShotKnt = 1 Then
-                    ' Fills in the target value only when the 11 record left it zero. A '.' in
+                    ' Fills in the start temperature only when the 11 record left it zero. A '.' in
                     ' columns 24-31 means the value is used as read instead of divided by 10.
-                    If TargetSNs(SetUpCount) = 0 Then
+                    If StartTemps(SetUpCount) = 0 Then
                         If InStr(Microsoft.VisualBasic.Mid(InFileB(FirstFileReadK), 24, 8), ".") > 0 Then
-                            TargetSNs(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 39, 9))
+                            StartTemps(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 39, 9))
                         Else
-                            TargetSNs(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 39, 9)) / 10
+                            StartTemps(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 39, 9)) / 10
                         End If
                     End If
                     blnTemp = True
                 ElseIf Microsoft.VisualBasic.Mid(strLine, 12, 4) = "0099" Then
                     If HasSunWind Then
                         If dlglvldefaults.OptSunWind.Checked Then
-                            BSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
-                            FSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
+                            SunCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
+                            WindCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
                         Else
-                            FSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
-                            BSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
+                            WindCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
+                            SunCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
                         End If
                     Else
                         If Mid(InFileB(FirstFileReadK), 65, 2) = "45" Then
                             If dlglvldefaults.OptSunWind.Checked Then
-                                BSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 78, 1))
-                                FSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 79, 1))
+                                SunCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 78, 1))
+                                WindCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 79, 1))
                             Else
-                                FSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 78, 1))
-                                BSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 79, 1))
+                                WindCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 78, 1))
+                                SunCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 79, 1))
                             End If
                         End If
                     End If
@@ -281,13 +281,13 @@ Partial Module modTransLate
             Microsoft.VisualBasic.Mid(strLineA, 14, 2) <> "B2" Then
 
                 PointNum = Val(Microsoft.VisualBasic.Mid(strLine, 12, 4))
-                ' An 83 code in columns 17-18 starts a fresh block. Collimation and partial
-                ' readings are cleared so values from the previous block do not carry over.
+                ' An 83 code in columns 17-18 starts a fresh block. Second readings and their counts
+                ' and errors are cleared so values from the previous block do not carry over.
                 If Microsoft.VisualBasic.Mid(strLine, 17, 2) = "83" Then
                     IntShotKnt = 0
                     FirstRecord = 1
-                    Collim = 0
-                    CollimFS = 0
+                    BSRead2 = 0
+                    FSRead2 = 0
                     NewStrBS = 0
                     NewStrFS = 0
                     NewFracttm1 = 0
@@ -306,7 +306,7 @@ Partial Module modTransLate
                                 If TempScale = "" Then
                                     TempScale = dlglvldefaults.cboTempScale.Text
                                 End If
-                                PrintIRec(LvlFileNum, ObserverNumber, TempScale)
+                                PrintIRec(LvlFileNum, ObserverHt, TempScale)
                                 IRecFlag = 1
                             End If
                             If CRecFlag = 0 Then
@@ -321,17 +321,17 @@ Partial Module modTransLate
                                     TempScale = dlglvldefaults.cboTempScale.Text
                                 End If
                                 ' The smallest slot is 1, matching the second pass, which also
-                                ' stores the first setup's target data in slot 1.
+                                ' stores the first setup's start data in slot 1.
                                 If SetUpCount = 0 Then
                                     SetUpCount = 1
                                 End If
-                                PrintCRec(LvlFileNum, TargNumbrs(SetUpCount), DateRun, NewCollim, TargetSNs(SetUpCount), TempScale)
+                                PrintCRec(LvlFileNum, StartTimes(SetUpCount), DateRun, NewCollim, StartTemps(SetUpCount), TempScale)
                                 CRecFlag = 1
                             End If
                             If SetUpCount = 0 Then
                                 SetUpCount = 1
                             End If
-                            PrintBRec(LvlFileNum, ObserverInitials, ObserverInitials, PointNum, TargetSNs(SetUpCount), FSFlag(SetUpCount), BSFlag(SetUpCount), TargNumbrs(SetUpCount), DateRun, NewTempScaleF, ObserverNumber, blnTemp)
+                            PrintBRec(LvlFileNum, ObserverInitials, ObserverInitials, PointNum, StartTemps(SetUpCount), WindCodes(SetUpCount), SunCodes(SetUpCount), StartTimes(SetUpCount), DateRun, RodOnMk, ObserverHt, blnTemp)
                             If ObserverInitials = "" Then
                                 PrintLine(ErrFileNum, "Observer initials not found.")
                             End If
@@ -480,16 +480,16 @@ Partial Module modTransLate
                     Case "335"
                         If Microsoft.VisualBasic.Mid(strLineA, 8, 8) <> "!" & StrDup(4, ".") & "331" Then
 
-                            Collim = Val(Microsoft.VisualBasic.Mid(strLine, 39, 9)) / 1000
+                            BSRead2 = Val(Microsoft.VisualBasic.Mid(strLine, 39, 9)) / 1000
                             Select Case Microsoft.VisualBasic.Mid(strLine, 38, 1)
                                 Case "1"
-                                    Collim = Collim / 3.28083333333333
+                                    BSRead2 = BSRead2 / 3.28083333333333
                                 Case "6"
-                                    Collim = Collim / 10
+                                    BSRead2 = BSRead2 / 10
                                 Case "7"
-                                    Collim = Collim / 32.8083333333333
+                                    BSRead2 = BSRead2 / 32.8083333333333
                                 Case "8"
-                                    Collim = Collim / 100
+                                    BSRead2 = BSRead2 / 100
                             End Select
                             Select Case Microsoft.VisualBasic.Mid(strLine, 49, 3)
                                 Case "52.", "521"
@@ -535,16 +535,16 @@ Partial Module modTransLate
                             strLineA = ""
                             FirstFileReadJ = FirstFileReadJ + 1
                         Else
-                            CollimFS = Val(Microsoft.VisualBasic.Mid(strLine, 39, 9)) / 1000
+                            FSRead2 = Val(Microsoft.VisualBasic.Mid(strLine, 39, 9)) / 1000
                             Select Case Microsoft.VisualBasic.Mid(strLine, 38, 1)
                                 Case "1"
-                                    CollimFS = CollimFS / 3.28083333333333
+                                    FSRead2 = FSRead2 / 3.28083333333333
                                 Case "6"
-                                    CollimFS = CollimFS / 10
+                                    FSRead2 = FSRead2 / 10
                                 Case "7"
-                                    CollimFS = CollimFS / 32.8083333333333
+                                    FSRead2 = FSRead2 / 32.8083333333333
                                 Case "8"
-                                    CollimFS = CollimFS / 100
+                                    FSRead2 = FSRead2 / 100
                             End Select
                             Select Case Microsoft.VisualBasic.Mid(strLine, 49, 3)
                                 Case "52.", "521"
@@ -578,16 +578,16 @@ Partial Module modTransLate
                             End If
                         End If
 
-                    ' Closes one sight. With a second reading pair (Collim > 0) the height
-                    ' difference is the mean of the two differences. For example, BS 1.500, Collim
-                    ' 1.502, FS 1.200 and CollimFS 1.204 give (1.500 + 1.502 - 1.200 - 1.204) / 2
+                    ' Closes one sight. With a second reading pair (BSRead2 > 0) the height
+                    ' difference is the mean of the two differences. For example, BS 1.500, BSRead2
+                    ' 1.502, FS 1.200 and FSRead2 1.204 give (1.500 + 1.502 - 1.200 - 1.204) / 2
                     ' = 0.299. Otherwise it is the single difference BS - FS.
                     Case "572", "573", "574"
                         IntShotKnt = IntShotKnt + 1
                         BSum = BSum + NewStadiaIntvl
                         FSum = FSum + NewStadiaIntvlFS
-                        If Collim > 0 Then
-                            NewBrecV = NewBrecV + ((NewFullBSft + Collim - NewFullFSft - CollimFS) / 2)
+                        If BSRead2 > 0 Then
+                            NewBrecV = NewBrecV + ((NewFullBSft + BSRead2 - NewFullFSft - FSRead2) / 2)
                         Else
                             NewBrecV = NewBrecV + NewFullBSft - NewFullFSft
                         End If
@@ -595,38 +595,38 @@ Partial Module modTransLate
                         ' (columns 23-31 and 39-47, divided by 10). Both are summed for the E
                         ' record averages. The index is advanced so that record is not read again.
                         If Microsoft.VisualBasic.Left(strLineA, 2) = "41" And Microsoft.VisualBasic.Mid(strLineA, 14, 2) = "33" Then
-                            NewSingleFS = Val(Microsoft.VisualBasic.Mid(InFileB(FirstFileReadJ + 1), 23, 9)) / 10
-                            NewTemp = NewTemp + NewSingleFS
+                            LowTemp = Val(Microsoft.VisualBasic.Mid(InFileB(FirstFileReadJ + 1), 23, 9)) / 10
+                            SumLowTemp = SumLowTemp + LowTemp
                             NewTally = NewTally + 1
-                            NewTemp2 = Val(Microsoft.VisualBasic.Mid(InFileB(FirstFileReadJ + 1), 39, 9)) / 10
-                            IntTemp = NewTemp2
-                            NewInCol3 = NewInCol3 + NewTemp2
+                            UpTemp = Val(Microsoft.VisualBasic.Mid(InFileB(FirstFileReadJ + 1), 39, 9)) / 10
+                            IntTemp = UpTemp
+                            SumUpTemp = SumUpTemp + UpTemp
                             NewTally2 = NewTally2 + 1
                             FirstFileReadJ = FirstFileReadJ + 1
                             strLine = ""
                             If Microsoft.VisualBasic.Mid(strLineA, 14, 2) = "99" Then 'Sun/wind found
-                                IntInCol1 = Microsoft.VisualBasic.Mid(strLineA, 28, 4)
+                                EndTime = Microsoft.VisualBasic.Mid(strLineA, 28, 4)
                                 If HasSunWind Then
-                                    NewTempScaleF = Val(Microsoft.VisualBasic.Mid(strLineA, 79, 1))
+                                    RodOnMk = Val(Microsoft.VisualBasic.Mid(strLineA, 79, 1))
                                     If dlglvldefaults.OptSunWind.Checked Then
-                                        BSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 78, 1))
-                                        FSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 79, 1))
+                                        SunCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 78, 1))
+                                        WindCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 79, 1))
                                     Else
-                                        FSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLineA, 46, 1))
-                                        BSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLineA, 47, 1))
+                                        WindCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLineA, 46, 1))
+                                        SunCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLineA, 47, 1))
                                     End If
                                 Else
-                                    NewTempScaleF = Val(Microsoft.VisualBasic.Mid(strLineA, 47, 1))
+                                    RodOnMk = Val(Microsoft.VisualBasic.Mid(strLineA, 47, 1))
                                     If Val(Microsoft.VisualBasic.Mid(strLineA, 56, 8)) <> 0 Then
                                         IntTemp = Val(Microsoft.VisualBasic.Mid(strLineA, 56, 8)) / 10
                                     End If
                                     If Microsoft.VisualBasic.Mid(strLine, 65, 2) = "45" Then
                                         If dlglvldefaults.OptSunWind.Checked Then
-                                            BSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLineA, 78, 1))
-                                            FSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLineA, 79, 1))
+                                            SunCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLineA, 78, 1))
+                                            WindCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLineA, 79, 1))
                                         Else
-                                            FSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLineA, 78, 1))
-                                            BSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLineA, 79, 1))
+                                            WindCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLineA, 78, 1))
+                                            SunCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLineA, 79, 1))
 
                                         End If
                                     End If
@@ -646,36 +646,36 @@ Partial Module modTransLate
                             BSum = BSum - NewStadiaIntvl
                             FSum = FSum - NewStadiaIntvlFS
                             If strLine = "" Then
-                                NewTemp = NewTemp - NewSingleFS
-                                NewInCol3 = NewInCol3 - NewTemp2
+                                SumLowTemp = SumLowTemp - LowTemp
+                                SumUpTemp = SumUpTemp - UpTemp
                                 NewTally = NewTally - 1
                                 NewTally2 = NewTally2 - 1
                             End If
-                            If Collim > 0 Then
-                                NewBrecV = NewBrecV - ((NewFullBSft + Collim - NewFullFSft - CollimFS) / 2)
+                            If BSRead2 > 0 Then
+                                NewBrecV = NewBrecV - ((NewFullBSft + BSRead2 - NewFullFSft - FSRead2) / 2)
                             Else
                                 NewBrecV = NewBrecV - NewFullBSft + NewFullFSft
                             End If
                         Else
                             ' With a second reading pair, each side's two values and counts are
                             ' combined by SDev2 before printing.
-                            If Collim > 0 Then
+                            If BSRead2 > 0 Then
                                 NewFracttm2 = SDev2(NewFracttm2, NewFractBS, NewFracttm1, NewStrBS)
                                 NewFracttm11 = SDev2(NewFracttm11, NewStrFS2, NewFracttmFS, NewStrFS)
                             End If
-                            PrintSRec(LvlFileNum, IntShotKnt, NewFullBSft, NewFractBS + NewStrBS, NewFracttm2, NewStadiaIntvl, NewFullFSft, NewStrFS2 + NewStrFS, NewFracttm11, NewStadiaIntvlFS, NewSingleFS, NewTemp2, Collim, CollimFS, "", "")
+                            PrintSRec(LvlFileNum, IntShotKnt, NewFullBSft, NewFractBS + NewStrBS, NewFracttm2, NewStadiaIntvl, NewFullFSft, NewStrFS2 + NewStrFS, NewFracttm11, NewStadiaIntvlFS, LowTemp, UpTemp, BSRead2, FSRead2, "", "")
 
-                            ' Once set, StadiaBSMinusFS is never cleared in this routine. Every
-                            ' later E record carries it.
+                            ' blnFieldRej stays set until the next E record is written; PrintERec
+                            ' then clears it through ByRef.
                             If gblVOrder = "1" Then
                                 If NewFracttm2 > 0.15 Or NewFracttm11 > 0.15 Then
-                                    StadiaBSMinusFS = True
+                                    blnFieldRej = True
                                 End If
                             End If
                             ' Clears the second-reading parts so the next sight uses the
                             ' single-difference formula unless it has its own 335/336 records.
-                            Collim = 0
-                            CollimFS = 0
+                            BSRead2 = 0
+                            FSRead2 = 0
                             NewStrBS = 0
                             NewStrFS = 0
                             NewFracttm1 = 0
@@ -705,23 +705,23 @@ Partial Module modTransLate
                                     If CodePointNum > 0 Then
                                         PointNum = CodePointNum
                                     End If
-                                    NewTotal = BSum - FSum
-                                    NewMean = BSum + FSum
-                                    NewInCol1 = NewTemp / NewTally
-                                    NewInCol2 = NewInCol3 / NewTally2
-                                    PrintERec(LvlFileNum, PointNum, IntTemp, FSFlag(SetUpCount), BSFlag(SetUpCount), IntInCol1, IntShotKnt, NewTotal, NewMean, NewBrecV, blnTemp, NewInCol1, NewInCol2, NewTempScaleF, StadiaBSMinusFS)
+                                    SumImb = BSum - FSum
+                                    SumDist = BSum + FSum
+                                    MeanLowTemp = SumLowTemp / NewTally
+                                    MeanUpTemp = SumUpTemp / NewTally2
+                                    PrintERec(LvlFileNum, PointNum, IntTemp, WindCodes(SetUpCount), SunCodes(SetUpCount), EndTime, IntShotKnt, SumImb, SumDist, NewBrecV, blnTemp, MeanLowTemp, MeanUpTemp, RodOnMk, blnFieldRej)
                                     NewBrecV = 0
                                     BSum = 0
                                     FSum = 0
                                     IntShotKnt = 0
                                     NewTally = 0
                                     NewTally2 = 0
-                                    NewTemp = 0
-                                    NewInCol3 = 0
-                                    NewTempScaleF = 1
+                                    SumLowTemp = 0
+                                    SumUpTemp = 0
+                                    RodOnMk = 1
                                     CodePointNum = 0
-                                    Collim = 0
-                                    CollimFS = 0
+                                    BSRead2 = 0
+                                    FSRead2 = 0
                                 End If
                                 ' Moves to the next setup's table slot even when no E record was
                                 ' written.
@@ -757,24 +757,24 @@ Partial Module modTransLate
                                     End If
                                     ' Numeric initials index the Observers tables directly and
                                     ' must be 0-999. Text initials use the first matching code.
-                                    ' With no match, ObserverNumber keeps its earlier value.
+                                    ' With no match, ObserverHt keeps its earlier value.
                                     If IsNumeric(ObserverInitials) Then
-                                        ObserverNumber = TargetNumbrs(CInt(Val(ObserverInitials)))
-                                        ObserverInitials = TargCode(CInt(Val(ObserverInitials)))
+                                        ObserverHt = arrObsHt(CInt(Val(ObserverInitials)))
+                                        ObserverInitials = arrObsInit(CInt(Val(ObserverInitials)))
                                     Else
                                         If VB.Trim(ObserverInitials) <> "" Then
-                                            For ObsIndex = LBound(TargCode) To UBound(TargCode)
-                                                If TargCode(ObsIndex) = ObserverInitials Then
-                                                    ObserverNumber = TargetNumbrs(ObsIndex)
+                                            For ObsIndex = LBound(arrObsInit) To UBound(arrObsInit)
+                                                If arrObsInit(ObsIndex) = ObserverInitials Then
+                                                    ObserverHt = arrObsHt(ObsIndex)
                                                     Exit For
                                                 End If
                                             Next ObsIndex
                                         Else
                                             If dlglvldefaults.txtObserver.Text <> "" Then
                                                 ObserverInitials = dlglvldefaults.txtObserver.Text
-                                                For ObsIndex = LBound(TargCode) To UBound(TargCode)
-                                                    If TargCode(ObsIndex) = ObserverInitials Then
-                                                        ObserverNumber = TargetNumbrs(ObsIndex)
+                                                For ObsIndex = LBound(arrObsInit) To UBound(arrObsInit)
+                                                    If arrObsInit(ObsIndex) = ObserverInitials Then
+                                                        ObserverHt = arrObsHt(ObsIndex)
                                                         Exit For
                                                     End If
                                                 Next ObsIndex
@@ -828,83 +828,83 @@ Partial Module modTransLate
                                     dlglvldefaults.txtRod2Code.Text = Microsoft.VisualBasic.Mid(NewRodDisp, 11, 3)
                                     ' Saves the serials so they become the defaults next time.
                                     dlglvldefaults.SaveDefaults()
-                                    PrintIRec(LvlFileNum, ObserverNumber, TempScale)
+                                    PrintIRec(LvlFileNum, ObserverHt, TempScale)
                                     IRecFlag = 1
-                                    ' When the next line is an 11 record, its target data is read
+                                    ' When the next line is an 11 record, its start data is read
                                     ' now so the C record below has it.
                                     If Microsoft.VisualBasic.Left(strLineA, 2) = "41" And RemLeadZeros(Microsoft.VisualBasic.Mid(strLineA, 8, 8)) = "11" Then
                                         If HasSunWind Then
-                                            TargNumbrs(SetUpCount + 1) = Microsoft.VisualBasic.Mid(strLineA, 28, 4)
-                                            NewTempScaleF = Val(Microsoft.VisualBasic.Mid(strLineA, 79, 1))
+                                            StartTimes(SetUpCount + 1) = Microsoft.VisualBasic.Mid(strLineA, 28, 4)
+                                            RodOnMk = Val(Microsoft.VisualBasic.Mid(strLineA, 79, 1))
                                             If dlglvldefaults.OptSunWind.Checked Then
-                                                BSFlag(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
-                                                FSFlag(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
+                                                SunCodes(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
+                                                WindCodes(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
                                             Else
-                                                FSFlag(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
-                                                BSFlag(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
+                                                WindCodes(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
+                                                SunCodes(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
                                             End If
                                         Else
-                                            TargNumbrs(SetUpCount) = Microsoft.VisualBasic.Mid(strLineA, 28, 4)
-                                            NewTempScaleF = Val(Microsoft.VisualBasic.Mid(strLineA, 47, 1))
+                                            StartTimes(SetUpCount) = Microsoft.VisualBasic.Mid(strLineA, 28, 4)
+                                            RodOnMk = Val(Microsoft.VisualBasic.Mid(strLineA, 47, 1))
                                             If Val(Microsoft.VisualBasic.Mid(strLineA, 56, 8)) <> 0 Then
-                                                TargetSNs(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLineA, 55, 9)) / 10
+                                                StartTemps(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLineA, 55, 9)) / 10
                                             End If
                                         End If
                                     End If
 
                                     If HasSunWind Then
-                                        PrintCRec(LvlFileNum, TargNumbrs(SetUpCount + 1), DateRun, NewCollim, TargetSNs(SetUpCount + 1), TempScale)
+                                        PrintCRec(LvlFileNum, StartTimes(SetUpCount + 1), DateRun, NewCollim, StartTemps(SetUpCount + 1), TempScale)
                                     Else
-                                        PrintCRec(LvlFileNum, TargNumbrs(SetUpCount), DateRun, NewCollim, TargetSNs(SetUpCount), TempScale)
+                                        PrintCRec(LvlFileNum, StartTimes(SetUpCount), DateRun, NewCollim, StartTemps(SetUpCount), TempScale)
                                     End If
 
                                     CRecFlag = 1
                                 Case "11"
                                     If HasSunWind Then
-                                        TargNumbrs(SetUpCount + 1) = Microsoft.VisualBasic.Mid(strLine, 28, 4)
-                                        FSFlag(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
-                                        BSFlag(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
-                                        NewTempScaleF = Val(Microsoft.VisualBasic.Mid(strLine, 79, 1))
+                                        StartTimes(SetUpCount + 1) = Microsoft.VisualBasic.Mid(strLine, 28, 4)
+                                        WindCodes(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
+                                        SunCodes(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
+                                        RodOnMk = Val(Microsoft.VisualBasic.Mid(strLine, 79, 1))
                                     Else
-                                        TargNumbrs(SetUpCount) = Microsoft.VisualBasic.Mid(strLine, 28, 4)
-                                        NewTempScaleF = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
+                                        StartTimes(SetUpCount) = Microsoft.VisualBasic.Mid(strLine, 28, 4)
+                                        RodOnMk = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
                                         If Microsoft.VisualBasic.Mid(strLine, 55, 9) <> "+00000000" Then
-                                            TargetSNs(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 55, 9)) / 10
+                                            StartTemps(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 55, 9)) / 10
                                         End If
                                     End If
                                 ' 22 records are handled by the look-ahead at 563.
                                 Case "22"
 
                                 Case "33"
-                                    NewSingleFS = Val(Microsoft.VisualBasic.Mid(strLine, 23, 9)) / 10
-                                    NewTemp2 = Val(Microsoft.VisualBasic.Mid(strLine, 39, 9)) / 10
-                                    IntTemp = NewTemp2
+                                    LowTemp = Val(Microsoft.VisualBasic.Mid(strLine, 23, 9)) / 10
+                                    UpTemp = Val(Microsoft.VisualBasic.Mid(strLine, 39, 9)) / 10
+                                    IntTemp = UpTemp
                                     TempKnt = TempKnt + 1
 
                                 Case "99"
-                                    IntInCol1 = Microsoft.VisualBasic.Mid(strLine, 28, 4)
+                                    EndTime = Microsoft.VisualBasic.Mid(strLine, 28, 4)
                                     If HasSunWind Then
-                                        NewTempScaleF = Val(Microsoft.VisualBasic.Mid(strLine, 79, 1))
+                                        RodOnMk = Val(Microsoft.VisualBasic.Mid(strLine, 79, 1))
                                         If dlglvldefaults.OptSunWind.Checked Then
-                                            BSFlag(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
-                                            FSFlag(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
+                                            SunCodes(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
+                                            WindCodes(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
                                         Else
-                                            FSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
-                                            BSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
+                                            WindCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
+                                            SunCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
                                         End If
                                         PointNum = Val(Microsoft.VisualBasic.Mid(strLine, 60, 4))
                                     Else
 
-                                        NewTempScaleF = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
+                                        RodOnMk = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
                                         If Microsoft.VisualBasic.Mid(strLine, 55, 9) <> "+00000000" Then
                                             IntTemp = Val(Microsoft.VisualBasic.Mid(strLine, 55, 9)) / 10
                                         End If
                                         If dlglvldefaults.OptSunWind.Checked Then
-                                            BSFlag(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
-                                            FSFlag(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
+                                            SunCodes(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 46, 1))
+                                            WindCodes(SetUpCount + 1) = Val(Microsoft.VisualBasic.Mid(strLine, 47, 1))
                                         Else
-                                            FSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 78, 1))
-                                            BSFlag(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 79, 1))
+                                            WindCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 78, 1))
+                                            SunCodes(SetUpCount) = Val(Microsoft.VisualBasic.Mid(strLine, 79, 1))
                                         End If
                                     End If
 
@@ -924,20 +924,20 @@ Partial Module modTransLate
                                             If CodePointNum > 0 Then
                                                 PointNum = CodePointNum
                                             End If
-                                            NewTotal = BSum - FSum
-                                            NewMean = BSum + FSum
-                                            NewInCol1 = NewTemp / NewTally
-                                            NewInCol2 = NewInCol3 / NewTally2
-                                            PrintERec(LvlFileNum, PointNum, IntTemp, FSFlag(SetUpCount), BSFlag(SetUpCount), IntInCol1, IntShotKnt, NewTotal, NewMean, NewBrecV, blnTemp, NewInCol1, NewInCol2, NewTempScaleF, StadiaBSMinusFS)
+                                            SumImb = BSum - FSum
+                                            SumDist = BSum + FSum
+                                            MeanLowTemp = SumLowTemp / NewTally
+                                            MeanUpTemp = SumUpTemp / NewTally2
+                                            PrintERec(LvlFileNum, PointNum, IntTemp, WindCodes(SetUpCount), SunCodes(SetUpCount), EndTime, IntShotKnt, SumImb, SumDist, NewBrecV, blnTemp, MeanLowTemp, MeanUpTemp, RodOnMk, blnFieldRej)
                                             NewBrecV = 0
                                             BSum = 0
                                             FSum = 0
                                             IntShotKnt = 0
                                             NewTally = 0
                                             NewTally2 = 0
-                                            NewTemp = 0
-                                            NewInCol3 = 0
-                                            NewTempScaleF = 1
+                                            SumLowTemp = 0
+                                            SumUpTemp = 0
+                                            RodOnMk = 1
                                             CodePointNum = 0
                                         End If
                                         SetUpCount = SetUpCount + 1
@@ -961,17 +961,17 @@ Partial Module modTransLate
             If CodePointNum > 0 Then
                 PointNum = CodePointNum
             End If
-            NewTotal = BSum - FSum
-            NewMean = BSum + FSum
-            NewInCol1 = NewTemp / NewTally
-            NewInCol2 = NewInCol3 / NewTally2
-            PrintERec(LvlFileNum, PointNum, IntTemp, FSFlag(SetUpCount), BSFlag(SetUpCount), IntInCol1, IntShotKnt, NewTotal, NewMean, NewBrecV, blnTemp, NewInCol1, NewInCol2, NewTempScaleF, StadiaBSMinusFS)
+            SumImb = BSum - FSum
+            SumDist = BSum + FSum
+            MeanLowTemp = SumLowTemp / NewTally
+            MeanUpTemp = SumUpTemp / NewTally2
+            PrintERec(LvlFileNum, PointNum, IntTemp, WindCodes(SetUpCount), SunCodes(SetUpCount), EndTime, IntShotKnt, SumImb, SumDist, NewBrecV, blnTemp, MeanLowTemp, MeanUpTemp, RodOnMk, blnFieldRej)
             BSum = 0
             FSum = 0
             NewTally = 0
             NewTally2 = 0
-            NewTemp = 0
-            NewInCol3 = 0
+            SumLowTemp = 0
+            SumUpTemp = 0
             CodePointNum = 0
         End If
         FileClose(LvlFileNum, ErrFileNum) 'Close output files

@@ -23,7 +23,7 @@ Partial Module modTransLate
 		Dim InpStr1() As String
 		Dim FrObsHt() As String
 		Dim FrInit() As String
-		Dim FrCode() As String
+		Dim FrUTemp() As String
 		Dim FrTemp() As String
 		Dim RefTime() As Date
 		Dim thermstr() As String
@@ -37,8 +37,8 @@ Partial Module modTransLate
 		Dim BRead As Double
 		Dim FRead As Double
 		Dim PtID As Short
-		Dim Direction As Short
-		Dim Direction1 As Short
+		Dim BCount As Short
+		Dim FCount As Short
 		Dim ObsTime As String = ""
 		Dim Instrument As String = ""
 		Dim ObsHt As String = ""
@@ -62,7 +62,7 @@ Partial Module modTransLate
 		Dim rodser As String = ""
 		Dim rodser2 As String = ""
 		Dim SDate As Date = Today
-		Dim ObsFlag As Short
+		Dim RodOnMk As Short
 		Dim Version As Boolean
 		Dim TempScale As String = ""
 		Dim strFileType As String = ""
@@ -82,7 +82,7 @@ Partial Module modTransLate
 		Dim Wind As Short
 		Dim Sun As Short
 		Dim FSeq As Short
-		Dim TimeCheck As Boolean
+		Dim FieldRej As Boolean
 		'
 		'-----------------------------------------------------------------------------------------
 		'
@@ -91,7 +91,7 @@ Partial Module modTransLate
 		ReDim InpStr1(0)
 		ReDim thermstr(0)
 		ReDim RefTime(0)
-		ReDim FrCode(0)
+		ReDim FrUTemp(0)
 		ReDim FrTemp(0)
 		'
 		' read the Whs observer file ***************************************************************
@@ -137,7 +137,7 @@ Partial Module modTransLate
 				FTA(ThermFile, thermstr, strFileType, ErrMsg, False)
 				If Not ErrMsg = "" Then Exit Sub
 				'
-				' Read the temperatures from the file and store in the RefTime array
+				' Read the times and temperatures from the file into RefTime, FrTemp and FrUTemp
 				'
 				For rn = LBound(thermstr) To UBound(thermstr)
 					If InStr(1, thermstr(rn), ",") > 0 Then
@@ -148,12 +148,12 @@ Partial Module modTransLate
 							' keeps the default date.
 							ReDim Preserve RefTime(Counter)
 							ReDim Preserve FrTemp(Counter)
-							ReDim Preserve FrCode(Counter)
+							ReDim Preserve FrUTemp(Counter)
 							' Builds the date from the parts of a year-first date, e.g.
 							' "2021/03/04", and then adds the time.
 							RefTime(Counter) = DateSerial(Val(Left(InpStr(0), 4)), Val(Mid(InpStr(0), 6, 2)), Val(Mid(InpStr(0), 9, 2))).Add(TimeValue(InpStr(1)).TimeOfDay)
 							FrTemp(Counter) = InpStr(3)
-							FrCode(Counter) = InpStr(4)
+							FrUTemp(Counter) = InpStr(4)
 						End If
 					End If
 				Next rn
@@ -267,17 +267,17 @@ Partial Module modTransLate
 			If Left(obs, 19) = "<MeasurementPointId" And Version = True Then
 				' LineLevelling blocks use fixed line offsets from the MeasurementPointId
 				' line: +2 reading type, +3 staff reading, +4 distance, +7 standard deviation, +9
-				' direction, +13 date, +14 time.
+				' number of readings, +13 date, +14 time.
 				If GetEData(InpStr1(rn + 2)) = "B1" Then
 					PtID = Val(GetEData(obs))
 					BRead = Val(GetEData(InpStr1(rn + 3)))
 					BH = Val(GetEData(InpStr1(rn + 4)))
 					BD = Val(GetEData(InpStr1(rn + 7))) * 1000
-					Direction = Val(GetEData(InpStr1(rn + 9)))
+					BCount = Val(GetEData(InpStr1(rn + 9)))
 					BTime = GetEData(InpStr1(rn + 14))
 					If SumDist = 0 Then
 						PointidF = PtID
-						PrintBRec(LvlFileNumber, Observer, Observer, PtID, InitTemp, Wind, Sun, ObsTime, ObsDate, ObsFlag, ObsHt, True)
+						PrintBRec(LvlFileNumber, Observer, Observer, PtID, InitTemp, Wind, Sun, ObsTime, ObsDate, RodOnMk, ObsHt, True)
 						FSeq = 0
 					End If
 				ElseIf GetEData(InpStr1(rn + 2)) = "F1" Then
@@ -285,7 +285,7 @@ Partial Module modTransLate
 					FRead = Val(GetEData(InpStr1(rn + 3)))
 					FH = Val(GetEData(InpStr1(rn + 4)))
 					FD = Val(GetEData(InpStr1(rn + 7))) * 1000
-					Direction1 = Val(GetEData(InpStr1(rn + 9)))
+					FCount = Val(GetEData(InpStr1(rn + 9)))
 					FTime = GetEData(InpStr1(rn + 14))
 					DTFrom = GetEData(InpStr1(rn + 13))
 					FSeq = FSeq + 1
@@ -298,7 +298,7 @@ Partial Module modTransLate
 					' never matches.
 					For Counter = StartIdx To UBound(RefTime)
 						If RefTime(Counter) > SDate Then
-							BC = Val(FrCode(Counter))
+							BC = Val(FrUTemp(Counter))
 							tempA = BC
 							CT = Val(FrTemp(Counter))
 							LastIdx = Counter
@@ -312,10 +312,11 @@ Partial Module modTransLate
 					ElevDiff = ElevDiff + BRead - FRead
 					SumDist = SumDist + BH + FH
 					DistDiff = DistDiff + BH - FH
-					PrintSRec(LvlFileNumber, FSeq, BRead, Direction, BD, BH, FRead, Direction1, FD, FH, CT, BC, 0, 0, BTime, FTime)
+					PrintSRec(LvlFileNumber, FSeq, BRead, BCount, BD, BH, FRead, FCount, FD, FH, CT, BC, 0, 0, BTime, FTime)
 					If gblVOrder = "1" Then
-						' Once set, TimeCheck is never cleared for the rest of the file.
-						If BD > 0.15 Or FD > 0.15 Then TimeCheck = True
+						' FieldRej stays set until the next E record; PrintERec then clears it
+						' through ByRef.
+						If BD > 0.15 Or FD > 0.15 Then FieldRej = True
 					End If
 				End If
 			ElseIf Left(obs, 28) = "<LevelRawObservation purpose" Then
@@ -325,14 +326,14 @@ Partial Module modTransLate
 					BRead = Val(Left(InpStr(5), 7))
 					BH = Val(Left(InpStr(6), 6))
 					BD = Val(Left(InpStr(8), 8)) * 1000
-					Direction = Val(Left(InpStr(10), 2))
+					BCount = Val(Left(InpStr(10), 2))
 				ElseIf Left(InpStr(1), 9) = "foresight" And UBound(InpStr) > 9 Then
 					SDate = TimeStampToDate(Left(InpStr(2), 19))
 					FTime = Format(SDate, "HHmmss")
 					FRead = Val(Left(InpStr(5), 7))
 					FH = Val(Left(InpStr(6), 6))
 					FD = Val(Left(InpStr(8), 8)) * 1000
-					Direction1 = Val(Left(InpStr(10), 2))
+					FCount = Val(Left(InpStr(10), 2))
 				End If
 				' A setup is written only after both a backsight and a foresight distance are
 				' held; both are zeroed afterwards, so the next setup needs a new pair.
@@ -341,7 +342,7 @@ Partial Module modTransLate
 					StartIdx = LastIdx
 					For Counter = StartIdx To UBound(RefTime)
 						If RefTime(Counter) > SDate Then
-							BC = Val(FrCode(Counter))
+							BC = Val(FrUTemp(Counter))
 							tempA = BC
 							CT = Val(FrTemp(Counter))
 							LastIdx = Counter
@@ -355,7 +356,7 @@ Partial Module modTransLate
 					ElevDiff = ElevDiff + BRead - FRead
 					SumDist = SumDist + BH + FH
 					DistDiff = DistDiff + BH - FH
-					PrintSRec(LvlFileNumber, FSeq, BRead, Direction, BD, BH, FRead, Direction1, FD, FH, CT, BC, 0, 0, BTime, FTime)
+					PrintSRec(LvlFileNumber, FSeq, BRead, BCount, BD, BH, FRead, FCount, FD, FH, CT, BC, 0, 0, BTime, FTime)
 					BH = 0
 					FH = 0
 				End If
@@ -363,11 +364,11 @@ Partial Module modTransLate
 				PtID = Val(Left(InpStr(1), 4))
 				SDate = TimeStampToDate(Left(InpStr(4), 19))
 				ObsTime = Format(SDate, "HHmm")
-				' An even setup count sets ObsFlag to 1; an odd count leaves it unchanged.
-				If FSeq Mod 2 = 0 Then ObsFlag = 1
+				' An even setup count sets RodOnMk to 1; an odd count leaves it unchanged.
+				If FSeq Mod 2 = 0 Then RodOnMk = 1
 				AvgCT = SumCT / CountCT
 				AvgBC = SumBC / CountBC
-				PrintERec(LvlFileNumber, PtID, tempA, Wind, Sun, ObsTime, FSeq, DistDiff, SumDist, ElevDiff, True, AvgCT, AvgBC, ObsFlag, TimeCheck)
+				PrintERec(LvlFileNumber, PtID, tempA, Wind, Sun, ObsTime, FSeq, DistDiff, SumDist, ElevDiff, True, AvgCT, AvgBC, RodOnMk, FieldRej)
 				SumCT = 0
 				SumBC = 0
 				CountCT = 0
@@ -385,7 +386,7 @@ Partial Module modTransLate
 						Observer = GetEData(InpStr1(rn + 5))
 					Case "11"
 						DTFrom = Trim(Replace(InpStr1(rn + 5), Chr(9), ""))
-						ObsFlag = Val(GetEData(DTFrom))
+						RodOnMk = Val(GetEData(DTFrom))
 						DTFrom = Trim(Replace(InpStr1(rn + 7), Chr(9), ""))
 						' The initial temperature is recorded in tenths of a degree.
 						InitTemp = Val(GetEData(DTFrom)) / 10
@@ -427,7 +428,7 @@ Partial Module modTransLate
 						' throw.
 						AvgCT = SumCT / CountCT
 						AvgBC = SumBC / CountBC
-						PrintERec(LvlFileNumber, PtID, tempA, Wind, Sun, ObsTime, FSeq, DistDiff, SumDist, ElevDiff, True, AvgCT, AvgBC, ObsFlag, TimeCheck)
+						PrintERec(LvlFileNumber, PtID, tempA, Wind, Sun, ObsTime, FSeq, DistDiff, SumDist, ElevDiff, True, AvgCT, AvgBC, RodOnMk, FieldRej)
 						SumCT = 0
 						SumBC = 0
 						CountCT = 0

@@ -2,8 +2,8 @@ Partial Module modTransLate
 
     ''' <summary>
     ''' Converts one raw Zeiss/Trimble file into leveling records in two passes over the same
-    ''' array. The first pass collects each line's collimation and face codes. The second pass
-    ''' writes the P, I, C, B, S and E records. "For M5" records keep their fields from column
+    ''' array. The first pass collects each line's start temperature and weather codes. The second
+    ''' pass writes the P, I, C, B, S and E records. "For M5" records keep their fields from column
     ''' 22 and older records from column 9, so every field is read at two sets of columns.
     ''' ErrMsg is empty on success. A non-empty ErrMsg means the sub stopped early; LvlFile then
     ''' keeps whatever records were already written.
@@ -20,7 +20,7 @@ Partial Module modTransLate
         Dim bsRead1 As Double
         Dim bsRead2 As Double
         Dim checkDist3 As Boolean
-        Dim blnEndClErr As Boolean
+        Dim blnFieldRej As Boolean
         Dim flagColAppl As Short
         Dim flagWriteColl As Short
         Dim tanColErr As Double
@@ -37,7 +37,7 @@ Partial Module modTransLate
         Dim flagMultStadBS As Short
         Dim countLowerTemp As Short
         Dim countUpperTemp As Short
-        Dim intFSCode As Short
+        Dim intRodOnMk As Short
         Dim intRodNum As Short
         Dim flagWriteINote As Short
         Dim intTRNumNow As Short
@@ -82,14 +82,14 @@ Partial Module modTransLate
         Dim strRod As String = ""
         Dim intRodIntv As Short
         Dim flagMultBS As Short
-        Dim sglColl(1000) As Single
-        Dim strFaces(1000) As String
+        Dim sglStartTemp(1000) As Single
+        Dim strWeather(1000) As String
         Dim strFileType As String = ""
-        Dim intBSCodeNum As Short
+        Dim intSunCode As Short
         Dim strTempScale As String = ""
         Dim strSkip As String = ""
         Dim strSkipBS As String = ""
-        Dim intFSCodeNum As Short
+        Dim intWindCode As Short
 
         ReDim arrFile(0)
         ReDim arrKD(0)
@@ -165,40 +165,40 @@ Partial Module modTransLate
                     strMethod = Trim(Mid(strRawLine, 25, 5))
                 End If
 
-                'Initialize collimation error.
+                'Initialize start temperature.
                 intRodNum = intRodNum + 1
-                ' intRodNum counts lines of levels from 1, and sglColl and strFaces are
+                ' intRodNum counts lines of levels from 1, and sglStartTemp and strWeather are
                 ' indexed by it. The second pass resets it to 0 and increments it at each
                 ' Start-Line, so both passes use the same index for the same line. -99 marks a
-                ' line with no collimation found yet. Both arrays hold indexes 0 to 1000.
-                sglColl(intRodNum) = -99
+                ' line with no start temperature found yet. Both arrays hold indexes 0 to 1000.
+                sglStartTemp(intRodNum) = -99
 
-                'Get collimation value in seconds if entered.
+                'Get start temperature if entered.
                 If Trim(Mid(arrKD(iPoints + 4), 22, 4)) <> "" Then
-                    ' The collimation in seconds sits four lines after Start-Line. A blank or
+                    ' The start temperature sits four lines after Start-Line. A blank or
                     ' zero value leaves the -99 marker.
                     strRawLine = arrKD(iPoints + 4)
                     If Trim(Mid(strRawLine, 22, 5)) <> "" _
                     And Trim(Mid(strRawLine, 22, 5)) <> "0" Then
-                        sglColl(intRodNum) = Val(Mid(strRawLine, 22, 5))
+                        sglStartTemp(intRodNum) = Val(Mid(strRawLine, 22, 5))
                     End If
                 Else
-                    ' This is the older layout, with the collimation at column 9 of the same
-                    ' fourth line.
+                    ' This is the older layout, with the start temperature at column 9 of the
+                    ' same fourth line.
                     If Trim(Mid(arrKD(iPoints + 4), 9, 4)) <> "" Then
                         strRawLine = arrKD(iPoints + 4)
                         If Trim(Mid(strRawLine, 9, 5)) <> "" _
                         And Val(Trim(Mid(strRawLine, 9, 5))) <> 0 Then
-                            sglColl(intRodNum) = Val(Mid(strRawLine, 9, 5))
+                            sglStartTemp(intRodNum) = Val(Mid(strRawLine, 9, 5))
                         End If
                     End If
                 End If
 
             ElseIf Mid(strRawLine, 9, 4) = "33.." Then
-                ' A collimation from the Start-Line block wins; the 33.. value is used only
-                ' when none was found or it was 0. Val stops at a second dot, so leading dots
-                ' are stripped first: Val("..15") is 0, but "15" gives 15.
-                If sglColl(intRodNum) = -99 Or sglColl(intRodNum) = 0 Then
+                ' A start temperature from the Start-Line block wins; the 33.. upper temperature is
+                ' used only when none was found or it was 0. Val stops at a second dot, so leading
+                ' dots are stripped first: Val("..15") is 0, but "15" gives 15.
+                If sglStartTemp(intRodNum) = -99 Or sglStartTemp(intRodNum) = 0 Then
                     strSkip = Mid(strRawLine, 18, 5)
                     If Left(strSkip, 1) = "." Then
                         strSkip = Mid(strSkip, 2)
@@ -209,14 +209,14 @@ Partial Module modTransLate
                     If Left(strSkip, 1) = "." Then
                         strSkip = Mid(strSkip, 2)
                     End If
-                    sglColl(intRodNum) = Val(strSkip)
+                    sglStartTemp(intRodNum) = Val(strSkip)
                 End If
                 ' Any 33.. line in the file sets blnTemp, which is then passed to every B and
                 ' E record.
                 blnTemp = True
 
             ElseIf Mid(strRawLine, 22, 4) = "33.." Then
-                If sglColl(intRodNum) = -99 Or sglColl(intRodNum) = 0 Then
+                If sglStartTemp(intRodNum) = -99 Or sglStartTemp(intRodNum) = 0 Then
                     strSkip = Mid(strRawLine, 31, 5)
                     If Left(strSkip, 1) = "." Then
                         strSkip = Mid(strSkip, 2)
@@ -227,25 +227,25 @@ Partial Module modTransLate
                     If Left(strSkip, 1) = "." Then
                         strSkip = Mid(strSkip, 2)
                     End If
-                    sglColl(intRodNum) = Val(strSkip)
+                    sglStartTemp(intRodNum) = Val(strSkip)
                 End If
                 blnTemp = True
 
             ElseIf InStr(1, strRawLine, "End-Line") > 1 _
             And UBound(arrKD) > (iPoints + 3) Then
 
-                'Get face codes from the lines following End-Line.
+                'Get weather codes from the lines following End-Line.
                 If Left(strRawLine, 6) = "For M5" Then
                     ' A ":" at column 24 of the second line after End-Line means that line
-                    ' holds a time, so the two face-code characters come from the line after
+                    ' holds a time, so the two weather-code characters come from the line after
                     ' it.
                     If Mid(arrKD(iPoints + 2), 24, 1) = ":" Then
-                        strFaces(intRodNum) = Mid(arrKD(iPoints + 3), 22, 2)
+                        strWeather(intRodNum) = Mid(arrKD(iPoints + 3), 22, 2)
                     Else
-                        strFaces(intRodNum) = Mid(arrKD(iPoints + 2), 22, 2)
+                        strWeather(intRodNum) = Mid(arrKD(iPoints + 2), 22, 2)
                     End If
                 Else
-                    strFaces(intRodNum) = Mid(arrKD(iPoints + 2), 9, 2)
+                    strWeather(intRodNum) = Mid(arrKD(iPoints + 2), 9, 2)
                 End If
             End If
 
@@ -272,10 +272,10 @@ Partial Module modTransLate
         ' Notes about bad input lines go to this file, not to LvlFile.
         FileOpen(intTapeRec, ErrFile, OpenMode.Output) '<--Create file for output!
 
-        ' -1 means the face codes of the current line are not known yet. They are filled from
-        ' strFaces at the first backsight of the line.
-        intFSCodeNum = -1
-        intBSCodeNum = -1
+        ' -1 means the weather codes of the current line are not known yet. They are filled from
+        ' strWeather at the first backsight of the line.
+        intWindCode = -1
+        intSunCode = -1
         intRodNum = 0
         ' intRodIntv is the setup number within the line. Its parity decides the sight order
         ' for aBF and aBFFB, and it ends one above the setup count on the "For M5" path.
@@ -765,24 +765,24 @@ Partial Module modTransLate
                                             tanColErr = Deg2Rad(tanColErr / 3600)
                                             tanColErr = Math.Tan(tanColErr) * 1000
                                             If strTempScale = "" Then strTempScale = dlglvldefaults.cboTempScale.Text
-                                            PrintCRec(tRecNumb, strLineTime, strRunDate, tanColErr, sglColl(intRodNum), strTempScale)
+                                            PrintCRec(tRecNumb, strLineTime, strRunDate, tanColErr, sglStartTemp(intRodNum), strTempScale)
                                             flagWriteColl = 1
                                         End If
                                     End If
 
                                     'Print beginning record of the line.
                                     If blnObsWritten = 0 Then
-                                        ' With OptSunWind checked, the first face character is
-                                        ' the backsight code and the second the foresight
-                                        ' code; otherwise they swap. For "12": checked gives
-                                        ' BS 1 and FS 2, unchecked gives FS 1 and BS 2.
-                                        If intFSCodeNum = -1 Or intBSCodeNum = -1 Then
+                                        ' With OptSunWind checked, the first weather character
+                                        ' is the sun code and the second the wind code;
+                                        ' otherwise they swap. For "12": checked gives sun 1
+                                        ' and wind 2, unchecked gives wind 1 and sun 2.
+                                        If intWindCode = -1 Or intSunCode = -1 Then
                                             If dlglvldefaults.OptSunWind.Checked = True Then
-                                                intBSCodeNum = Val(Left(strFaces(intRodNum), 1))
-                                                intFSCodeNum = Val(Mid(strFaces(intRodNum), 2, 1))
+                                                intSunCode = Val(Left(strWeather(intRodNum), 1))
+                                                intWindCode = Val(Mid(strWeather(intRodNum), 2, 1))
                                             Else
-                                                intFSCodeNum = Val(Left(strFaces(intRodNum), 1))
-                                                intBSCodeNum = Val(Mid(strFaces(intRodNum), 2, 1))
+                                                intWindCode = Val(Left(strWeather(intRodNum), 1))
+                                                intSunCode = Val(Mid(strWeather(intRodNum), 2, 1))
                                             End If
                                         End If
 
@@ -799,8 +799,8 @@ Partial Module modTransLate
                                         ' The B record is written once per line of levels, at
                                         ' its first backsight. blnObsWritten is cleared again
                                         ' by the E record or the next Start-Line.
-                                        PrintBRec(tRecNumb, strObsInit, strObsInit, intTRNumNow, sglColl(intRodNum), _
-                                                  intFSCodeNum, intBSCodeNum, strLineTime, strRunDate, 1, strObsHt, blnTemp)
+                                        PrintBRec(tRecNumb, strObsInit, strObsInit, intTRNumNow, sglStartTemp(intRodNum), _
+                                                  intWindCode, intSunCode, strLineTime, strRunDate, 1, strObsHt, blnTemp)
 
                                         blnObsWritten = 1
                                     End If
@@ -826,12 +826,12 @@ Partial Module modTransLate
 
                                     'Flag large standard deviations for first order levels.
                                     If gblVOrder = "1" Then
-                                        ' blnEndClErr is never cleared in this sub. Once one
-                                        ' setup exceeds 0.15, every later end record in the
-                                        ' file receives True. After the factor of 1000, 0.15
-                                        ' corresponds to a raw deviation of 0.00015.
+                                        ' blnFieldRej stays set until the next end record is
+                                        ' written; PrintERec then clears it through ByRef.
+                                        ' After the factor of 1000, 0.15 corresponds to a raw
+                                        ' deviation of 0.00015.
                                         If bsSDev1 > 0.15 Or fsSDev1 > 0.15 Then
-                                            blnEndClErr = True
+                                            blnFieldRej = True
                                         End If
                                     End If
                                     ' Incremented after printing, so the first S record on
@@ -885,9 +885,9 @@ Partial Module modTransLate
                         Or Mid(strRawLine, 22, 4) = "9999" Then
                             'Line header.
 
-                            'Reinitialize face codes.
-                            intFSCodeNum = -1
-                            intBSCodeNum = -1
+                            'Reinitialize weather codes.
+                            intWindCode = -1
+                            intSunCode = -1
 
                             'Reinitialize variable for writing instrument record.
                             flagWriteInst = 0
@@ -1045,10 +1045,10 @@ Partial Module modTransLate
 
                                 If flagWriteColl = 0 Then
                                     ' The header comes before the Start-Line that increments
-                                    ' intRodNum, so intRodNum + 1 selects the collimation the
-                                    ' first pass stored for the line about to begin. The value
-                                    ' is -99 when that line had none.
-                                    PrintCRec(tRecNumb, strLineTime, strRunDate, tanColErr, sglColl(intRodNum + 1), strTempScale)
+                                    ' intRodNum, so intRodNum + 1 selects the start temperature
+                                    ' the first pass stored for the line about to begin. The
+                                    ' value is -99 when that line had none.
+                                    PrintCRec(tRecNumb, strLineTime, strRunDate, tanColErr, sglStartTemp(intRodNum + 1), strTempScale)
                                     flagWriteColl = 1
                                 End If
                             End If
@@ -1100,9 +1100,9 @@ Partial Module modTransLate
                                 ' A Start-Line that finds setups still pending writes the end
                                 ' record the previous line never got, then clears the per-line
                                 ' totals.
-                                PrintERec(tRecNumb, intTRNumNow, endTemp, intFSCodeNum, intBSCodeNum, _
+                                PrintERec(tRecNumb, intTRNumNow, endTemp, intWindCode, intSunCode, _
                                           strLineTime, intRodIntv - 1, bsDistSum - fsDistSum, bsDistSum + fsDistSum, _
-                                          elevDiff, blnTemp, sumLowerTemp / countLowerTemp, sumUpperTemp / countUpperTemp, intFSCode, blnEndClErr)
+                                          elevDiff, blnTemp, sumLowerTemp / countLowerTemp, sumUpperTemp / countUpperTemp, intRodOnMk, blnFieldRej)
 
                                 flagWriteINote = 0
                                 flagMultBS = 1
@@ -1123,8 +1123,8 @@ Partial Module modTransLate
                             'Get method of the line.
                             strMethod = Trim(Mid(strRawLine, 38, 5))
 
-                            ' This increment must match the first pass so that sglColl and
-                            ' strFaces refer to this line.
+                            ' This increment must match the first pass so that sglStartTemp and
+                            ' strWeather refer to this line.
                             intRodNum = intRodNum + 1
 
                             intRodIntv = 1
@@ -1143,20 +1143,20 @@ Partial Module modTransLate
                                 strLineTime = Replace(strLineTime, ":", "")
                             End If
 
-                            ' Without a TO line three lines below, the foresight code defaults
+                            ' Without a TO line three lines below, the rod-on-mark code defaults
                             ' to 1.
                             If Mid(arrKD(iPoints + 3), 18, 2) = "TO" Then
-                                intFSCode = Val(Mid(arrKD(iPoints + 3), 22, 1))
+                                intRodOnMk = Val(Mid(arrKD(iPoints + 3), 22, 1))
                             Else
-                                intFSCode = 1
+                                intRodOnMk = 1
                             End If
 
                             If Mid(arrKD(iPoints + 4), 18, 2) = "TO" Then
                                 If Trim(Mid(arrKD(iPoints + 4), 22, 4)) <> "" Then
                                     ' Only a stored 0 is replaced here. A -99 marker from the
                                     ' first pass stays.
-                                    If sglColl(intRodNum) = 0 Then
-                                        sglColl(intRodNum) = Val(Mid(arrKD(iPoints + 4), 22, 5))
+                                    If sglStartTemp(intRodNum) = 0 Then
+                                        sglStartTemp(intRodNum) = Val(Mid(arrKD(iPoints + 4), 22, 5))
                                     End If
                                 End If
                             End If
@@ -1189,17 +1189,17 @@ Partial Module modTransLate
                                         strLineTime = Replace(strLineTime, ":", "")
                                     End If
 
-                                    ' Face codes are taken only from a TO line whose columns
+                                    ' Weather codes are taken only from a TO line whose columns
                                     ' 24 to 43 are blank.
                                     If Mid(arrKD(iPoints + 2), 18, 2) = "TO" _
                                     And Mid(arrKD(iPoints + 2), 24, 20) = Space(20) Then
-                                        'Face codes.
+                                        'Weather codes.
                                         If dlglvldefaults.OptSunWind.Checked = True Then
-                                            intBSCodeNum = Val(Mid(arrKD(iPoints + 2), 22, 1))
-                                            intFSCodeNum = Val(Mid(arrKD(iPoints + 2), 23, 1))
+                                            intSunCode = Val(Mid(arrKD(iPoints + 2), 22, 1))
+                                            intWindCode = Val(Mid(arrKD(iPoints + 2), 23, 1))
                                         Else
-                                            intFSCodeNum = Val(Mid(arrKD(iPoints + 2), 22, 1))
-                                            intBSCodeNum = Val(Mid(arrKD(iPoints + 2), 23, 1))
+                                            intWindCode = Val(Mid(arrKD(iPoints + 2), 22, 1))
+                                            intSunCode = Val(Mid(arrKD(iPoints + 2), 23, 1))
                                         End If
 
                                     End If
@@ -1207,7 +1207,7 @@ Partial Module modTransLate
                                     If UBound(arrKD) > iPoints + 2 Then
                                         If Mid(arrKD(iPoints + 3), 18, 2) = "TO" _
                                         And Mid(arrKD(iPoints + 3), 24, 20) = Space(20) Then
-                                            intFSCode = Val(Mid(arrKD(iPoints + 3), 22, 1))
+                                            intRodOnMk = Val(Mid(arrKD(iPoints + 3), 22, 1))
                                         End If
                                     End If
 
@@ -1226,9 +1226,9 @@ Partial Module modTransLate
                                     If countLowerTemp = 0 Then countLowerTemp = 1
                                     If countUpperTemp = 0 Then countUpperTemp = 1
 
-                                    PrintERec(tRecNumb, intTRNumNow, endTemp, intFSCodeNum, intBSCodeNum, _
+                                    PrintERec(tRecNumb, intTRNumNow, endTemp, intWindCode, intSunCode, _
                                               strLineTime, intRodIntv - 1, bsDistSum - fsDistSum, bsDistSum + fsDistSum, _
-                                              elevDiff, blnTemp, sumLowerTemp / countLowerTemp, sumUpperTemp / countUpperTemp, intFSCode, blnEndClErr)
+                                              elevDiff, blnTemp, sumLowerTemp / countLowerTemp, sumUpperTemp / countUpperTemp, intRodOnMk, blnFieldRej)
 
                                     flagWriteINote = 0
                                     flagMultBS = 1
@@ -1248,9 +1248,9 @@ Partial Module modTransLate
 
                                 ' This branch runs for an End-Line with at most one line after
                                 ' it.
-                                PrintERec(tRecNumb, intTRNumNow, endTemp, intFSCodeNum, intBSCodeNum, _
+                                PrintERec(tRecNumb, intTRNumNow, endTemp, intWindCode, intSunCode, _
                                           strLineTime, intRodIntv, bsDistSum - fsDistSum, bsDistSum + fsDistSum, _
-                                          elevDiff, blnTemp, sumLowerTemp / countLowerTemp, sumUpperTemp / countUpperTemp, intFSCode, blnEndClErr)
+                                          elevDiff, blnTemp, sumLowerTemp / countLowerTemp, sumUpperTemp / countUpperTemp, intRodOnMk, blnFieldRej)
                             End If
 
                         ElseIf Mid(strRawLine, 24, 1) = ":" And Mid(strRawLine, 27, 1) = ":" Then
@@ -1286,9 +1286,9 @@ checkIfEndLine:
             Or Mid(strRawLine, 9, 4) = "9999" Then
                 'Line header.
 
-                'Reinitialize face codes.
-                intFSCodeNum = -1
-                intBSCodeNum = -1
+                'Reinitialize weather codes.
+                intWindCode = -1
+                intSunCode = -1
 
                 'Reinitialize variable for writing instrument record.
                 flagWriteInst = 0
@@ -1405,7 +1405,7 @@ checkIfEndLine:
                     If flagWriteColl = 0 Then
                         ' The header precedes its Start-Line, so intRodNum + 1 is the line
                         ' about to begin.
-                        PrintCRec(tRecNumb, strLineTime, strRunDate, tanColErr, sglColl(intRodNum + 1), strTempScale)
+                        PrintCRec(tRecNumb, strLineTime, strRunDate, tanColErr, sglStartTemp(intRodNum + 1), strTempScale)
                         flagWriteColl = 1
                     End If
 
@@ -1440,7 +1440,7 @@ checkIfEndLine:
                 intIPointCntr = intIPointCntr + 1
 
                 ' The fixed lines after Start-Line are: +1 point number at columns 13 to 16,
-                ' +2 time at columns 9 to 13, and +3 foresight code at column 9.
+                ' +2 time at columns 9 to 13, and +3 rod-on-mark code at column 9.
                 intTRNumNow = Val(Mid(strRawLine, 13, 4))
                 elevDiff = 0
                 iPoints = iPoints + 1
@@ -1452,16 +1452,16 @@ checkIfEndLine:
                 strRawLine = arrKD(iPoints)
                 intIPointCntr = intIPointCntr + 1
 
-                ' A fourth line with a non-blank, non-zero value is read as the collimation
-                ' and consumed.
-                intFSCode = Val(Mid(strRawLine, 9, 1))
+                ' A fourth line with a non-blank, non-zero value is read as the start
+                ' temperature and consumed.
+                intRodOnMk = Val(Mid(strRawLine, 9, 1))
                 If Trim(Mid(arrKD(iPoints + 1), 9, 4)) <> "" _
                 And Trim(Mid(arrKD(iPoints + 1), 9, 4)) <> "0" Then
-                    'Collimation on next line.
+                    'Start temperature on next line.
                     iPoints = iPoints + 1
                     strRawLine = arrKD(iPoints)
                     intIPointCntr = intIPointCntr + 1
-                    sglColl(intRodNum) = Val(Mid(strRawLine, 9, 5))
+                    sglStartTemp(intRodNum) = Val(Mid(strRawLine, 9, 5))
                 End If
 
                 ' This flag makes the first Rb of the line write the I, C and B records.
@@ -1487,22 +1487,22 @@ checkIfEndLine:
                     strLineTime = Mid(strRawLine, 9, 5)
                     strLineTime = Replace(strLineTime, ":", "")
 
-                    'Get face codes.
+                    'Get weather codes.
                     iPoints = iPoints + 1
                     strRawLine = arrKD(iPoints)
-                    ' The face codes sit at columns 9 and 10, with the same OptSunWind swap as
+                    ' The weather codes sit at columns 9 and 10, with the same OptSunWind swap as
                     ' elsewhere.
                     If dlglvldefaults.OptSunWind.Checked = True Then
-                        intBSCodeNum = Val(Mid(strRawLine, 9, 1))
-                        intFSCodeNum = Val(Mid(strRawLine, 10, 1))
+                        intSunCode = Val(Mid(strRawLine, 9, 1))
+                        intWindCode = Val(Mid(strRawLine, 10, 1))
                     Else
-                        intFSCodeNum = Val(Mid(strRawLine, 9, 1))
-                        intBSCodeNum = Val(Mid(strRawLine, 10, 1))
+                        intWindCode = Val(Mid(strRawLine, 9, 1))
+                        intSunCode = Val(Mid(strRawLine, 10, 1))
                     End If
 
                     iPoints = iPoints + 1
                     strRawLine = arrKD(iPoints)
-                    intFSCode = Val(Mid(strRawLine, 9, 1))
+                    intRodOnMk = Val(Mid(strRawLine, 9, 1))
 
                     ' The fourth line is read as the end temperature only when it is not the
                     ' next header or Start-Line. A blank or 0 keeps the last setup's temperature.
@@ -1521,9 +1521,9 @@ checkIfEndLine:
                     If countUpperTemp = 0 Then countUpperTemp = 1
 
                     ' Here intRodIntv equals the number of S records written for the line.
-                    PrintERec(tRecNumb, intTRNumNow, endTemp, intFSCodeNum, intBSCodeNum, _
+                    PrintERec(tRecNumb, intTRNumNow, endTemp, intWindCode, intSunCode, _
                               strLineTime, intRodIntv, bsDistSum - fsDistSum, bsDistSum + fsDistSum, _
-                              elevDiff, blnTemp, sumLowerTemp / countLowerTemp, sumUpperTemp / countUpperTemp, intFSCode, blnEndClErr)
+                              elevDiff, blnTemp, sumLowerTemp / countLowerTemp, sumUpperTemp / countUpperTemp, intRodOnMk, blnFieldRej)
 
                     ' intRodIntv and blnObsWritten are left as they are; the next Start-Line
                     ' resets the counter.
@@ -1608,24 +1608,24 @@ checkIfEndLine:
                             tanColErr = Deg2Rad(tanColErr / 3600)
                             tanColErr = Math.Tan(tanColErr) * 1000
                             If strTempScale = "" Then strTempScale = dlglvldefaults.cboTempScale.Text
-                            PrintCRec(tRecNumb, strLineTime, strRunDate, tanColErr, sglColl(intRodNum), strTempScale)
+                            PrintCRec(tRecNumb, strLineTime, strRunDate, tanColErr, sglStartTemp(intRodNum), strTempScale)
                             flagWriteColl = 1
                         End If
 
-                        If intFSCodeNum = -1 Or intBSCodeNum = -1 Then
-                            'Get face codes for new line.
+                        If intWindCode = -1 Or intSunCode = -1 Then
+                            'Get weather codes for new line.
                             If dlglvldefaults.OptSunWind.Checked = True Then
-                                intBSCodeNum = Val(Left(strFaces(intRodNum), 1))
-                                intFSCodeNum = Val(Mid(strFaces(intRodNum), 2, 1))
+                                intSunCode = Val(Left(strWeather(intRodNum), 1))
+                                intWindCode = Val(Mid(strWeather(intRodNum), 2, 1))
                             Else
-                                intFSCodeNum = Val(Left(strFaces(intRodNum), 1))
-                                intBSCodeNum = Val(Mid(strFaces(intRodNum), 2, 1))
+                                intWindCode = Val(Left(strWeather(intRodNum), 1))
+                                intSunCode = Val(Mid(strWeather(intRodNum), 2, 1))
                             End If
                         End If
 
                         ' After the B record, flagWriteINote is cleared, so later backsights
                         ' of the line skip this block.
-                        PrintBRec(tRecNumb, strObsInit, strObsInit, intTRNumNow, sglColl(intRodNum), intFSCodeNum, intBSCodeNum, strLineTime, strRunDate, 1, strObsHt, blnTemp)
+                        PrintBRec(tRecNumb, strObsInit, strObsInit, intTRNumNow, sglStartTemp(intRodNum), intWindCode, intSunCode, strLineTime, strRunDate, 1, strObsHt, blnTemp)
                         flagWriteINote = 0
                         intRodIntv = 0
                     End If
@@ -1713,7 +1713,7 @@ checkIfEndLine:
 
                     If gblVOrder = "1" Then
                         If bsSDev1 > 0.15 Or fsSDev1 > 0.15 Then
-                            blnEndClErr = True
+                            blnFieldRej = True
                         End If
                     End If
 
