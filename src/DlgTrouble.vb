@@ -7,7 +7,7 @@ Public Class DlgTrouble
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         DialogResult = DialogResult.OK
         Dim arFiles() As String
-        Dim strAllForms As String = ""
+        Dim ErrMsg As String = ""
         Dim ndxFile As Integer
         Dim strFName As String = ""
         Dim strEmail As String = txtEmail.Text
@@ -25,7 +25,7 @@ Public Class DlgTrouble
 
         If Not (IsWebConnected("https://www.google.com")) Then
             'Not able to continue in Offline Mode
-            strAllForms = "Unable to connect to NGS!"
+            ErrMsg = "Unable to connect to NGS!"
             GoTo Err_OKButtonclick
         End If
 
@@ -66,8 +66,8 @@ Public Class DlgTrouble
                     'Upload the file as Trouble/MMDD-HHMMSS-FileName
                     strSFTPDir = BaseFtp & "/Trouble/" & Format(Now, "MMdd-HHmmss") & "-" & strFName
                     FtpUpldFile("reporter@uploads.example", "<FTP_PASSWORD>",
-                        strSFTPDir, strFName, strResponse, strAllForms)
-                    If strAllForms <> "" Then
+                        strSFTPDir, strFName, strResponse, ErrMsg)
+                    If ErrMsg <> "" Then
                         'An error occurred; skip through to exit
                         GoTo Err_OKButtonclick
                     End If
@@ -82,7 +82,7 @@ Public Class DlgTrouble
             SB.Items(0).Text = "Files sent."
         End If
         'When all the files have been sent, then send the report
-        If strAllForms <> "" Then
+        If ErrMsg <> "" Then
             'An error occurred; skip through to exit
             GoTo Err_OKButtonclick
         End If
@@ -109,15 +109,15 @@ Public Class DlgTrouble
                     strLastError & vbNewLine &
                     "Description of problem: " & txtProblem.Text & vbNewLine & vbNewLine &
                     "Files included: " & vbNewLine & txtFiles.Text
-        STF(strFName, strProbDesc, strAllForms)
+        STF(strFName, strProbDesc, ErrMsg)
         dblTimer = DateAndTime.Timer
         While DateAndTime.Timer - dblTimer < 0.2
         End While
 
         'Upload the trouble report
         FtpUpldFile("reporter@uploads.example", "<FTP_PASSWORD>",
-                    BaseFtp & "/Trouble/" & Format(Now, "MMdd-HHmmss") & "-" & strFName, strFName, strResponse, strAllForms)
-        If strAllForms <> "" Then
+                    BaseFtp & "/Trouble/" & Format(Now, "MMdd-HHmmss") & "-" & strFName, strFName, strResponse, ErrMsg)
+        If ErrMsg <> "" Then
             'An error occurred; skip through to exit
             GoTo Err_OKButtonclick
         End If
@@ -139,9 +139,9 @@ Err_OKButtonclick:
         FileClose()
         SB.Items(0).Text = "Problem sending report!"
         Cursor.Current = Cursors.Default
-        MsgBox(Err.Description & vbCrLf & strAllForms, MsgBoxStyle.Exclamation)
+        MsgBox(Err.Description & vbCrLf & ErrMsg, MsgBoxStyle.Exclamation)
         'Save description of error
-        SaveErrorInfo(Err.Description, strAllForms, Me.Name, "OK_Button_Click")
+        SaveErrorInfo(Err.Description, ErrMsg, Me.Name, "OK_Button_Click")
     End Sub
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click

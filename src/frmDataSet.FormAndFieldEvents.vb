@@ -5,8 +5,8 @@ Partial Class frmDataSet
 
     Private Sub cmdCompute_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCompute.Click
         Dim MinLat, MinLon, MaxElv, MaxLat, MaxLon As Double
-        Dim ll(9999) As Double
-        Dim kk(9999) As Double
+        Dim arrLat(9999) As Double
+        Dim arrLon(9999) As Double
         Dim NSHemi As String = ""
         Dim EWHemi As String = ""
         Dim TempRad As Double
@@ -17,7 +17,7 @@ Partial Class frmDataSet
 
         ' Get Min, Max Lat and Long
         GetLatLonLimits(DesFile, MinLat, MinLon, MaxLat, MaxLon, MaxElv, _
-                        NSHemi, EWHemi, ll, kk)
+                        NSHemi, EWHemi, arrLat, arrLon)
 
         ' Max latitude rounds up to next largest arc-sec
         MaxLat = MaxLat * 3600

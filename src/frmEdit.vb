@@ -902,7 +902,7 @@ L0:
     End Sub
     Public Sub mnuSaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSaveAs.Click
         Dim result As DialogResult
-        Dim thiscap As String = ""
+        Dim strText As String = ""
         Dim buf As String = ""
         Dim extn As String = Path.GetExtension(EditFileName)
 
@@ -931,21 +931,21 @@ L0:
                 Exit Sub
             End If
         End With
-        thiscap = txtEdit.Text
+        strText = txtEdit.Text
 
         ' In Unix mode every CR is removed. Otherwise LF is expanded to CRLF only when the text
         ' has no CR at all.
         If blnUnix = True Then
-            thiscap = Replace(thiscap, vbCr, "")
+            strText = Replace(strText, vbCr, "")
 
         Else
-            If InStr(thiscap, vbCr) = 0 Then
+            If InStr(strText, vbCr) = 0 Then
 
-                thiscap = Replace(thiscap, vbLf, vbCrLf)
+                strText = Replace(strText, vbLf, vbCrLf)
             End If
         End If
 
-        STF(SFD1.FileName, thiscap, buf)
+        STF(SFD1.FileName, strText, buf)
 
         ' An empty buf means STF reported no problem. Otherwise control falls into L0 so the
         ' message is shown.

@@ -148,7 +148,7 @@ ErrHandler:
     ''' </summary>
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
         Dim intError As Short
-        Dim exists As Boolean
+        Dim blnNewDesc As Boolean
         Dim sdes, tempz, temphgt, tempehgt, slat, tlng As String
         Dim ErrMsg, szone As String
         Dim ssnum2 As Short
@@ -182,9 +182,9 @@ ErrHandler:
         ClearDescVariable()
         ReadRecord(DesFile, intError, ssnum2)
         If intError = 0 Then
-            exists = False
+            blnNewDesc = False
         Else
-            exists = True
+            blnNewDesc = True
         End If
         ' Blank fields leave the values just read from the record unchanged, so a save overwrites
         ' only what the user entered.
@@ -236,7 +236,7 @@ ErrHandler:
             ' If DesFile does not exist, nothing is written and no message shows, but the zone is
             ' still saved and the form cleared below.
             If File.Exists(DesFile) Then
-                WriteRecord(DesFile, ssnum2, exists, ErrMsg)
+                WriteRecord(DesFile, ssnum2, blnNewDesc, ErrMsg)
                 ' An empty ErrMsg means the step succeeded. Otherwise it holds the message the
                 ' handler shows in place of Err.Description.
                 If ErrMsg = "" Then

@@ -12,7 +12,7 @@ Partial Public Class frmMain
 
         Dim value As String = ""
         Dim blnFirstLine As Boolean
-        Dim LvlCode As String = ""
+        Dim ErrMsg As String = ""
         Dim fn As Short
         Dim tmp As String = ""
         Dim TimeNow As Date = Now
@@ -88,11 +88,11 @@ Partial Public Class frmMain
             Print(fn, "*15*COLLIMATION CHECK TAKEN DAILY AND STORED INTERNALLY IN ")
             'Print internal instrument name
             If IntSerial(0) <> "" Then
-                Call GetInstData(IntSerial(0), tmp, TimeNow, LvlCode)
-                If LvlCode <> "" Then
+                Call GetInstData(IntSerial(0), tmp, TimeNow, ErrMsg)
+                If ErrMsg <> "" Then
                     PrintLine(fn, "")
                     ' The error handler closes the book with an empty *15* line. Err.Description
-                    ' is empty here, so only LvlCode is shown. The com file is not updated.
+                    ' is empty here, so only ErrMsg is shown. The com file is not updated.
                     GoTo ErrHandler
                 Else
                     ' Characters 38 to 45 of the record returned by GetInstData.
@@ -162,10 +162,10 @@ ErrHandler:
         FileClose()
 
         'Display error message
-        If LvlCode = "" Then LvlCode = "Error in mnuLevelLine procedure."
-        MsgBox(LvlCode & vbCrLf & Err.Description, MsgBoxStyle.OkOnly, "New Level Line")
+        If ErrMsg = "" Then ErrMsg = "Error in mnuLevelLine procedure."
+        MsgBox(ErrMsg & vbCrLf & Err.Description, MsgBoxStyle.OkOnly, "New Level Line")
 
-        SaveErrorInfo(Err.Description, LvlCode, Me.Name, ModName)
+        SaveErrorInfo(Err.Description, ErrMsg, Me.Name, ModName)
 
     End Sub
 

@@ -22,7 +22,7 @@ Partial Public Class frmMain
         Dim MsrYear As Short
         Dim InFileNum As Short, OutFileNum As Short, ErrFileNum As Short
         Dim dDist As Double, dAz As Double, dLat1 As Double, dLon1 As Double, dLat2 As Double, dLon2 As Double
-        Dim dCtrLat As Double
+        Dim dBkAz As Double
         ' A series can hold at most 1000 lines before its E record. Index 0 is never used.
         Dim iReadCount As Short, sAllLines(1000) As String, iRecCount As Short
         Dim sUnitFlag As String = ""
@@ -112,7 +112,7 @@ Partial Public Class frmMain
                         dLat2 = DMSToRad(sDMS)
                         sDMS = Mid(LatLon(iSsnum), 7, 7)
                         dLon2 = DMSToRad(sDMS)
-                        Call GeoInv(dLat1, dLon1, dLat2, dLon2, dAz, dCtrLat, dDist)
+                        Call GeoInv(dLat1, dLon1, dLat2, dLon2, dAz, dBkAz, dDist)
                         ' These checks only log. Prediction still runs for a zero or over-5000
                         ' distance.
                         If dDist = 0 Then

@@ -413,7 +413,7 @@ ErrHandler:
         Dim arrLines() As String
         Dim M As Double
         Dim N As Double
-        Dim X As String = ""
+        Dim ErrMsg As String = ""
         Dim I As Integer
         Dim strFileType As String = ""
         Dim strBbkDir As String = ""
@@ -425,7 +425,7 @@ ErrHandler:
 
         M = Val(InputBox("Enter temperature bias correction for upper probe:", "Correct Upper Probe Temps", "0.0"))
         If Math.Abs(M) > 1 Then
-            X = "Invalid bias!"
+            ErrMsg = "Invalid bias!"
             GoTo ErrHandler
         End If
 
@@ -450,7 +450,7 @@ ErrHandler:
         SaveSetting(My.Application.Info.Title, "Settings", "LastDirectory", OFD1.FileName)
 
         strFileName = OFD1.FileName
-        FTA(strFileName, arrLines, strFileType, X, False)
+        FTA(strFileName, arrLines, strFileType, ErrMsg, False)
 
         For I = LBound(arrLines) To UBound(arrLines)
             If VB.Left(arrLines(I), 1) = "S" Then
@@ -462,13 +462,13 @@ ErrHandler:
             End If
         Next
 
-        ATF(strFileName, arrLines, strFileType, X, 0)
+        ATF(strFileName, arrLines, strFileType, ErrMsg, 0)
 
         MsgBox("Done!")
         Exit Sub
 
 ErrHandler:
-        MsgBox(X)
+        MsgBox(ErrMsg)
         Exit Sub
 
     End Sub

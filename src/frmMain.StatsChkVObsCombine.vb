@@ -34,7 +34,7 @@ Partial Public Class frmMain
 		Dim FsumDist As Double
 		Dim FromSpsn As Short
 		Dim RunTime As Double
-		Dim Datum As String = ""
+		Dim InstInfo As String = ""
 		Dim Ssn As String = ""
 		Dim BbkNu As String = ""
 		Dim InstSerialNu As String = ""
@@ -78,8 +78,8 @@ Partial Public Class frmMain
 			If Mid(Barcode, 8, 2) = "40" Then
 				CurDate = DateTime.Parse(Mid(Barcode, 13, 2) & "/" & Mid(Barcode, 15, 2) & "/" & _
 					Mid(Barcode, 11, 2), System.Globalization.CultureInfo.InvariantCulture)
-				GetInstData(Mid(Barcode, 20, 8), Datum, CurDate, CErrDesc)
-				StadiaFactor(0) = Val(Mid(Datum, 78, 3))
+				GetInstData(Mid(Barcode, 20, 8), InstInfo, CurDate, CErrDesc)
+				StadiaFactor(0) = Val(Mid(InstInfo, 78, 3))
 			End If
 
 			If Mid(Barcode, 8, 2) = "41" Then

@@ -25,7 +25,7 @@ Partial Public Class frmMain
         Dim ErrCnt As Short
         Dim WrnCnt As Short
         Dim PZD As String = ""
-        Dim ThermFile As String = ""
+        Dim strXMLText As String = ""
         Dim TempLevFN As String = ""
         Dim RawXMLFileName As String = ""
 
@@ -82,14 +82,14 @@ Partial Public Class frmMain
         Refresh()
 
 
-        FTS(RawXMLFileName, ThermFile, ErrMsg)
+        FTS(RawXMLFileName, strXMLText, ErrMsg)
         ' The Topcon marker is tested first, so a file holding both markers is translated as
         ' Topcon. If neither marker is found, no translator is called.
-        If InStr(1, ThermFile, "<DLMeasurement>") > 0 Then
+        If InStr(1, strXMLText, "<DLMeasurement>") > 0 Then
 
             TopconXMLTolvl(RawXMLFileName, LvlFileName, ErrFile, ErrMsg)
 
-        ElseIf InStr(1, ThermFile, "Leica") > 0 Then
+        ElseIf InStr(1, strXMLText, "Leica") > 0 Then
             Response = "Do you have a thermistor file?"
             LineNum = MsgBox(Response, vbYesNo, "Translate xml File")
             If LineNum = vbYes Then

@@ -39,7 +39,7 @@ Partial Public Class frmMain
 		Dim Correc As String = ""
 		Dim strObs As String = ""
 		Dim strRod As String = ""
-		Dim strDt As String = ""
+		Dim strRod2 As String = ""
 		Dim strO As String = ""
 		Dim strD As String = ""
 		Dim RodC As String = ""
@@ -381,12 +381,12 @@ Partial Public Class frmMain
 						Call GetRodData(strRod, 1, RodC, ErrMsg)
 						If ErrMsg <> "" Then GoTo Err_Handler
 					End If
-					If Trim(strDt) <> Trim(Mid(strI, 45 + 1, 8)) Then
+					If Trim(strRod2) <> Trim(Mid(strI, 45 + 1, 8)) Then
 						blnFU = True
-						strDt = Mid(strI, 45 + 1, 8)
-						If Trim(strDt) <> "" Then
+						strRod2 = Mid(strI, 45 + 1, 8)
+						If Trim(strRod2) <> "" Then
 							'  Get the foresight rod info.
-							Call GetRodData(strDt, 2, RodC, ErrMsg)
+							Call GetRodData(strRod2, 2, RodC, ErrMsg)
 						End If
 						If ErrMsg <> "" Then GoTo Err_Handler
 					End If
@@ -452,19 +452,19 @@ Partial Public Class frmMain
 							Call RodCalCorr(1, strRod, Slt, LevSf, "H", Ch, ErrMsg)
 							StaRec = StaRec + Ch * 500
 							LevSf = Int(MLevS * 200)
-							Call RodCalCorr(2, strDt, 0, LevSf, "L", Ch, ErrMsg)
+							Call RodCalCorr(2, strRod2, 0, LevSf, "L", Ch, ErrMsg)
 							StaRec = StaRec - Ch * 500
 							LevSf = Int(BSKm * 200)
-							Call RodCalCorr(2, strDt, Dlt, LevSf, "H", Ch, ErrMsg)
+							Call RodCalCorr(2, strRod2, Dlt, LevSf, "H", Ch, ErrMsg)
 							StaRec = StaRec - Ch * 500
 							BSN = BSN - Slt
 							BSKm = BSKm - Dlt
 						Else
 							LevSf = Int(MLatS * 200)
-							Call RodCalCorr(2, strDt, 0, LevSf, "L", Ch, ErrMsg)
+							Call RodCalCorr(2, strRod2, 0, LevSf, "L", Ch, ErrMsg)
 							StaRec = StaRec + Ch * 500
 							LevSf = Int(BSN * 200)
-							Call RodCalCorr(2, strDt, Dlt, LevSf, "H", Ch, ErrMsg)
+							Call RodCalCorr(2, strRod2, Dlt, LevSf, "H", Ch, ErrMsg)
 							StaRec = StaRec + Ch * 500
 							LevSf = Int(MLevS * 200)
 							Call RodCalCorr(1, strRod, 0, LevSf, "L", Ch, ErrMsg)

@@ -712,7 +712,7 @@ ErrorHandler:
         Dim Hemi2 As String = ""
         Dim size As SizeF
         Dim MinLat As Double
-        Dim CentralMeridian As Double
+        Dim Convergence As Double
         Dim Zone As Short
         Dim X As Single
         Dim Y As Single
@@ -765,16 +765,16 @@ ErrorHandler:
         Dim TempRad As Double = DegToRad(MaxLon)
         ' The second argument to GPPCTM is the latitude and the third the longitude. Corners: 1 is
         ' MaxLat/MaxLon, 2 is MaxLat/MinLon, 3 is MinLat/MaxLon, 4 is MinLat/MinLon.
-        Call GPPCTM(ZoneType, InRadians, TempRad, TickN(1), TickE(1), CentralMeridian, ScaleFactor)
+        Call GPPCTM(ZoneType, InRadians, TempRad, TickN(1), TickE(1), Convergence, ScaleFactor)
         TempRad = DegToRad(MaxLat)
         InRadians = DegToRad(MinLon)
-        Call GPPCTM(ZoneType, TempRad, InRadians, TickN(2), TickE(2), CentralMeridian, ScaleFactor)
+        Call GPPCTM(ZoneType, TempRad, InRadians, TickN(2), TickE(2), Convergence, ScaleFactor)
         InRadians = DegToRad(MinLat)
         TempRad = DegToRad(MaxLon)
-        Call GPPCTM(ZoneType, InRadians, TempRad, TickN(3), TickE(3), CentralMeridian, ScaleFactor)
+        Call GPPCTM(ZoneType, InRadians, TempRad, TickN(3), TickE(3), Convergence, ScaleFactor)
         TempRad = DegToRad(MinLat)
         InRadians = DegToRad(MinLon)
-        Call GPPCTM(ZoneType, TempRad, InRadians, TickN(4), TickE(4), CentralMeridian, ScaleFactor)
+        Call GPPCTM(ZoneType, TempRad, InRadians, TickN(4), TickE(4), Convergence, ScaleFactor)
         For i = 1 To 4
             ' Ticks with a non-positive projected north or east are skipped. The m_Res test keeps
             ' the divisions below from dividing by zero.
@@ -883,7 +883,7 @@ ErrorHandler:
         Dim DrawableRectangle As Rectangle
         Dim SmPlaces As String = ""
         Dim sFormat As StringFormat
-        Dim MsgMod As String = ""
+        Dim strFileType As String = ""
         Dim PrevPnt As String = ""
         Dim Size As SizeF
         Dim Text3 As String = ""
@@ -1113,7 +1113,7 @@ ErrorHandler:
             End If
         End If
         fn = gblAppDataFolder & "Connection.tmp"
-        Call FTA(fn, arrHistory, MsgMod, ErrString, False)
+        Call FTA(fn, arrHistory, strFileType, ErrString, False)
         If ErrString <> "" Then Exit Sub
         ' ensure that association is pt to pt, not pt to azimuth
         Ord2 = LBound(arrHistory)
@@ -1299,7 +1299,7 @@ ErrorHandler:
         Dim m_SectionDiff As Double
         Dim FromPt, ToPt As Integer
         Dim SecondaryErrMsg As String = ""
-        Dim MsgModifier As String = ""
+        Dim strFileType As String = ""
         On Error GoTo ErrorHandler
         ' Entries start at index 1, so a UBound below 2 means fewer than two entries.
         If UBound(arrLoopPt) < 2 Then
@@ -1310,7 +1310,7 @@ ErrorHandler:
             ErrMsg = ".hgz file not found."
             Exit Sub
         Else
-            Call FTA(AbsFile, arrLines, MsgModifier, ErrMsg, False)
+            Call FTA(AbsFile, arrLines, strFileType, ErrMsg, False)
             If ErrMsg <> "" Then Exit Sub
         End If
         Call GetConLandScape(arrLines, arrDatum, ErrMsg)

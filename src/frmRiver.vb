@@ -343,10 +343,10 @@ ErrHandler:
 
     Private Sub btnDelLastLine_Click(sender As Object, e As EventArgs) Handles btnDelLastLine.Click
         Dim allLines() As String
-        Dim ec As String = "", fn As String = ""
+        Dim ec As String = "", strFileType As String = ""
         On Error GoTo ErrHandler
         ReDim allLines(0)
-        FTA(strRiverLVL, allLines, fn, ec, False)
+        FTA(strRiverLVL, allLines, strFileType, ec, False)
         If ec = "" Then
         Else
             ' A non-empty ec without a runtime error still jumps to the handler. Err.Description
@@ -361,7 +361,7 @@ ErrHandler:
         ' The display is rebuilt from the kept lines, with a trailing line break so later appends
         ' start on a new line.
         txtComp.Text = Join(allLines, vbCrLf) & vbCrLf
-        ATF(strRiverLVL, allLines, fn, ec, 0)
+        ATF(strRiverLVL, allLines, strFileType, ec, 0)
         If ec <> "" Then GoTo ErrHandler
         Exit Sub
 ErrHandler:

@@ -22,7 +22,7 @@ Friend Class frmSunPos
         Dim MyDateTime As Date
         Dim JD As Double, LineAz As Double, AstroCorrMM As Double, LineDistKM As Double, Sunaz As Double
         Dim ObsElev As Double, MoonAz As Double, GMTOffset As Double, TimeStr As String = ""
-        Dim rad2 As Double, T As Double, Latit As Double, PhiF As Double
+        Dim rad2 As Double, T As Double, Latit As Double, Longit As Double
         Dim SunZen As Double, MoonZen As Double, AngleDMS As String = ""
         ' Input fields must be valid.
         ' All values represent the date of the observation.
@@ -62,11 +62,11 @@ Friend Class frmSunPos
 
                 ' Input Latitude and Longitude in radians.
                 Latit = modCalcs.DMSToRad((txtLat.Text))
-                PhiF = modCalcs.DMSToRad((txtLon.Text))
+                Longit = modCalcs.DMSToRad((txtLon.Text))
                 ' Convert from date format to Julian Date.
                 GetJulian(MyDateTime, JD, T)
                 ' Invoke the Astro5 function in module modAstroComps.
-                modAstroComps.Astro5(MyDateTime, T, Latit, PhiF, ObsElev, LineAz, LineDistKM, Sunaz, SunZen, MoonAz, MoonZen, AstroCorrMM)
+                modAstroComps.Astro5(MyDateTime, T, Latit, Longit, ObsElev, LineAz, LineDistKM, Sunaz, SunZen, MoonAz, MoonZen, AstroCorrMM)
                 modCalcs.RadToDMS(Sunaz, AngleDMS, 3, 0, False, False)
                 lblSunAz.Text = AngleDMS
 

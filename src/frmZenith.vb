@@ -582,14 +582,14 @@ MyErrorHandler:
     End Sub
 
     Private Sub btnDelLastLine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelLastLine.Click
-        Dim arrFile() As String, strMsg As String = "", strFilter As String = ""
+        Dim arrFile() As String, strMsg As String = "", strFileType As String = ""
         On Error GoTo MyErrorHandler
 
         If MsgBox("Are you sure?", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, "Delete Last Line") = MsgBoxResult.No Then
             Exit Sub
         End If
         ReDim arrFile(0)
-        FTA(strRiverLVL, arrFile, strFilter, strMsg, False)
+        FTA(strRiverLVL, arrFile, strFileType, strMsg, False)
         If strMsg <> "" Then
             GoTo MyErrorHandler
         End If
@@ -599,7 +599,7 @@ MyErrorHandler:
         ReDim Preserve arrFile(UBound(arrFile) - 2)
         txtComp.Text = Join(arrFile, vbCrLf) & vbCrLf
         txtComp.SelectionStart = Len(txtComp.Text)
-        ATF(strRiverLVL, arrFile, strFilter, strMsg, 0)
+        ATF(strRiverLVL, arrFile, strFileType, strMsg, 0)
         If strMsg <> "" Then
             GoTo MyErrorHandler
         End If

@@ -47,7 +47,7 @@ Partial Module modChkVObs
     Dim SMStadiaIntercept As Single
     Dim UnitsPt40 As String = ""
     Dim lastLine As String = ""
-    Dim SAz As Double, rdist As Double, StDist As Double
+    Dim SAz As Double, rdist As Double, BkAz As Double
     Dim SLat As Double, SLon As Double
     Dim ELat As Double, ELon As Double
     Dim PartNum As Short
@@ -76,7 +76,7 @@ Partial Module modChkVObs
     Dim strJobCode As String = ""
     Dim tTemp As Single
     Dim strTmp As String = ""
-    Dim ca As String = ""
+    Dim strGrpCode As String = ""
     Dim strRodOneCalDate As String = ""
     Dim strRodTwoCalDate As String = ""
     Dim BegTime As Double
@@ -301,7 +301,7 @@ Partial Module modChkVObs
           ' A mismatch only warns, showing the name expected for the abbreviation.
           If Not DoesONameMatchOCode(strOrgName, LS) Then
             LS = Mid(strTemp, 19, 6)
-            Call GetAgcyGrpCode(LS, ca, strTmp)
+            Call GetAgcyGrpCode(LS, strGrpCode, strTmp)
             errtxt = "Submitting agency name does Not match abbreviation" & vbCrLf & Space(23) & "'" & Left(strTmp, 42) & "' expected"
             Call PrntWarn(errFN, strTemp, 25, 42, RecNum, errtxt, NumWarn)
           End If
@@ -1562,7 +1562,7 @@ Partial Module modChkVObs
             SLon = DMSToRad(Mid(LatLon(SPSN), 7, 7))
             ELat = DMSToRad(Left(LatLon(NextSPSN), 6))
             ELon = DMSToRad(Mid(LatLon(NextSPSN), 7, 7))
-            GeoInv(SLat, SLon, ELat, ELon, SAz, StDist, rdist)
+            GeoInv(SLat, SLon, ELat, ELon, SAz, BkAz, rdist)
             If rdist - RunDist > 350 Then
               errtxt = "Distance computed from Lat/Lon (" & Format(rdist / 1000, "##0.00") & " km) exceeds field" & vbCrLf & "      distance (" & Format(RunDist / 1000, "##0.00") & " km) by more than 0.35 km"
               Call PrntWarn(errFN, strTemp, 49, 17, RecNum, errtxt, NumWarn)
@@ -1813,7 +1813,7 @@ Partial Module modChkVObs
               SLon = DMSToRad(Mid(LatLon(SPSN), 7, 7))
               ELat = DMSToRad(Left(LatLon(NextSPSN), 6))
               ELon = DMSToRad(Mid(LatLon(NextSPSN), 7, 7))
-              GeoInv(SLat, SLon, ELat, ELon, SAz, StDist, rdist)
+              GeoInv(SLat, SLon, ELat, ELon, SAz, BkAz, rdist)
               If Math.Abs(rdist - RunDist) > 200 Then
                 errtxt = "Distance does Not check inverse from lat/lon in description file by more than 200 M"
                 Call PrntErr(errFN, strTemp, 61, 5, RecNum, errtxt, NumErrs)

@@ -23,7 +23,7 @@ Partial Module modDsdata
         Dim Latitude, Longitude As String
         Dim tStr As String
         Dim tLat As Double, tLon As Double, tX As Double, tY As Double, tZ As Double
-        Dim tUTME As Double, tUTMN As Double, tMerid As Double, tConv As Double
+        Dim tUTME As Double, tUTMN As Double, tConvRad As Double, tScale As Double
 
 
         If GeoidModArr Is Nothing Then
@@ -683,19 +683,19 @@ Partial Module modDsdata
         End If
         If Desc.HSource = "A" Then ' start of UTM
             Call UTMConst(UTMZne, tLon, 0)
-            ' tConv is printed under "Scale Factor" and passed to PrintComGriFac in the slot where
-            ' the State Plane calls pass SclFctr. tMerid, converted to DMS text in DD, fills the
+            ' tScale is printed under "Scale Factor" and passed to PrintComGriFac in the slot where
+            ' the State Plane calls pass SclFctr. tConvRad, converted to DMS text in DD, fills the
             ' "Converg." column and also feeds FindAzMk and PrintUTMAz.
-            Call GPPCTM(UTMZne, tLat, tLon, tUTMN, tUTME, tMerid, tConv)
+            Call GPPCTM(UTMZne, tLat, tLon, tUTMN, tUTME, tConvRad, tScale)
             ' A southern northing is 10,000,000 minus the GPPCTM value; for example, 1,234,567.890
             ' becomes 8,765,432.110. The USNG call at 668 receives this adjusted value.
             If Desc.Hemi1 = "S" Then tUTMN = 10000000 - tUTMN
-            Call RadToDMS(tMerid, DD, 2, 1, False, False)
+            Call RadToDMS(tConvRad, DD, 2, 1, False, False)
             Print(FileNum, " " & PointID & ";UTM  " & Mid(UTMZne, 9, 2), TAB(22), "-")
             Print(FileNum, TAB(24), Fmt(tUTMN, "#,###,##0.000"))
             Print(FileNum, TAB(38), Fmt(tUTME, "#,###,##0.000"))
             Print(FileNum, TAB(53), " MT")
-            Print(FileNum, TAB(58), Fmt(tConv, "0.00000000"))
+            Print(FileNum, TAB(58), Fmt(tScale, "0.00000000"))
             ' The DMS text in DD always gets an explicit sign: a + is added unless it already
             ' starts with + or -.
             If Left(DD, 1) <> "-" And Left(DD, 1) <> "+" Then DD = "+" & DD
@@ -722,13 +722,13 @@ Partial Module modDsdata
                 If Trim(RemNull(Desc.SPCSZone5)) <> "" Then
                     Call PrintComGriFac(PointID, Desc.SPCSZone5, tLat, FileNum, SclFctr(5))
                 End If
-                Call PrintComGriFac(PointID, Mid(UTMZne, 9, 2), tLat, FileNum, tConv)
+                Call PrintComGriFac(PointID, Mid(UTMZne, 9, 2), tLat, FileNum, tScale)
                 PrintLine(FileNum, " " & PointID)
             End If
             ' A lost mark (SurfCat "L") gets no azimuth mark search here and no azimuth section
             ' below.
             If Desc.SurfCat <> "L" Then
-                Call FindAzMk(PointID, Mid(UTMZne, 9, 2), tMerid, F1, FileNum)
+                Call FindAzMk(PointID, Mid(UTMZne, 9, 2), tConvRad, F1, FileNum)
             End If
         Else
             PrintLine(FileNum, " " & PointID)
@@ -746,7 +746,7 @@ Partial Module modDsdata
             ' The UTM values are computed above only for adjusted positions, so they are computed
             ' again here for the address.
             Call UTMConst(UTMZne, tLon, 0)                      '20120423
-            Call GPPCTM(UTMZne, tLat, tLon, tUTMN, tUTME, tMerid, tConv)
+            Call GPPCTM(UTMZne, tLat, tLon, tUTMN, tUTME, tConvRad, tScale)
             If Desc.Hemi1 = "S" Then tUTMN = 10000000 - tUTMN
             Select Case Desc.HTech
                 Case "X"
@@ -794,7 +794,7 @@ Partial Module modDsdata
                         If Trim(RemNull(Desc.SPCSZone3)) <> "" Then Call PrintAzimuths(PointID, Desc.SPCSZone3, tLat, tLon, tNHT, Azim, FileNum)
                         If Trim(RemNull(Desc.SPCSZone4)) <> "" Then Call PrintAzimuths(PointID, Desc.SPCSZone4, tLat, tLon, tNHT, Azim, FileNum)
                         If Trim(RemNull(Desc.SPCSZone5)) <> "" Then Call PrintAzimuths(PointID, Desc.SPCSZone5, tLat, tLon, tNHT, Azim, FileNum)
-                        Call PrintUTMAz(PointID, Mid(UTMZne, 9, 2), tMerid, tNHT, Azim, FileNum)
+                        Call PrintUTMAz(PointID, Mid(UTMZne, 9, 2), tConvRad, tNHT, Azim, FileNum)
                         PrintLine(FileNum, " " & PointID)
                     End If
                     k6 = k6 + 1                                               'more than one reference obj to an az mk

@@ -8,8 +8,8 @@ Partial Module modDsdata
 
         Dim utmy As Double,
         utmx As Double,
-        utmh As Double,
-        utmk As Double,
+        utmscale As Double,
+        utmconv As Double,
         utmn As Double
 
         Dim utmcm As Double
@@ -38,11 +38,11 @@ Partial Module modDsdata
         Dim minlon As Double
 
         Dim maxlatx As String
-        Dim minlatx As String
+        Dim ewhemi As String
         Dim maxlonx As String
-        Dim minlonx As String
+        Dim nshemi As String
 
-        Dim cm As Double
+        Dim maxel As Double
 
         Dim VarArr1(9999) As Double 'arrays to hold min and max coord values
         Dim VarArr2(9999) As Double
@@ -65,8 +65,8 @@ Partial Module modDsdata
         Dim k As Short
         Dim err As Short
 
-        GetLatLonLimits(DesFile, minlat, minlon, maxlat, maxlon, cm,
-                        minlonx, minlatx, VarArr1, VarArr2) 'try to find some geo positions
+        GetLatLonLimits(DesFile, minlat, minlon, maxlat, maxlon, maxel,
+                        nshemi, ewhemi, VarArr1, VarArr2) 'try to find some geo positions
 
         If maxlat = 0 Or maxlon = 0 Then
             ErrMsg = "No geographic positions found!"
@@ -114,7 +114,7 @@ Partial Module modDsdata
                 LongitudeRad = DegToRad(LongD)
 
                 ' convert to UTM Meters
-                GPPCTM(utmnn, LatitudeRad, LongitudeRad, utmy, utmx, utmk, utmh)
+                GPPCTM(utmnn, LatitudeRad, LongitudeRad, utmy, utmx, utmconv, utmscale)
 
                 If Desc.Hemi1 = "S" Then
                     'negative utm y's have problems on moving maps
@@ -157,7 +157,7 @@ Partial Module modDsdata
             ' latitudes above 37.8.
             If LatD > minlat - 0.2 And LatD < maxlat + 0.2 And LongD > minlon - 0.2 And LongD < maxlon + 0.2 Then
 
-                GPPCTM(utmnn, LatitudeRad, LongitudeRad, utmy, utmx, utmk, utmh)
+                GPPCTM(utmnn, LatitudeRad, LongitudeRad, utmy, utmx, utmconv, utmscale)
 
                 ' Town lines have no SSNum, so they start at column 6.
                 Print(outfile2, TAB(6), utmy.ToString("00000000") & " ")

@@ -116,7 +116,7 @@ Err_:
                     ' without gaps over the written lines.
                     ctr = ctr + 1
                     GPPCTM(UTMZone, Lat, Lon,
-                       UTMNorthing, UTMEasting, pointscale, meridianconvergence)
+                       UTMNorthing, UTMEasting, meridianconvergence, pointscale)
                     ' Numbers are formatted to whole units with zero padding. A counter above
                     ' 99999 or a coordinate above eight digits widens its field and shifts later
                     ' columns.
@@ -149,7 +149,7 @@ Err_:
             If LatDeg > minlat And LatDeg < maxlat And LonDeg > minlon And LonDeg < maxlon Then
 
                 GPPCTM(UTMZone, Lat, Lon,
-                        UTMNorthing, UTMEasting, pointscale, meridianconvergence)
+                        UTMNorthing, UTMEasting, meridianconvergence, pointscale)
                 ' TAB(6) places the northing under the northing column of UTMCoords.dat, just past
                 ' its five-digit counter.
                 Print(F2, TAB(6), UTMNorthing.ToString("00000000") & " ")
@@ -231,7 +231,7 @@ Err_:
                 Lon = DegToRad(LonDeg)
                 PidNum += 1
                 GPPCTM(UTMZone, Lat, Lon,
-                   Northing, Easting, pointscale, meridianconvergence)
+                   Northing, Easting, meridianconvergence, pointscale)
                 Print(F2, Fmt(PidNum, "00000") & Fmt(Northing, "00000000") & " ")
                 Print(F2, Fmt(Easting, "00000000") &
                    " " & P8ClID & " ")
@@ -261,7 +261,7 @@ Err_:
             If LatDeg > minlat And LatDeg < maxlat And LonDeg > minlon And LonDeg < maxlon Then
 
                 GPPCTM(UTMZone, Lat, Lon,
-                        Northing, Easting, pointscale, meridianconvergence)
+                        Northing, Easting, meridianconvergence, pointscale)
                 Print(F2, TAB(6), Fmt(Northing, "00000000") & " ")
                 PrintLine(F2, Fmt(Easting, "00000000") & " " & Trim(Left(InSt2, 28)))
             End If

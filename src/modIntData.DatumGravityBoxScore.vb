@@ -93,12 +93,12 @@ Partial Module modIntData
     Public Sub Nadcon2783(ByRef str27Lat As String, ByRef str27Lon As String, ByRef str83Lat As String, ByRef str83Lon As String, ByRef strState As String, ByVal intTimeOut As Integer, ByRef ErrMsg As String)
         'Does Nadcon 27 to 83 NAD 83 on NAD83 UNIT MASTER
         'NSRS Internet Version
-        Dim sngLon27 As Double
+        Dim dblLonRad As Double
         Dim strGrid As String = ""
         Dim dblLat83 As Double
         Dim dblLon83 As Double
         Dim shrNum As Short
-        Dim dbLat29 As Double
+        Dim dblLatRad As Double
         Dim strLat27 As String = "", strLon27 As String = "", strLat83 As String = "", strLon83 As String = ""
         Dim strGETMSG As String = ""
         Dim strURL As String = ""
@@ -184,11 +184,11 @@ Partial Module modIntData
         If ErrMsg <> "" Then Exit Sub
         'get results for return
         str83Lat = LTrim(Mid(strGETMSG, InStr(1, strGETMSG, "HPGN datum values:") + 31, 14))
-        dbLat29 = DMSToRad(str83Lat)
-        RadToDMS(dbLat29, str83Lat, 4, shrNum, False, False)
+        dblLatRad = DMSToRad(str83Lat)
+        RadToDMS(dblLatRad, str83Lat, 4, shrNum, False, False)
         str83Lon = LTrim(Mid(strGETMSG, InStr(1, strGETMSG, "HPGN datum values:") + 55, 15))
-        sngLon27 = DMSToRad(str83Lon)
-        RadToDMS(sngLon27, str83Lon, 4, shrNum, False, True)
+        dblLonRad = DMSToRad(str83Lon)
+        RadToDMS(dblLonRad, str83Lon, 4, shrNum, False, True)
 
     End Sub
     Public Sub NAVDGravity(ByRef strLat As String, ByRef strLon As String, ByRef strGravity As String, ByRef strGravSigma As String, ByVal intTimeOut As Integer, ByRef ErrMsg As String)

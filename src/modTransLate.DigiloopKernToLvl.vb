@@ -33,7 +33,7 @@ Partial Module modTransLate
         Dim DateToday As Date = Today
         Dim arrObsHt(999) As String
         Dim arrInitials(999) As String
-        Dim AbsFileName As String = ""
+        Dim InstInfo As String = ""
         Dim strRodRecord As String = ""
         Dim sngRodConst1, sngRodConst2 As Double
         Dim intGetIBench As Short
@@ -103,12 +103,12 @@ Partial Module modTransLate
         If UBound(EquipArray) = 6 Then
             IntSerial(0) = EquipArray(2)
             dlglvldefaults.txtInstSerial.Text = EquipArray(2)
-            Call GetInstData(IntSerial(0), AbsFileName, DateToday, ErrMsg)
-            If AbsFileName <> "" Then
-                ' AbsFileName is a fixed-column record: the instrument code sits at 11-13 and
+            Call GetInstData(IntSerial(0), InstInfo, DateToday, ErrMsg)
+            If InstInfo <> "" Then
+                ' InstInfo is a fixed-column record: the instrument code sits at 11-13 and
                 ' the stadia factor at 78-80.
-                dlglvldefaults.txtInstCode.Text = Mid(AbsFileName, 11, 3)
-                dlglvldefaults.txtStadiaF.Text = Mid(AbsFileName, 78, 3)
+                dlglvldefaults.txtInstCode.Text = Mid(InstInfo, 11, 3)
+                dlglvldefaults.txtStadiaF.Text = Mid(InstInfo, 78, 3)
             End If
             strTempScale = dlglvldefaults.cboTempScale.Text
             RodOneSerial(0) = EquipArray(3)

@@ -28,7 +28,7 @@ Partial Module modTransLate
         Dim StartTemp As Single
         Dim EndTemp As Single
         Dim ASR As Double
-        Dim IntCode As String = ""
+        Dim InstInfo As String = ""
         Dim CollTime As String = ""
         Dim BSRead As Double
         Dim BSNum As Short
@@ -150,12 +150,12 @@ Partial Module modTransLate
 
             IntSerial(0) = RawArray(11)
 
-            GetInstData(IntSerial(0), IntCode, CDate2, ErrMsg)
+            GetInstData(IntSerial(0), InstInfo, CDate2, ErrMsg)
             Dlglvldefaults.txtInstSerial.Text = IntSerial(0)
 
-            If IntCode <> "" Then
-                Dlglvldefaults.txtInstCode.Text = Mid(IntCode, 11, 3)
-                Dlglvldefaults.txtStadiaF.Text = Mid(IntCode, 78, 3)
+            If InstInfo <> "" Then
+                Dlglvldefaults.txtInstCode.Text = Mid(InstInfo, 11, 3)
+                Dlglvldefaults.txtStadiaF.Text = Mid(InstInfo, 78, 3)
             End If
 
 

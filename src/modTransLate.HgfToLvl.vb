@@ -22,7 +22,7 @@ Partial Module modTransLate
 		Dim tLSN As String = ""
 		Dim tDate As String = ""
 		Dim tDateVal As Date
-		Dim PointFromDesFile As Short
+		Dim intError As Short
 		Dim tPMCode As Short
 		Dim tVMtd As String = ""
 		Dim tCS As Short
@@ -123,10 +123,10 @@ Partial Module modTransLate
 					If DesFile <> "" Then
 						ClearDescVariable()
 						
-						Call ReadRecord(DesFile, PointFromDesFile, tPN)
-						' The time zone is looked up only when ReadRecord sets PointFromDesFile to
+						Call ReadRecord(DesFile, intError, tPN)
+						' The time zone is looked up only when ReadRecord sets intError to
 						' 0.
-						If PointFromDesFile = 0 Then
+						If intError = 0 Then
 							tDateVal = CnvDt2(tDate)
 							GetTZ(Desc.Country, Desc.State, Desc.County, tDateVal, tSTZ, tTZ, AnswerTZ, ErrMsg)
 							If Trim(tSTZ) <> "" Then dlglvldefaults.cboTimeZone.Text = tSTZ

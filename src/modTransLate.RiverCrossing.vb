@@ -47,8 +47,8 @@ Partial Module modTransLate
         Dim strInstExt As String = ""
         Dim SectDist As Single
         Dim strLine As String = ""
-        Dim strThisInst As String = ""
-        Dim PrevTelescope As String = ""
+        Dim strRod1 As String = ""
+        Dim strRod2 As String = ""
         Dim strCol As String = ""
         Dim strBbkDir As String = ""
         Dim strAmp As String = ""
@@ -61,7 +61,7 @@ Partial Module modTransLate
         Dim Telescope As String = ""
         Dim RiverCrossingRes As String = ""
         Dim RiverCrossingResB As String = ""
-        Dim strSegment As String = ""
+        Dim strRodRec As String = ""
         Dim RodSide As Short
 
         '------------------------------------ Setup -------------------------------------
@@ -226,30 +226,30 @@ Partial Module modTransLate
                     If Mid(strInstExt, 62, 2) = "CM" Then RodFactor = 100
 
                     'Get rod data if new rod name encountered (prevent unnecessary file operations)
-                    If strThisInst <> Mid(strInstExt, 26, 8) Then 'New rod name encountered
+                    If strRod1 <> Mid(strInstExt, 26, 8) Then 'New rod name encountered
 
                         bln1stBS = True
-                        strThisInst = Mid(strInstExt, 26, 8)
+                        strRod1 = Mid(strInstExt, 26, 8)
 
                         RodSide = 1
 
-                        Call GetRodData(strThisInst, RodSide, strSegment, ErrMsg)
+                        Call GetRodData(strRod1, RodSide, strRodRec, ErrMsg)
 
                         If ErrMsg <> "" Then GoTo RiverCrossingErr
                     End If
 
 
                     'Check for another rod data
-                    If Trim(PrevTelescope) <> Trim(Mid(strInstExt, 46, 8)) Then 'Check against preceding second rod name
+                    If Trim(strRod2) <> Trim(Mid(strInstExt, 46, 8)) Then 'Check against preceding second rod name
 
                         bln1stBS = True
-                        PrevTelescope = Mid(strInstExt, 46, 8)
+                        strRod2 = Mid(strInstExt, 46, 8)
 
                         ' A blank second rod name skips the lookup, but bln1stBS is still reset.
-                        If Trim(PrevTelescope) <> "" Then
+                        If Trim(strRod2) <> "" Then
 
                             RodSide = 2
-                            Call GetRodData(PrevTelescope, RodSide, strSegment, ErrMsg)
+                            Call GetRodData(strRod2, RodSide, strRodRec, ErrMsg)
 
                         End If
 

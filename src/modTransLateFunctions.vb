@@ -41,9 +41,9 @@ Partial Module modTransLate
 		Dim ArrLvl() As String
 		Dim ArrX() As String
 		Dim ArrY() As String
-		Dim ji As Date = Today
+		Dim dtObs As Date = Today
 		Dim temp, FNum As Short
-		Dim InstName As String = ""
+		Dim InstInfo As String = ""
 		Dim T2 As Short
 		Dim rl As Integer
 		Dim CorResult As String = ""
@@ -52,7 +52,7 @@ Partial Module modTransLate
 		Dim ThisComment As String = ""
 		Dim BMHt As String = ""
 		Dim sLine As String = ""
-		Dim rodname As String = ""
+		Dim RodRec As String = ""
 		Dim strFileType As String = ""
 		Dim sTempScale As String = ""
 		Dim AllUnits As String = ""
@@ -156,7 +156,7 @@ Partial Module modTransLate
 							' The field is reordered into DateUsed as YYMMDD, e.g. "031524" gives
 							' "240315", which is then read as a date whatever the culture.
 							DateUsed = Right(ArrLvl(1), 2) & Left(ArrLvl(1), 4)
-							ji = Date.ParseExact(DateUsed, "yyMMdd", Globalization.CultureInfo.InvariantCulture)
+							dtObs = Date.ParseExact(DateUsed, "yyMMdd", Globalization.CultureInfo.InvariantCulture)
 							line1 = Trim(ArrLvl(2))
 							If IsNumeric(line1) Then
 								' A numeric observer is an index into the Observers.txt tables, so
@@ -196,16 +196,16 @@ Partial Module modTransLate
 							' Codes are looked up only when blank, so values already on the dialog
 							' are kept. Chars 11-13 of the returned name form the code.
 							If Trim(dlglvldefaults.txtInstCode.Text) = "" Then
-								GetInstData(Trim(ArrLvl(1)), InstName, ji, ErrMsg)
-								dlglvldefaults.txtInstCode.Text = VB.Mid(InstName, 11, 3)
+								GetInstData(Trim(ArrLvl(1)), InstInfo, dtObs, ErrMsg)
+								dlglvldefaults.txtInstCode.Text = VB.Mid(InstInfo, 11, 3)
 							End If
 							If Trim(dlglvldefaults.txtRod1Code.Text) = "" Then
-								GetRodData(Trim(ArrLvl(3)), 1, rodname, ErrMsg)
-								dlglvldefaults.txtRod1Code.Text = VB.Mid(rodname, 11, 3)
+								GetRodData(Trim(ArrLvl(3)), 1, RodRec, ErrMsg)
+								dlglvldefaults.txtRod1Code.Text = VB.Mid(RodRec, 11, 3)
 							End If
 							If Trim(dlglvldefaults.txtRod2Code.Text) = "" Then
-								GetRodData(Trim(ArrLvl(4)), 1, rodname, ErrMsg)
-								dlglvldefaults.txtRod2Code.Text = VB.Mid(rodname, 11, 3)
+								GetRodData(Trim(ArrLvl(4)), 1, RodRec, ErrMsg)
+								dlglvldefaults.txtRod2Code.Text = VB.Mid(RodRec, 11, 3)
 							End If
 
 							PrintIRec(temp, ThisComment, sTempScale)

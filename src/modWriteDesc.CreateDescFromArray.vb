@@ -3,7 +3,7 @@ Imports VB = Microsoft.VisualBasic
 Partial Module modWriteDesc
 
     Public Sub CreateDescFromArrayData(strDesFName As String, ByRef arrPids() As String, ByRef arrIDBData() As String, ByRef arrIDBVData() As String, ByRef arrIDBText() As String, ByRef ErrMsg As String)
-        Dim JustVerifyOK As Boolean
+        Dim blnNewDesc As Boolean
         Dim i As Integer, j As Integer
         Dim strText As String = ""
         Dim strPid As String = ""
@@ -143,7 +143,7 @@ Partial Module modWriteDesc
 
             ' A record is written for every valid PID, even one with no matching data row; any
             ' error text stops the whole run, so ErrMsg must be empty on entry.
-            WriteRecord(strDesFName, SS, JustVerifyOK, ErrMsg)
+            WriteRecord(strDesFName, SS, blnNewDesc, ErrMsg)
             If ErrMsg <> "" Then
                 Exit Sub
             End If

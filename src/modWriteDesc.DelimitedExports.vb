@@ -189,7 +189,7 @@ ErrHandler:
         Dim UtmConv As Double
         Dim Lat As Double
         Dim Lon As Double
-        Dim LatDMS As String = ""
+        Dim ConvDMS As String = ""
         Dim Num As Short
         Dim OldUSNG As String = ""
         'OldUSNGex is a character variable in the form GZD digraph easting northing such as 18SUJ23490210.
@@ -340,8 +340,8 @@ ErrHandler:
                 Print(F2, CombFactor.ToString("0.00000000") & "|")
             End If
             If arrItem(43) = 1 Then
-                RadToDMS(Conv, LatDMS, 2, 1, False, False)
-                Print(F2, LatDMS & "|")
+                RadToDMS(Conv, ConvDMS, 2, 1, False, False)
+                Print(F2, ConvDMS & "|")
             End If
         End If
         If arrItem(44) = 1 Then
@@ -354,8 +354,8 @@ ErrHandler:
                 Print(F2, CombFactor.ToString("0.00000000") & "|")
             End If
             If arrItem(47) = 1 Then
-                RadToDMS(UtmConv, LatDMS, 2, 1, False, False)
-                Print(F2, LatDMS & "|")
+                RadToDMS(UtmConv, ConvDMS, 2, 1, False, False)
+                Print(F2, ConvDMS & "|")
             End If
         End If
         'N.AM. Land Datum 1927 Latitude N.AM. Land Datum 1927 Longitude

@@ -396,9 +396,9 @@ Ex:
 
         'For HSCtr - get Accession for current SSNum        
 
-        Dim RecNum As Short
+        Dim intError As Short
 
-        ReadRecord(DesFile, RecNum, 0)
+        ReadRecord(DesFile, intError, 0)
 
         Return ""
 
@@ -425,9 +425,9 @@ Ex:
 
         'For nbchts - get name of the part where desig was found
 
-        Dim RecNum As Short
+        Dim intError As Short
 
-        ReadRecord(DesFile, RecNum, 0)
+        ReadRecord(DesFile, intError, 0)
 
         Return ""
 

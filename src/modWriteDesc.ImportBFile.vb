@@ -317,7 +317,7 @@ Partial Module modWriteDesc
     ''' </summary>
     Public Sub UpdatePosByOpusBfile(BFileName As String, ByRef intPosUpdated As Integer, ByRef intOUpdt As Integer, ByRef intGUpdt As Integer, ByRef intEUpdt As Integer, ByRef ErrMsg As String)
         Dim AryBFile(0) As String
-        Dim blnWriteIt As Boolean
+        Dim blnNewDesc As Boolean
         Dim ctr1 As Integer
         Dim intReadErr As Integer
         Dim strFileType As String = ""
@@ -369,7 +369,7 @@ Partial Module modWriteDesc
                             End If
                         End If
                         ' The record is written back even when no field changed.
-                        Call WriteRecord(DesFile, recnum, blnWriteIt, ErrMsg)
+                        Call WriteRecord(DesFile, recnum, blnNewDesc, ErrMsg)
                     End If
             End Select
         Next

@@ -12,7 +12,7 @@ Partial Module modWriteDesc
         Dim tBuff As String, SDF As clsSDF
         Dim tempPID As Integer
         Dim strStateCode As String
-        Dim bolIgnoreError As Boolean
+        Dim blnNewDesc As Boolean
 
         strStateCode = ""
         ErrMsg = ""
@@ -80,7 +80,7 @@ Partial Module modWriteDesc
             Desc.SpellCheck = "N"
             Desc.NeighborRun = "N"
 
-            WriteRecord(strDesFName, tempPID, bolIgnoreError, ErrMsg) 'pass in the desc file number that we want to write to in strDesFName
+            WriteRecord(strDesFName, tempPID, blnNewDesc, ErrMsg) 'pass in the desc file number that we want to write to in strDesFName
 
         Next
         ' The index is rebuilt once, after every record has been written.

@@ -332,10 +332,10 @@ errhand:
         Dim Az21 As Double
         Dim Az12 As Double
         Dim Distance As Double
-        Dim strAz21 As String = ""
-        Dim cSSNum As String = ""
+        Dim ErrMsg As String = ""
+        Dim strAz12 As String = ""
         Dim strSurfCat As String = ""
-        Dim RecNum As Short
+        Dim intError As Short
         Dim CurRecNum As Short
         Dim RecCount As Short
         Dim Reclen As Integer
@@ -373,11 +373,11 @@ errhand:
                     ' Both longitudes are negated unless this station's Hemi2 is "E". The hub's
                     ' sign therefore follows each station, not the hub.
                     If Desc.Hemi2 = "E" Then
-                        GeoInv2(HubLat, HubLong, Lat, Lng, Az12, Az21, Distance, strAz21)
+                        GeoInv2(HubLat, HubLong, Lat, Lng, Az12, Az21, Distance, ErrMsg)
                     Else
-                        GeoInv2(HubLat, -HubLong, Lat, -Lng, Az12, Az21, Distance, strAz21)
+                        GeoInv2(HubLat, -HubLong, Lat, -Lng, Az12, Az21, Distance, ErrMsg)
                     End If
-                    RadToDMS(Az12, cSSNum, 4, 1, True, True)
+                    RadToDMS(Az12, strAz12, 4, 1, True, True)
                     If Distance > 1 And Distance < 10000 Then
                         ' A designation containing " AZ " takes precedence over " RM ", and both
                         ' take precedence over SurfCat "L".
@@ -401,7 +401,7 @@ errhand:
                                 ' For example, 1534.2 is written as "1.534KM".
                                 arrBoxScr(k) = Desc.Pid & strSurfCat & Fmt(Distance / 1000, "###0.000") & "KM"
                             End If
-                            arrBoxScr(k) = arrBoxScr(k) & cSSNum & Left$(Desc.Designation, 30)
+                            arrBoxScr(k) = arrBoxScr(k) & strAz12 & Left$(Desc.Designation, 30)
                         End If
                     End If
                 End If
@@ -409,7 +409,7 @@ errhand:
 
             FileClose(CurRecNum)
             ' The loop overwrote Desc, so the hub record is read back.
-            ReadRecord(DesFile, RecNum, HubSSNum)
+            ReadRecord(DesFile, intError, HubSSNum)
         End If
         Exit Sub
 

@@ -175,7 +175,7 @@ ReadRecordErr:
 		Dim lngStartup As Integer
 		Dim MyFileLength As Integer
 		Dim FN As Short
-		Dim S As Double
+		Dim BkAz As Double
 		Dim AZ As Double
 		Dim x As Integer
 		Dim intX As Integer
@@ -221,7 +221,7 @@ ReadRecordErr:
 			FileGet(FN, Desc, x)
 			LatR(x) = DMSToRad(Desc.Latitude)
 			LonR(x) = DMSToRad(Desc.Longitude)
-			GeoInv2(LatR(0), LonR(0), LatR(x), LonR(x), AZ, S, DistAZ(x), ErrMsg)
+			GeoInv2(LatR(0), LonR(0), LatR(x), LonR(x), AZ, BkAz, DistAZ(x), ErrMsg)
 			If ErrMsg <> "" Then GoTo ReadRecLatLonErr
 		Next x
 		
