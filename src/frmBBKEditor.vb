@@ -666,7 +666,6 @@ ErrorHandler:
 
 	End Sub
 
-	'UPGRADE_WARNING: Event frmBBKEditor.Activate may fire when form is initialized. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
 	Private Sub frmBBKEditor_Activated(ByVal Sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
 		' Items(1) shows the Insert state and Items(0) shows Num Lock.
 		' Where the platform can't report the Insert state (Mono) the error is passed by and

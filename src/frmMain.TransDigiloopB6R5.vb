@@ -212,7 +212,6 @@ Bad:
         End If
 
         'Determine output file attributes
-        'UPGRADE_WARNING: Couldn't resolve default property of object dlglvldefaults.Tag. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
         dlglvldefaults.ShowDialog()
         ' By this point an existing .lvl has already been sent to the Recycle Bin. Cancelling the
         ' defaults dialog, which leaves Tag empty, therefore ends with no .lvl file at all.
@@ -371,7 +370,6 @@ Bad:
 
         '
         'Determine output file attributes
-        'UPGRADE_WARNING: Couldn't resolve default property of object dlglvldefaults.Tag. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
         dlglvldefaults.ShowDialog()
         If dlglvldefaults.Tag = "" Then Exit Sub
 
@@ -431,7 +429,6 @@ Bad:
 
 
     Private Sub mnuTransHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTransHelp.Click
-        'UPGRADE_WARNING: SendKeys has new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="memory"'
         SendKeys.Send("{F1}")
     End Sub
 

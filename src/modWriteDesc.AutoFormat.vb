@@ -156,34 +156,27 @@ Partial Module modWriteDesc
 						' Two decimals are shown only when the entered number had two. For 20 MI:
 						' 20 * 1.609 = 32.18, which gives "MI (32.2 KM)".
 						If NumDec(LastWord, True) = 2 Then 'check for user entered decimals
-							'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
 							strAbb = "MI (" & (Val(LastWord) * 1.609).ToString("####0.00") & " KM)"
 						Else
-							'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
 							strAbb = "MI (" & (Val(LastWord) * 1.609).ToString("####0.0") & " KM)"
 						End If
 					' The sentence-ending period is kept after the parenthesis.
 					Case "MILES."
 						'put a decimal in the metric generated
 						If NumDec(LastWord, True) = 2 Then 'check for user entered decimals
-                            'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             strAbb = "MI (" & (Val(LastWord) * 1.609).ToString("####0.00") & " KM)."
                         Else
-                            'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             strAbb = "MI (" & (Val(LastWord) * 1.609).ToString("####0.0") & " KM)."
                         End If
                     ' For 10 KM: 10 / 1.609 = 6.2, which gives "KM (6.2 MI)".
                     Case "KM", "KILOMETER", "KILOMETERS", "KILOMETER,", "KILOMETERS,", "KM,"
                         If NumDec(LastWord, True) = 2 Then 'check for user entered decimals
-                            'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             strAbb = "KM (" & (Val(LastWord) / 1.609).ToString("####0.00") & " MI)"
                         Else
-                            'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             strAbb = "KM (" & (Val(LastWord) / 1.609).ToString("####0.0") & " MI)"
                         End If
                     ' For 100 YDS: 100 / 1.0936 = 91.4, which gives "YDS (91.4 M)".
                     Case "YDS", "YARDS", "YDS,", "YARDS,"
-						'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
 						strAbb = "YDS (" & (Val(LastWord) / 1.09361111111111).ToString("###0.0") & " M)"
                     Case "FT", "FEET", "FT,", "FEET,", "FOOT", "FOOT,", "FT."
                         ' Under one foot the size is shown in whole centimetres: 0.5 FT gives 15
@@ -191,7 +184,6 @@ Partial Module modWriteDesc
                         If Val(LastWord) < 1 Then
                             strAbb = "FT (" & (Val(LastWord) / 0.0328083333333333).ToString("###0") & " CM)"    'whole centimeters
                         Else
-                            'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             strAbb = "FT (" & (Val(LastWord) / 3.28083333333333).ToString("###0.0") & " M)"
                         End If
                     ' The unit is converted only after one of these words, so the word IN used as
@@ -200,47 +192,34 @@ Partial Module modWriteDesc
                     Case "IN.", "IN", "IN,", "INCH,", "INCH" 'Inches: only convert when the word before inches is a, an, the etc.
                         If Trim(B4LastWord) = "A" Or Trim(B4LastWord) = "AN" Or Trim(B4LastWord) = "THE" _
                         Or Trim(B4LastWord) = "IS" Or Trim(B4LastWord) = "DOUBLE" Or Trim(B4LastWord) = "TRIPLE" Or Trim(B4LastWord) = "ABOUT" Then
-                            'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             If Val(LastWord) < 2 Then
-                                'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                                 strAbb = "INCH (" & (Val(LastWord) * 25.4).ToString("#0") & " MM)"
                             Else
-                                'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                                 strAbb = "INCH (" & (Val(LastWord) * 2.54).ToString("#0") & " CM)"
                             End If
                         End If
                     Case "INCHES", "INCHES,"
-                        'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         strAbb = "INCHES (" & (Val(LastWord) * 2.54).ToString("#0") & " CM)"
                     Case Is = "INCHES." 'add .
-                        'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         strAbb = "INCHES (" & (Val(LastWord) * 2.54).ToString("#0") & " CM)."
                     Case "M.", "MT", "METER", "METERS", "M,", "MT,", "METER,", "METERS,"
-                        'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         strAbb = "M (" & (Val(LastWord) * 3.28083333333333).ToString("###0.0") & " FT)"
                         ' The table lookup below now searches for "M" instead of the spelled-out
                         ' word.
                         NewStateAbb = "M"
                     Case "M"
-                        'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         If Mid(LastWord, 4, 1) <> "-" Then strAbb = "M (" & (Val(LastWord) * 3.28083333333333).ToString("###0.0") & " FT)"
                     Case "CM", "CM,", "CENTIMETERS" 'whole centimeters
-                        'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         If Val(LastWord) < 3.9 Or PrevWord = "A" Or PrevWord = "AN" Or PrevWord = "THE" Then
-                            'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             strAbb = "CM (" & (Val(LastWord) / 2.54).ToString("#0") & " INCH)"
                         Else
-                            'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             strAbb = "CM (" & (Val(LastWord) / 2.54).ToString("#0") & " INCHES)"
                         End If
                     Case "MM", "MM," 'add the inch conversion to MM.
-                        'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         If Val(LastWord) > 50 Then
-                            'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             strAbb = strAbb & " (" & (Val(LastWord) / 25.4).ToString("#0") & " INCH)"
                         Else
                             'Add the fraction of an inch so speech verification will work better (easier to read)
-                            'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             intSixteenths = CInt(Val(LastWord) / 1.5875)
                             Select Case intSixteenths
                                 Case 1, 3, 5, 7, 9, 11, 13, 15
@@ -278,38 +257,28 @@ Partial Module modWriteDesc
                 ' 12.7, which gives " (13 MM)".
                 If Val(strJunk) > 0 Then 'Add the equivalent inches or mms onto the lastword
                     If InStr(1, strAbb, "-IN") > 0 Or InStr(1, strAbb, "-INCH") > 0 Then
-                        'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         If Val(strJunk) < 1 Then 'whole millimeters instead of .5mm
-                            'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             strAbb = strAbb & " (" & (Val(strJunk) * 25.4).ToString("#0") & " MM)"
                         Else
-                            'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             strAbb = strAbb & " (" & (Val(strJunk) * 2.54).ToString("#0") & " CM)"
                         End If
                     ElseIf InStr(1, strAbb, "-MM") > 0 Then 'For the last word add the equivalent inches
-                        'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         strAbb = strAbb & " (" & (Val(strJunk) / 25.4).ToString("#0") & " INCH"
-                        'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         If Val(strJunk) < 39 Or PrevWord = "A" Or PrevWord = "AN" Or PrevWord = "THE" Then
                             strAbb = strAbb & ")"
                         Else
                             strAbb = strAbb & "ES)"
                         End If
                     ElseIf InStr(1, strAbb, "-CM,") > 0 Then 'For the last word add the equivalent inches
-                        'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         strAbb = Replace(strAbb, "-CM,", "-CM") & " (" & (Val(strJunk) / 2.54).ToString("#0") & " INCH"
-                        'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         If Val(strJunk) < 3.9 Then
                             strAbb = strAbb & "),"
                         Else
                             strAbb = strAbb & "ES),"
                         End If
                     Else
-                        'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                         If Val(LastWord) > 0 And strAbb = "CM" Then 'add the inches to CM
-                            'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             strAbb = strAbb & " (" & (Val(LastWord) / 2.54).ToString("#0") & " INCH"
-                            'UPGRADE_WARNING: Val() was upgraded to Val(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
                             If Val(LastWord) < 3.9 Or PrevWord = "A" Or PrevWord = "AN" Or PrevWord = "THE" Then
                                 strAbb = strAbb & ")"
                             Else

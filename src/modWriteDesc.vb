@@ -92,7 +92,6 @@ Partial Module modWriteDesc
 		Dim MyFileLength As Integer
 		Dim lngStartup As Integer
 		Dim FileNum As Short
-		'UPGRADE_WARNING: Get has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="092D9435-7FBE-4241-B1E2-1C824F9B6718"'
 		
 		lngStartup = Len(Desc)
 		MyFileLength = FileLen(DesFName) / lngStartup
@@ -132,7 +131,6 @@ ReadRecordErr:
 		On Error GoTo ReadRecordErr
 		'File empty
 		intE = 1
-		'UPGRADE_WARNING: Get has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="092D9435-7FBE-4241-B1E2-1C824F9B6718"'
 		
 		lngStartup = Len(Desc)
 		MyFileLength = FileLen(DesFile) / lngStartup
@@ -185,7 +183,6 @@ ReadRecordErr:
 		
 		On Error GoTo ReadRecLatLonErr
 		ErrMsg = ""
-		'UPGRADE_WARNING: Get has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="092D9435-7FBE-4241-B1E2-1C824F9B6718"'
 		
 		lngStartup = Len(Desc)
 		MyFileLength = FileLen(DesFile) / lngStartup
