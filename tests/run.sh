@@ -19,18 +19,27 @@ cd "$HOME"
 # The verdict is read from the results file, since Mono's runner may crash on its way out after
 # the last test has finished. It may also hang there, unloading the tests' domain (a Timer thread
 # aborted mid-sort, and Environment.Exit waiting on the unload): then it is stopped a minute after
-# "Finished:", and the verdict is counted from the per-test lines that -verbose printed.
+# "Finished:", and the verdict is counted from the per-test lines that -verbose printed. A runner
+# that the runtime aborted (Mono's crash report may then hang), or that printed nothing for ten
+# minutes, is stopped too. libgdiplus may free a font twice when the finalizer and the UI thread
+# both use fonts, so a run that the runtime aborted is made once more; a second abort fails.
 set +e
-log="$HOME/runner.log"
-(xvfb-run -a mono "$runner" "$out/Melvolio.Tests.dll" -noshadow -parallel none -verbose -xml "$HOME/results.xml" "$@"
- echo $? >"$HOME/rc") 2>&1 | tee "$log" & tests=$!
-left=60
-while [ ! -f "$HOME/rc" ] && [ "$left" -gt 0 ]; do
-  sleep 1
-  grep -q "^  Finished:" "$log" && left=$((left - 1))
+for attempt in 1 2; do
+  log="$HOME/runner$attempt.log"
+  rm -f "$HOME/rc" "$HOME/results.xml"
+  (xvfb-run -a mono "$runner" "$out/Melvolio.Tests.dll" -noshadow -parallel none -verbose -xml "$HOME/results.xml" "$@"
+   echo $? >"$HOME/rc") 2>&1 | tee "$log" & tests=$!
+  left=60 idle=0 size=0
+  while [ ! -f "$HOME/rc" ] && [ "$left" -gt 0 ] && [ "$idle" -lt 600 ]; do
+    sleep 1
+    grep -q -e "^  Finished:" -e "Native Crash Reporting" "$log" && left=$((left - 1))
+    now=$(stat -c %s "$log"); [ "$now" = "$size" ] && idle=$((idle + 1)) || idle=0; size=$now
+  done
+  [ -f "$HOME/rc" ] || { echo "runner hung or aborted: stopped"; pkill -f "$out/Melvolio.Tests.dll"; }
+  wait $tests
+  grep -q "^  Finished:" "$log" || ! grep -q "Native Crash Reporting" "$log" && break
+  [ "$attempt" = 1 ] && echo "the runtime aborted: the tests run once more"
 done
-[ -f "$HOME/rc" ] || { echo "runner hung on its way out: stopped"; pkill -f "$out/Melvolio.Tests.dll"; }
-wait $tests
 rc=$(cat "$HOME/rc" 2>/dev/null)
 attr() { grep -o "<assembly [^>]*" "$HOME/results.xml" 2>/dev/null | grep -o " $1=\"[0-9]*\"" | grep -o "[0-9]*"; }
 passed=$(attr passed); failed=$(attr failed); errors=$(attr errors)

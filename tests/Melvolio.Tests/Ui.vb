@@ -46,6 +46,10 @@ Public Module Ui
         Dim err As Exception = Nothing
         Main.Invoke(New MethodInvoker(Sub()
                                           Try
+                                              ' Earlier steps' fonts are finalized while this thread waits:
+                                              ' libgdiplus frees them unsafely while another thread uses fonts.
+                                              GC.Collect()
+                                              GC.WaitForPendingFinalizers()
                                               action()
                                           Catch ex As Exception
                                               err = ex
@@ -120,6 +124,12 @@ Public Module Ui
     Private Sub Tick(sender As Object, e As EventArgs)
         Dim forms = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso x.Modal).ToList()
         For Each f In forms
+            ' Mono's file dialog makes thumbnails of a folder's pictures on a thread that waits on this one,
+            ' and deadlocks if the dialog closes meanwhile: a file dialog is answered after half a second.
+            If FileDialogOf(f) IsNot Nothing Then
+                If Not seen.ContainsKey(f) Then seen(f) = Now
+                If (Now - seen(f)).TotalSeconds < 0.5 Then Continue For
+            End If
             Dim act As Action(Of Form) = Nothing
             SyncLock answers
                 Dim i = answers.FindIndex(Function(a) a.Key(f))
@@ -129,6 +139,7 @@ Public Module Ui
                 End If
             End SyncLock
             If act IsNot Nothing Then
+                seen.Remove(f)
                 act(f)
                 Continue For
             End If
