@@ -22,7 +22,9 @@ cd "$HOME"
 # "Finished:", and the verdict is counted from the per-test lines that -verbose printed. A runner
 # that the runtime aborted (Mono's crash report may then hang), or that printed nothing for ten
 # minutes, is stopped too. libgdiplus may free a font twice when the finalizer and the UI thread
-# both use fonts, so a run that the runtime aborted is made once more; a second abort fails.
+# both use fonts, so a run that the runtime aborted is made once more; a second abort fails. A
+# larger nursery makes the collections, and so the finalizer's runs among the steps, fewer.
+export MONO_GC_PARAMS=nursery-size=64m
 set +e
 for attempt in 1 2; do
   log="$HOME/runner$attempt.log"
@@ -35,7 +37,7 @@ for attempt in 1 2; do
     grep -q -e "^  Finished:" -e "Native Crash Reporting" "$log" && left=$((left - 1))
     now=$(stat -c %s "$log"); [ "$now" = "$size" ] && idle=$((idle + 1)) || idle=0; size=$now
   done
-  [ -f "$HOME/rc" ] || { echo "runner hung or aborted: stopped"; pkill -f "$out/Melvolio.Tests.dll"; }
+  [ -f "$HOME/rc" ] || { echo "runner hung or aborted: stopped"; pkill -KILL -f "^mono .*$out/Melvolio.Tests.dll"; }
   wait $tests
   grep -q "^  Finished:" "$log" || ! grep -q "Native Crash Reporting" "$log" && break
   [ "$attempt" = 1 ] && echo "the runtime aborted: the tests run once more"
