@@ -41,6 +41,8 @@ for attempt in 1 2; do
   wait $tests
   grep -q "^  Finished:" "$log" || ! grep -q "Native Crash Reporting" "$log" && break
   [ "$attempt" = 1 ] && echo "the runtime aborted: the tests run once more"
+  # The tests find their uploads by name, so those of the aborted run go.
+  rm -rf "$HOME/uploads"/*
 done
 rc=$(cat "$HOME/rc" 2>/dev/null)
 attr() { grep -o "<assembly [^>]*" "$HOME/results.xml" 2>/dev/null | grep -o " $1=\"[0-9]*\"" | grep -o "[0-9]*"; }
