@@ -73,6 +73,8 @@ Partial Public Class frmMain
         Call frmDataSet.SetUpForm(CurrentDirectory)
         frmDataSet.Tag = ""
         frmDataSet.ShowDialog()
+        ' Only OK sets Tag to "Okay"; a cancelled or closed dialog writes no header.
+        If frmDataSet.Tag <> "Okay" Then Return
 
         ' DateString is month-day-year with four-digit year. Its pieces are rearranged into year,
         ' month, day for the header's date field.
@@ -179,6 +181,8 @@ ErrHandler:
         SaveSetting(My.Application.Info.Title, "Settings", "LastDirectory", strPath)
         Me.Text = My.Application.Info.Title & "     " & RstObsFile
 
+        ' Only OK sets Tag to "Okay"; closing with the window button leaves it as it was.
+        frmRstGenInfo.Tag = ""
         frmRstGenInfo.ShowDialog()
 
         ' Records are built only when the dialog returns "Okay". Otherwise nothing is written, but

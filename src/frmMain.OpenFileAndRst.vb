@@ -301,6 +301,7 @@ Partial Public Class frmMain
         Response = MsgBox("Add new observations?", vbYesNo)
         If Response = vbYes Then
             With frmRstGenInfo
+                .Tag = ""
                 .ShowDialog()
                 If .Tag = "Okay" Then
                     Make90Records(strData)
@@ -345,6 +346,7 @@ ErrHandler:
 
         On Error GoTo ErrHandler
 
+        frmRstGenInfo.Tag = ""
         frmRstGenInfo.ShowDialog()
         ' An empty Tag means the dialog was cancelled.
         If frmRstGenInfo.Tag = "" Then Exit Sub

@@ -50,6 +50,12 @@ Public Class FileJobsTests
                                            End Sub)
         Ui.Run(Sub() Ui.Main.mnuFileNewHgz.PerformClick())
         Assert.Equal("XY", code)
+        ' A cancelled project dialog writes no header.
+        Assert.False(File.Exists(Path.Combine(dir, "new.hgz")))
+        Ui.PickFile(Path.Combine(dir, "new.hgz"))
+        Ui.PickFile(Path.Combine(dir, "proj.bbk"))
+        Ui.Answer(Of Melvolio.frmDataSet)(Sub(f) f.cmdOkay.PerformClick())
+        Ui.Run(Sub() Ui.Main.mnuFileNewHgz.PerformClick())
         Dim head = File.ReadAllLines(Path.Combine(dir, "new.hgz"))(0)
         Assert.StartsWith("000010*XY*VERTOBS MDOT  MARYLAND DEPARTMENT", head)
     End Sub
@@ -104,6 +110,15 @@ Public Class FileJobsTests
         Dim lines = File.ReadAllLines(rst)
         Assert.Equal(before + 3, lines.Length)
         Assert.Contains(lines, Function(l) l.Contains("K 512 RESET 2"))
+        ' Closing the dialog with its window button adds nothing, though OK ended it last time.
+        Ui.Reset()
+        Ui.PickFile(rst)
+        CancelFile()
+        Ui.Press("Add new observations?", "Yes")
+        Ui.Answer(Of Melvolio.frmRstGenInfo)(Sub(f) f.Close())
+        Ui.Run(Sub() Ui.Main.mnuFileOpenRst.PerformClick())
+        Assert.DoesNotContain("Done!", Ui.Messages)
+        Assert.Equal(lines.Length, File.ReadAllLines(rst).Length)
     End Sub
 
     <Fact>

@@ -62,7 +62,7 @@ Public Class StartFormsTests
         ' File > New > .hgz lists the new file with its description file.
         Ui.PickFile(hgz)
         Ui.PickFile(bbk)
-        Ui.Answer(Of Melvolio.frmDataSet)(Sub(f) f.cmdCancel.PerformClick())
+        Ui.Answer(Of Melvolio.frmDataSet)(Sub(f) f.cmdOkay.PerformClick())
         Ui.Run(Sub() Ui.Main.mnuFileNewHgz.PerformClick())
         Dim item As ToolStripItem = Nothing
         Ui.Run(Sub()
