@@ -211,6 +211,8 @@ CancelPressed:
             If Mid(Str, 7, 4) = "*30*" Then
                 Ssn = CShort(Val(Mid(Str, 11, 4)))
                 If Trim$(Mid(Str, 15, 25)) = Trim$(VB.Left(Des(Ssn), 25)) Then 'Check to see if the SSNs and designations match
+                    ' A Mid assignment never lengthens a string, so short lines are padded to 80.
+                    If Len(Str) < 80 Then Str = Str & Space(80 - Len(Str))
                     Mid(Str, 68, 13) = LatLon(Ssn)
                 Else
                     CountSupp += 1

@@ -372,10 +372,10 @@ ErrHandler:
 
             'INSERT TEMPS INTO BBKFILE
             If B > 0 Then
-                ' Columns 50-54 get the upper value and 56-60 the lower, rounded to one decimal,
+                ' Columns 50-54 get the lower value and 56-60 the upper, rounded to one decimal,
                 ' so 23.46 becomes "23.5". The sums are cleared so the next S record starts fresh.
-                Mid(arrLines(I), 50, 5) = Fmt(UpperT, "##0.0")
-                Mid(arrLines(I), 56, 5) = Fmt(LowerT, "##0.0")
+                Mid(arrLines(I), 50, 5) = Fmt(LowerT, "##0.0")
+                Mid(arrLines(I), 56, 5) = Fmt(UpperT, "##0.0")
                 C = C + 1
                 AvgTemp = 0
                 AvgHt = 0

@@ -121,11 +121,16 @@ Public Class ToolsTests
         Ui.Reset()
         Dim dir = Folder()
         Dim hgz = Path.Combine(dir, "sample.hgz")
+        ' Mark 2's line ends at column 67 and mark 3's at column 60, before any position.
+        Dim lines = File.ReadAllLines(hgz)
+        lines(5) = lines(5).Substring(0, 67)
+        lines(6) = lines(6).Substring(0, 60)
+        File.WriteAllText(hgz, String.Join(vbCrLf, lines) & vbCrLf)
         OpenProject(hgz, Path.Combine(dir, "sample.dsc"))
         Click(Ui.Main.mnuAddPos)
         Dim text = File.ReadAllText(hgz)
         Assert.Contains("MT114.48015 AB12353905150765153", text)
-        Assert.Contains("MT113.45662 AB12363905210765119", text)
+        Assert.Contains("MT113.45662" & Space(7) & "3905210765119", text)
         ' Mark 1's designation differs in the .dsc, so it is listed and keeps its position.
         Assert.Contains("MT112.34567 AB12343905120765230", text)
         Assert.Contains(Ui.Messages, Function(m) m.Contains("1  K 512 1998 RESET"))
@@ -261,7 +266,13 @@ Public Class ToolsTests
         Ui.PickFile(Path.Combine(dir, "hh306a.txt"))
         Click(Ui.Main.mnuInsertTempsFromHH306A)
         Assert.Contains("12 Temperatures inserted!", Ui.Messages)
-        Assert.StartsWith("S  1 1.14603  3 0.05 37.99 0.98238  3 0.06 38.11  20.0  18.0 0831", File.ReadAllLines(lvl)(3))
+        ' The upper value (20.0) goes to the upper probe column 56-60, the lower (18.0) to 50-54.
+        Assert.StartsWith("S  1 1.14603  3 0.05 37.99 0.98238  3 0.06 38.11  18.0  20.0 0831", File.ReadAllLines(lvl)(3))
+        ' Correct Upper Probe Temps then moves the upper value only.
+        Type("Correct Upper Probe Temps", "0.5")
+        Ui.PickFile(lvl)
+        Click(Ui.Main.mnuCorrUpperT)
+        Assert.StartsWith("S  1 1.14603  3 0.05 37.99 0.98238  3 0.06 38.11  18.0  20.5 0831", File.ReadAllLines(lvl)(3))
     End Sub
     <Fact>
     Public Sub PredictTempsFillsTheSightTemperatures()
