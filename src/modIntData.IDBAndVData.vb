@@ -207,10 +207,11 @@ Partial Module modIntData
                 j% = j% + 1
             Next
 
-            'UBound here may come out as UBound+1 when data is not present (empty list).
-            If j% + k% > UBound(arrPids) Then Exit For
-            'For empty data file with set of pids, arrPids(k) returns "".
-            If arrPids(k% + j%) = vbNullString Then Exit For
+            ' The block covered indices k to k+99, whatever number of records came back, so the
+            ' list is done when the block reached its last entry.
+            If k% + 99 >= UBound(arrPids) Then Exit For
+            'For empty data file with set of pids, the next block's first entry returns "".
+            If arrPids(k% + 100) = vbNullString Then Exit For
 
             ' Value must not exceed Maximum, or the progress bar throws.
             If blnChangePB Then If k% + j% < frmMain.PB.Maximum Then frmMain.PB.Value = k% + j%

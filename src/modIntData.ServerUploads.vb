@@ -77,19 +77,29 @@ Partial Module modIntData
     Public Sub UploadWithCurl(ByVal strType As String, ByVal strFullPath As String, _
             ByRef strResponse As String, ByRef ErrMsg As String)
 
-        Dim strCmd As String
-        Dim intResp As Integer
+        Dim strArgs As String
+        Dim objCurl As Process
 
+        ' curl is started directly with its arguments, with no command line for a shell to read.
         ' Double quotes are stripped from the type and the path so neither can end its quoted -F
-        ' argument early.
-        strCmd = "curl -F " & Chr(34) & "upload_type=" & Replace(strType, Chr(34), "") & Chr(34) _
+        ' argument early. --fail makes curl exit non-zero when the server rejects the upload.
+        strArgs = "--fail -F " & Chr(34) & "upload_type=" & Replace(strType, Chr(34), "") & Chr(34) _
                 & " -F upload_file=@" & Chr(34) & Replace(strFullPath, Chr(34), "") _
                 & Chr(34) & " https://geodesy.noaa.gov/cgi-bin/dsworld_upload_files.py"
 
         Try
-            ' Shell waits up to 60000 ms for curl. "Success" is set whenever Shell does not throw,
-            ' so it does not depend on what the server answered.
-            intResp = Shell(strCmd, vbMinimizedNoFocus, True, 60000)
+            ' Waits up to 60000 ms for curl. "Success" is set only when curl ends in time with exit
+            ' code 0.
+            objCurl = Process.Start(New ProcessStartInfo("curl", strArgs) With {.UseShellExecute = False, .CreateNoWindow = True})
+            If Not objCurl.WaitForExit(60000) Then
+                objCurl.Kill()
+                ErrMsg = "Upload timed out."
+                Exit Sub
+            End If
+            If objCurl.ExitCode <> 0 Then
+                ErrMsg = "Upload failed (curl exit code " & objCurl.ExitCode.ToString & ")."
+                Exit Sub
+            End If
             strResponse = "Success"
         Catch ex As Exception
             ErrMsg = ex.Message

@@ -452,7 +452,9 @@ Partial Module modTransLate
 
         For i = 1 To UBound(dblA1)
             CompDistHtDiff(dblA1(i), dblA2(i), SepB, dblD1(i), dblC1(i), ErrMsg)
+            If ErrMsg <> "" Then GoTo RiverCrossingErr
             CompDistHtDiff(dblB1(i), dblB2(i), SepA, dblD2(i), dblC2(i), ErrMsg)
+            If ErrMsg <> "" Then GoTo RiverCrossingErr
         Next i
 
         ' Means 

@@ -267,8 +267,8 @@ GetHighestSSNEr:
         ' Takes the first free name from 01_RENUMBER.csv to 99_RENUMBER.csv. If all 99 exist,
         ' sprReno stays empty and opening it raises an error, handled below.
         For ix = 1 To 99
-            If System.IO.File.Exists(sStartFolder + ix.ToString("00") + "_RENUMBER.csv") = False Then
-                sprReno = sStartFolder + (ix).ToString("00") + "_RENUMBER.csv"
+            If System.IO.File.Exists(System.IO.Path.Combine(sStartFolder, ix.ToString("00") + "_RENUMBER.csv")) = False Then
+                sprReno = System.IO.Path.Combine(sStartFolder, (ix).ToString("00") + "_RENUMBER.csv")
                 Exit For
             End If
         Next

@@ -455,4 +455,24 @@ Public Class FileJobsTests
         Assert.StartsWith("River crossing", File.ReadAllText(Path.Combine(dir2, "241215-1arx.rpt")))
         Assert.Contains("*42*24121500010002Q09000900", File.ReadAllText(Path.Combine(dir2, "sample.hgz")))
     End Sub
+
+    <Fact>
+    Public Sub RiverCrossingImportStopsAtASetWithoutAngles()
+        Ui.Reset()
+        Dim d = Folder("sample.hgz", "sample.des")
+        For Each f In {"241215-1a", "241215-1b"}
+            ' Side A was observed in seven sets, so its eighth set has no angles.
+            File.WriteAllLines(Path.Combine(d, f & ".lvl"), File.ReadAllLines(Path.Combine(Ui.AppDir, "data", "river", f & ".lvl")).
+                               Where(Function(l) Not l.StartsWith("Z A FS 3.00000 08")))
+        Next
+        OpenHgz(Path.Combine(d, "sample.hgz"), Path.Combine(d, "sample.des"))
+        Ui.Reset()
+        Reply("1")
+        Ui.Answer(Of Melvolio.frmLineInfo)(Sub(f) f.cmdOkay.PerformClick())
+        Ui.PickFile("""" & Path.Combine(d, "241215-1a.lvl") & """ """ & Path.Combine(d, "241215-1b.lvl") & """")
+        Ui.Run(Sub() Ui.Main.mnuImportRiverLvl.PerformClick())
+        Assert.Contains(Ui.Messages, Function(m) m.Contains("Zenith angle to lower target"))
+        Assert.DoesNotContain("Done!", Ui.Messages)
+        Assert.DoesNotContain("*42*241215", File.ReadAllText(Path.Combine(d, "sample.hgz")))
+    End Sub
 End Class

@@ -443,6 +443,11 @@ Public Class WebJobsTests
         Dim arrOak = Split(arrData(0), "|")
         Assert.Equal({"OAK", "HV1201", "N385012.34561", "W0771805.12345"}, {arrOak(2), arrOak(4), arrOak(31), arrOak(32)})
         Assert.Equal("FAIRFAX CH", Split(arrData(1), "|")(2))
+        ' A blank entry in the list: the service sends one record fewer than the block held.
+        Dim arrGapData(0) As String, strErr7 = ""
+        Ui.Run(Sub() GetIDBDataForAllJson({"HV1201", "", "HV1213"}, arrGapData, gblTimeOut, strErr7, False))
+        Assert.Equal("", strErr7)
+        Assert.Contains(arrGapData, Function(l) l IsNot Nothing AndAlso l.Contains("|FAIRFAX CH|"))
         Assert.Contains(arrNbrs, Function(n) n.Contains("HV1202") AndAlso n.Contains("OAK RM 1"))
         Assert.Contains("HV1203", arrMulti(0))
         ' A position without a latitude is not sent; the next one still gets its own neighbors.
