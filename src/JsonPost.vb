@@ -22,8 +22,8 @@ Public Class JsonPost
             Dim postBytes As Byte()
 
             wc.Headers("content-type") = "application/json"
-            ' The JSON is encoded with the system default code page.
-            postBytes = Encoding.[Default].GetBytes(JsonConvert.SerializeObject(dictData, Formatting.Indented))
+            ' JSON goes as UTF-8, whatever the system code page.
+            postBytes = Encoding.UTF8.GetBytes(JsonConvert.SerializeObject(dictData, Formatting.Indented))
             response = wc.UploadData(urlToPost, "post", postBytes)
             responseStr = Encoding.[Default].GetString(response)
             Console.WriteLine(responseStr)

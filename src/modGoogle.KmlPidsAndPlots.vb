@@ -209,7 +209,7 @@ Partial Module modGoogle
 		PrintLine(F, "</ScreenOverlay>")
 		
 	End Sub
-	Public Sub GooglePlot(ByVal strPID As String, ByVal strDesig As String, ByVal strLat As String, ByVal strHemi1 As String, ByVal strLon As String, ByVal strHemi2 As String, ByVal ErrMsg As String, Optional ByVal ViewHt As Integer = 250)
+	Public Sub GooglePlot(ByVal strPID As String, ByVal strDesig As String, ByVal strLat As String, ByVal strHemi1 As String, ByVal strLon As String, ByVal strHemi2 As String, ByRef ErrMsg As String, Optional ByVal ViewHt As Integer = 250)
 		
 		Dim Sng1 As Short
 		Dim arrGoogleFeed() As String

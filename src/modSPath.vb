@@ -145,7 +145,7 @@ Module modSPath
             Else
                 ' Within a pair, keep the record with the smallest distance; the start and end
                 ' dates still cover every record of the pair.
-                If Val(Mid(arrLinks(ft), 45, 5)) < Val(Mid(arrLinks(ft - 1), 45, 5)) Then
+                If Val(Mid(arrLinks(ft), 45, 5)) < Val(Mid(arrPM(j), 45, 5)) Then
                     arrPM(j) = arrLinks(ft)
                 End If
                 If DateDiff(DateInterval.Day, dt, arrStartDt(j)) > 0 Then arrStartDt(j) = dt

@@ -134,6 +134,8 @@ Module modTSInterface
         Dim lTimer As Single
         Dim lTimer2 As Single
         Dim strTmp As String = ""
+        ' The readings given in Rxd, kept for manual entry since Rxd is cleared below.
+        Dim strRxdIn As String = Rxd
 
         On Error GoTo DoError
 
@@ -309,7 +311,7 @@ Module modTSInterface
 
             Case "MANUAL", ""
 
-                Asep = Split(Rxd, " ")
+                Asep = Split(strRxdIn, " ")
 
                 Ha = Asep(1)
                 Va = Asep(2)

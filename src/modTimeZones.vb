@@ -94,7 +94,7 @@ Module modTimeZones
                 ' its county rows, because state and county rows are only tested after the level
                 ' above has matched. Columns 5-6 hold the code, 70 the standard TZ1 letter, 72 the
                 ' daylight TZ1 letter, 74 the standard TZ2 letter, 76 the daylight TZ2 letter and
-                ' 80-81 the region.
+                ' 80 on the region (US, EU, MEXICO, ...).
                 If Left(strText, 2) = "RA" And Mid(strText, 5, 2) = strCountry Then 'Find the Country level data
                     pastCountry = strCountry
                     If Trim(Mid(strText, 70, 1)) <> "" Then 'If standard time is given at the country level, then use it.
@@ -102,7 +102,7 @@ Module modTimeZones
                         TZ1Dst = Mid(strText, 72, 1)
                         TZ2Std = Mid(strText, 74, 1)
                         TZ2Dst = Mid(strText, 76, 1)
-                        region = Mid(strText, 80, 2)
+                        region = Trim(Mid(strText, 80))
                         Exit Do
                     End If
                 ElseIf pastCountry = strCountry Then 'State level data
@@ -114,7 +114,7 @@ Module modTimeZones
                             TZ2Std = Mid(strText, 74, 1)
                             TZ2Dst = Mid(strText, 76, 1)
                             If (Trim(Mid(strText, 80, 2)) <> "") Then
-                                region = Mid(strText, 80, 2)
+                                region = Trim(Mid(strText, 80))
                             End If
                             Exit Do
                         End If
@@ -131,7 +131,7 @@ Module modTimeZones
                             TZ2Std = Mid(strText, 74, 1)
                             TZ2Dst = Mid(strText, 76, 1)
                             If (Trim(Mid(strText, 80, 2)) <> "") Then
-                                region = Mid(strText, 80, 2)
+                                region = Trim(Mid(strText, 80))
                             End If
                             Exit Do
                         End If

@@ -72,7 +72,7 @@ Public Class CreateEditViewTests
     <Fact>
     Public Sub FindPathTreePicksTheShorterOfTwoPaths()
         ' loop.hgz runs 0001-0002 directly over 2 km and through 0003 over 0.5 + 0.5 km.
-        OpenProject("loop.hgz")
+        Dim dir = OpenProject("loop.hgz")
         Ui.Run(Sub()
                    Dim strPath = "", sngDist As Single, dblDh As Double, strErr = ""
                    Melvolio.modSPath.NewNetwork()
@@ -84,6 +84,20 @@ Public Class CreateEditViewTests
                    ' An unknown end mark comes back through ErrMsg.
                    Melvolio.modSPath.FindPathTree(1, 9, strPath, sngDist, dblDh, strErr)
                    Assert.Equal("Ending node not found", strErr)
+               End Sub)
+        ' 0001-0002 run twice more, over 0.4 km at 07:00 and 0.6 km at 09:30: the link keeps the
+        ' smallest of its three distances, whatever their order.
+        Dim hgz = Path.Combine(dir, "loop.hgz")
+        File.WriteAllText(hgz, File.ReadAllText(hgz).Replace("000120*AB*",
+            "000120*41*24031500010002Q07000745C12.514.012 12           KM0.400MT2.13456   JDS" & vbCrLf &
+            "000130*41*24031500010002Q09301015C12.514.012 12           KM0.600MT2.13456   JDS" & vbCrLf & "000140*AB*"))
+        Ui.Run(Sub()
+                   Dim strPath = "", sngDist As Single, dblDh As Double, strErr = ""
+                   Melvolio.modSPath.NewNetwork()
+                   Melvolio.modSPath.LoadNetwork(strErr)
+                   Melvolio.modSPath.FindPathTree(1, 2, strPath, sngDist, dblDh, strErr)
+                   Assert.Equal("0001 0002", Trim(strPath))
+                   Assert.Equal(0.4!, sngDist)
                End Sub)
     End Sub
 

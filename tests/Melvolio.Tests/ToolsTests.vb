@@ -375,7 +375,7 @@ Public Class ToolsTests
     <Fact>
     Public Sub TimeZoneCalculatorGivesTheCountyZone()
         Ui.Reset()
-        Folder()
+        Dim dir = Folder()
         Click(Ui.Main.mnuTZCalc)
         Ui.Run(Sub()
                    Dim f = Melvolio.My.MyProject.Forms.frmTimeZoneInfo
@@ -399,6 +399,19 @@ Public Class ToolsTests
                    f.cboCountry.Text = "MX"
                    GetType(Melvolio.frmTimeZoneInfo).GetMethod("cboCountry_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.cboCountry, EventArgs.Empty})
                    Assert.Equal({"BC BAJA CALIFORNIA", "SO SONORA"}, f.cboState.Items.Cast(Of String)())
+                   ' With the region MEXICO in Baja California's row, daylight time begins on 7 April 2024.
+                   File.WriteAllLines(Path.Combine(dir, "TimeZones.dat"), File.ReadAllLines(Path.Combine(Ui.AppDir, "TimeZones.dat")).
+                                      Select(Function(l) If(l.StartsWith("RB*;BC"), l.Substring(0, 79) & "MEXICO", l)))
+                   Dim keep = Melvolio.SupportFilePath
+                   Melvolio.SupportFilePath = dir & "\"
+                   Try
+                       f.cboState.Text = "BC"
+                       f.cboCounty.Text = ""
+                       f.DTP.Value = New Date(2024, 3, 20)
+                   Finally
+                       Melvolio.SupportFilePath = keep
+                   End Try
+                   Assert.Equal("U", f.txtTZLetter.Text)
                    f.Close()
                End Sub)
     End Sub
@@ -449,6 +462,21 @@ Public Class ToolsTests
         Threading.Thread.Sleep(2000)
         Return p
     End Function
+
+    <Fact>
+    Public Sub ManualTotalStationTakesTheReadingsGiven()
+        ' With no instrument the readings come in the input string, after a first word.
+        Dim strHa = "", strVa = "", strD = "", strUnits = "", strRxd = "HVD 123.4530 89.5950 12.345", strErr = ""
+        Dim strKeep = Melvolio.strInstMake
+        Melvolio.strInstMake = "MANUAL"
+        Try
+            Melvolio.GetHVD(3, 1, strHa, strVa, strD, strUnits, strRxd, strErr)
+        Finally
+            Melvolio.strInstMake = strKeep
+        End Try
+        Assert.Equal("", strErr)
+        Assert.Equal({"123.4530", "89.5950", "12.345"}, {strHa, strVa, strD})
+    End Sub
 
     <Fact>
     Public Sub RiverCrossingSideAndZenithSet()

@@ -311,6 +311,13 @@ Public Class WebJobsTests
         Assert.Contains("H 21", strText)
         Assert.Contains("HV1201", strText)
     End Sub
+
+    <Fact>
+    Public Sub GooglePlotTellsTheCallerOfAMissingPosition()
+        Dim strErr = ""
+        Ui.Run(Sub() modGoogle.GooglePlot("HV1206", "H 21", "", "N", "", "W", strErr))
+        Assert.Equal("Lat and Lon required!", strErr)
+    End Sub
     ''' <summary>Shows text in an editor window, selects the PID in it and clicks one of its right-click items.</summary>
     Private Shared Sub EditorMenu(strPid As String, mnu As Func(Of frmEdit, ToolStripMenuItem))
         Ui.Run(Sub()
