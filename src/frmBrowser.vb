@@ -581,7 +581,8 @@ ErrorHandler:
     End Sub
 
     Private Sub brwWebBrowser_Navigating(sender As Object, e As System.Windows.Forms.WebBrowserNavigatingEventArgs) Handles brwWebBrowser.Navigating
-        strLastURL = cboAddress.Text
+        ' The page being left: the combo already holds the new address when it started the navigation.
+        strLastURL = Convert.ToString(brwWebBrowser.Url)
     End Sub
 
     Private Sub cmdGoogleView_Click(sender As Object, e As EventArgs) Handles cmdGoogleView.Click

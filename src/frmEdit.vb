@@ -96,6 +96,7 @@ Friend Class frmEdit
 
         'simply replace the selected text
         txtEdit.SelectedText = txtReplace.Text
+        ChangesNotSaved = True
         cmdFindNext_Click(cmdFindNext, New System.EventArgs())
 
     End Sub
@@ -112,6 +113,7 @@ Friend Class frmEdit
         ' Replace compares case-sensitively here, unlike Find Next. Some text that Find Next
         ' selects may therefore not be replaced. The old text stays in strLastDTxt.
         txtEdit.Text = Replace(txtEdit.Text, txtFind.Text, txtReplace.Text)
+        ChangesNotSaved = True
     End Sub
 
     Private Sub frmEdit_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
@@ -465,7 +467,8 @@ L0:
 
                 If rs = MsgBoxResult.Yes Then
                     mnuSaveFile_Click(mnuSaveFile, New System.EventArgs())
-                    ChangesNotSaved = False
+                    ' A cancelled save dialog or a failed save leaves ChangesNotSaved set: the form stays open.
+                    Cancel = ChangesNotSaved
                 End If
 
             End If
@@ -529,7 +532,7 @@ L0:
             If MResult = MsgBoxResult.Cancel Then Exit Sub
             If MResult = MsgBoxResult.Yes Then
                 mnuSaveFile_Click(mnuSaveFile, New System.EventArgs())
-
+                If ChangesNotSaved Then Exit Sub
             End If
         End If
         ChangesNotSaved = False
@@ -558,6 +561,7 @@ L0:
         intSelectionStart = txtEdit.SelectionStart
         My.Computer.Clipboard.SetText(txtEdit.SelectedText)
         txtEdit.SelectedText = ""
+        ChangesNotSaved = True
         txtEdit.SelectionStart = intSelectionStart
         mnuCut.Enabled = 0
         mnuCopy.Enabled = 0
@@ -674,6 +678,7 @@ L0:
         strLastDTxt = txtEdit.Text
 
         txtEdit.SelectedText = My.Computer.Clipboard.GetText()
+        ChangesNotSaved = True
 
         mnuCut.Enabled = 1
         mnuCopy.Enabled = 1
@@ -1054,6 +1059,7 @@ L0:
             sData = Split(txtEdit.Text, vbLf)
             SortStringList(sData, sortfld)
             txtEdit.Text = Join(sData, vbLf)
+            ChangesNotSaved = True
         End If
 
         Exit Sub

@@ -185,7 +185,7 @@ On Error GoTo Vert_Err
         DGV1.Rows.Add("Foresight Offset (nn.nnnnn)", Mid(Record, 32, 8))
         DGV1.Rows.Add("Number of Measurements (nn)", Mid(Record, 41, 2))
         DGV1.Rows.Add("Standard Error mm (n.nn)", Mid(Record, 44, 4))
-        DGV1.Rows.Add("(A)bove or (B)elow Datum Pt (a)", Mid(Record, 46, 6))
+        DGV1.Rows.Add("(A)bove or (B)elow Datum Pt (a)", Mid(Record, 49, 1))
         DGV1.Rows.Add("Comments (29 Char)", Mid(Record, 51, 29))
         strKeySet = "12194191948"
 

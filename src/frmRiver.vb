@@ -117,7 +117,7 @@ ErrHandler:
         strRec = "I" & " " & Fmt3(InstCode, 3) & " " & Fmt3(InstSerial, 8) & " " & Fmt3(InstStadiaFactor, 3)
         strRec = strRec & " " & Fmt3(InstStadiaCode, 1) & " " & Fmt3(Rod1Code, 3) & " " & Fmt3(Rod1Serial, 8)
         strRec = strRec & " " & Fmt3(Rod1Const, 6) & " " & Fmt3(Rod2Code, 3) & " " & Fmt3(Rod2Serial, 8)
-        strRec = strRec & " " & Fmt3(Rod2Const, 6) & " " & Fmt3(RodUnits, 2) & " " & Fmt3(UpperProbeHt, 3)
+        strRec = strRec & " " & Fmt3(Rod2Const, 6) & " " & Fmt3(RodUnits, 2) & " " & Fmt3(UpperProbeHt, 4)
         strRec = strRec & " " & Fmt3(TempScale, 1) & " " & Fmt3(TimeZone, 1) & " " & Fmt3(VOrder, 1)
         strRec = strRec & " " & Fmt3(VClass, 1)
         Call frmlvlEditor.SetUpForm(strRec, 1)

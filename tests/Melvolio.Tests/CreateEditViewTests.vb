@@ -348,6 +348,7 @@ Public Class CreateEditViewTests
                                                 strFault = StatusEventsFault(f)
                                                 f.cmdSave.PerformClick()
                                             End Sub)
+        Ui.Answer(Of Melvolio.frmlvlEditor)(Sub(f) f.cmdSave.PerformClick())
         ' A value the on-screen keyboard lets in and Save refuses (it overflows the conversion).
         Ui.Answer(Of Melvolio.frmlvlEditor)(Sub(f)
                                                 f.DGV1.Rows(3).Cells(1).Value = "&HFFFFFFFFFFFFFFFFFFFF"
@@ -361,6 +362,11 @@ Public Class CreateEditViewTests
                    lvlEd.SetUpForm(strRec, 3)
                    lvlEd.ShowDialog()
                    Assert.Equal(strRec, CStr(lvlEd.Tag))
+                   ' An offsets record, its foresight below the datum point (B in column 49), saved unchanged.
+                   Dim strORec = "O    1  1.23456  3 0.05 A    2  0.98765  3 0.06 B CULVERT"
+                   lvlEd.SetUpForm(strORec, 4)
+                   lvlEd.ShowDialog()
+                   Assert.Equal(strORec, CStr(lvlEd.Tag))
                    ' The refused Save hands back nothing, not the record saved before.
                    lvlEd.SetUpForm(strRec, 3)
                    lvlEd.ShowDialog()
@@ -421,6 +427,49 @@ Public Class CreateEditViewTests
                End Sub)
         Assert.True(Ui.Messages.Contains("No data to save!"), String.Join("/", Ui.Messages))
         Assert.Equal(18, File.ReadAllLines(Path.Combine(dir, "cev.hgz")).Length)
+    End Sub
+
+    <Fact>
+    Public Sub EditorCloseKeepsEditsThatWereNotSaved()
+        OpenProject()
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        ' A cut through the menu, then the window activated again, as on coming back from another window.
+        Ui.Run(Sub()
+                   Ui.Main.mnuEditMult.PerformClick()
+                   SelectLine("000060*30*")
+                   Editor.mnuCut.PerformClick()
+                   GetType(Form).GetMethod("OnActivated", flags).Invoke(Editor, {EventArgs.Empty})
+                   Editor.Close()
+               End Sub)
+        Assert.True(Ui.Messages.Contains("Save Changes?"), String.Join("/", Ui.Messages))
+        ' An unnamed text: Yes to saving, then the save dialog cancelled, leaves it open, from the menu and from the title bar.
+        For i = 1 To 2
+            Ui.Press("Save Changes?", "Yes")
+            Ui.Answer(Function(f) f.Text = "Save File As...", Sub(f) Ui.ClickButton(f, "Cancel"))
+        Next
+        Ui.Run(Sub()
+                   Ui.Main.mnuEditMult.PerformClick()
+                   Editor.EditFileName = ""
+                   Editor.txtEdit.Text &= "EDITED"
+                   Editor.mnuCloseEditor.PerformClick()
+                   Assert.True(Editor.Visible, String.Join("/", Ui.Messages))
+                   Editor.Close()
+                   Assert.True(Editor.Visible, String.Join("/", Ui.Messages))
+                   Assert.EndsWith("EDITED", Editor.txtEdit.Text)
+                   CloseEditor()
+               End Sub)
+        ' A Replace All that keeps the length asks too.
+        Ui.Press("replace all occurrences", "Yes")
+        Ui.Run(Sub()
+                   Ui.Main.mnuEditMult.PerformClick()
+                   GetType(Form).GetMethod("OnActivated", flags).Invoke(Editor, {EventArgs.Empty})
+                   Editor.mnuFind.PerformClick()
+                   Editor.txtFind.Text = "JDS"
+                   Editor.txtReplace.Text = "ABC"
+                   Editor.cmdReplaceAll.PerformClick()
+                   Editor.Close()
+               End Sub)
+        Assert.Equal(2, Ui.Messages.Where(Function(m) m = "Save Changes?").Count())
     End Sub
 
     <Fact>

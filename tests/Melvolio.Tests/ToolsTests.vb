@@ -538,4 +538,42 @@ Public Class ToolsTests
         Dim lines = File.ReadAllLines(lvl)
         Assert.Equal("Z A BS 70.0000 02 " & lines(1).Substring(18, 4) & " 89 59 50.0 00.0 90 00 39.0 02.0", lines(1))
     End Sub
+
+    <Fact>
+    Public Sub RiverCrossingInstrumentRecordKeepsItsDefaults()
+        Ui.Reset()
+        Dim dir = Folder()
+        OpenProject(Path.Combine(dir, "sample.hgz"), Path.Combine(dir, "sample.des"))
+        Click(Ui.Main.mnuToolsRiverXing)
+        Dim river As Melvolio.frmRiver = Nothing
+        Ui.Run(Sub() river = Melvolio.My.MyProject.Forms.frmRiver)
+        ' The record saves its fields as the level defaults: the other jobs' defaults are put back after.
+        Dim arrOld = GetAllSettings("Melvolio", "Defaults")
+        Try
+            SaveSetting("Melvolio", "Defaults", "TempScale", "F")
+            SaveSetting("Melvolio", "Defaults", "TimeZone", "E")
+            Melvolio.gblVOrder = "2"
+            Melvolio.gblVClass = "1"
+            Type("Occasion", "1")
+            Type("Occupied Side", "b")
+            Ui.PickFile(Path.Combine(dir, "inst.lvl"))
+            Ui.Run(Sub() river.mnuNewLvl.PerformClick())
+            ' No start record kept; the instrument record accepted as the editor shows it.
+            Ui.Answer(Of Melvolio.frmlvlEditor)(Sub(f) f.cmdExit.PerformClick())
+            Ui.Answer(Of Melvolio.frmlvlEditor)(Sub(f) f.cmdSave.PerformClick())
+            Ui.Run(Sub()
+                       river.btnStart.PerformClick()
+                       river.btnLevelInst.PerformClick()
+                       river.Close()
+                   End Sub)
+            ' Temperature scale, time zone, order and class in columns 70, 72, 74 and 76.
+            Assert.Equal("1.30 F E 2 1", File.ReadAllLines(Path.Combine(dir, "inst.lvl")).Single().Substring(64))
+            Assert.Equal({"F", "E", "2", "1"}, {GetSetting("Melvolio", "Defaults", "TempScale"), GetSetting("Melvolio", "Defaults", "TimeZone"), Melvolio.gblVOrder, Melvolio.gblVClass})
+        Finally
+            DeleteSetting("Melvolio", "Defaults")
+            For i = 0 To If(arrOld Is Nothing, -1, arrOld.GetUpperBound(0))
+                SaveSetting("Melvolio", "Defaults", arrOld(i, 0), arrOld(i, 1))
+            Next
+        End Try
+    End Sub
 End Class
