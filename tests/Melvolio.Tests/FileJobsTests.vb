@@ -426,13 +426,14 @@ Public Class FileJobsTests
 
     <Fact>
     Public Sub RiverCrossingImportAddsTheCrossingRecords()
-        ' Copies the two sides under the given extension into a new project folder and imports
-        ' them as part 1; gives back the folder.
-        Dim import = Function(ext As String)
+        ' Copies the two sides under the given extension, without the lines that start with
+        ' strDrop, into a new project folder and imports them as part 1; gives back the folder.
+        Dim import = Function(ext As String, strDrop As String)
                          Ui.Reset()
                          Dim d = Folder("sample.hgz", "sample.des")
                          For Each f In {"241215-1a", "241215-1b"}
                              File.Copy(Path.Combine(Ui.AppDir, "data", "river", f & ".lvl"), Path.Combine(d, f & ext))
+                             If strDrop <> "" Then File.WriteAllLines(Path.Combine(d, f & ext), File.ReadAllLines(Path.Combine(d, f & ext)).Where(Function(l) Not l.StartsWith(strDrop)))
                          Next
                          OpenHgz(Path.Combine(d, "sample.hgz"), Path.Combine(d, "sample.des"))
                          Ui.Reset()
@@ -440,39 +441,25 @@ Public Class FileJobsTests
                          Ui.Answer(Of Melvolio.frmLineInfo)(Sub(f) f.cmdOkay.PerformClick())
                          Ui.PickFile("""" & Path.Combine(d, "241215-1a" & ext) & """ """ & Path.Combine(d, "241215-1b" & ext) & """")
                          Ui.Run(Sub() Ui.Main.mnuImportRiverLvl.PerformClick())
-                         Assert.Contains("Done!", Ui.Messages)
                          Return d
                      End Function
-        Dim dir = import(".lvl")
+        Dim dir = import(".lvl", "")
+        Assert.Contains("Done!", Ui.Messages)
         Dim hgz = Path.Combine(dir, "sample.hgz")
         ' Side A's mark 1 to side B's mark 2: times, mean distance and the mean of the forward and
         ' backward differences; the end line stays last.
         Dim lines = File.ReadAllLines(hgz).Where(Function(l) l.Trim() <> "").Select(Function(l) l.Substring(6))
         Assert.Equal({"*40*241215", "*42*24121500010002Q09000900" & Space(25) & "KM5.345MT-2.99767", "*43*241215000100020900", "*AB*"}, lines.Skip(lines.Count - 4))
         ' Upper-case extensions: the report goes beside the input, which stays whole.
-        Dim dir2 = import(".LVL")
+        Dim dir2 = import(".LVL", "")
+        Assert.Contains("Done!", Ui.Messages)
         Assert.StartsWith("I 245", File.ReadAllText(Path.Combine(dir2, "241215-1a.LVL")))
         Assert.StartsWith("River crossing", File.ReadAllText(Path.Combine(dir2, "241215-1arx.rpt")))
         Assert.Contains("*42*24121500010002Q09000900", File.ReadAllText(Path.Combine(dir2, "sample.hgz")))
-    End Sub
-
-    <Fact>
-    Public Sub RiverCrossingImportStopsAtASetWithoutAngles()
-        Ui.Reset()
-        Dim d = Folder("sample.hgz", "sample.des")
-        For Each f In {"241215-1a", "241215-1b"}
-            ' Side A was observed in seven sets, so its eighth set has no angles.
-            File.WriteAllLines(Path.Combine(d, f & ".lvl"), File.ReadAllLines(Path.Combine(Ui.AppDir, "data", "river", f & ".lvl")).
-                               Where(Function(l) Not l.StartsWith("Z A FS 3.00000 08")))
-        Next
-        OpenHgz(Path.Combine(d, "sample.hgz"), Path.Combine(d, "sample.des"))
-        Ui.Reset()
-        Reply("1")
-        Ui.Answer(Of Melvolio.frmLineInfo)(Sub(f) f.cmdOkay.PerformClick())
-        Ui.PickFile("""" & Path.Combine(d, "241215-1a.lvl") & """ """ & Path.Combine(d, "241215-1b.lvl") & """")
-        Ui.Run(Sub() Ui.Main.mnuImportRiverLvl.PerformClick())
+        ' Side A was observed in seven sets, so its eighth set has no angles: the import stops there.
+        Dim dir3 = import(".lvl", "Z A FS 3.00000 08")
         Assert.Contains(Ui.Messages, Function(m) m.Contains("Zenith angle to lower target"))
         Assert.DoesNotContain("Done!", Ui.Messages)
-        Assert.DoesNotContain("*42*241215", File.ReadAllText(Path.Combine(d, "sample.hgz")))
+        Assert.DoesNotContain("*42*241215", File.ReadAllText(Path.Combine(dir3, "sample.hgz")))
     End Sub
 End Class
