@@ -194,7 +194,7 @@ ErrorHandler:
         On Error Resume Next
         If mbDontNavigateNow Then Exit Sub
         timTimer.Enabled = True
-        If Microsoft.VisualBasic.Left(cboAddress.Text, 4) = "www." Then
+        If Microsoft.VisualBasic.Left(cboAddress.Text, 4) = "www." Or Not Uri.TryCreate(cboAddress.Text, UriKind.Absolute, Nothing) Then
             cboAddress.Text = "http://" & cboAddress.Text
         ElseIf Microsoft.VisualBasic.Left(cboAddress.Text, 4) = "ftp:" Then
             'ok

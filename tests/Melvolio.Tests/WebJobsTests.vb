@@ -250,17 +250,23 @@ Public Class WebJobsTests
     <Fact>
     Public Sub LocusAndProposalOpenTheBrowserAtTheirPages()
         Ui.Reset()
-        Dim strLocus As String = "", strProposal As String = ""
+        Dim strLocus As String = "", strProposal As String = "", strTyped As String = ""
         Ui.Run(Sub()
                    Ui.Main.mnuLocus.PerformClick()
                    strLocus = Melvolio.My.MyProject.Forms.frmBrowser.cboAddress.Text
                    Ui.Main.mnuProjProp.PerformClick()
                    strProposal = Melvolio.My.MyProject.Forms.frmBrowser.cboAddress.Text
+                   ' An address typed without a scheme, then Enter.
+                   Dim cbo = Melvolio.My.MyProject.Forms.frmBrowser.cboAddress
+                   cbo.Text = New Uri(BaseUrl).Authority & "/locus/"
+                   GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cbo, {New KeyPressEventArgs(Chr(13))})
+                   strTyped = cbo.Text
                    Melvolio.My.MyProject.Forms.frmBrowser.Close()
                End Sub)
         Assert.Equal(BaseUrl & "/locus/", strLocus)
         ' The window is still open: the second item must still go to its own page.
         Assert.Equal(BaseUrl & "/project_tracking/surveyproposal", strProposal)
+        Assert.Equal("http://" & New Uri(BaseUrl).Authority & "/locus/", strTyped)
     End Sub
 
     ''' <summary>Clicks a button of the browser window with PIDs in its box.</summary>
