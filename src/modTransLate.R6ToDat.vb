@@ -208,7 +208,7 @@ Partial Module modTransLate
         For SSN = LowSSN To HighSSN
             If PID(SSN) <> "" Then
                 If intMode = 0 Then
-                    CntrlStr = CntrlStr & "# E " & SSN.ToString & " " & DesEl(SSN) & " !" & vbCrLf
+                    CntrlStr = CntrlStr & "# E " & Fmt(SSN, "0000") & " " & DesEl(SSN) & " !" & vbCrLf
                 ElseIf intMode = 1 Then
                     CntrlStr = CntrlStr & "# E " & PID(SSN) & " " & DesEl(SSN) & " !" & vbCrLf
                 End If
@@ -229,7 +229,7 @@ Partial Module modTransLate
                 LonRad = DMSToRad(strField)
                 GPPCTM(ZonStr, LatRad, LonRad, Northing, Easting, Grh, hK)
                 If intMode = 0 Then
-                    OutLL = OutLL & "C " & SSN.ToString & " " & Fmt(Northing, "########") & " " & Fmt(Easting, "########") & vbCrLf
+                    OutLL = OutLL & "C " & Fmt(SSN, "0000") & " " & Fmt(Northing, "########") & " " & Fmt(Easting, "########") & vbCrLf
                 ElseIf intMode = 1 Then
                     OutLL = OutLL & "C " & PID(SSN) & " " & Fmt(Northing, "########") & " " & Fmt(Easting, "########") & vbCrLf
                 End If

@@ -433,12 +433,12 @@ Public Class ToolsTests
         Assert.Equal({"Done!"}, Ui.Messages)
         Dim dat = File.ReadAllLines(r6 & ".dat")
         ' Control heights come from the web service for every PID.
-        Assert.Equal({"# E 1   98.76500 !", "# E 2  104.22100 !", "# E 3  110.90300 !"}, dat.Skip(2).Take(3))
+        Assert.Equal({"# E 0001   98.76500 !", "# E 0002  104.22100 !", "# E 0003  110.90300 !"}, dat.Skip(2).Take(3))
         ' The 43* corrections (thousandths) are added: 5.456 + 0.016.
         Assert.StartsWith("L 0001-0002    5.47200  914 'G 21", dat(5))
         ' A 42* section carries its difference in columns 66-75 too: -7.5388 + 0.005.
         Assert.StartsWith("L 0003-0001   -7.53380 1751 'F 21", dat(7))
-        Assert.Equal("C 1  4300850   298191", dat(8))
+        Assert.Equal("C 0001  4300850   298191", dat(8))
     End Sub
     ''' <summary>Mono's own configuration parser (the runtime's exported entry).</summary>
     Private Declare Sub mono_config_parse_memory Lib "__Internal" (ByVal config As String)
