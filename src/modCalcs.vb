@@ -755,7 +755,7 @@ FmtLatLonErrorMgs:
     ''' <summary>
     ''' Puts "+" before the last two whole-number digits. 1234.5 with one decimal gives "12+34.5".
     ''' </summary>
-    Public Function FmtSta(ByRef myNumber As VariantType, ByRef Decimals As Short) As Object
+    Public Function FmtSta(ByRef myNumber As Object, ByRef Decimals As Short) As Object
         '-------------------------------------------------------------------------------
         '---Formats a number as a station, e.g. 1234.5 -> 12+34.5
         Dim dblValue As Double
@@ -2703,7 +2703,7 @@ ErrorHandler:
     ''' <summary>
     ''' Zero gives "+".
     ''' </summary>
-    Function Sn(ByRef X As VariantType) As String
+    Function Sn(ByRef X As Object) As String
         If Val(X) >= 0 Then
             Return "+"
         Else

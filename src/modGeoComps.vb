@@ -30,8 +30,9 @@ Module modGeoComps
     Public Sub GeoFwd(ByRef LatRad1 As Double, ByRef LonRad1 As Double, ByRef LatRad2 As Double, ByRef LonRad2 As Double, ByRef AzRad As Double, ByRef BkAzRad As Double, ByRef DistM As Double)
         On Error GoTo Errhappened2
 
-        ' Only dbla gets a default here; e2 and ep2 are used as they stand, zero included.
         If dbla = 0 Then dbla = 6378137
+        If e2 = 0 Then e2 = 0.006694380023
+        If ep2 = 0 Then ep2 = 0.00673949677548162
 
         Dim tmp1, tmp2, Elong, Ns1, Zs1, Zb0, Ybb2 As Double
         Dim Yb2, Zb2, M, X As Double

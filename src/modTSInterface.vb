@@ -1087,6 +1087,7 @@ Module modTSInterface
             If NumDec(Ha, True) = 4 Then
                 i = InStr(Ha, ".")
                 Ha = Left(Ha, i - 1) & " " & Mid(Ha, i + 1, 2) & " " & Mid(Ha, i + 3)
+                i = InStr(Va, ".")
                 Va = Left(Va, i - 1) & " " & Mid(Va, i + 1, 2) & " " & Mid(Va, i + 3)
             End If
         End If

@@ -287,6 +287,19 @@ Public Class ToolsTests
         Dim s1 = File.ReadAllLines(lvl)(3)
         Assert.StartsWith("S  1 1.14603  3 0.05 37.99 0.98238  3 0.06 38.11", s1)
         Assert.NotEqual("  13.1  13.6", s1.Substring(48, 12))
+        ' Predict's forward step with the ellipsoid unset takes the default ellipsoid, as GeoFwd2
+        ' does (its longitude runs the other way): 10 km at 45 degrees from 39 N.
+        Dim keep = {Melvolio.dbla, Melvolio.e2, Melvolio.ep2}
+        Dim lat1 = 39 * Math.PI / 180, lon1 = 1.0, az = Math.PI / 4, d = 10000.0, lat2, lon2, bk, lat2b, lon2b, bkb As Double
+        Try
+            Melvolio.dbla = 0 : Melvolio.e2 = 0 : Melvolio.ep2 = 0
+            Melvolio.GeoFwd(lat1, lon1, lat2, lon2, az, bk, d)
+            Melvolio.GeoFwd2(lat1, lon1, lat2b, lon2b, az, bkb, d)
+        Finally
+            Melvolio.dbla = keep(0) : Melvolio.e2 = keep(1) : Melvolio.ep2 = keep(2)
+        End Try
+        Assert.Equal(lat2b, lat2, 9)
+        Assert.Equal(lon2b - lon1, lon1 - lon2, 9)
     End Sub
     <Fact>
     Public Sub RenumberLinesOfHgzAndInstDat()
@@ -471,11 +484,22 @@ Public Class ToolsTests
         Melvolio.strInstMake = "MANUAL"
         Try
             Melvolio.GetHVD(3, 1, strHa, strVa, strD, strUnits, strRxd, strErr)
+            Assert.Equal("", strErr)
+            Assert.Equal({"123.4530", "89.5950", "12.345"}, {strHa, strVa, strD})
+            ' Space formatting splits each angle at its own point: one whole digit horizontal, two vertical.
+            strRxd = "HVD 1.4530 89.5950 12.345"
+            Melvolio.GetHVD(3, 1, strHa, strVa, strD, strUnits, strRxd, strErr, blnSpcFmt:=True)
         Finally
             Melvolio.strInstMake = strKeep
         End Try
-        Assert.Equal("", strErr)
-        Assert.Equal({"123.4530", "89.5950", "12.345"}, {strHa, strVa, strD})
+        Assert.Equal({"1 45 30", "89 59 50"}, {strHa, strVa})
+    End Sub
+
+    <Fact>
+    Public Sub StationAndSignKeepTheFraction()
+        ' A station keeps its decimal, and a small negative number is signed "-".
+        Assert.Equal("12+34.5", Melvolio.FmtSta(1234.5, 1))
+        Assert.Equal("-", Melvolio.Sn(-0.4))
     End Sub
 
     <Fact>
