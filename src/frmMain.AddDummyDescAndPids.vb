@@ -336,8 +336,8 @@ err_handler:
                     ' trimming.
                     If Trim(Mid(OutFile, 15, 25)) = Trim(VB.Left(Des(i), 25)) Then
 
-                        ' The count includes only empty PID slots, but the slot is overwritten in
-                        ' every case.
+                        ' The count includes only empty PID slots. A blank loaded PID leaves the
+                        ' slot as it is.
                         If Trim(Pid(i)) <> "" And Trim(Mid(OutFile, 62, 6)) = "" Then
                             PidsAdded = PidsAdded + 1
                         End If
@@ -348,7 +348,9 @@ err_handler:
                             OutFile = OutFile + Space(80 - Len(OutFile))
                         End If
 
-                        Mid(OutFile, 62, 6) = Fmt3(Pid(i), 6)
+                        If Trim(Pid(i)) <> "" Then
+                            Mid(OutFile, 62, 6) = Fmt3(Pid(i), 6)
+                        End If
 
                     Else
                         k = k + 1

@@ -269,6 +269,7 @@ Partial Public Class frmMain
 ReadBbKObsError:
         ' With no arguments this closes every open file, including both temporary files.
         FileClose()
+        intError = 1
         MsgBox(Err.Description & vbCrLf & strError, , "Read BbkObs File")
         SaveErrorInfo(Err.Description, strError, Name, "ReadBbkObs")
     End Sub

@@ -451,6 +451,7 @@ ErrHandler:
 
         strFileName = OFD1.FileName
         FTA(strFileName, arrLines, strFileType, ErrMsg, False)
+        If ErrMsg <> "" Then GoTo ErrHandler
 
         For I = LBound(arrLines) To UBound(arrLines)
             If VB.Left(arrLines(I), 1) = "S" Then
@@ -463,6 +464,7 @@ ErrHandler:
         Next
 
         ATF(strFileName, arrLines, strFileType, ErrMsg, 0)
+        If ErrMsg <> "" Then GoTo ErrHandler
 
         MsgBox("Done!")
         Exit Sub

@@ -34,6 +34,13 @@ Public Class CreateEditViewTests
         ' The *30* records are rewritten with the abstract's distances and elevations.
         Assert.True(File.ReadAllText(Path.Combine(dir, "cev.hgz")).Contains("*30*0002L 512 1998               KM0.912   MT114.48024"),
                     String.Join("/", Ui.Messages))
+        ' A first record without "VERTOBS " at column 11 stops the job before the abstract form.
+        Dim hgz = Path.Combine(dir, "cev.hgz"), bad = File.ReadAllText(hgz).Replace("*AB*VERTOBS ", "*AB*VERTOBX ")
+        File.WriteAllText(hgz, bad)
+        AnswerAbstract()
+        Ui.Run(Sub() Ui.Main.mnuCreateAbs.PerformClick())
+        Assert.Contains("Error reading obs file", Ui.Messages)
+        Assert.Equal(bad, File.ReadAllText(hgz))
     End Sub
 
     <Fact>

@@ -97,12 +97,16 @@ Public Class ToolsTests
         Dim dir = Folder()
         Dim hgz = Path.Combine(dir, "sample.hgz")
         File.WriteAllText(hgz, File.ReadAllText(hgz).Replace("AB1235", "      "))
-        OpenProject(hgz, Path.Combine(dir, "sample.des"))
+        ' Mark 1's PID is blank in the .des: the one in the .hgz stays.
+        Dim des = Path.Combine(dir, "sample.des"), latin1 = Text.Encoding.GetEncoding(28591)
+        File.WriteAllText(des, File.ReadAllText(des, latin1).Replace("AB1234", "      "), latin1)
+        OpenProject(hgz, des)
         ' An .hgz88 opened earlier in the session stays named.
         File.WriteAllText(Path.Combine(dir, "old.hgz88"), "000010*AB*" & vbCrLf)
         Melvolio.RstObsFile = Path.Combine(dir, "old.hgz88")
         Click(Ui.Main.mnuAddPidsdes)
         Assert.Contains("000060*30*0002L 512 1998               KM0.913   MT114.48015 AB1235", File.ReadAllText(hgz))
+        Assert.Contains("MT112.34567 AB1234", File.ReadAllText(hgz))
         Assert.Contains("1 PIDs added!", Ui.Messages)
     End Sub
     <Fact>
@@ -227,6 +231,13 @@ Public Class ToolsTests
         Click(Ui.Main.mnuCorrUpperT)
         Assert.Contains("Invalid bias!", Ui.Messages)
         Ui.Run(Sub() Assert.True(Ui.Main.Visible))
+        ' An empty file is reported, not corrected.
+        Ui.Reset()
+        File.WriteAllText(lvl, "")
+        Type("Correct Upper Probe Temps", "0.5")
+        Ui.PickFile(lvl)
+        Click(Ui.Main.mnuCorrUpperT)
+        Assert.Equal({lvl & " file empty!"}, Ui.Messages)
     End Sub
 
     <Fact>
